@@ -1,0 +1,7 @@
+Imports RibbonControlsLibrary
+Imports Utilities
+Partial Public Class UserControl1
+    Inherits System.Windows.Controls.UserControl
+
+
+End Class
