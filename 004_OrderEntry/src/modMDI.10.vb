@@ -761,8 +761,8 @@ Partial Module modMDI
                 ' Values are reset first, so keys missing from the file, or a missing file, leave
                 ' blanks rather than values from an earlier read.
                 InitializeValues()
-                If File.Exists(Application.StartupPath & "\" & strActualFileName) Then
-                    objFileReader = New System.IO.StreamReader(Application.StartupPath & "\" & strActualFileName)
+                If File.Exists(IO.Path.Combine(Application.StartupPath, strActualFileName)) Then
+                    objFileReader = New System.IO.StreamReader(IO.Path.Combine(Application.StartupPath, strActualFileName))
                     strLine = objFileReader.ReadLine
                     While Not strLine Is Nothing
                         arrStrings = strLine.Split(CChar(strDelimiter))
@@ -801,7 +801,7 @@ Partial Module modMDI
 
                 Else
                     Trace.WriteLine("Error in Read Port. File not found." & _
-                        Application.StartupPath & "\" & strActualFileName)
+                        IO.Path.Combine(Application.StartupPath, strActualFileName))
                 End If
             Catch ex As Exception
                 Trace.WriteLine("Error in ReadPorts : " & ex.Message)
@@ -829,11 +829,11 @@ Partial Module modMDI
 
             Dim objFileWriter As StreamWriter = Nothing
             Try
-                If File.Exists(Application.StartupPath & "\" & strActualFileName) Then
+                If File.Exists(IO.Path.Combine(Application.StartupPath, strActualFileName)) Then
                     ' Attributes such as read-only are cleared so the writer can replace the file.
-                    File.SetAttributes(Application.StartupPath & "\" & strActualFileName, FileAttributes.Normal)
+                    File.SetAttributes(IO.Path.Combine(Application.StartupPath, strActualFileName), FileAttributes.Normal)
                 End If
-                objFileWriter = New System.IO.StreamWriter(Application.StartupPath & "\" & strActualFileName)
+                objFileWriter = New System.IO.StreamWriter(IO.Path.Combine(Application.StartupPath, strActualFileName))
                 ' The whole file is rewritten with all six keys in this order, so any other lines
                 ' in it are lost. A value containing "=" will not read back.
                 objFileWriter.WriteLine(PORTS_CONNECTIONMODE & "=" & mstrConnectionMode)

@@ -542,11 +542,11 @@ Partial Module modMDI
         pstrMessage = ""
 
         ' Files are looked for beside the executable, with ".db" added to each constant name.
-        If Not System.IO.File.Exists(System.Windows.Forms.Application.StartupPath & "\" & Constants.General.DATABASE_MASTERS & ".db") Then
+        If Not System.IO.File.Exists(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, Constants.General.DATABASE_MASTERS & ".db")) Then
             pstrMessage = pstrMessage & " File Not Found : " & Constants.General.DATABASE_MASTERS & ".db"
         End If
 
-        If Not System.IO.File.Exists(System.Windows.Forms.Application.StartupPath & "\" & Constants.General.DATABASE_SCREENS & ".db") Then
+        If Not System.IO.File.Exists(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, Constants.General.DATABASE_SCREENS & ".db")) Then
             pstrMessage = pstrMessage & vbCrLf & " File Not Found : " & Constants.General.DATABASE_SCREENS & ".db"
         End If
 

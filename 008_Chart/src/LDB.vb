@@ -58,7 +58,7 @@ Public Class LDB
     Public Shared Function getMissingDateData(ByVal pFrmDt As Date, ByVal pTodt As Date, ByVal pstrTokenList As ArrayList) As String
         Dim mstrTokenWithDate As New Text.StringBuilder
         Dim mobjConn As OleDbConnection = Nothing
-        Dim mobjRs As OleDbDataReader = Nothing
+        Dim mobjRs As Data.Common.DbDataReader = Nothing
         Dim mobjLDBCmd As OleDbCommand = Nothing
         Dim mstrSearchFromDt As String
         Dim mstrSearchToDt As String
@@ -67,23 +67,18 @@ Public Class LDB
 
         Try
             For Each mstrToken As String In pstrTokenList
-                If LDB.DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & mstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & mstrToken) Then
+                If LDB.DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & mstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & mstrToken) Then
                     Try
                         Dim strQuery As String
                         Dim DbDataList As ArrayList
                         mstrToken = LDB.ConvertedFileName(mstrToken)
-                        mobjConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\;Extended Properties=" & Chr(34) & "text;HDR=YES;FMT=Delimited" & Chr(34))
-                        mobjConn.Open()
-                        mobjLDBCmd = mobjConn.CreateCommand
-                        mobjLDBCmd.CommandType = CommandType.Text
                         strQuery = " SELECT distinct HistDate From " & mstrToken & ".TXT WHERE HistDate BETWEEN #" & mstrSearchFromDt & "# AND #" & mstrSearchToDt & "#"
-                        mobjLDBCmd.CommandText = strQuery
                         ' The table name needs the converted name, but the output has to carry the
                         ' caller's token, so the conversion is reversed before the string is
                         ' built. Every underscore becomes ^, so a token that already contains an
                         ' underscore comes back changed.
                         mstrToken = LDB.ConvertedFileNameBackToOrignal(mstrToken)
-                        mobjRs = mobjLDBCmd.ExecuteReader
+                        mobjRs = JetTextDriver.TextQuery.Execute(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER, strQuery).CreateDataReader
                         If Not mobjRs Is Nothing Then
                             DbDataList = New ArrayList
                             Do While mobjRs.Read
@@ -100,7 +95,7 @@ Public Class LDB
 
                     Finally
                         If Not mobjRs Is Nothing Then mobjRs.Close()
-                        If mobjConn.State = ConnectionState.Open Then mobjConn.Close()
+                        If mobjConn IsNot Nothing AndAlso mobjConn.State = ConnectionState.Open Then mobjConn.Close()
                         If Not mobjLDBCmd Is Nothing Then
                             mobjLDBCmd = Nothing
                         End If
@@ -125,22 +120,17 @@ Public Class LDB
     Public Shared Function getHistDataFrmLdb(ByVal pfrmDt As Date, ByVal ptoDt As Date, ByVal pstrToken As String) As ArrayList
         Dim mHistoPointData As BarData : Dim mobjHistData As New ArrayList
         Dim mobjConn As OleDbConnection = Nothing
-        Dim mobjRs As OleDbDataReader = Nothing
+        Dim mobjRs As Data.Common.DbDataReader = Nothing
         Dim mobjLDBCmd As OleDbCommand = Nothing
         Dim mstrFrmDt As String = pfrmDt.ToString("dd/MM/yyyy")
         Dim mstrToDt As String = ptoDt.ToString("dd/MM/yyyy")
 
-        If LDB.DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & pstrToken) Then
+        If LDB.DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) Then
             Try
                 Dim strQuery As String
                 pstrToken = LDB.ConvertedFileName(pstrToken)
-                mobjConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\;Extended Properties=" & Chr(34) & "text;HDR=YES;FMT=Delimited" & Chr(34))
-                mobjConn.Open()
-                mobjLDBCmd = mobjConn.CreateCommand
-                mobjLDBCmd.CommandType = CommandType.Text
                 strQuery = "SELECT " & modStartUp.HistTblColName.HistDate & "," & modStartUp.HistTblColName.HistOpen & "," & modStartUp.HistTblColName.HistClose & "," & modStartUp.HistTblColName.HistHigh & " ," & modStartUp.HistTblColName.HistLow & "," & modStartUp.HistTblColName.HistVolume & " From " & pstrToken & ".TXT WHERE HistDate BETWEEN #" & mstrFrmDt & "# AND #" & mstrToDt & "#"
-                mobjLDBCmd.CommandText = strQuery
-                mobjRs = mobjLDBCmd.ExecuteReader
+                mobjRs = JetTextDriver.TextQuery.Execute(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER, strQuery).CreateDataReader
                 If Not mobjRs Is Nothing Then
                     Do While mobjRs.Read
                         ' mHistoPointData is reused for every row, and each field is reassigned
@@ -200,7 +190,7 @@ Public Class LDB
         Dim mstrQry As String : Dim mobjLDBCmd As OleDbCommand
 
         pstrToken = LDB.ConvertedFileName(pstrToken)
-        If DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & pstrToken) Then
+        If DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) Then
             Dim mobjMaxID As Object : Dim strMAxId As String
             Try
                 mstrQry = "SELECT Max(" & 0 & ") FROM " & pstrToken & ".TXT"
@@ -299,10 +289,10 @@ Public Class LDB
 
     Public Shared Function getIntraDayData(ByVal pstrToken As String) As ArrayList
         Dim mDBPointData As BarData : Dim mobjIntraPoints As New ArrayList
-        Dim mobjConn As OleDbConnection = Nothing : Dim mobjLDBCmd As OleDbCommand = Nothing : Dim mobjRs As OleDbDataReader = Nothing
+        Dim mobjConn As OleDbConnection = Nothing : Dim mobjLDBCmd As OleDbCommand = Nothing : Dim mobjRs As Data.Common.DbDataReader = Nothing
         Dim mIsManuallyConverted As Boolean
 
-        If Not pstrToken Is Nothing AndAlso pstrToken.Trim.Length > 0 AndAlso LDB.DoseFileExists(Application.StartupPath & INTRADAY_DATEWISE_FOLDER & "\" & pstrToken) = True Then
+        If Not pstrToken Is Nothing AndAlso pstrToken.Trim.Length > 0 AndAlso LDB.DoseFileExists(Application.StartupPath & INTRADAY_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) = True Then
             pstrToken = ConvertedFileName(pstrToken)
             Try
                 Dim strQuery As String
@@ -310,11 +300,7 @@ Public Class LDB
                 ' GetManualDateTime splits. IntraLtp is selected several times because it fills
                 ' all four prices.
                 strQuery = "SELECT FORMAT(" & modStartUp.IntraTblColName.IntraDate & ",'dd/MM/yyyy HH:mm:ss') As " & modStartUp.IntraTblColName.IntraDate & "," & modStartUp.IntraTblColName.IntraLtp & "," & modStartUp.IntraTblColName.IntraLtp & "," & modStartUp.IntraTblColName.IntraLtp & " ," & modStartUp.IntraTblColName.IntraLtp & "," & modStartUp.IntraTblColName.IntraVolume & "," & modStartUp.IntraTblColName.IntraLtp & " From " & pstrToken & ".TXT"
-                mobjConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & INTRADAY_DATEWISE_FOLDER & "\;Extended Properties=" & Chr(34) & "text;HDR=YES;FMT=Delimited" & Chr(34))
-                mobjConn.Open()
-                mobjLDBCmd = mobjConn.CreateCommand
-                mobjLDBCmd.CommandText = strQuery
-                mobjRs = mobjLDBCmd.ExecuteReader()
+                mobjRs = JetTextDriver.TextQuery.Execute(Application.StartupPath & INTRADAY_DATEWISE_FOLDER, strQuery).CreateDataReader()
                 If Not mobjRs Is Nothing Then
                     Do While mobjRs.Read()
                         Try
@@ -407,15 +393,11 @@ Public Class LDB
         Dim mobjLDBCmd As OleDbCommand
 
         pstrToken = LDB.ConvertedFileName(pstrToken)
-        If DoseFileExists(Application.StartupPath & INTRADAY_DATEWISE_FOLDER & "\" & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & INTRADAY_DATEWISE_FOLDER & "\" & pstrToken) Then
+        If DoseFileExists(Application.StartupPath & INTRADAY_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & INTRADAY_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) Then
             Dim mobjMaxID As Object : Dim strMAxId As String
             Try
                 Dim strQuery As String = "SELECT Max(" & modStartUp.IntraTblColName.id & ") FROM " & pstrToken & ".TXT"
-                mobjConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & INTRADAY_DATEWISE_FOLDER & "\;Extended Properties=" & Chr(34) & "text;HDR=YES;FMT=Delimited" & Chr(34))
-                mobjConn.Open()
-                mobjLDBCmd = mobjConn.CreateCommand
-                mobjLDBCmd.CommandText = strQuery
-                mobjMaxID = mobjLDBCmd.ExecuteScalar
+                mobjMaxID = JetTextDriver.TextQuery.Execute(Application.StartupPath & INTRADAY_DATEWISE_FOLDER, strQuery).Rows(0)(0)
                 If mobjMaxID Is DBNull.Value Then
                     strMAxId = 0
                 Else
@@ -479,9 +461,9 @@ Public Class LDB
         pstrToken = LDB.ConvertedFileName(pstrToken)
         CreateFileIfNotPresent(pblnIsHistrocial, pstrToken)
         If pblnIsHistrocial Then
-            mstrFilePath = Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\" & pstrToken & ".TXT"
+            mstrFilePath = Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken & ".TXT"
         Else
-            mstrFilePath = Application.StartupPath & INTRADAY_DATEWISE_FOLDER & "\" & pstrToken & ".TXT"
+            mstrFilePath = Application.StartupPath & INTRADAY_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken & ".TXT"
         End If
         Try
             If pblnAppend Then
@@ -508,29 +490,29 @@ Public Class LDB
     Public Shared Function CreateFileIfNotPresent(ByVal pblnHistrocial As Boolean, ByVal pstrFileName As String) As Boolean
         Dim mFStream As System.IO.FileStream
         pstrFileName = ConvertedFileName(pstrFileName)
-        If Not System.IO.Directory.Exists(Application.StartupPath & "\ChartsData") Then
-            System.IO.Directory.CreateDirectory(Application.StartupPath & "\ChartsData")
+        If Not System.IO.Directory.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "ChartsData") Then
+            System.IO.Directory.CreateDirectory(Application.StartupPath & IO.Path.DirectorySeparatorChar & "ChartsData")
         End If
         If pblnHistrocial = True Then
-            If Not System.IO.Directory.Exists(Application.StartupPath & "\ChartsData\Historical") Then
-                System.IO.Directory.CreateDirectory(Application.StartupPath & "\ChartsData\Historical")
+            If Not System.IO.Directory.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical")) Then
+                System.IO.Directory.CreateDirectory(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical"))
             End If
-            If Not System.IO.Directory.Exists(Application.StartupPath & "\ChartsData\Historical\" & mstrDate) Then
-                System.IO.Directory.CreateDirectory(Application.StartupPath & "\ChartsData\Historical\" & mstrDate)
+            If Not System.IO.Directory.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & mstrDate) Then
+                System.IO.Directory.CreateDirectory(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & mstrDate)
             End If
-            If Not System.IO.File.Exists(Application.StartupPath & "\ChartsData\Historical\" & mstrDate & "\" & pstrFileName & ".TXT") Then
-                mFStream = System.IO.File.Create(Application.StartupPath & "\ChartsData\Historical\" & mstrDate & "\" & pstrFileName & ".TXT")
+            If Not System.IO.File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & mstrDate & IO.Path.DirectorySeparatorChar & pstrFileName & ".TXT") Then
+                mFStream = System.IO.File.Create(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & mstrDate & IO.Path.DirectorySeparatorChar & pstrFileName & ".TXT")
                 mFStream.Close()
             End If
         Else
-            If Not System.IO.Directory.Exists(Application.StartupPath & "\ChartsData\IntraDayData") Then
-                System.IO.Directory.CreateDirectory(Application.StartupPath & "\ChartsData\IntraDayData")
+            If Not System.IO.Directory.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData")) Then
+                System.IO.Directory.CreateDirectory(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData"))
             End If
-            If Not System.IO.Directory.Exists(Application.StartupPath & "\ChartsData\IntraDayData\" & mstrDate) Then
-                System.IO.Directory.CreateDirectory(Application.StartupPath & "\ChartsData\IntraDayData\" & mstrDate)
+            If Not System.IO.Directory.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & mstrDate) Then
+                System.IO.Directory.CreateDirectory(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & mstrDate)
             End If
-            If Not System.IO.File.Exists(Application.StartupPath & "\ChartsData\IntraDayData\" & mstrDate & "\" & pstrFileName & ".TXT") Then
-                mFStream = System.IO.File.Create(Application.StartupPath & "\ChartsData\IntraDayData\" & mstrDate & "\" & pstrFileName & ".TXT")
+            If Not System.IO.File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & mstrDate & IO.Path.DirectorySeparatorChar & pstrFileName & ".TXT") Then
+                mFStream = System.IO.File.Create(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & mstrDate & IO.Path.DirectorySeparatorChar & pstrFileName & ".TXT")
                 mFStream.Close()
             End If
         End If
@@ -542,7 +524,7 @@ Public Class LDB
     ''' </summary>
     Public Shared Sub ClearAllOldIntradayRecords()
         Try
-            Dim mIntraDayDir As New System.IO.DirectoryInfo(Application.StartupPath & "\ChartsData\IntraDayData")
+            Dim mIntraDayDir As New System.IO.DirectoryInfo(Application.StartupPath & IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData"))
             Dim mDayDirReqToCheck As System.IO.DirectoryInfo
             If mIntraDayDir.Exists Then
                 For Each mDayDirReqToCheck In mIntraDayDir.GetDirectories

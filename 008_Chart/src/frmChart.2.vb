@@ -17,6 +17,7 @@ Partial Public Class frmChart
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        CD1 = New AxMSComDlg.AxCommonDialog
     End Sub
 
     ''' <summary>

@@ -10,7 +10,6 @@ Partial Public Class frmChart
 
 #Region "Constant Declaration Section"
 
-    Private Declare Function GetInputState Lib "user32" () As Integer
 
 #End Region
 

@@ -70,7 +70,6 @@ Partial Public Class frmChart
     ''' <summary>
     ''' This is the raster-operation code passed to BitBlt in CreateBitmap.
     ''' </summary>
-    Public Const SRCCOPY As Integer = 13369376
 
 #End Region
 
@@ -362,7 +361,7 @@ Partial Public Class frmChart
             Try
                 ' The file name comes from the chart title. A title with characters that are not
                 ' allowed in a path makes Save throw, which is caught below.
-                lstrFileName = Application.StartupPath & "\" & mstrTitle & ".bmp"
+                lstrFileName = Application.StartupPath & IO.Path.DirectorySeparatorChar & mstrTitle & ".bmp"
                 ' mPrintBitMap must be captured before each call. It is cleared right after
                 ' saving, so a second call without a new capture throws and shows the error box
                 ' below.

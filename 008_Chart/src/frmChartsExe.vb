@@ -126,7 +126,7 @@ Partial Public Class frmChartsExe
     ''' reading silently and keeps colours already set.
     ''' </summary>
     Private Sub ReadUsersColors()
-        Dim lstrColorfilePath As String = Application.StartupPath + "\ChartColors.txt"
+        Dim lstrColorfilePath As String = IO.Path.Combine(Application.StartupPath, "ChartColors.txt")
         Try
             If File.Exists(lstrColorfilePath) Then
                 Dim lobjFileStream As FileStream = File.Open(lstrColorfilePath, FileMode.Open, FileAccess.Read)
@@ -510,10 +510,10 @@ Partial Public Class frmChartsExe
                             If CDbl(mobjRecordHelper.getField(1, 0)) > 0 Then
                                 lblnAppendRecord = False
                                 strToken = mobjRecordHelper.getField(2, 1)
-                                Dim contentTowrite As String = LDB.ConvertDataForFile(pstrResult, True)
+                                Dim contentTowrite As String = LDB.ConvertDataForFile(pstrResult, True, False)
                                 ' Historical data overwrites the token's file rather than
                                 ' appending to it.
-                                LDB.WriteDataToFile(strToken, contentTowrite, lblnAppendRecord)
+                                LDB.WriteDataToFile(strToken, contentTowrite, lblnAppendRecord, True)
                                 UpdateSchema(LDB.ConvertedFileName(strToken))
                             End If
                             Me.BeginInvoke(ShowStatus, New Object() {"Data Saved in Local", True})
@@ -821,7 +821,7 @@ Partial Public Class frmChartsExe
                 End If
             Case "PRINT"
                 If Not Me.ActiveMdiChild Is Nothing Then
-                    CType(Me.ActiveMdiChild, frmChart).printPicture()
+                    CType(Me.ActiveMdiChild, frmChart).printPicture(False)
                 End If
             Case "DOWNLOAD"
                 Dim obj As New frmDownLoadData

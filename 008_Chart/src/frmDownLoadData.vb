@@ -576,7 +576,7 @@ Public Class frmDownLoadData
         Try
             If mobjSQLLiteCon Is Nothing Then
                 mobjSQLLiteCon = New SQLiteConnection
-                mobjSQLLiteCon.ConnectionString = "Data Source=" & Windows.Forms.Application.StartupPath & "\" & Constants.General.DATABASE_MASTERS & ".db" & ";New=False;Synchronous=False"
+                mobjSQLLiteCon.ConnectionString = "Data Source=" & Windows.Forms.Application.StartupPath & IO.Path.DirectorySeparatorChar & Constants.General.DATABASE_MASTERS & ".db" & ";New=False;Synchronous=False"
                 mobjSQLLiteCon.Open()
             Else
                 If mobjSQLLiteCon.State = ConnectionState.Closed Then

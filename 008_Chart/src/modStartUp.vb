@@ -8,7 +8,7 @@ Module modStartUp
 
     Public mobjSocketHelper As SocketHelper
     Public mobjBusinessLogic As BusinessLogic
-    Public mstrDataFile As String = "\BusinessLogic.data"
+    Public mstrDataFile As String = IO.Path.DirectorySeparatorChar & "BusinessLogic.data"
     Public Const CHARTBASEDBFILE As String = "\ChartBaseDB.db"
     Public Const INTRADAYBASEDBFILE As String = "\IntraDayData.db"
 
@@ -20,8 +20,8 @@ Module modStartUp
     Public Const INTRADAYTBLNM As String = "tblIntraday"
 
     Public Const DISPLACEMENT_UPDATE As Integer = 6
-    Public INTRADAY_DATEWISE_FOLDER As String = "\ChartsData\IntraDayData\" & Now.ToLongDateString().ToString
-    Public HISTORICAL_DATEWISE_FOLDER As String = "\ChartsData\Historical\" & Now.ToLongDateString().ToString
+    Public INTRADAY_DATEWISE_FOLDER As String = IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & Now.ToLongDateString().ToString
+    Public HISTORICAL_DATEWISE_FOLDER As String = IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & Now.ToLongDateString().ToString
     Public Const FileExtention As String = ".TXT"
 
 
@@ -49,7 +49,7 @@ Module modStartUp
 
 
             If CBool(TraceSwitch.GetValue(DEBUG_NAME, GetType(Boolean))) = True Then
-                objTracker = New TextWriterTraceListener(Application.StartupPath & "\" & DEBUG_FILE_NAME)
+                objTracker = New TextWriterTraceListener(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME)
                 objTracker.Name = DEBUG_NAME
                 Debug.Listeners.Add(objTracker)
                 Debug.AutoFlush = True
@@ -83,8 +83,8 @@ Module modStartUp
     Public Function IsDebugFileLarge() As Boolean
         Try
 
-            If File.Exists(Application.StartupPath & "\" & DEBUG_FILE_NAME) Then
-                Dim file_stream = File.OpenRead(Application.StartupPath & "\" & DEBUG_FILE_NAME)
+            If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME) Then
+                Dim file_stream = File.OpenRead(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME)
                 If file_stream.Length > DEBUG_FILE_SIZE Then
                     file_stream.Close()
                     Return True
@@ -99,9 +99,9 @@ Module modStartUp
 
     Private Sub DeleteDebugFile()
         Try
-            If File.Exists(Application.StartupPath & "\" & DEBUG_FILE_NAME) Then
-                File.SetAttributes(Application.StartupPath & "\" & DEBUG_FILE_NAME, FileAttributes.Normal)
-                File.Delete(Application.StartupPath & "\" & DEBUG_FILE_NAME)
+            If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME) Then
+                File.SetAttributes(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME, FileAttributes.Normal)
+                File.Delete(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME)
             End If
         Catch ex As Exception
 
@@ -249,7 +249,7 @@ Module modStartUp
                 Next
                 gobjOpenTokenColl.Add(pstrToken)
 
-                objSw = New System.IO.StreamWriter(Application.StartupPath & "\" & INTRADAY_DATEWISE_FOLDER & "\" & "Schema.ini")
+                objSw = New System.IO.StreamWriter(Application.StartupPath & IO.Path.DirectorySeparatorChar & INTRADAY_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & "Schema.ini")
                 objSw.WriteLine(GetSchema(objStringBuilder.ToString()))
                 objSw.Close()
             End If
@@ -285,8 +285,8 @@ Module modStartUp
             If (args.Length > 0) Then
                 mstrKeyValue = args(0)
             End If
-            If (Not Directory.Exists(Application.StartupPath & modStartUp.CHARTDBFILE)) Then
-                Directory.CreateDirectory(Application.StartupPath & modStartUp.CHARTDBFILE)
+            If (Not Directory.Exists(Application.StartupPath & modStartUp.CHARTDBFILE.Replace("\"c, IO.Path.DirectorySeparatorChar))) Then
+                Directory.CreateDirectory(Application.StartupPath & modStartUp.CHARTDBFILE.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End If
 
 

@@ -1377,6 +1377,7 @@ Public Class InheritedVirtualList
             If strFormNm = "frmOrdTrdSummary" Then
                 strFormNm = "frmListOrders"
             End If
+            If ListColorController IsNot Nothing Then lobjColorInfoCollection = ListColorController.ColorInfoCollection(strFormNm)
 
             If Not (lobjColorInfoCollection Is Nothing) AndAlso (lobjColorInfoCollection.Count > 0) Then
                 Dim lintLength As Integer

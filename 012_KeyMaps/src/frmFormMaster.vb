@@ -195,7 +195,7 @@ Public Class frmFormMaster
         ' be captured.
         If e.KeyCode <> Keys.PageUp AndAlso e.KeyCode <> Keys.PageDown AndAlso e.KeyCode <> Keys.Insert AndAlso _
         e.KeyCode <> Keys.PageDown AndAlso e.KeyCode <> Keys.NumLock AndAlso e.KeyCode <> Keys.PageUp AndAlso _
-        e.KeyCode <> Keys.PrintScreen AndAlso e.KeyCode <> Keys.ScrollLock AndAlso _
+        e.KeyCode <> Keys.PrintScreen AndAlso e.KeyCode <> Keys.Scroll AndAlso _
         e.KeyCode <> Keys.CapsLock AndAlso e.KeyCode <> Keys.Pause AndAlso e.KeyCode <> Keys.CapsLock AndAlso _
         e.KeyCode <> Keys.PageUp AndAlso e.KeyCode <> Keys.Oemtilde AndAlso e.KeyCode <> Keys.LWin AndAlso e.KeyCode <> Keys.RWin AndAlso e.KeyCode <> Keys.OemQuestion AndAlso _
         e.KeyCode <> Keys.OemPeriod AndAlso e.KeyCode <> Keys.Oemcomma AndAlso e.KeyCode <> Keys.Space AndAlso e.KeyCode <> Keys.Right AndAlso e.KeyCode <> Keys.Right AndAlso _

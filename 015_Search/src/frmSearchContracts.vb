@@ -1547,7 +1547,7 @@ Partial Public Class frmSearchContracts
             If mobjSQLLiteCon Is Nothing Then
                 mobjSQLLiteCon = New SQLiteConnection
                 mobjSQLLiteCon.ConnectionString = "Data Source=" & Application.StartupPath _
-                & "\" & DATABASE_MASTERS & ".db;" & _
+                & IO.Path.DirectorySeparatorChar & DATABASE_MASTERS & ".db;" & _
                 "New=False;Synchronous=False"
 
 
@@ -1717,7 +1717,10 @@ Partial Public Class frmSearchContracts
                 End If
         End Select
     End Sub
-    Declare Function GetInputState Lib "user32" () As Long
+    ' Stands in for user32's GetInputState, which Mono cannot call: input may be pending, so DoEvents runs.
+    Private Function GetInputState() As Long
+        Return 1
+    End Function
     Private Sub lvwSearchedContracts_KeyDown(ByVal sender As Object, _
                                              ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvwSearchedContracts.KeyDown
         ' Key code 13 is Enter.

@@ -56,11 +56,11 @@ Module startUp
 
     Public Sub DeleteDebugFile()
         Try
-            If System.IO.File.Exists(Application.StartupPath & "\" & DEBUG_VERSION_FILE_NAME) Then
+            If System.IO.File.Exists(IO.Path.Combine(Application.StartupPath, DEBUG_VERSION_FILE_NAME)) Then
                 ' Clears a read-only flag, since File.Delete fails on read-only files; any failure
                 ' is ignored.
-                System.IO.File.SetAttributes(Application.StartupPath & "\" & DEBUG_VERSION_FILE_NAME, IO.FileAttributes.Normal)
-                System.IO.File.Delete(Application.StartupPath & "\" & DEBUG_VERSION_FILE_NAME)
+                System.IO.File.SetAttributes(IO.Path.Combine(Application.StartupPath, DEBUG_VERSION_FILE_NAME), IO.FileAttributes.Normal)
+                System.IO.File.Delete(IO.Path.Combine(Application.StartupPath, DEBUG_VERSION_FILE_NAME))
             End If
         Catch ex As Exception
             ' 17-Jan-07, Bug fix Id 3934. 
@@ -77,7 +77,7 @@ Module startUp
         Dim objReader As New AppSettingsReader()
 
         Try
-            objDebugTraceListner = New System.Diagnostics.TextWriterTraceListener(Application.StartupPath & "\" & DEBUG_VERSION_FILE_NAME)
+            objDebugTraceListner = New System.Diagnostics.TextWriterTraceListener(IO.Path.Combine(Application.StartupPath, DEBUG_VERSION_FILE_NAME))
             objDebugTraceListner.Name = DEBUG_VERSION_FILE_NAME
             Debug.Listeners.Add(objDebugTraceListner)
 

@@ -45,12 +45,20 @@ Public Class frmUpgardeVersion
         AddHandler Me.mobjDownLoadVersion.EshowIndividualFileDownloadProgrs, New clsDownLoadVersion.EshowIndividualFileDownloadProgrsEventHandler(AddressOf Me.showIndividualFileDownloadProgrs)
 
         ' The banner image is optional; without the file the panel simply stays blank.
-        If System.IO.File.Exists(Application.StartupPath & "\" & "Login.JPG") Then
-            Dim objImage As New Bitmap(Application.StartupPath & "\" & "Login.JPG")
+        If System.IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Login.JPG")) Then
+            Dim objImage As New Bitmap(IO.Path.Combine(Application.StartupPath, "Login.JPG"))
             ' Draws a copy scaled to the panel's display area, e.g. 344 by 56 with the designer
             ' size.
             Me.pnlImage.BackgroundImage = New Bitmap(objImage, pnlImage.DisplayRectangle.Width, pnlImage.DisplayRectangle.Height)
         End If
+    End Sub
+    ''' <summary>
+    ''' Starts the download on its own thread, so the form keeps showing the progress.
+    ''' </summary>
+    Private Sub btndownload_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.btndownload.Enabled = False
+        Me.mobjDownloadThread = New Threading.Thread(AddressOf Me.mobjDownLoadVersion.StartDownLoad)
+        Me.mobjDownloadThread.Start()
     End Sub
     ''' <summary>
     ''' To initialize the control for the download process
@@ -110,8 +118,8 @@ Public Class frmUpgardeVersion
             Me.btndownload.Enabled = True
             If pblnStatus = False Then 'if error 
                 Me.lblDownLoadRate.ForeColor = Color.Red
-                ' On failure pstrMsg is not shown; the label always shows this fixed text.
-                Me.lblDownLoadRate.Text = "Error Occured While Downloading"
+                ' The fixed text is followed by pstrMsg, the FTP server's error.
+                Me.lblDownLoadRate.Text = "Error Occured While Downloading : " & pstrMsg
             Else 'if sucess
                 ' "CLOSE" marks a success with nothing to report, and the form closes without
                 ' asking to restart.

@@ -1,0 +1,14 @@
+using System;
+
+namespace Constants
+{
+    /// <summary>
+    /// Mode of a cash order entry.
+    /// </summary>
+    public enum OrderModes
+    {
+        AddMode,
+        ArbitrageMode,
+        QueryMode
+    }
+}

@@ -1,0 +1,18 @@
+using System;
+
+namespace Constants
+{
+    /// <summary>
+    /// Field names of a rights and limits record.
+    /// </summary>
+    public class RightLimitBean
+    {
+        public static String f_Id = "RLID";
+        public static String f_PfId = "RLPFID";
+        public static String f_Exchange = "RLExchangeId";
+        public static String f_Market = "RLMarketId";
+        public static String f_Segment = "RLSegmentId";
+        public static String f_Type = "RLType";
+        public static String f_UserLevel = "RLUserLevel";
+    }
+}

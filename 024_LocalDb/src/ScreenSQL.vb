@@ -1,0 +1,123 @@
+''' <summary>
+''' The fields of one screen for one user from the local SQL Server databases (LDB mode): table
+''' ScreenFields of the screens database and table UserScreenFields of the user's database. It also
+''' gives the Select Columns dialog its pre-edit records and saves the user's choice. Without a
+''' connection the screen has no fields and the pre-edit reply is an error.
+''' </summary>
+Public Class ScreenSQL
+
+    ''' <summary>One field of a screen.</summary>
+    Public Class ScreenField
+        Public Property Id() As Long
+        Public Property Name() As String = ""
+        Public Property DisplayName() As String = ""
+        Public Property DataType() As Integer
+        Public Property Width() As Integer
+        Public Property Position() As Integer
+    End Class
+
+    Private mlngUserId As Long
+    Private mintScreenId As Integer
+    Private mobjScreensCon As SqlConnection
+    Private mobjUserScreenFieldsCon As SqlConnection
+    Private mobjScreenFieldsArray As New ArrayList
+    ''' <summary>SFID -> USFPosition of the user's own rows.</summary>
+    Private mobjUserPositions As New Hashtable
+
+    Public Sub New(ByVal plngUserId As Long, ByVal pintScreenId As Integer, ByVal pobjScreensCon As SqlConnection, ByVal pobjUserScreenFieldsCon As SqlConnection)
+        mlngUserId = plngUserId
+        mintScreenId = pintScreenId
+        mobjScreensCon = pobjScreensCon
+        mobjUserScreenFieldsCon = pobjUserScreenFieldsCon
+        Try
+            If mobjScreensCon Is Nothing Then Exit Sub
+            If mobjScreensCon.State <> ConnectionState.Open Then mobjScreensCon.Open()
+            Dim lobjCommand As New SqlCommand("SELECT SFID, SFName, SFDisplayName, SFDataType, SFWidth, SFPosition FROM " & General.TABLE_SCREEN_FIELDS & " WHERE SFSCRID = @ScrId ORDER BY SFPosition", mobjScreensCon)
+            lobjCommand.Parameters.AddWithValue("@ScrId", pintScreenId)
+            Using lobjReader As SqlDataReader = lobjCommand.ExecuteReader()
+                While lobjReader.Read()
+                    Dim lobjField As New ScreenField
+                    lobjField.Id = CLng(lobjReader(0))
+                    lobjField.Name = CStr(lobjReader(1))
+                    lobjField.DisplayName = CStr(lobjReader(2))
+                    lobjField.DataType = CInt(lobjReader(3))
+                    lobjField.Width = If(IsDBNull(lobjReader(4)), 0, CInt(lobjReader(4)))
+                    lobjField.Position = If(IsDBNull(lobjReader(5)), 0, CInt(lobjReader(5)))
+                    mobjScreenFieldsArray.Add(lobjField)
+                End While
+            End Using
+            If mobjUserScreenFieldsCon Is Nothing Then Exit Sub
+            If mobjUserScreenFieldsCon.State <> ConnectionState.Open Then mobjUserScreenFieldsCon.Open()
+            lobjCommand = New SqlCommand("SELECT USFSFID, USFPosition FROM UserScreenFields WHERE USFUSID = @UsId AND USFSCRID = @ScrId", mobjUserScreenFieldsCon)
+            lobjCommand.Parameters.AddWithValue("@UsId", plngUserId)
+            lobjCommand.Parameters.AddWithValue("@ScrId", pintScreenId)
+            Using lobjReader As SqlDataReader = lobjCommand.ExecuteReader()
+                While lobjReader.Read()
+                    mobjUserPositions(CLng(lobjReader(0))) = CInt(lobjReader(1))
+                End While
+            End Using
+            For Each lobjField As ScreenField In mobjScreenFieldsArray
+                If mobjUserPositions.Contains(lobjField.Id) Then lobjField.Position = CInt(mobjUserPositions(lobjField.Id))
+            Next
+        Catch ex As Exception
+            System.Diagnostics.Trace.WriteLine("Error while reading the screen fields of screen " & pintScreenId & ": " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>The screen's fields (ScreenField), in screen order.</summary>
+    Public ReadOnly Property ScreenFieldsArray() As ArrayList
+        Get
+            Return mobjScreenFieldsArray
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The pre-edit reply of the Select Columns dialog: record 0 "0||count", then one record per
+    ''' field: the 15 UserScreenFields values (USFID .. USFROWSTATE, the width in USFFIELD3), the
+    ''' display name, "Y" (removable) and "Y"/"N" (shown). A user without rows, or pblnSetToDefault,
+    ''' shows every field.
+    ''' </summary>
+    Public Function GetPreEditUserScreenFields(ByVal pblnSetToDefault As Boolean) As String
+        If mobjScreensCon Is Nothing Then Return "1|The local screens database is not connected"
+        Dim lobjBuilder As New System.Text.StringBuilder
+        lobjBuilder.Append("0||" & mobjScreenFieldsArray.Count)
+        Dim lblnShowAll As Boolean = pblnSetToDefault OrElse mobjUserPositions.Count = 0
+        For Each lobjField As ScreenField In mobjScreenFieldsArray
+            Dim lblnShown As Boolean = lblnShowAll OrElse mobjUserPositions.Contains(lobjField.Id)
+            lobjBuilder.Append("~" & String.Join("|", New String() {"0", CStr(mlngUserId), CStr(ScreenConstants.MODE_THICK_CLIENT), CStr(mintScreenId), CStr(lobjField.Id), CStr(lobjField.Position), _
+                                                                   "", "", "", "", "", "", CStr(lobjField.Width), "", "", lobjField.DisplayName, "Y", If(lblnShown, "Y", "N")}))
+        Next
+        Return lobjBuilder.ToString
+    End Function
+
+    ''' <summary>
+    ''' Saves the user's columns from the dialog's string: record 0 "0||count", then records of 15
+    ''' values in UserScreenFields order. The user's rows of this screen are replaced by the
+    ''' records that name a field (USFSFID).
+    ''' </summary>
+    Public Sub SetPreEditUserScreenFields(ByVal pstrData As String)
+        If mobjUserScreenFieldsCon Is Nothing Then Throw New InvalidOperationException("The local user database is not connected")
+        If mobjUserScreenFieldsCon.State <> ConnectionState.Open Then mobjUserScreenFieldsCon.Open()
+        Dim lstrRecords() As String = pstrData.Split("~"c)
+        Dim lobjCommand As New SqlCommand("DELETE FROM UserScreenFields WHERE USFUSID = @UsId AND USFSCRID = @ScrId", mobjUserScreenFieldsCon)
+        lobjCommand.Parameters.AddWithValue("@UsId", mlngUserId)
+        lobjCommand.Parameters.AddWithValue("@ScrId", mintScreenId)
+        lobjCommand.ExecuteNonQuery()
+        mobjUserPositions.Clear()
+        For i As Integer = 1 To lstrRecords.Length - 1
+            Dim lstrFields() As String = lstrRecords(i).Split("|"c)
+            If lstrFields.Length < 6 OrElse lstrFields(4).Trim = "" Then Continue For
+            lobjCommand = New SqlCommand("INSERT INTO UserScreenFields (USFID, USFUSID, USFModeId, USFSCRID, USFSFID, USFPosition, USFCreatedBy, USFCreatedAt, USFFIELD3, USFROWSTATE) " & _
+                                         "VALUES (@Id, @UsId, @ModeId, @ScrId, @SfId, @Position, @UsId, GETDATE(), @Width, 0)", mobjUserScreenFieldsCon)
+            lobjCommand.Parameters.AddWithValue("@Id", i)
+            lobjCommand.Parameters.AddWithValue("@UsId", mlngUserId)
+            lobjCommand.Parameters.AddWithValue("@ModeId", ScreenConstants.MODE_THICK_CLIENT)
+            lobjCommand.Parameters.AddWithValue("@ScrId", mintScreenId)
+            lobjCommand.Parameters.AddWithValue("@SfId", CLng(lstrFields(4)))
+            lobjCommand.Parameters.AddWithValue("@Position", If(IsNumeric(lstrFields(5)), CInt(lstrFields(5)), i - 1))
+            lobjCommand.Parameters.AddWithValue("@Width", If(lstrFields.Length > 12, lstrFields(12), ""))
+            lobjCommand.ExecuteNonQuery()
+            mobjUserPositions(CLng(lstrFields(4))) = If(IsNumeric(lstrFields(5)), CInt(lstrFields(5)), i - 1)
+        Next
+    End Sub
+End Class

@@ -1,0 +1,19 @@
+' Stand-in for Crownwood.Magic.Docking.RestoreAutoHideState (Magic library, served by no registry):
+' puts a content back, shown, at the given side of its manager's container.
+Namespace Crownwood.Magic.Docking
+    Public Class RestoreAutoHideState
+        Private mState As State
+        Private mobjContent As Content
+
+        Public Sub New(ByVal pState As State, ByVal c As Content)
+            mState = pState
+            mobjContent = c
+        End Sub
+
+        Public Sub PerformRestore(ByVal dm As DockingManager)
+            mobjContent.State = mState
+            mobjContent.AutoHidePanel = Nothing
+            dm.Place(mobjContent)
+        End Sub
+    End Class
+End Namespace

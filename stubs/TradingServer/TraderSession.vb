@@ -1,0 +1,8 @@
+' Stand-in trading server: one logged-in session.
+''' <summary>A login: the key handed out by /LoginServlet and checked on every later request and socket command.</summary>
+Public Class TraderSession
+    Public LoginKey As String
+    Public User As TraderUser
+    Public LoginTime As Date
+    Public LastSeen As Date
+End Class
