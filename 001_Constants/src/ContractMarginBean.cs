@@ -14,7 +14,7 @@ namespace Constants
         public static String SERVLET_NAME_DELETE_CONTRACT_MARGIN = "DeleteContractMargin";
         public static String f_Id = "CMID";
         public static String f_PfId = "CMPFID";
-        public static String f_ExId = "CMExchangeId";
+        public static String f_ExId = "CMEXID";
         public static String f_SegmentId = "CMSegmentId";
     }
 }

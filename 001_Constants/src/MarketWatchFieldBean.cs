@@ -7,17 +7,17 @@ namespace Constants
     /// </summary>
     public class MarketWatchFieldBean
     {
-        public static String f_Id = "MFID";
-        public static String f_FieldId = "MFFieldId";
-        public static String f_LegId = "MFLegId";
-        public static String f_FMId = "MFFMID";
-        public static String f_Position = "MFPosition";
-        public static String f_Field1 = "MFFIELD1";
-        public static String f_Field2 = "MFFIELD2";
-        public static String f_Field3 = "MFFIELD3";
-        public static String f_Field4 = "MFFIELD4";
-        public static String f_RowState = "MFROWSTATE";
-        public static String f_SortOrder = "MFSortOrder";
-        public static String f_SortSequence = "MFSortSequence";
+        public static String f_Id = "MWFID";
+        public static String f_FieldId = "MWFFieldId";
+        public static String f_LegId = "MWFLegId";
+        public static String f_FMId = "MWFFMID";
+        public static String f_Position = "MWFPosition";
+        public static String f_Field1 = "MWFFIELD1";
+        public static String f_Field2 = "MWFFIELD2";
+        public static String f_Field3 = "MWFFIELD3";
+        public static String f_Field4 = "MWFFIELD4";
+        public static String f_RowState = "MWFROWSTATE";
+        public static String f_SortOrder = "MWFSortOrder";
+        public static String f_SortSequence = "MWFSortSequence";
     }
 }

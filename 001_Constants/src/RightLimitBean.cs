@@ -9,9 +9,9 @@ namespace Constants
     {
         public static String f_Id = "RLID";
         public static String f_PfId = "RLPFID";
-        public static String f_Exchange = "RLExchangeId";
-        public static String f_Market = "RLMarketId";
-        public static String f_Segment = "RLSegmentId";
+        public static String f_Exchange = "RLExchange";
+        public static String f_Market = "RLMarket";
+        public static String f_Segment = "RLSegment";
         public static String f_Type = "RLType";
         public static String f_UserLevel = "RLUserLevel";
     }

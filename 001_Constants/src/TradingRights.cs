@@ -16,9 +16,9 @@ namespace Constants
         public static String f_PfId = "TRGPFID";
         public static String f_Symbol = "TRGSymbol";
         public static String f_UserLevel = "TRGUserLevel";
-        public static String f_Exchange = "TRGExchangeId";
-        public static String f_Market = "TRGMarketId";
-        public static String f_Segment = "TRGSegmentId";
+        public static String f_Exchange = "TRGExchange";
+        public static String f_Market = "TRGMarket";
+        public static String f_Segment = "TRGSegment";
         public static String f_Permissions = "TRGPermissions";
     }
 }

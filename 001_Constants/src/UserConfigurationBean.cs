@@ -12,7 +12,7 @@ namespace Constants
         public static String SERVLET_NAME_PREEDIT_USERCONFIGURATION = "PreEditUserConfiguration";
         public static String SERVLET_NAME_EDIT_USERCONFIGURATION = "EditUserConfiguration";
         public static String SERVLET_NAME_DELETE_USERCONFIGURATION = "DeleteUserConfiguration";
-        public static String f_UsId = "UCUSID";
-        public static String f_PFId = "UCPFID";
+        public static String f_UsId = "UCUsId";
+        public static String f_PFId = "UCPFId";
     }
 }

@@ -89,6 +89,7 @@ Partial Public Class frmLogin
                 GetUserSettings()
             End If
 
+            gobjKeyMapController = New KeyMaps.KeyMapController(CInt(gobjUtilityLoginDetails.UserId))
             InitializeAdminJunior()
             saveLastLoggedUser()
 
@@ -159,14 +160,27 @@ Partial Public Class frmLogin
             gintNumberOfMarketWatch += 1
         Next
 
-        ' Sub-users: "id^loginId^backOfficeId" each.
+        ' Sub-users: "id^loginId^backOfficeId^firstName^lastName^participantCode" each. They are
+        ' also written to the Users.txt that LDB.User and the back-office id control read.
         Dim lobjIds As New ArrayList, lobjLoginIds As New ArrayList, lobjBackOfficeIds As New ArrayList
+        Dim lobjSubUsers As New List(Of Utilities.UserDetails)
         For Each lstrField As String In GetFields(pobjReply, LOGIN_RESPONSE.SUBUSER_DETAILS)
-            lstrParts = (lstrField & "^^").Split("^"c)
+            lstrParts = (lstrField & "^^^^^").Split("^"c)
             lobjIds.Add(lstrParts(0))
             lobjLoginIds.Add(lstrParts(1))
             lobjBackOfficeIds.Add(lstrParts(2))
+            Dim lobjSubUser As New Utilities.UserDetails
+            lobjSubUser.UserId = lstrParts(0)
+            lobjSubUser.LoginId = lstrParts(1)
+            lobjSubUser.BackOfficeId = lstrParts(2)
+            lobjSubUser.FirstName = lstrParts(3)
+            lobjSubUser.LastName = lstrParts(4)
+            lobjSubUser.ParticipantCode = lstrParts(5)
+            lobjSubUsers.Add(lobjSubUser)
         Next
+        Dim lstrUsersFolder As String = IO.Path.Combine(Application.StartupPath, "Users_" & gobjUtilityLoginDetails.UserId)
+        LoginBackOfficeIdControl.User.SaveUsers(lstrUsersFolder, lobjSubUsers.ToArray)
+        LDB.User.FilePath = lstrUsersFolder
         gobjUtilityLoginDetails.HasSubUsers = lobjIds.Count > 0
         gobjUtilityLoginDetails.NumberOfSubUsers = lobjIds.Count
         gobjUtilityLoginDetails.SubUserIds = CType(lobjIds.ToArray(GetType(String)), String())

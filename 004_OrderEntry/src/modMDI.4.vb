@@ -16,7 +16,6 @@ Partial Module modMDI
 	'Purpose    : This Connection Object will be used by all the Forms
 
 	' Test existing key state.
-	Public Declare Function GetInputState Lib "user32" () As Long
 
 
 	' Holds List of SwitchPopupWindow Forms available in Popup Window
@@ -25,7 +24,6 @@ Partial Module modMDI
 
 	' Set focus on the specified screen element
 	'*****************************************************************
-	Private Declare Function Putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
 
 #Region "DisConnectSQlLite"
 	Public Function DisConnectSQLLiteMasters() As Boolean

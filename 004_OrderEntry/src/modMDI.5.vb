@@ -8,26 +8,10 @@ Imports System.Text
 
 Partial Friend Module modMDI
 
-    Public gobjUtilityEMS As Utilities.UtilitiesHelper.UtilityEMS
-    Public gobjUtilityScript As Utilities.UtilitiesHelper.UtilityScript
-    Public gobjServerSocket As ServerSocket
-    Public gintCurrentConnectionIndex As Integer
-    Public gfrmActiveMarketWatch As frmMultiLegMW
-    Public gobjExcelAndChartMsgMessagePumpThread As Thread
-    Public gstrBroadcastMode As String
-    Public gobjReceiveSocket As SocketHelper
-    Public gobjHBSocket As SocketHelper
-    Private mobjSocketExcelAndChartMsgQueue As Queue
-    Public gobjSync_ExcelAndChartMsgQueue As Queue
 
-    Public Event ForceFullExcelOrderSent As ForceFullExcelOrderSentEventHandler
 
 
     'Velocity
-    Public gstrServerSocketIP As String
-    Public gstrServerSocketPort As Integer
-    Public gobjExcelOrderColl As System.Collections.Hashtable
-    Public gblnConnectOnHTTP As Boolean
 
     Public Sub SendMBPMessages(ByVal pstrCloseMsg As String)
         Try
@@ -494,7 +478,6 @@ Partial Friend Module modMDI
     End Sub
 
 
-    Private mstrOrderNameParameters() As String
 
     Private Sub SetOrderNameParameters()
 

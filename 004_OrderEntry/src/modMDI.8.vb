@@ -14,7 +14,7 @@ Imports System.Threading.Timer
 Imports Utilities.DateAndTimeHelper
 Imports Utilities
 
-Module modMDI
+Partial Module modMDI
 
 #Region "Declarations"
 
@@ -69,57 +69,23 @@ Module modMDI
     Public gblnUseDefaultQuantity, gblnUseDefaultPrice As Boolean
     Public gblnUseDefaultProtectionPercentage As Boolean
     Public gblnDefaultSettingOfProClientIfApplicable As Boolean
-    Public gblnResizeMainWindow As Boolean
-    Public gblnFloatingIndices As Boolean
-    Public gintHighlightedDecInMBPMW As Integer
-    Public gblnTimeInStatusStripDefault As Boolean
-    Public gstrTimeInStatusStripForeColor As String
-    Public gstrTimeInStatusStripBackColor As String
-    Public gstrAccountPrefix As String
-    Public gstrRptAccountPrefix As String
 
-    Public glngScripSearchTimeDelayInMilliSeconds As Long
-    Public glngUserSearchTimeDelayInMilliSeconds As Long
 
-    Public gblnShowSingleLineBroadCast As Boolean 'false indicates multi-line broadcast is enabled..else single line broadcast is set...
 
-    Public gstrSetFocusOnControl As String
     ''CR69611 To set user defined focus and to retain client in order entry control
-    Public gblnShowDownloadScriptsWarningOnLogin As Boolean
 
-    Public gblnRefreshBooksOnBroadcast As Boolean
-    Public gblnRefreshMTM As Boolean 'CR57032
-    Public gblnOnlineMTMPL As Boolean
 
-    Public gblnDisplaySelectedContractInAdd As Boolean
-    Public gstrDefaultExchange As String
 
 #Region "Add User settings"
 
-    Public gstrMaxOrderQuantity, gstrMaxOrderValue As String
 
-    Public gstrMinOrderQuantity As String
 
-    Public glngDefaultQuantity, glngDefaultDisclosedQuantity, glngDQPercentage As Long
 
-    Public glngDefaultPrice, glngDefaultProtectionPercentage As Double
 
-    Public gblnShowAdminPopUp As Boolean
-    Public gblnDisableConfirmationPopUp As Boolean
-    Public gblnDoNotCloseMWonLock As Boolean
 
-    Public gblnBeepOnTrade As Boolean 'Added for computer beep on trade CR 59005
 
-    Public gstrOrdRetentionStatus As String
 
-    Public gblnControlOnOrderEntry As Boolean
-    Public gblnCustomOrderEntryKeys As Boolean
-    Public gstrOrderKey1 As String
-    Public gstrOrderKey2 As String
 
-    Public gstrArbitrageOrderPriceType As String
-    Public gstrArbitrageOrderVolumeType As String
-    Public gstrArbitrageOrderVolumeValue As String
 
 #End Region
 

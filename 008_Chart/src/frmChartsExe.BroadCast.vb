@@ -12,7 +12,7 @@ Partial Public Class frmChartsExe
         ' One read of the socket may carry several ticks, one a line.
         For Each lstrTick As String In pstrMessage.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
             Try
-                Dim lobjRecord As New RecordHelper(lstrTick)
+                Dim lobjRecord As New RecordSplitter.RecordHelper(lstrTick)
                 Dim lstrKey As String = lobjRecord.getField(0, BroadCastPosition.TOKEN) & "^" & lobjRecord.getField(0, BroadCastPosition.EXCHANGE) & "^" & lobjRecord.getField(0, BroadCastPosition.MARKET)
                 If gobjChartsColl Is Nothing OrElse Not gobjChartsColl.ContainsKey(lstrKey) Then Continue For
                 Dim lobjChart As frmChart = CType(gobjChartsColl.Item(lstrKey), frmChart)

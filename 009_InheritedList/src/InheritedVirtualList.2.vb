@@ -394,8 +394,8 @@ Public Class InheritedVirtualList
                 Dim imglist As New ImageList()
                 ' Image.FromFile needs both files beside the executable; a missing file throws out
                 ' of SetMessage.
-                imglist.Images.Add(Image.FromFile(Application.StartupPath + "\unchecked.png"))
-                imglist.Images.Add(Image.FromFile(Application.StartupPath + "\checked.png"))
+                imglist.Images.Add(Image.FromFile(IO.Path.Combine(Application.StartupPath, "unchecked.png")))
+                imglist.Images.Add(Image.FromFile(IO.Path.Combine(Application.StartupPath, "checked.png")))
                 Me.SmallImageList = imglist
             End If
         End If
@@ -412,8 +412,8 @@ Public Class InheritedVirtualList
                 AddHandler Me.MouseClick, AddressOf ctlInheritedList_MouseClick
                 AddHandler Me.KeyDown, AddressOf ctlInheritedList_KeyDown
                 Dim imglist As New ImageList()
-                imglist.Images.Add(Image.FromFile(Application.StartupPath + "\unchecked.png"))
-                imglist.Images.Add(Image.FromFile(Application.StartupPath + "\checked.png"))
+                imglist.Images.Add(Image.FromFile(IO.Path.Combine(Application.StartupPath, "unchecked.png")))
+                imglist.Images.Add(Image.FromFile(IO.Path.Combine(Application.StartupPath, "checked.png")))
                 Me.SmallImageList = imglist
             End If
         End If

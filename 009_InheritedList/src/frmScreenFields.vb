@@ -75,7 +75,13 @@ Public Class frmScreenFields
     ''' </summary>
     Const LVM_GETCOLUMN As Integer = LVM_FIRST + 95
     Const LVM_SETCOLUMN As Integer = LVM_FIRST + 96
-    Declare Auto Function SendMessage Lib "user32.dll" (ByVal hWnd As System.IntPtr, ByVal Message As Integer, ByVal wParam As Integer, ByRef objLVCOLUMN As LV_COLUMN) As Integer
+    ' Stands in for user32's SendMessage (LVM_GETCOLUMN), which Mono cannot call: gives the column's display order.
+    Public Shared Function SendMessage(ByVal hWnd As System.IntPtr, ByVal Message As Integer, ByVal wParam As Integer, ByRef objLVCOLUMN As LV_COLUMN) As Integer
+        Dim lobjListView As ListView = TryCast(Control.FromHandle(hWnd), ListView)
+        If lobjListView Is Nothing OrElse wParam < 0 OrElse wParam >= lobjListView.Columns.Count Then Return 0
+        objLVCOLUMN.iOrder = lobjListView.Columns(wParam).DisplayIndex
+        Return 1
+    End Function
 
 #End Region
 
@@ -142,7 +148,7 @@ Public Class frmScreenFields
             ' Each line of ScreenId.txt is "id,name", and the id must convert with CLng. A missing
             ' file or bad line ends reading silently, and items added before it stay. Each call
             ' adds items without clearing the combo.
-            objStrReader = New IO.StreamReader(Application.StartupPath + "\ScreenId.txt")
+            objStrReader = New IO.StreamReader(IO.Path.Combine(Application.StartupPath, "ScreenId.txt"))
             Do Until IsDBNull(lstrCurrentLine)
 
 
@@ -409,7 +415,7 @@ Public Class frmScreenFields
             ' The file sits in a folder named by the user id under the startup path. The folder is
             ' not created here, so if it is missing the stream throws and the failure text is
             ' returned.
-            Dim lstrFilepath As String = Application.StartupPath + "\" + CStr(mlngUserId) + "\netpositioncollist.txt"
+            Dim lstrFilepath As String = IO.Path.Combine(Application.StartupPath, CStr(mlngUserId), "netpositioncollist.txt")
             ' The old file is deleted because Append mode would otherwise add to its contents.
             If System.IO.File.Exists(lstrFilepath) Then
                 System.IO.File.Delete(lstrFilepath)

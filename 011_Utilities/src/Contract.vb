@@ -1,7 +1,8 @@
 ''' <summary>
 ''' One row of a contract master (derivatives, currency or commodities of one exchange), read through
-''' the column names of MyContractFieldName. Prices are in paise, the expiry is the exchange's long
-''' number and DisplayExpiryDate its text.
+''' the column names of MyContractFieldName. The strike is in rupees (-0.01 for futures, whose
+''' master strike is -1 paise), tick size in paise, the expiry is the exchange's long number and
+''' DisplayExpiryDate its text.
 ''' </summary>
 <Serializable()> _
 Public Class Contract
@@ -18,7 +19,7 @@ Public Class Contract
     Private mstrSeries As String = ""
     Private mlngExpiryDate As Long
     Private mstrDisplayExpiryDate As String = ""
-    Private mdblStrikePrice As Double = -1
+    Private mdblStrikePrice As Double = -0.01
     Private mlngTickSize As Long
     Private mlngBoardLotQuantity As Long
     Private mlngPQFactor As Long
@@ -130,7 +131,7 @@ Public Class Contract
         End Set
     End Property
 
-    ''' <summary>Strike in paise; -1 for futures.</summary>
+    ''' <summary>Strike in rupees; -0.01 for futures.</summary>
     Public Property StrikePrice() As Double
         Get
             Return mdblStrikePrice
@@ -140,11 +141,10 @@ Public Class Contract
         End Set
     End Property
 
-    ''' <summary>The strike in rupees as the screens show it ("" for futures).</summary>
+    ''' <summary>The strike as the screens show it, two decimals ("-0.01" for futures).</summary>
     Public ReadOnly Property DisplayStrikePrice() As String
         Get
-            If mdblStrikePrice <= 0 Then Return ""
-            Return (mdblStrikePrice / 100).ToString("0.00")
+            Return mdblStrikePrice.ToString("0.00", Globalization.CultureInfo.InvariantCulture)
         End Get
     End Property
 

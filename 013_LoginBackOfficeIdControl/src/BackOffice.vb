@@ -713,6 +713,8 @@ Public Shared Property AccountPrefix() As String
         Dim lobjDel_HandleUsers As mobjDel_HandleUsers
         Dim lobjDelegate As [Delegate]
         lobjDelegate = [Delegate].CreateDelegate(GetType(mobjDel_HandleUsers), Me, "HandleSelectedUsersOnMainThread")
+        ' Raised on this control's own thread (no Users.txt): a BeginInvoke waited for here would never run.
+        If Not InvokeRequired Then HandleSelectedUsersOnMainThread(pobjUsers) : Exit Sub
         If Not lobjDelegate Is Nothing Then
             lobjDel_HandleUsers = lobjDelegate
             Dim lobjIAR As IAsyncResult = BeginInvoke(lobjDel_HandleUsers, New Object() {pobjUsers})

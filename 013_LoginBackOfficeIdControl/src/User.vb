@@ -192,6 +192,23 @@ Public Class User
         GetUpdateQuery = LocalDbUtility.GetUpdateQuery("Users.txt", arrEnumCollection, arrValueCollection, 1, 9)
     End Function
 
+    ''' <summary>
+    ''' Writes the logged-in user's sub-users to Users.txt in pstrFilePath (made if missing), with a
+    ''' header row and the columns in UserMsg order, and points FilePath at that folder.
+    ''' </summary>
+    Public Shared Sub SaveUsers(ByVal pstrFilePath As String, ByVal pobjUsers() As UserDetails)
+        Dim lobjLines As New System.Collections.Generic.List(Of String)
+        lobjLines.Add("USID,USFirstName,USLastName,USLoginId,USBackOfficeId,USStatus,USType,USCreatedAt,IS_InstitutionClient,ParticipantCode")
+        If pobjUsers IsNot Nothing Then
+            For Each lobjUser As UserDetails In pobjUsers
+                lobjLines.Add(String.Join(",", New String() {lobjUser.UserId, lobjUser.FirstName, lobjUser.LastName, lobjUser.LoginId, lobjUser.BackOfficeId, "", "", "", "N", lobjUser.ParticipantCode}))
+            Next
+        End If
+        Directory.CreateDirectory(pstrFilePath)
+        File.WriteAllLines(Path.Combine(pstrFilePath, "Users.txt"), lobjLines.ToArray)
+        mstrFilePath = pstrFilePath
+    End Sub
+
     ' Delete All the Users 
     Public Shared Sub ClearAllUsers()
         Dim objCommand As OleDbCommand
@@ -385,9 +402,8 @@ Public Class User
             End While
             mobjFetchCustomerDetails.EndInvoke(objResult)
         Else
-            ' Without the file, the event still fires, with a one-element array whose only item is
-            ' Nothing.
-            Dim objUserDetails(0) As UserDetails
+            ' Without the file, the event still fires, with an empty array.
+            Dim objUserDetails() As UserDetails = {}
             RaiseEvent SearchedUsers(objUserDetails)
         End If
         Return True

@@ -228,33 +228,40 @@ Partial Public Class frmSecurity
     End Sub
 
     ''' <summary>
-    ''' Shows the details of one security: asks the server (GetSecurityDetail) for the security of
-    ''' the symbol and series on the exchange and puts each value of the reply into the control
-    ''' named after its column (txt/chk/dtp + column name). The server's message is shown when it
-    ''' sends an error.
+    ''' Shows the details of one security: its row of the Securities table of the local masters
+    ''' (by symbol and series) goes into the controls named after the columns (txt/chk/dtp + column
+    ''' name). A security that is not there is said so. The exchange only heads the window.
     ''' </summary>
     Public Sub ShowSecurityDetails(ByVal pstrSymbol As String, ByVal pstrSeries As String, ByVal pstrExchange As String)
         txtSymbol.Text = pstrSymbol
         txtSeries.Text = pstrSeries
-        Dim lstrNames() As String = {Constants.SecurityBean.f_Symbol, Constants.SecurityBean.f_Series, Constants.SearchConstants.PARAMEXCHANGE}
-        Dim lstrValues() As String = {pstrSymbol, pstrSeries, pstrExchange}
-        Dim lobjRecordHelper As RecordSplitter.RecordHelper
+        Me.Text = "Security Details - " & pstrSymbol & " " & pstrSeries & " " & pstrExchange
+        Dim lblnFound As Boolean
         Try
-            lobjRecordHelper = New RecordSplitter.RecordHelper(DataForStocks.GetDataForStocks.GetInstance.GetDataFromServer(Constants.SecurityConstants.SERVLET_NAME_GET_SECURITY_DETAIL, lstrNames, lstrValues, False, Nothing))
+            If Utilities.UtilitiesHelper.UtilityScript.GetInstance.ConnectToSQLLiteMasters() Then
+                Dim lobjCommand As Finisar.SQLite.SQLiteCommand = Utilities.UtilitiesHelper.UtilityScript.MastersConnection.CreateCommand()
+                lobjCommand.CommandText = "SELECT * FROM " & Constants.General.TABLE_SECURITIES & " WHERE " & Constants.SecurityBean.f_Symbol & " = @Symbol AND " & Constants.SecurityBean.f_Series & " = @Series"
+                For Each lobjPair As String() In {New String() {"@Symbol", pstrSymbol.Trim}, New String() {"@Series", pstrSeries.Trim}}
+                    Dim lobjParameter As Data.Common.DbParameter = lobjCommand.CreateParameter()
+                    lobjParameter.ParameterName = lobjPair(0)
+                    lobjParameter.Value = lobjPair(1)
+                    lobjCommand.Parameters.Add(lobjParameter)
+                Next
+                Using lobjReader As Finisar.SQLite.SQLiteDataReader = lobjCommand.ExecuteReader()
+                    If lobjReader.Read() Then
+                        lblnFound = True
+                        For i As Integer = 0 To lobjReader.FieldCount - 1
+                            ShowValue(Me, lobjReader.GetName(i), Convert.ToString(lobjReader(i)))
+                        Next
+                    End If
+                End Using
+            End If
         Catch ex As Exception
-            CommonDialog.MyMessage.Show(ex.Message, "", GUI.Constants.MY_TITLE, CommonDialog.CustomDialogIcons.Error)
-            Exit Sub
+            System.Diagnostics.Trace.WriteLine("Error while reading the security details: " & ex.Message)
         End Try
-        If Convert.ToInt16(lobjRecordHelper.getField(0, 0)) <> 0 Then
-            CommonDialog.MyMessage.Show(lobjRecordHelper.getField(0, 1), "", GUI.Constants.MY_TITLE, CommonDialog.CustomDialogIcons.Information)
-            Exit Sub
+        If Not lblnFound Then
+            CommonDialog.MyMessage.Show("Security " & pstrSymbol & " " & pstrSeries & " is not in the masters", "", GUI.Constants.MY_TITLE, CommonDialog.CustomDialogIcons.Information)
         End If
-        If lobjRecordHelper.numberOfRecords() <= Constants.General.ROW_COLUMN_NAME + 1 Then Exit Sub
-        Dim lstrColumns() As String = lobjRecordHelper.getRecord(Constants.General.ROW_COLUMN_NAME)
-        Dim lstrData() As String = lobjRecordHelper.getRecord(Constants.General.ROW_COLUMN_NAME + 1)
-        For i As Integer = 0 To Math.Min(lstrColumns.Length, lstrData.Length) - 1
-            ShowValue(Me, lstrColumns(i).Trim, lstrData(i))
-        Next
     End Sub
 
     Private Sub ShowValue(ByVal pobjParent As Control, ByVal pstrColumn As String, ByVal pstrValue As String)

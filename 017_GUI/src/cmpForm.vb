@@ -47,13 +47,14 @@ Public Class cmpForm
         mobjFormBackColor = SystemColors.Control
     End Sub
 
-    ''' <summary>The screen's title, used as the caption of its window and its messages.</summary>
+    ''' <summary>The screen's title, used as the caption of its window and its messages (its Text until set).</summary>
     Public Property MyText() As String
         Get
+            If mstrMyText.Length = 0 Then Return Me.Text
             Return mstrMyText
         End Get
         Set(ByVal value As String)
-            mstrMyText = value
+            mstrMyText = value & ""
             Me.Text = value
         End Set
     End Property

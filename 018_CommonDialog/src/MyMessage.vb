@@ -5,11 +5,7 @@
 ''' </summary>
 Public Class MyMessage
 
-    Public Shared Function Show(ByVal pstrText As String, ByVal pstrCaption As String, ByVal pstrTitle As String) As CustomDialogResults
-        Return Show(pstrText, pstrCaption, pstrTitle, CustomDialogButtons.OK, CustomDialogIcons.Information)
-    End Function
-
-    Public Shared Function Show(ByVal pstrText As String, ByVal pstrCaption As String, ByVal pstrTitle As String, ByVal penmIcon As CustomDialogIcons) As CustomDialogResults
+    Public Shared Function Show(ByVal pstrText As String, Optional ByVal pstrCaption As String = "", Optional ByVal pstrTitle As String = "", Optional ByVal penmIcon As CustomDialogIcons = CustomDialogIcons.Information) As CustomDialogResults
         Return Show(pstrText, pstrCaption, pstrTitle, CustomDialogButtons.OK, penmIcon)
     End Function
 

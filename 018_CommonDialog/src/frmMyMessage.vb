@@ -8,7 +8,7 @@ Public Class frmMyMessage
     Public Sub New(ByVal pstrText As String, ByVal pstrWindowText As String, ByVal penmButtons As CustomDialogButtons, ByVal penmIcon As CustomDialogIcons)
         Dim lobjIcon As New PictureBox
         Dim lobjText As New Label
-        Dim lobjButtons As New FlowLayoutPanel
+        Dim lobjButtons As New List(Of Button)
 
         Me.Name = "frmMyMessage"
         Me.Text = pstrWindowText
@@ -17,23 +17,15 @@ Public Class frmMyMessage
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = FormStartPosition.CenterScreen
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Me.Padding = New Padding(10)
 
         lobjIcon.Image = IconOf(penmIcon).ToBitmap()
-        lobjIcon.SizeMode = PictureBoxSizeMode.AutoSize
-        lobjIcon.Location = New Point(10, 10)
+        lobjIcon.Size = New Size(32, 32)
+        lobjIcon.Location = New Point(14, 14)
 
         lobjText.Text = pstrText
         lobjText.AutoSize = True
         lobjText.MaximumSize = New Size(420, 0)
-        lobjText.Location = New Point(60, 14)
-
-        lobjButtons.FlowDirection = FlowDirection.RightToLeft
-        lobjButtons.AutoSize = True
-        lobjButtons.WrapContents = False
-        lobjButtons.Anchor = AnchorStyles.Right Or AnchorStyles.Top
+        lobjText.Location = New Point(60, 18)
 
         Select Case penmButtons
             Case CustomDialogButtons.YesNo
@@ -52,9 +44,20 @@ Public Class frmMyMessage
 
         Me.Controls.Add(lobjIcon)
         Me.Controls.Add(lobjText)
-        Me.Controls.Add(lobjButtons)
-        lobjButtons.Location = New Point(60, Math.Max(lobjIcon.Bottom, lobjText.Top + lobjText.PreferredSize.Height) + 14)
-        lobjButtons.MinimumSize = New Size(Math.Max(lobjText.PreferredSize.Width, 180), 0)
+
+        ' The buttons sit in a row, right-aligned, under the text and the icon.
+        Dim lobjTextSize As Size = lobjText.Size
+        Dim lintRowWidth As Integer = lobjButtons.Count * 81 - 6
+        Dim lintWidth As Integer = Math.Max(lobjText.Left + lobjTextSize.Width, lintRowWidth + 14) + 14
+        Dim lintTop As Integer = Math.Max(lobjIcon.Bottom, lobjText.Top + lobjTextSize.Height) + 16
+        Dim lintLeft As Integer = lintWidth - 14 - lintRowWidth
+        For Each lobjButton As Button In lobjButtons
+            lobjButton.Size = New Size(75, 23)
+            lobjButton.Location = New Point(lintLeft, lintTop)
+            lintLeft += 81
+            Me.Controls.Add(lobjButton)
+        Next
+        Me.ClientSize = New Size(lintWidth, lintTop + 23 + 12)
     End Sub
 
     ''' <summary>The button pressed; closing the window counts as No, Cancel or OK as the buttons allow.</summary>
@@ -65,16 +68,15 @@ Public Class frmMyMessage
         End Get
     End Property
 
-    Private Sub AddButtons(ByVal pobjPanel As FlowLayoutPanel, ByVal ParamArray penmResults As CustomDialogResults())
-        ' Right to left: the last button is added first so that they read in the order given.
-        For lintIndex As Integer = penmResults.Length - 1 To 0 Step -1
+    Private Sub AddButtons(ByVal pobjButtons As List(Of Button), ByVal ParamArray penmResults As CustomDialogResults())
+        For lintIndex As Integer = 0 To penmResults.Length - 1
             Dim lobjButton As New Button
             Dim lenmResult As CustomDialogResults = penmResults(lintIndex)
             lobjButton.Name = "btn" & CaptionOf(lenmResult)
             lobjButton.Text = "&" & CaptionOf(lenmResult)
             lobjButton.Tag = lenmResult
             AddHandler lobjButton.Click, AddressOf Button_Click
-            pobjPanel.Controls.Add(lobjButton)
+            pobjButtons.Add(lobjButton)
             If lintIndex = 0 Then Me.AcceptButton = lobjButton
             If lintIndex = penmResults.Length - 1 Then Me.CancelButton = lobjButton
         Next

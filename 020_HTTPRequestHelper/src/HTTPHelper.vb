@@ -1,9 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Text
-Imports System.Security.Cryptography.X509Certificates
-Imports HTTPRequestHelper.Constants
-
 ''' <summary>
 ''' Posts name/value pairs to a servlet of the application server and hands back the reply text
 ''' (records split by "~", fields by "|"). send() waits for the reply; sendThread() posts on a

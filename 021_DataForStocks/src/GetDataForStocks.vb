@@ -1,6 +1,3 @@
-Imports HTTPRequestHelper
-Imports Utilities.UtilitiesHelper
-
 ''' <summary>
 ''' The one object the screens and Chart.exe post their requests through. It holds the connection
 ''' parameters of the session (server, proxy, login key) and posts a servlet call with
@@ -63,8 +60,9 @@ Public Class GetDataForStocks
 
     Public ReadOnly Property UserId() As Long
         Get
-            If mobjConnectionParameters Is Nothing Then Return 0
-            Return CLng(mobjConnectionParameters.UserId)
+            Dim llngUserId As Long
+            If mobjConnectionParameters IsNot Nothing Then Long.TryParse(CStr(mobjConnectionParameters.UserId), llngUserId)
+            Return llngUserId
         End Get
     End Property
 
@@ -108,7 +106,11 @@ Public Class GetDataForStocks
         Dim lobjHTTPHelper As HTTPHelper
         Dim lstrData As String = ""
 
-        RaiseEvent ForceDoEvent()
+        Try
+            RaiseEvent ForceDoEvent()
+        Catch ex As Exception
+            ' A failing pump must not stop the request.
+        End Try
 
         If pstrParameters Is Nothing OrElse pstrValues Is Nothing OrElse pstrParameters.Length <> pstrValues.Length Then
             Return "1|Parameter size mismatch|0"
@@ -136,9 +138,9 @@ Public Class GetDataForStocks
 
             If pobjDelegate IsNot Nothing Then
                 If Not pblnIsOrderBook Then
-                    AddHandler lobjHTTPHelper.OnHTTPResponseCompleted, CType(pobjDelegate, HTTPHelper.ResponseReturned)
+                    AddHandler lobjHTTPHelper.OnHTTPResponseCompleted, CType(AsDelegate(pobjDelegate, GetType(HTTPHelper.ResponseReturned)), HTTPHelper.ResponseReturned)
                 Else
-                    AddHandler lobjHTTPHelper.OnHTTPOrderResponseCompleted, CType(pobjDelegate, HTTPHelper.ResponseReturnedForOrder)
+                    AddHandler lobjHTTPHelper.OnHTTPOrderResponseCompleted, CType(AsDelegate(pobjDelegate, GetType(HTTPHelper.ResponseReturnedForOrder)), HTTPHelper.ResponseReturnedForOrder)
                 End If
                 lobjHTTPHelper.sendThread()
                 lstrData = ""
@@ -154,6 +156,12 @@ Public Class GetDataForStocks
         End Try
 
         Return lstrData
+    End Function
+
+    ''' <summary>A callback of another delegate type with the same signature is re-bound to the event's type.</summary>
+    Private Shared Function AsDelegate(ByVal pobjDelegate As [Delegate], ByVal pobjType As Type) As [Delegate]
+        If pobjType.IsInstanceOfType(pobjDelegate) Then Return pobjDelegate
+        Return [Delegate].CreateDelegate(pobjType, pobjDelegate.Target, pobjDelegate.Method)
     End Function
 
     ''' <summary>

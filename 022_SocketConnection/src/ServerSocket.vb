@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Text
-Imports System.Threading
-
 ''' <summary>
 ''' The local listener (127.0.0.1:2222) that Chart.exe and the Excel add-in connect to. Every
 ''' client gets a clsgState in gobjList; what it sends is raised as SocketMessageDataReceive, one

@@ -1,7 +1,3 @@
-Imports System.Net.Sockets
-Imports System.Text
-Imports System.Threading
-
 ''' <summary>
 ''' Client of one server socket (broadcast, interactive or heartbeat). Commands go out as ASCII
 ''' text lines ending in CRLF; pushed records come in the same way, one MessageArrived per line.
@@ -32,6 +28,8 @@ Public Class SocketHelper
     Private mintSleepTime As Integer
     Private mblnConnected As Boolean
     Private mblnMarketWatchSent As Boolean
+    ''' <summary>Set by Disconnect: the heartbeat stops until the next Connect.</summary>
+    Private mblnStopped As Boolean = True
 
     Public Sub New()
     End Sub
@@ -130,6 +128,7 @@ Public Class SocketHelper
             mobjClient.Connect(mstrServerIP, mintServerPort)
             mobjStream = mobjClient.GetStream()
             mblnConnected = True
+            mblnStopped = False
             mblnMarketWatchSent = False
             mobjReceiveThread = New Thread(AddressOf ReceiveLoop)
             mobjReceiveThread.IsBackground = True
@@ -162,8 +161,8 @@ Public Class SocketHelper
     End Sub
 
     Public Sub Disconnect()
-        Dim lblnWasConnected As Boolean = mblnConnected
         mblnConnected = False
+        mblnStopped = True
         Try
             If mobjClient IsNot Nothing Then mobjClient.Close()
         Catch
@@ -213,7 +212,7 @@ Public Class SocketHelper
 
     Private Sub StartHeartBeat()
         If mobjHeartBeatThread IsNot Nothing AndAlso mobjHeartBeatThread.IsAlive Then Exit Sub
-        If String.IsNullOrEmpty(mstrMessage) OrElse mintSleepTime <= 0 Then Exit Sub
+        If mblnStopped OrElse String.IsNullOrEmpty(mstrMessage) OrElse mintSleepTime <= 0 Then Exit Sub
         mobjHeartBeatThread = New Thread(AddressOf HeartBeatLoop)
         mobjHeartBeatThread.IsBackground = True
         mobjHeartBeatThread.Name = "Socket heartbeat"
@@ -221,7 +220,7 @@ Public Class SocketHelper
     End Sub
 
     Private Sub HeartBeatLoop()
-        Do While Not String.IsNullOrEmpty(mstrMessage) AndAlso mintSleepTime > 0
+        Do While Not mblnStopped AndAlso Not String.IsNullOrEmpty(mstrMessage) AndAlso mintSleepTime > 0
             If mblnConnected Then send(mstrMessage)
             Thread.Sleep(mintSleepTime)
         Loop

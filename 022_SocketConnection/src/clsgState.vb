@@ -1,5 +1,3 @@
-Imports System.Net.Sockets
-
 ''' <summary>
 ''' One client of the local ServerSocket (Chart.exe or the Excel add-in). intIndex is its position
 ''' in ServerSocket.gobjList and stays valid after it disconnects; sTag says what the client is

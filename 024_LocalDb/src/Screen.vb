@@ -22,7 +22,7 @@ Public Class Screen
     Public Sub New(ByVal plngUserId As Long, ByVal pintScreenId As Integer, ByVal pobjScreensCon As Finisar.SQLite.SQLiteConnection, ByVal pobjUserScreenFieldsCon As Finisar.SQLite.SQLiteConnection)
         Try
             If pobjScreensCon Is Nothing Then
-                If Not IO.File.Exists(IO.Path.Combine(Windows.Forms.Application.StartupPath, General.DATABASE_SCREENS & ".db")) Then Exit Sub
+                If Not IO.File.Exists(IO.Path.Combine(Utilities.LocalDbUtility.DatabaseFolder, General.DATABASE_SCREENS & ".db")) Then Exit Sub
                 Utilities.LocalDbUtility.OpenDatabase(pobjScreensCon, General.DATABASE_SCREENS, False)
             End If
             If pobjScreensCon.State <> ConnectionState.Open Then pobjScreensCon.Open()

@@ -37,6 +37,40 @@ Namespace FasTradeListview
             End Get
         End Property
 
+        ''' <summary>Removes the columns and the rows (in virtual mode: the model objects).</summary>
+        Public Shadows Sub Clear()
+            If Me.VirtualMode Then
+                Me.Columns.Clear()
+                ClearObjects()
+            Else
+                MyBase.Clear()
+            End If
+        End Sub
+
+        ''' <summary>Text shown over the list while it has columns but no rows.</summary>
+        Public Property EmptyListMsg() As String = "No records found"
+        Private mlblEmptyListMsg As Label
+
+        Private Sub ShowEmptyListMsg()
+            Dim lblnShow As Boolean = Me.Columns.Count > 0 AndAlso GetItemCount() = 0 AndAlso Not String.IsNullOrEmpty(EmptyListMsg)
+            If mlblEmptyListMsg Is Nothing Then
+                If Not lblnShow Then Exit Sub
+                mlblEmptyListMsg = New Label With {.AutoSize = True, .BackColor = Color.Transparent, .Location = New Point(8, 28)}
+                Me.Controls.Add(mlblEmptyListMsg)
+            End If
+            mlblEmptyListMsg.Text = EmptyListMsg
+            mlblEmptyListMsg.ForeColor = mobjOverlayText.TextColor
+            mlblEmptyListMsg.Visible = lblnShow
+            If lblnShow Then mlblEmptyListMsg.BringToFront()
+        End Sub
+
+        ''' <summary>True while the empty-list text is up.</summary>
+        Public ReadOnly Property IsEmptyListMsgShown() As Boolean
+            Get
+                Return mlblEmptyListMsg IsNot Nothing AndAlso Me.Columns.Count > 0 AndAlso GetItemCount() = 0 AndAlso mlblEmptyListMsg.Text.Length > 0
+            End Get
+        End Property
+
         Public Overridable Sub SetObjects(ByVal pobjCollection As IEnumerable)
             mobjModelObjects = New ArrayList
             mobjCheckedObjects.Clear()
@@ -46,6 +80,7 @@ Namespace FasTradeListview
                 Next
             End If
             BuildList()
+            ShowEmptyListMsg()
         End Sub
 
         Public Overridable Sub ClearObjects()
@@ -56,6 +91,7 @@ Namespace FasTradeListview
         Public Overridable Sub AddObject(ByVal pobjModel As Object)
             mobjModelObjects.Insert(0, pobjModel)
             BuildList()
+            ShowEmptyListMsg()
         End Sub
 
         Public Overridable Sub RemoveObjectAt(ByVal pintIndex As Integer)
@@ -63,6 +99,7 @@ Namespace FasTradeListview
             mobjCheckedObjects.Remove(mobjModelObjects(pintIndex))
             mobjModelObjects.RemoveAt(pintIndex)
             BuildList()
+            ShowEmptyListMsg()
         End Sub
 
         Public Function GetModelObject(ByVal pintIndex As Integer) As Object

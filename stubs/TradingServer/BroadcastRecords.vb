@@ -13,6 +13,12 @@ Public NotInheritable Class BroadcastRecords
         Return pdecValue.ToString("0.00", Globalization.CultureInfo.InvariantCulture)
     End Function
 
+    ''' <summary>Prices with as many decimals as the tick size needs (at least 2).</summary>
+    Private Shared Function P(ByVal i As Instrument, ByVal pdecValue As Decimal) As String
+        Dim lintDecimals As Integer = Math.Max(2, CInt((Decimal.GetBits(i.TickSize)(3) >> 16) And &HFF))
+        Return Math.Round(pdecValue, lintDecimals).ToString("F" & lintDecimals, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Private Shared Function Stamp(ByVal pdtmTime As Date) As String
         Return pdtmTime.ToString("HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
     End Function
@@ -36,43 +42,46 @@ Public NotInheritable Class BroadcastRecords
         f(5) = If(i.ExchangeId = 2, CStr(i.Token), "0")
         f(6) = If(i.ExchangeId = 1, CStr(i.Token), "0")
         f(7) = CStr(i.Volume)
-        f(8) = N(i.LastPrice)
+        f(8) = P(i, i.LastPrice)
         f(9) = If(ldecChange < 0, "-", "+")
-        f(10) = N(Math.Abs(ldecChange))
+        f(10) = P(i, Math.Abs(ldecChange))
         f(11) = N(ldecPercent)
         f(12) = CStr(i.LastQuantity)
         f(13) = Stamp(i.LastTradeTime)
-        f(14) = N(i.AveragePrice)
+        f(14) = P(i, i.AveragePrice)
         f(15) = CStr(i.BuyQuantity)
-        f(16) = N(i.BuyPrice)
+        f(16) = P(i, i.BuyPrice)
         f(17) = CStr(i.TotalBuyQuantity)
         f(18) = CStr(i.SellQuantity)
-        f(19) = N(i.SellPrice)
+        f(19) = P(i, i.SellPrice)
         f(20) = CStr(i.TotalSellQuantity)
-        f(21) = N(i.ClosePrice)
-        f(22) = N(i.OpenPrice)
-        f(23) = N(i.HighPrice)
-        f(24) = N(i.LowPrice)
-        f(25) = N(i.YearLow)
-        f(26) = N(i.YearHigh)
+        f(21) = P(i, i.ClosePrice)
+        f(22) = P(i, i.OpenPrice)
+        f(23) = P(i, i.HighPrice)
+        f(24) = P(i, i.LowPrice)
+        f(25) = P(i, i.YearLow)
+        f(26) = P(i, i.YearHigh)
         f(27) = N(i.TradedValue)
         f(28) = CStr(i.NumberOfTrades)
-        f(29) = N(i.UpperCircuit)
-        f(30) = N(i.LowerCircuit)
+        f(29) = P(i, i.UpperCircuit)
+        f(30) = P(i, i.LowerCircuit)
         f(31) = CStr(i.ExchangeId)
         f(32) = CStr(i.ExchangeId)
-        f(33) = N(Math.Abs(ldecChange))
+        f(33) = P(i, Math.Abs(ldecChange))
         f(34) = N(ldecPercent)
         f(35) = i.Key
         Return String.Join("|", f)
     End Function
 
     ''' <summary>
-    ''' 0 id, 1 LogTime, 2 Exchange, 3 Market, 4 Token, 5 NseToken, 6 BseToken, then five buy levels
-    ''' (quantity, price, orders) and five sell levels, then total buy and total sell quantity,
-    ''' LTP, LTQ, volume, ATP, open, high, low, close.
+    ''' 58 fields: 0 id, 1 LogTime, 2 Exchange, 3 Market, 4 Token, 5 NseToken, 6 BseToken, 7 LTQ, 8 LTT,
+    ''' 9 ATP, 10 TotBuyQty, 11 TotSellQty, 12 NetChange, 13 Volume, 14 LTP (read by Chart.exe and the
+    ''' net-position MTM), 15-29 five buy levels (quantity, price, orders), 30-44 five sell levels,
+    ''' 45 %Change, 46 NoOfTrades, 47 Value, 48 UpperCkt, 49 LowerCkt, 50 YrHigh, 51 YrLow,
+    ''' 52 NetChangeInd, 53 Close, 54 Open, 55 High, 56 Low, 57 SecurityKey.
     ''' </summary>
     Public Shared Function MarketByPrice(ByVal i As Instrument) As String
+        Dim ldecChange As Decimal = i.LastPrice - i.ClosePrice
         Dim f As New List(Of String)
         f.Add(MARKET_BY_PRICE)
         f.Add(Stamp(Date.Now))
@@ -81,26 +90,37 @@ Public NotInheritable Class BroadcastRecords
         f.Add(CStr(i.Token))
         f.Add(If(i.ExchangeId = 2, CStr(i.Token), "0"))
         f.Add(If(i.ExchangeId = 1, CStr(i.Token), "0"))
+        f.Add(CStr(i.LastQuantity))
+        f.Add(Stamp(i.LastTradeTime))
+        f.Add(P(i, i.AveragePrice))
+        f.Add(CStr(i.TotalBuyQuantity))
+        f.Add(CStr(i.TotalSellQuantity))
+        f.Add(P(i, Math.Abs(ldecChange)))
+        f.Add(CStr(i.Volume))
+        f.Add(P(i, i.LastPrice))
         For lintLevel As Integer = 0 To DEPTH - 1
             f.Add(CStr(i.BuyQuantity + lintLevel * i.LotSize * 3))
-            f.Add(N(i.RoundToTick(i.BuyPrice - lintLevel * i.TickSize)))
+            f.Add(P(i, i.RoundToTick(i.BuyPrice - lintLevel * i.TickSize)))
             f.Add(CStr(1 + (lintLevel + i.NumberOfTrades) Mod 4))
         Next
         For lintLevel As Integer = 0 To DEPTH - 1
             f.Add(CStr(i.SellQuantity + lintLevel * i.LotSize * 2))
-            f.Add(N(i.RoundToTick(i.SellPrice + lintLevel * i.TickSize)))
+            f.Add(P(i, i.RoundToTick(i.SellPrice + lintLevel * i.TickSize)))
             f.Add(CStr(1 + (lintLevel + i.NumberOfTrades) Mod 3))
         Next
-        f.Add(CStr(i.TotalBuyQuantity))
-        f.Add(CStr(i.TotalSellQuantity))
-        f.Add(N(i.LastPrice))
-        f.Add(CStr(i.LastQuantity))
-        f.Add(CStr(i.Volume))
-        f.Add(N(i.AveragePrice))
-        f.Add(N(i.OpenPrice))
-        f.Add(N(i.HighPrice))
-        f.Add(N(i.LowPrice))
-        f.Add(N(i.ClosePrice))
+        f.Add(N(If(i.ClosePrice = 0, 0D, Math.Round(ldecChange * 100D / i.ClosePrice, 2))))
+        f.Add(CStr(i.NumberOfTrades))
+        f.Add(N(i.TradedValue))
+        f.Add(P(i, i.UpperCircuit))
+        f.Add(P(i, i.LowerCircuit))
+        f.Add(P(i, i.YearHigh))
+        f.Add(P(i, i.YearLow))
+        f.Add(If(ldecChange < 0, "-", "+"))
+        f.Add(P(i, i.ClosePrice))
+        f.Add(P(i, i.OpenPrice))
+        f.Add(P(i, i.HighPrice))
+        f.Add(P(i, i.LowPrice))
+        f.Add(i.Key)
         Return String.Join("|", f)
     End Function
 

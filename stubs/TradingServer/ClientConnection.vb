@@ -1,5 +1,4 @@
 ' Stand-in trading server: one terminal connection on a socket port.
-Imports System.Net.Sockets
 
 ''' <summary>A socket client: CRLF-terminated ASCII lines both ways.</summary>
 Public Class ClientConnection
@@ -7,8 +6,10 @@ Public Class ClientConnection
     Public ReadOnly PortName As String
     ''' <summary>User id of the session its commands carried.</summary>
     Public UserId As String = ""
-    ''' <summary>True once CONNECT came on it: pushed records for the user go here.</summary>
+    ''' <summary>True once CONNECT came on it (broadcast or heartbeat port): market data for the user goes here.</summary>
     Public IsBroadcast As Boolean
+    ''' <summary>True once CONNECT came on the interactive port: order and trade records go here.</summary>
+    Public IsInteractive As Boolean
     Public Closed As Boolean
     Private ReadOnly mobjSendLock As New Object
 

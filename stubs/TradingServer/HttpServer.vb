@@ -1,6 +1,4 @@
 ' Stand-in trading server: the application server's HTTP side.
-Imports System.IO.Compression
-Imports System.Net
 
 ''' <summary>
 ''' Takes form POSTs (and GETs with a query string) on http://host:port/..., hands the last part of

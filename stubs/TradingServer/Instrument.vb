@@ -34,6 +34,11 @@ Public Class Instrument
     Public TotalSellQuantity As Long
     Public YearHigh As Decimal
     Public YearLow As Decimal
+    ''' <summary>Every trade of the day, oldest first (the open is the first).</summary>
+    Public ReadOnly Ticks As New List(Of PriceTick)
+    ''' <summary>Past days, oldest first.</summary>
+    Public ReadOnly DailyBars As New List(Of DailyBar)
+    Private Shared mlngLastTickId As Long
     ''' <summary>Circuit band around the close, as a fraction.</summary>
     Public Const CIRCUIT_BAND As Decimal = 0.1D
 
@@ -94,7 +99,59 @@ Public Class Instrument
         YearHigh = RoundToTick(ClosePrice * 1.3D)
         YearLow = RoundToTick(ClosePrice * 0.7D)
         LastTradeTime = Date.Now
+        Volume = 0
+        TradedValue = 0
+        NumberOfTrades = 0
+        Ticks.Clear()
+        AddTick(LastTradeTime)
         SetQuotes()
+    End Sub
+
+    Private Sub AddTick(ByVal pdtmTime As Date)
+        Dim lobjTick As New PriceTick
+        lobjTick.Id = Threading.Interlocked.Increment(mlngLastTickId)
+        lobjTick.Time = pdtmTime
+        lobjTick.Price = LastPrice
+        lobjTick.Volume = Volume
+        Ticks.Add(lobjTick)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the day from 09:15 up to now (at most 15:30) with one move a minute, and the past
+    ''' pintDays weekdays with daily bars walking back from the close.
+    ''' </summary>
+    Public Sub BackFill(ByVal pobjRandom As Random, ByVal pintMaxTicks As Integer, ByVal pintDays As Integer)
+        Dim ldtmOpen As Date = Date.Today.AddHours(9).AddMinutes(15)
+        Dim ldtmEnd As Date = If(Date.Now < Date.Today.AddHours(15).AddMinutes(30), Date.Now, Date.Today.AddHours(15).AddMinutes(30))
+        If ldtmEnd > ldtmOpen Then
+            Ticks.Clear()
+            AddTick(ldtmOpen)
+            Dim ldtmTime As Date = ldtmOpen.AddMinutes(1)
+            Do While ldtmTime <= ldtmEnd
+                Move(pobjRandom.Next(-pintMaxTicks, pintMaxTicks + 1), pobjRandom.Next(1, 20))
+                Ticks(Ticks.Count - 1).Time = ldtmTime
+                LastTradeTime = ldtmTime
+                ldtmTime = ldtmTime.AddMinutes(1)
+            Loop
+        End If
+        DailyBars.Clear()
+        Dim ldecClose As Decimal = ClosePrice
+        Dim ldtmDay As Date = Date.Today.AddDays(-1)
+        Do While DailyBars.Count < pintDays
+            If ldtmDay.DayOfWeek <> DayOfWeek.Saturday AndAlso ldtmDay.DayOfWeek <> DayOfWeek.Sunday Then
+                Dim lobjBar As New DailyBar
+                lobjBar.Date = ldtmDay
+                lobjBar.Close = ldecClose
+                lobjBar.Open = RoundToTick(ldecClose + pobjRandom.Next(-pintMaxTicks * 10, pintMaxTicks * 10 + 1) * TickSize)
+                If lobjBar.Open <= 0 Then lobjBar.Open = ldecClose
+                lobjBar.High = Math.Max(lobjBar.Open, lobjBar.Close) + RoundToTick(pobjRandom.Next(0, pintMaxTicks * 5 + 1) * TickSize)
+                lobjBar.Low = Math.Max(TickSize, Math.Min(lobjBar.Open, lobjBar.Close) - RoundToTick(pobjRandom.Next(0, pintMaxTicks * 5 + 1) * TickSize))
+                lobjBar.Volume = pobjRandom.Next(100, 5000) * CLng(LotSize)
+                DailyBars.Insert(0, lobjBar)
+                ldecClose = lobjBar.Open
+            End If
+            ldtmDay = ldtmDay.AddDays(-1)
+        Loop
     End Sub
 
     ''' <summary>Moves the price by pintTicks ticks (bounded by the circuit band) and books one trade of pintQuantity.</summary>
@@ -113,6 +170,7 @@ Public Class Instrument
         TradedValue += LastQuantity * ldecPrice
         NumberOfTrades += 1
         LastTradeTime = Date.Now
+        AddTick(LastTradeTime)
         SetQuotes()
     End Sub
 

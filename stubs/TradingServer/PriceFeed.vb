@@ -18,6 +18,12 @@ Public Class PriceFeed
         mintInterval = Math.Max(50, pintInterval)
         mobjRandom = If(pintSeed = 0, New Random(), New Random(pintSeed))
         mintMaxTicks = CInt(pobjStore.Parameter("MAXTICKS", "3"))
+        Dim lintDays As Integer = CInt(pobjStore.Parameter("HISTORYDAYS", "60"))
+        SyncLock pobjStore.SyncRoot
+            For Each lobjInstrument As Instrument In pobjStore.Instruments.Values
+                lobjInstrument.BackFill(mobjRandom, mintMaxTicks, lintDays)
+            Next
+        End SyncLock
     End Sub
 
     Public Sub Start()
@@ -31,7 +37,7 @@ Public Class PriceFeed
 
     Private Sub OnTick(ByVal pobjState As Object)
         Try
-            Step()
+            Me.Step()
         Catch ex As Exception
             Console.WriteLine("TradingServer: price move failed " & ex.Message)
         End Try

@@ -14,15 +14,26 @@ Public Class ServerHost
         Sockets = New SocketServer(Store)
         Feed = New PriceFeed(Store, Sockets, pobjSettings.TickInterval, pobjSettings.RandomSeed)
         mobjHttp = New HttpServer(Me)
-        ' One line per servlet group; later screens add theirs here.
-        SessionServlets.Register(Servlets)
+        RegisterServletGroups()
+    End Sub
+
+    ''' <summary>
+    ''' Every class of this program with a Public Shared Sub Register(ServletRegistry) is a servlet
+    ''' group (Servlets/*.vb, one file per group); each registers its servlets by name. A new group
+    ''' needs only its own file.
+    ''' </summary>
+    Private Sub RegisterServletGroups()
+        For Each lobjType As Type In GetType(ServerHost).Assembly.GetTypes()
+            Dim lobjMethod As Reflection.MethodInfo = lobjType.GetMethod("Register", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static, Nothing, New Type() {GetType(ServletRegistry)}, Nothing)
+            If lobjMethod IsNot Nothing Then lobjMethod.Invoke(Nothing, New Object() {Servlets})
+        Next
     End Sub
 
     Public Sub Start()
         mobjHttp.Start(Settings.HttpAddress)
-        Sockets.Listen(Settings.BroadcastAddress, "broadcast")
-        Sockets.Listen(Settings.InteractiveAddress, "interactive")
-        If Settings.HeartBeatAddress <> Settings.BroadcastAddress Then Sockets.Listen(Settings.HeartBeatAddress, "heartbeat")
+        Sockets.Listen(Settings.BroadcastAddress, SocketServer.BROADCAST)
+        Sockets.Listen(Settings.InteractiveAddress, SocketServer.INTERACTIVE)
+        If Settings.HeartBeatAddress <> Settings.BroadcastAddress Then Sockets.Listen(Settings.HeartBeatAddress, SocketServer.HEARTBEAT)
         Feed.Start()
         Console.WriteLine("TradingServer: " & Store.Users.Count & " users, " & Store.Instruments.Count & " instruments, " & Store.Indices.Count & " indices from " & Settings.DataFolder)
     End Sub

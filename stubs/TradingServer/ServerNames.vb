@@ -1,5 +1,4 @@
 ' Stand-in trading server: the parameter and servlet names both ends share.
-Imports System.Reflection
 
 ''' <summary>
 ''' Names the terminal posts are the values of its Constants classes; the stand-in reads them from

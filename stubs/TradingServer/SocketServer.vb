@@ -1,6 +1,4 @@
 ' Stand-in trading server: the broadcast, interactive and heartbeat sockets.
-Imports System.Net
-Imports System.Net.Sockets
 
 ''' <summary>
 ''' Listens on the socket ports and takes the terminal's "|"-separated commands (any case, trimmed):
@@ -16,6 +14,9 @@ Public Class SocketServer
     Private ReadOnly mobjConnections As New List(Of ClientConnection)
     Private ReadOnly mobjSubscriptions As New Dictionary(Of String, UserSubscriptions)
     Private mblnRunning As Boolean
+    Public Const BROADCAST As String = "broadcast"
+    Public Const INTERACTIVE As String = "interactive"
+    Public Const HEARTBEAT As String = "heartbeat"
 
     Public Sub New(ByVal pobjStore As DataStore)
         mobjStore = pobjStore
@@ -128,7 +129,13 @@ Public Class SocketServer
         SyncLock lobjSubs
             Select Case lstrCommand
                 Case "CONNECT"
-                    pobjConnection.IsBroadcast = True
+                    ' Market data goes to broadcast connections; order, trade and message
+                    ' records (later screens) to interactive ones, so nothing arrives twice.
+                    If pobjConnection.PortName = INTERACTIVE Then
+                        pobjConnection.IsInteractive = True
+                    Else
+                        pobjConnection.IsBroadcast = True
+                    End If
                 Case "HEARTBEAT"
                     ' The session lookup above already marked the session as seen.
                 Case "OPEN", "ADD"
@@ -188,9 +195,14 @@ Public Class SocketServer
         Return pstrSource = "" OrElse String.Equals(pstrSource, pobjIndex.Source, StringComparison.OrdinalIgnoreCase)
     End Function
 
+    ''' <summary>The user's interactive connections (for order, trade and message records).</summary>
+    Public Function InteractiveTargetsOf(ByVal pstrUserId As String) As List(Of ClientConnection)
+        Return Connections().Where(Function(c) c.UserId = pstrUserId AndAlso c.IsInteractive).ToList()
+    End Function
+
     Private Function TargetsOf(ByVal pstrUserId As String, ByVal pobjOrigin As ClientConnection) As List(Of ClientConnection)
         Dim lobjTargets As List(Of ClientConnection) = Connections().Where(Function(c) c.UserId = pstrUserId AndAlso c.IsBroadcast).ToList()
-        If lobjTargets.Count = 0 AndAlso pobjOrigin IsNot Nothing AndAlso Not pobjOrigin.Closed Then lobjTargets.Add(pobjOrigin)
+        If lobjTargets.Count = 0 AndAlso pobjOrigin IsNot Nothing AndAlso Not pobjOrigin.Closed AndAlso pobjOrigin.PortName <> INTERACTIVE Then lobjTargets.Add(pobjOrigin)
         Return lobjTargets
     End Function
 
@@ -219,7 +231,7 @@ Public Class SocketServer
             Dim lobjTargets As List(Of ClientConnection) = TargetsOf(lobjEntry.Key, Nothing)
             If lobjTargets.Count = 0 Then
                 ' No CONNECT yet: fall back to the connections the user's commands came on.
-                lobjTargets = Connections().Where(Function(c) c.UserId = lobjEntry.Key).ToList()
+                lobjTargets = Connections().Where(Function(c) c.UserId = lobjEntry.Key AndAlso c.PortName <> INTERACTIVE).ToList()
             End If
             If lobjTargets.Count = 0 Then Continue For
             For Each lobjInstrument As Instrument In pobjMoved

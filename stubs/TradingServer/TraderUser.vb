@@ -1,7 +1,7 @@
 ' Stand-in trading server: one user of data/users.txt.
 ''' <summary>A user the stand-in knows, one line of users.txt (fields in Columns order).</summary>
 Public Class TraderUser
-    Public Shared ReadOnly Columns() As String = {"UserId", "LoginId", "Password", "TransactionPassword", "FirstName", "LastName", "BackOfficeId", "UserType", "Status", "AllowDownload", "Speculative", "ProOrders", "BrokerId", "InstitutionalOrders", "DownloadScripts", "AskTransactionPassword", "PasswordChangedOn", "ParentUserId", "Exchanges"}
+    Public Shared ReadOnly Columns() As String = {"UserId", "LoginId", "Password", "TransactionPassword", "FirstName", "LastName", "BackOfficeId", "UserType", "Status", "AllowDownload", "Speculative", "ProOrders", "BrokerId", "InstitutionalOrders", "DownloadScripts", "AskTransactionPassword", "PasswordChangedOn", "ParentUserId", "Exchanges", "ParticipantCode"}
 
     Public Values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 

@@ -1,4 +1,4 @@
-Namespace UtilitiesHelper
+Partial Public Class UtilitiesHelper
 
     ''' <summary>
     ''' Where and how the application server is reached (from the connection settings) and the
@@ -21,12 +21,12 @@ Namespace UtilitiesHelper
         Public Property PROXYPORT As String = ""
         Public Property PROXYUSER As String = ""
         Public Property PROXYPASSWORD As String = ""
-        Public Property ThickClientParameter As String = ""
-        Public Property ThickClientValue As String = ""
-        Public Property LoginKeyName As String = ""
+        Public Property ThickClientParameter As String = "Thick Client"
+        Public Property ThickClientValue As String = "Y"
+        Public Property LoginKeyName As String = "LoginKey"
         Public Property LoginKeyValue As String = ""
-        Public Property UserId As String = ""
+        Public Property UserId As Long
 
     End Class
 
-End Namespace
+End Class

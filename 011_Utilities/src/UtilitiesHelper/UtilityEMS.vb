@@ -1,4 +1,4 @@
-Namespace UtilitiesHelper
+Partial Public Class UtilitiesHelper
 
     ''' <summary>
     ''' Exchanges, markets and segments: their ids and names, which exchange/market pairs the user
@@ -12,9 +12,12 @@ Namespace UtilitiesHelper
 
         Private Shared mobjInstance As UtilityEMS
 
-        Private ReadOnly mstrExchanges() As String = {"", "BSE", "NSE", "NCDEX", "NMCE", "MCX", "GBOT", "USE"}
-        Private ReadOnly mstrMarkets() As String = {"", "Equity", "Derivatives", "Commodities", "Currency"}
-        Private ReadOnly mstrSegments() As String = {"", "EQUITY", "FUTURES", "OPTIONS", "COMM CASH", "COMM FUTURES", "COMM OPTIONS"}
+        Private ReadOnly mstrExchanges() As String = {"", Constants.General.EX_BSE, Constants.General.EX_NSE, Constants.General.EX_NCDEX, _
+                                                      Constants.General.EX_NMCE, Constants.General.EX_MCX, Constants.General.EX_GBOT, Constants.General.EX_USE}
+        Private ReadOnly mstrMarkets() As String = {"", Constants.General.MKT_EQUITY, Constants.General.MKT_DERIVATIVE, _
+                                                    Constants.General.MKT_COMMODITIES, Constants.General.MKT_CURRENCY}
+        Private ReadOnly mstrSegments() As String = {"", Constants.General.SGT_EQUITY, Constants.General.SGT_FUTURES, Constants.General.SGT_OPTIONS, _
+                                                     Constants.General.SGT_COMM_CASH, Constants.General.SGT_COMM_FUTURES, Constants.General.SGT_COMM_OPTIONS}
         ''' <summary>Segments offered per market id.</summary>
         Private ReadOnly mintMarketSegments()() As Integer = {New Integer() {}, New Integer() {1}, New Integer() {2, 3}, _
                                                              New Integer() {4, 5, 6}, New Integer() {2, 3}}
@@ -30,14 +33,14 @@ Namespace UtilitiesHelper
 
         Public Sub New()
             ' Until the login says otherwise, every pair the masters hold is valid.
-            SetValidExchangeMarkets(New String() {"1^1", "1^2", "1^4", "2^1", "2^2", "2^4", "3^3", "4^3", "5^3", "5^4", "6^3", "7^4"})
+            InitializeEMS(New String() {"1^1", "1^2", "1^4", "2^1", "2^2", "2^4", "3^3", "4^3", "5^3", "5^4", "6^3", "7^4"})
         End Sub
 
         ''' <summary>
         ''' Sets the pairs the user may trade, one "exchangeId^marketId" per entry (the EMS record
         ''' of the login reply).
         ''' </summary>
-        Public Sub SetValidExchangeMarkets(ByVal pstrPairs() As String)
+        Public Sub InitializeEMS(ByVal pstrPairs() As String)
             ReDim mintValidMarketIDs(mstrExchanges.Length - 1, mstrMarkets.Length - 1)
             If pstrPairs Is Nothing Then Exit Sub
             For Each lstrPair As String In pstrPairs
@@ -158,7 +161,7 @@ Namespace UtilitiesHelper
         End Function
 
         ''' <summary>Futures or options segment from the instrument name; equity otherwise.</summary>
-        Public Function GetSegmentIDBasedonInstrument(ByVal pstrInstrumentName As String) As Integer
+        Public Shared Function GetSegmentIDBasedonInstrument(ByVal pstrInstrumentName As String) As Integer
             Dim lstrName As String = If(pstrInstrumentName, "").Trim.ToUpper
             Dim lblnCommodity As Boolean = lstrName.Contains("COM")
             If lstrName.StartsWith("FUT") Then Return If(lblnCommodity, 5, 2)
@@ -387,4 +390,4 @@ Namespace UtilitiesHelper
 
     End Class
 
-End Namespace
+End Class

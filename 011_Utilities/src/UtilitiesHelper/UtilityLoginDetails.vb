@@ -1,4 +1,4 @@
-Namespace UtilitiesHelper
+Partial Public Class UtilitiesHelper
 
     ''' <summary>
     ''' The logged-in user as the login reply describes it (filled by the login screen), shared by
@@ -21,7 +21,7 @@ Namespace UtilitiesHelper
         Public Property UserBackOfficeId As String = ""
         Public Property UserFirstName As String = ""
         Public Property UserLastName As String = ""
-        Public Property UserType As Integer
+        Public Property UserType As String = ""
         Public Property LoginKeyValue As String = ""
         Public Property DefaultMWID As String = ""
         Public Property LoginDone As Boolean
@@ -35,4 +35,4 @@ Namespace UtilitiesHelper
 
     End Class
 
-End Namespace
+End Class

@@ -1,0 +1,133 @@
+Imports System.IO
+
+''' <summary>
+''' The list grids (009) and the scrip search (015): a server list reply shown in the screen's
+''' columns, copy of the selected rows, colour rules, and finding a scrip of the shipped masters.
+''' </summary>
+Public Class ListsTests
+
+    ' Header: ok, 2 rows, 3 columns; names; types (the third column hidden); widths; positions; rows.
+    Private Const REPLY As String = "0||2|3~Order No|Qty|Hidden~SLAO|SRNO|HRNO~90|60|50~1|2|3~A1|5|x~A2|7|y"
+
+    Private Shared ReadOnly BIN As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
+
+    Private Shared Function Host(ByVal pobjControl As Control) As Form
+        Utilities.LocalDbUtility.DatabaseFolder = BIN
+        Dim lfrmHost As New Form With {.Name = "frmListTest"}
+        pobjControl.Dock = DockStyle.Fill
+        lfrmHost.Controls.Add(pobjControl)
+        lfrmHost.Show()
+        Return lfrmHost
+    End Function
+
+    Private Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
+        Dim ldtmEnd As Date = Now.AddSeconds(20)
+        While Not pobjCondition() AndAlso Now < ldtmEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub FastGrid_ShowsReplyRowsInTheScreensColumns()
+        Dim lvwList As New InheritedList.InheritedVirtualListfast With {.ScreenId = "80"}
+        Using Host(lvwList)
+            lvwList.SetMessage(REPLY)
+            Assert.Equal(3, lvwList.Columns.Count)
+            Assert.Equal(0, lvwList.Columns(2).Width)
+            Assert.Equal(2, lvwList.GetItemCount)
+            Assert.Equal("A2", lvwList.Items(1).SubItems(0).Text)
+            Assert.Equal("7", lvwList.GetItemAt(1, 1))
+            ' Screen 80 of the shipped screens database types "Qty" as an integer.
+            Assert.Equal(GetType(Long), lvwList.GetModelObject(1).GetType.GetField("Field_1").FieldType)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FastGrid_KeepsTheTotalsRowAsText()
+        Dim lvwList As New InheritedList.InheritedVirtualListfast With {.ScreenId = "80"}
+        Using Host(lvwList)
+            lvwList.SetMessage("0||2|3|1~Order No|Qty|Hidden~SLAO|SRNO|HRNO~90|60|50~1|2|3~A1|5|x~Total|12|")
+            Assert.True(lvwList.TotalIncluded)
+            Assert.Equal(GetType(String), lvwList.GetModelObject(1).GetType.GetField("Field_1").FieldType)
+            Assert.Equal("12", lvwList.GetItemAt(1, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FastGrid_CopiesSelectedRowsWithoutHiddenColumns()
+        Dim lvwList As New InheritedList.InheritedVirtualListfast With {.ScreenId = "80"}
+        Using Host(lvwList)
+            lvwList.SetMessage(REPLY)
+            lvwList.Items(1).Selected = True
+            Clipboard.Clear()
+            lvwList.ContextMenuStrip.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = "&Copy Selected Rows").PerformClick()
+            Assert.Equal("A2,7," & vbCrLf, Clipboard.GetText())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub List_AddsTheReplyRowsAndColoursThemByTheRules()
+        Dim lstrFolder As String = Path.Combine(Path.GetTempPath(), "liststest" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(lstrFolder, "0"))
+        File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), "frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "|" & vbLf)
+        InheritedList.InheritedList.ListColorController = New MyColorConfiguration.ColorController(0, lstrFolder, False)
+        Dim lvwList As New InheritedList.InheritedList
+        Try
+            Using Host(lvwList)
+                lvwList.SetMessage(REPLY)
+                Assert.Equal(2, lvwList.Items.Count)
+                Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
+                Assert.NotEqual(Drawing.Color.Red.ToArgb, lvwList.Items(0).SubItems(0).BackColor.ToArgb)
+            End Using
+        Finally
+            InheritedList.InheritedList.ListColorController = Nothing
+        End Try
+    End Sub
+
+    Private Shared Function NewScripSearch() As Search.frmSearchContracts
+        Utilities.LocalDbUtility.DatabaseFolder = BIN
+        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(New String() {"2^1", "1^1", "2^2"})
+        Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
+        ' The search opens the masters beside the program; under the test runner that is the runner's folder.
+        Search.frmSearchContracts.mobjSQLLiteCon = New Finisar.SQLite.SQLiteConnection("Data Source=" & Path.Combine(BIN, "Masters.db") & ";New=False")
+        Dim lfrmSearch As New Search.frmSearchContracts
+        lfrmSearch.Show()
+        lfrmSearch.ExchangeId = 2
+        lfrmSearch.MarketId = 1
+        Return lfrmSearch
+    End Function
+
+    Private Shared Function SearchGrid(ByVal pfrmSearch As Form) As InheritedList.InheritedVirtualListfast
+        Return CType(pfrmSearch.Controls.Find("lvwSearchedContracts", True)(0), InheritedList.InheritedVirtualListfast)
+    End Function
+
+    <Fact>
+    Public Sub ScripSearch_FindsTheSymbolAndHandsItToTheCaller()
+        Dim lfrmSearch As Search.frmSearchContracts = NewScripSearch()
+        Dim lstrPicked As String = Nothing
+        ' The search clears its collection once the handlers have run, so the handler reads it at once.
+        AddHandler lfrmSearch.SelectionFinished, Sub(sender As Object, e As Search.ISearchEventArgs)
+                                                     If e.Script IsNot Nothing AndAlso e.Script.Count > 0 Then lstrPicked = CType(e.Script.Item(0), Utilities.IScript).Symbol
+                                                 End Sub
+        lfrmSearch.FindScrip("RELIANCE", , , , "EQ")
+        Dim lvwFound As InheritedList.InheritedVirtualListfast = SearchGrid(lfrmSearch)
+        WaitFor(Function() lvwFound.GetItemCount > 0)
+        Assert.Equal(1, lvwFound.GetItemCount)
+        lvwFound.Items(0).Selected = True
+        CType(lfrmSearch.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+        Assert.Equal("RELIANCE", lstrPicked)
+        lfrmSearch.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ScripSearch_SaysSoWhenNothingMatches()
+        Dim lfrmSearch As Search.frmSearchContracts = NewScripSearch()
+        lfrmSearch.FindScrip("ZZZNOTLISTED", , , , "EQ")
+        Dim lvwFound As InheritedList.InheritedVirtualListfast = SearchGrid(lfrmSearch)
+        WaitFor(Function() lvwFound.Columns.Count > 0 AndAlso lvwFound.IsEmptyListMsgShown)
+        Assert.Equal(0, lvwFound.GetItemCount)
+        Assert.True(lvwFound.IsEmptyListMsgShown)
+        lfrmSearch.Dispose()
+    End Sub
+End Class
