@@ -67,4 +67,12 @@ Public Class ChartTests
         End Using
     End Sub
 
+    ' The historical chart asks the server only for the weekdays of the range it has not cached: with
+    ' nothing cached, Friday and Monday are asked for and the weekend is not.
+    <Fact>
+    Public Sub getMissingDateData_AsksForTheWeekdaysNotCached()
+        Dim lstrMissing As String = Chart.LDB.getMissingDateData(New Date(2026, 12, 11), New Date(2026, 12, 14), New ArrayList From {"999^2^1"})
+        Assert.Equal("999^2^1|11/12/2026|14/12/2026~", lstrMissing)
+    End Sub
+
 End Class

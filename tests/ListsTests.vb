@@ -130,4 +130,20 @@ Public Class ListsTests
         Assert.True(lvwFound.IsEmptyListMsgShown)
         lfrmSearch.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub ContractSelector_FindsTheContractOfTheChosenExpiry()
+        Dim lctlSelector As New ContractSelector.ContractSelector
+        Using Host(lctlSelector)
+            lctlSelector.SetExchangeMarket("2", "2")
+            lctlSelector.InstrumentName = "FUTIDX"
+            lctlSelector.Symbol = "NIFTY"
+            lctlSelector.ExpiryDates = Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetExpiryDates(2, 2, "NIFTY", "FUTIDX", False)
+            lctlSelector.ExpiryDate = lctlSelector.ExpiryDates(1)
+            lctlSelector.OptionType = "XX"
+            lctlSelector.PopulateCurrentToken()
+            Assert.Equal("", lctlSelector.IsValidContract())
+            Assert.Equal(35002, lctlSelector.CurrentToken)
+        End Using
+    End Sub
 End Class

@@ -100,9 +100,9 @@ Partial Public Class frmListOrders
                                         lstr_Exchange = ctlInheritedList.GetItemAt(larr_MatchedRows(l_i_ItemIndex), Me.mintExchangeIndex)
                                         lstr_Segment = ctlInheritedList.GetItemAt(larr_MatchedRows(l_i_ItemIndex), Me.mintSegmentIndex)
                                         lstr_Instrument = ctlInheritedList.GetItemAt(larr_MatchedRows(l_i_ItemIndex), Me.mintInstrumentIndex)
-                                        If lstr_Exchange.Trim.ToUpper = lobjRecordHelper.records(5).Item(Me.mintExchangeIndex).ToString().Trim.ToUpper AndAlso _
-                                           lstr_Segment.Trim.ToUpper = lobjRecordHelper.records(5).Item(Me.mintSegmentIndex).ToString().Trim.ToUpper AndAlso _
-                                           lstr_Instrument.Trim.ToUpper = lobjRecordHelper.records(5).Item(Me.mintInstrumentIndex).ToString().Trim.ToUpper Then
+                                        If lstr_Exchange.Trim.ToUpper = lobjRecordHelper.records(5)(Me.mintExchangeIndex).ToString().Trim.ToUpper AndAlso _
+                                           lstr_Segment.Trim.ToUpper = lobjRecordHelper.records(5)(Me.mintSegmentIndex).ToString().Trim.ToUpper AndAlso _
+                                           lstr_Instrument.Trim.ToUpper = lobjRecordHelper.records(5)(Me.mintInstrumentIndex).ToString().Trim.ToUpper Then
                                             sh_ItemIndex = larr_MatchedRows(l_i_ItemIndex)
                                             lblnFoundExOrdNo = True
                                         End If

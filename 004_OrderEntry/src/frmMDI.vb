@@ -196,6 +196,7 @@ Public Class frmMDI
         If IsNumeric(lstrMarketWatchId) Then OpenMarketWatch(CInt(lstrMarketWatchId))
 
         ShowFloatingIndicesPnl(True)
+        SendOpenMessages()
         If gblnAutoShowExchangeTime Then
             gfrmExchangeTime = New frmExchangeTime
             gfrmExchangeTime.Show(Me)
@@ -255,6 +256,28 @@ Public Class frmMDI
         End If
     End Sub
 
+    ''' <summary>
+    ''' Subscriptions of what is on screen, sent after a connect: the index bar's indices, the
+    ''' open market watches, depth windows, index and auction windows (as SendAllMessagesOverHTTP
+    ''' sends them in HTTP mode).
+    ''' </summary>
+    Public Sub SendOpenMessages()
+        Dim lobjMessages As New List(Of String)
+        lobjMessages.AddRange(GetConcizeIndexMessageString(True))
+        For Each lstrMessages() As String In New String()() {GetOpenMWMessage(), GetOpenMBPMessage(), GetOpenIndicesMessage(), GetOpenAuctionMessage()}
+            If lstrMessages IsNot Nothing Then lobjMessages.AddRange(lstrMessages)
+        Next
+        Dim lobjSocket As SocketConnection.SocketHelper = If(gobjHBSocket IsNot Nothing, gobjHBSocket, gobjReceiveSocket)
+        For Each lstrMessage As String In lobjMessages
+            If lstrMessage Is Nothing OrElse lstrMessage.Trim.Length = 0 Then Continue For
+            If gblnConnectOnHTTP Then
+                SendMSGOverHTTP(lstrMessage)
+            ElseIf lobjSocket IsNot Nothing Then
+                lobjSocket.send(lstrMessage)
+            End If
+        Next
+    End Sub
+
     ''' <summary>first host:port of a "host:port[,host:port]" setting</summary>
     Private Shared Function SplitAddress(ByVal pstrAddress As String, ByRef pstrHost As String, ByRef pintPort As Integer) As Boolean
         If pstrAddress Is Nothing Then Return False
@@ -305,6 +328,7 @@ Public Class frmMDI
                     End If
                     If Is_ChartsOpen() Then SendDataToChart(lstrMessage)
                 Case CODE_MBP
+                    If gfrmMarketByPrice IsNot Nothing AndAlso gfrmMarketByPrice.Visible Then gfrmMarketByPrice.MessageArrived(lstrMessage)
                     If Is_ExcelOpen() Then SendDataToExcel(e)
                 Case CODE_INDEX
                     UpdateIndices(lstrMessage)
@@ -581,7 +605,9 @@ Public Class frmMDI
         If gfrmMarketByPrice Is Nothing OrElse gfrmMarketByPrice.IsDisposed Then
             gfrmMarketByPrice = New frmMarketByPrice
             Me.AddOwnedForm(gfrmMarketByPrice)
+            gfrmPopupWinColl("frmMarketByPrice") = gfrmMarketByPrice
         End If
+        gstrActivePopupWin = "frmMarketByPrice"
         If gintCurrentSegment = Constants.General.MKT_EQUITY_VALUE Then
             gfrmMarketByPrice.TokenString = glngCMToken & "^" & gobjUtilityEMS.GetExchangeId(gstrCMExchange) & "^" & gintCurrentSegment
         Else
@@ -829,6 +855,7 @@ Public Class frmMDI
         Finally
             gblnTerminalLocked = False
             gdteLastTime = DateTime.Now
+            Me.Activate()
         End Try
     End Sub
 

@@ -242,10 +242,7 @@ Public Class User
             ' Top 100 limits the driver read to the first 100 data rows.
             strSQL = "Select Top 100 UsId,USLoginid,USBackOfficeId,USFirstName,USLastName,USStatus,USType,USCreatedAt,IS_InstitutionClient,ParticipantCode from Users.txt"
             Try
-                myConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-
-                myDataAdapter = New OleDb.OleDbDataAdapter(strSQL, myConnection)
-                myDataAdapter.Fill(ds)
+                ds = JetTextDriver.TextQuery.Execute(mstrFilePath, strSQL)
                 ' Any exception in a row, thrown on purpose or not, is swallowed by the empty
                 ' Catch, so that row is skipped and the loop goes on.
                 For pintUserMsgcounter = 0 To ds.Rows.Count - 1
@@ -318,7 +315,7 @@ Public Class User
                     ' lines whose first field is a recorded Id, so it adds back only the rows
                     ' skipped above.
                     If objListOfUserIdNotExist.Count > 0 Then
-                        myStreamReader = New System.IO.StreamReader(mstrFilePath & "\Users.txt")
+                        myStreamReader = New System.IO.StreamReader(System.IO.Path.Combine(mstrFilePath, "Users.txt"))
                         Dim line As String
                         Do While myStreamReader.Peek() <> -1
 
@@ -559,16 +556,11 @@ Public Class User
         Dim mdbConnection As OleDb.OleDbConnection = Nothing
         If DoseFileExists() = True Then
             Try
-                mdbConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-                mdbConnection.Open()
-                lcmd = mdbConnection.CreateCommand()
                 lQuery = "Select Usid From " & "Users.txt" & " where UCASE( UsBackOfficeId ) = ?"
 
-                lcmd.CommandText = lQuery
                 ' The input is trimmed and upper-cased, and the column is upper-cased too, so the
                 ' match ignores case and outer spaces. Only the first matching Id is returned.
-                lcmd.Parameters.AddWithValue("?", pstrUserBackOfficeId.Trim.ToUpper)
-                Return CStr(lcmd.ExecuteScalar())
+                Return CStr(JetTextDriver.TextQuery.Execute(mstrFilePath, lQuery, pstrUserBackOfficeId.Trim.ToUpper).Rows(0)(0))
             Catch ex As Exception
                 ' This covers any failure, including a Nothing argument, which returns "" just as
                 ' a missing file does.

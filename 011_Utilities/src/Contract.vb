@@ -16,7 +16,6 @@ Public Class Contract
     Private mstrName As String = ""
     Private mstrInstrumentName As String = ""
     Private mstrOptionType As String = ""
-    Private mstrSeries As String = ""
     Private mlngExpiryDate As Long
     Private mstrDisplayExpiryDate As String = ""
     Private mdblStrikePrice As Double = -0.01
@@ -24,8 +23,6 @@ Public Class Contract
     Private mlngBoardLotQuantity As Long
     Private mlngPQFactor As Long
     Private mlngTradingUnit As Long
-    Private mlngNumerator As Long
-    Private mlngDenominator As Long
     Private mblnIsDefaultOrdSettings As Boolean
     Private mstrDefaultQTY As String = ""
     Private mstrDefaultPrice As String = ""
@@ -104,15 +101,6 @@ Public Class Contract
         End Set
     End Property
 
-    Public Property Series() As String
-        Get
-            Return mstrSeries
-        End Get
-        Set(ByVal value As String)
-            mstrSeries = value
-        End Set
-    End Property
-
     Public Property ExpiryDate() As Long
         Get
             Return mlngExpiryDate
@@ -181,24 +169,6 @@ Public Class Contract
         End Get
         Set(ByVal value As Long)
             mlngTradingUnit = value
-        End Set
-    End Property
-
-    Public Property Numerator() As Long
-        Get
-            Return mlngNumerator
-        End Get
-        Set(ByVal value As Long)
-            mlngNumerator = value
-        End Set
-    End Property
-
-    Public Property Denominator() As Long
-        Get
-            Return mlngDenominator
-        End Get
-        Set(ByVal value As Long)
-            mlngDenominator = value
         End Set
     End Property
 

@@ -50,10 +50,6 @@ Public Class LocalDbUtilitySQL
         End Try
     End Function
 
-    Public Shared Function GetStringValue(ByVal pobjValue As Object) As String
-        Return LocalDbUtility.GetStringValue(pobjValue)
-    End Function
-
     Public Shared Function GetSQLStringValue(ByVal pstrValue As String) As String
         Return LocalDbUtility.GetSQLStringValue(pstrValue)
     End Function
@@ -69,12 +65,6 @@ Public Class LocalDbUtilitySQL
     Public Shared Function GetInsertQuery(ByVal pstrTableName As String, ByVal pstrNames() As String, ByVal pstrValues() As String, _
                                           ByVal pintCount As Integer, Optional ByVal pblnFromOne As Boolean = True) As String
         Return LocalDbUtility.GetInsertQuery(pstrTableName, pstrNames, pstrValues, pintCount, pblnFromOne)
-    End Function
-
-    Public Shared Function GetUpdateQuery(ByVal pstrTableName As String, ByVal pstrNames() As String, ByVal pstrValues() As String, _
-                                          ByVal pintKeySlot As Integer, ByVal pintCount As Integer, _
-                                          Optional ByVal pblnFromOne As Boolean = True) As String
-        Return LocalDbUtility.GetUpdateQuery(pstrTableName, pstrNames, pstrValues, pintKeySlot, pintCount, pblnFromOne)
     End Function
 
     Public Shared Function ExecuteInsertQuery(ByVal pobjConnection As SqlConnection, ByVal pstrQuery As String) As Boolean

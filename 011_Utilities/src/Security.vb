@@ -11,7 +11,6 @@ Public Class Security
     Private mintMarketId As Integer
     Private mstrSymbol As String = ""
     Private mstrSeries As String = ""
-    Private mstrCompanyName As String = ""
     Private mlngNSEToken As Long = -1
     Private mlngBSEToken As Long = -1
     Private mlngNSETickSize As Long
@@ -19,7 +18,6 @@ Public Class Security
     Private mlngNSEBoardLotQuantity As Long
     Private mlngBSEBoardLotQuantity As Long
     Private mstrBSEGroupName As String = ""
-    Private mstrBSEScriptId As String = ""
     Private mstrBSEScriptName As String = ""
 
     Public Property Id() As Long Implements IScript.Id
@@ -76,15 +74,6 @@ Public Class Security
         End Get
         Set(ByVal value As String)
             mstrSeries = value
-        End Set
-    End Property
-
-    Public Property CompanyName() As String
-        Get
-            Return mstrCompanyName
-        End Get
-        Set(ByVal value As String)
-            mstrCompanyName = value
         End Set
     End Property
 
@@ -150,15 +139,6 @@ Public Class Security
         End Get
         Set(ByVal value As String)
             mstrBSEGroupName = value
-        End Set
-    End Property
-
-    Public Property BSEScriptId() As String
-        Get
-            Return mstrBSEScriptId
-        End Get
-        Set(ByVal value As String)
-            mstrBSEScriptId = value
         End Set
     End Property
 

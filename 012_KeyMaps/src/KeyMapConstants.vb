@@ -28,8 +28,8 @@ Public NotInheritable Class KeyMapConstants
     Public Const M2M As String = "M2M"
     Public Const DELINTRA As String = "DELINTRA"
 
-    Public Const DealerID As String = "Dealer Id"
-    Public Const MTMPL As String = "MTM P&L"
-    Public Const UniqueIdentifier As String = "Unique Id"
-    Public Const CMPIndentifier As String = "CMP Identifier"
+    Public Const DealerID As String = "DEALER ID"
+    Public Const MTMPL As String = "M2M+PL"
+    Public Const UniqueIdentifier As String = "UNIQUE IDENTIFIER"
+    Public Const CMPIndentifier As String = "CMP IDENTIFIER"
 End Class

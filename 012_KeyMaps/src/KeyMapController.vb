@@ -162,19 +162,21 @@ Public Class KeyMapController
         Dim lstrCommon(,) As String = {{KeyMapConstants.KEY, "Token"}, {KeyMapConstants.TOKEN, "Token"}, {KeyMapConstants.EXCHANGE, "Exch"}, _
             {KeyMapConstants.MARKET, "Segment"}, {KeyMapConstants.SEGMENT, "Segment"}, {KeyMapConstants.USERID, "User Id"}}
         Dim lstrOrders(,) As String = {{KeyMapConstants.TOTALQTY, "Qty"}, {KeyMapConstants.TOTALPENDINGQTY, "Pending Qty"}, {KeyMapConstants.TOTALVALUE, "Value"}}
-        Dim lstrPositions(,) As String = {{KeyMapConstants.BQTY, "Buy Qty"}, {KeyMapConstants.BVAL, "Buy Value"}, {KeyMapConstants.SQTY, "Sell Qty"}, _
-            {KeyMapConstants.SVAL, "Sell Value"}, {KeyMapConstants.BFQTY, "B/F Qty"}, {KeyMapConstants.BFVAL, "B/F Value"}, {KeyMapConstants.BFAVPR, "B/F Avg Price"}, _
-            {KeyMapConstants.CFQTY, "C/F Qty"}, {KeyMapConstants.CFVAL, "C/F Value"}, {KeyMapConstants.CFAVPR, "C/F Avg Price"}, {KeyMapConstants.CMP, "CMP"}, _
-            {KeyMapConstants.PROFITLOSS, "P&L"}, {KeyMapConstants.M2M, "MTM"}, {KeyMapConstants.DELINTRA, "Del/Intra"}}
+        ' The net position lists name their columns as their record map does (frmListNetPosition.7.vb).
+        Dim lstrPositions(,) As String = {{KeyMapConstants.KEY, "SELECT"}, {KeyMapConstants.TOKEN, "SELECT"}, {KeyMapConstants.EXCHANGE, "EXCH"}, _
+            {KeyMapConstants.MARKET, "MKT"}, {KeyMapConstants.SEGMENT, "SEG"}, {KeyMapConstants.USERID, "USERID"}, _
+            {KeyMapConstants.BQTY, "B. QTY"}, {KeyMapConstants.BVAL, "B. VAL"}, {KeyMapConstants.SQTY, "S. QTY."}, {KeyMapConstants.SVAL, "S. VAL"}, _
+            {KeyMapConstants.BFQTY, "B/F QTY"}, {KeyMapConstants.BFVAL, "B/F VAL"}, {KeyMapConstants.BFAVPR, "B/F AV PR"}, _
+            {KeyMapConstants.CFQTY, "C/F QTY"}, {KeyMapConstants.CFVAL, "C/F VAL"}, {KeyMapConstants.CFAVPR, "C/F AV PR"}, {KeyMapConstants.CMP, "CMP"}, _
+            {KeyMapConstants.PROFITLOSS, "P/L"}, {KeyMapConstants.M2M, "M2M"}, {KeyMapConstants.DELINTRA, "DEL/INTRA DAY"}}
 
         If GUI.cmpForm.FormColumnHash Is Nothing Then GUI.cmpForm.FormColumnHash = New Hashtable
         If GUI.cmpForm.FormsHash Is Nothing Then GUI.cmpForm.FormsHash = New Hashtable
         For Each lstrForm As String In New String() {"frmListOrders", "frmListNetPosition", "frmListNetPosition_TradeWise", "frmListTopGainers", _
                 "frmListTopLosers", "frmListMostActiveByVolume", "frmListMostActiveByValue", "frmAdminMarginSummary"}
             Dim lobjColumns As New Hashtable
-            AddColumnMaps(lobjColumns, lstrForm, lstrCommon)
+            AddColumnMaps(lobjColumns, lstrForm, If(lstrForm.StartsWith("frmListNetPosition"), lstrPositions, lstrCommon))
             If lstrForm = "frmListOrders" Then AddColumnMaps(lobjColumns, lstrForm, lstrOrders)
-            If lstrForm.StartsWith("frmListNetPosition") Then AddColumnMaps(lobjColumns, lstrForm, lstrPositions)
             GUI.cmpForm.FormColumnHash(lstrForm) = lobjColumns
         Next
         For Each lobjForm As FormMaster In mobjFormMasterCollection.Values

@@ -22,7 +22,7 @@ Public Class FetchUsers
     Private mobjMyConnection As OleDbConnection
     Private mobjDataAdapter As OleDbDataAdapter
     Private mobjCommand As OleDbCommand
-    Private mobjReader As OleDbDataReader
+    Private mobjReader As DataTableReader
     Private mobjDataSet As New DataSet
 
     Public Sub Cancel()
@@ -63,6 +63,13 @@ Public Class FetchUsers
         ' debugger.
         mobjThread.Name = "FetchUser " + Now.ToString
         mobjThread.Priority = ThreadPriority.Highest
+    End Sub
+
+    ''' <summary>
+    ''' Starts the search. The caller handles UsersSelectionFinished first: a search started in the
+    ''' constructor could finish before anyone listens, and its result was lost.
+    ''' </summary>
+    Public Sub Start()
         mobjThread.Start()
     End Sub
 
@@ -70,12 +77,7 @@ Public Class FetchUsers
         Dim objUserDetails As UserDetails
         Try
             If Not mblnCancel Then
-                mobjMyConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-                mobjMyConnection.Open()
-
-                mobjCommand = mobjMyConnection.CreateCommand
-                mobjCommand.CommandText = mstrQuery
-                mobjReader = mobjCommand.ExecuteReader
+                mobjReader = JetTextDriver.TextQuery.Execute(mstrFilePath, mstrQuery).CreateDataReader
 
                 While mobjReader.Read
                     If Not mblnCancel Then

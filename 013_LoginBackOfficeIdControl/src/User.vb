@@ -266,11 +266,7 @@ Public Class User
         Try
             If DoseFileExists() = True Then
                 strQuery = "Select USID,USLoginid,USBackOfficeId,USFirstName,USLastName,USStatus,USType,USCreatedAt,IS_InstitutionClient,ParticipantCode from Users.txt"
-                myConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-
-                objDataAdapter = New OleDbDataAdapter(strQuery, myConnection)
-                ' Fill opens and closes the connection by itself.
-                objDataAdapter.Fill(dsUsers, "Users")
+                dsUsers.Tables.Add(JetTextDriver.TextQuery.Execute(mstrFilePath, strQuery))
 
                 For intLoopCounter = 0 To dsUsers.Tables(0).Rows.Count - 1
                     objDataRow = dsUsers.Tables(0).Rows(intLoopCounter)
@@ -319,7 +315,7 @@ Public Class User
     Public Function GetDataWithBackOfficeId(ByVal pstrBackOfficeId As String) As UserDetails
         Dim objCommand As OleDbCommand
         Dim blnIsDataFound As Boolean = False
-        Dim objDataReader As OleDbDataReader
+        Dim objDataReader As DataTableReader
         Dim objUserDetails As UserDetails
         pstrBackOfficeId = pstrBackOfficeId.ToUpper()
         If DoseFileExists() = True Then
@@ -328,14 +324,7 @@ Public Class User
             Dim strQuery As String = "Select TOP 1 USID,USLoginid,USBackOfficeId,USFirstName,USLastName,USStatus,USType,USCreatedAt,ParticipantCode from Users.txt where USBackOfficeId = ?"
             'Extended properties have been modified to create connection with the headers
             Try
-                myConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-                myConnection.Open()
-
-                objCommand = myConnection.CreateCommand
-                objCommand.CommandText = strQuery
-                ' OLE DB binds "?" by position, not by this name.
-                objCommand.Parameters.AddWithValue("@BackOfficeId", pstrBackOfficeId.Trim.ToUpper())
-                objDataReader = objCommand.ExecuteReader
+                objDataReader = JetTextDriver.TextQuery.Execute(mstrFilePath, strQuery, pstrBackOfficeId.Trim.ToUpper()).CreateDataReader
                 ' When no row matches, the Item reads below throw and the error is caught, so the
                 ' caller gets a UserDetails holding only defaults.
                 objDataReader.Read()
@@ -421,6 +410,7 @@ Public Class User
         If pstrQuery.Trim.Length > 0 Then
             mobjFetchUser = New FetchUsers(mstrFilePath, pstrQuery)
             AddHandler mobjFetchUser.UsersSelectionFinished, AddressOf HandleUsersSelection
+            mobjFetchUser.Start()
         End If
     End Sub
 
@@ -444,11 +434,7 @@ Public Class User
         If (DoseFileExists()) Then
             Try
                 strQuery.Append("SELECT MAX(").Append(constants.UserBean.f_Id).Append(") FROM ").Append("Users.txt")
-                objOleDbConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-                objOleDbConn.Open()
-                Dim comm As OleDbCommand = objOleDbConn.CreateCommand
-                comm.CommandText = strQuery.ToString
-                objResult = comm.ExecuteScalar()
+                objResult = JetTextDriver.TextQuery.Execute(mstrFilePath, strQuery.ToString).Rows(0)(0)
                 If objResult Is DBNull.Value Then
                     strResult = 0
                 Else

@@ -11,9 +11,12 @@ Public Class UserSearchEventArgs
         mobjUsers = pobjUsers
     End Sub
 
-    Public ReadOnly Property Users() As Collection
+    Public Property Users() As Collection
         Get
             Return mobjUsers
         End Get
+        Set(ByVal value As Collection)
+            mobjUsers = value
+        End Set
     End Property
 End Class

@@ -5,11 +5,15 @@
 ''' </summary>
 Public Class MyMessage
 
+    Public Shared Function Show(ByVal pstrText As String, ByVal pstrCaption As String, ByVal pstrTitle As String) As CustomDialogResults
+        Return Show(pstrText, pstrCaption, pstrTitle, CustomDialogButtons.OK, CustomDialogIcons.Information)
+    End Function
+
     Public Shared Function Show(ByVal pstrText As String, Optional ByVal pstrCaption As String = "", Optional ByVal pstrTitle As String = "", Optional ByVal penmIcon As CustomDialogIcons = CustomDialogIcons.Information) As CustomDialogResults
         Return Show(pstrText, pstrCaption, pstrTitle, CustomDialogButtons.OK, penmIcon)
     End Function
 
-    Public Shared Function Show(ByVal pstrText As String, ByVal pstrCaption As String, ByVal pstrTitle As String, ByVal penmButtons As CustomDialogButtons, ByVal penmIcon As CustomDialogIcons) As CustomDialogResults
+    Public Shared Function Show(ByVal pstrText As String, Optional ByVal pstrCaption As String = "", Optional ByVal pstrTitle As String = "", Optional ByVal penmButtons As CustomDialogButtons = CustomDialogButtons.OK, Optional ByVal penmIcon As CustomDialogIcons = CustomDialogIcons.Information) As CustomDialogResults
         Dim lstrWindowText As String = pstrCaption & ""
         If (pstrTitle & "").Trim.Length > 0 AndAlso pstrTitle <> lstrWindowText Then
             If lstrWindowText.Trim.Length > 0 Then lstrWindowText &= " - "

@@ -120,4 +120,78 @@ Public Class ScreenSQL
             mobjUserPositions(CLng(lstrFields(4))) = If(IsNumeric(lstrFields(5)), CInt(lstrFields(5)), i - 1)
         Next
     End Sub
+
+#Region "Net position (LDB mode)"
+    ''' <summary>Asks the host for the connection of the transaction database that holds the net position view.</summary>
+    Public Event GetDatabaseConnection(ByRef pobjDatabaseConn As SqlConnection, ByVal pintScreenId As Integer)
+
+    ''' <summary>Column display name (upper case) -> field index in a net position record (-1: no field, shown as "0").</summary>
+    Public Property NameLocationMap() As Hashtable
+
+    Private mstrFullData As String = ""
+
+    ''' <summary>The list reply built by ProcessHeaderData.</summary>
+    Public ReadOnly Property FullData() As String
+        Get
+            Return mstrFullData
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Builds FullData, a list reply of the screen's columns (records 1-4: display names, types,
+    ''' widths, positions; in screen order) with one row per net position record: the records of
+    ''' pobjRecordHelper when given, else the records kept in the net position view (newest first).
+    ''' Each column takes the record field NameLocationMap names for it. The where clause names
+    ''' fields inside the kept records, which the view does not have as columns, so it is not
+    ''' applied here.
+    ''' </summary>
+    Public Sub ProcessHeaderData(ByVal pstrWhereClause As String, ByVal pobjRecordHelper As RecordSplitter.RecordHelper)
+        Dim lobjFields As New ArrayList(mobjScreenFieldsArray)
+        lobjFields.Sort(New PositionComparer)
+        Dim lobjRecords As New List(Of String())
+        If pobjRecordHelper IsNot Nothing Then
+            For i As Integer = 0 To pobjRecordHelper.numberOfRecords() - 1
+                lobjRecords.Add(pobjRecordHelper.getRecord(i))
+            Next
+        Else
+            Dim lobjConnection As SqlConnection = Nothing
+            RaiseEvent GetDatabaseConnection(lobjConnection, mintScreenId)
+            If lobjConnection IsNot Nothing Then
+                Dim lobjCommand As New SqlCommand("SELECT NPMData FROM " & General.VIEW_VVNETPOSITON_ID & " ORDER BY NPMID DESC", lobjConnection)
+                Using lobjReader As SqlDataReader = lobjCommand.ExecuteReader()
+                    While lobjReader.Read()
+                        lobjRecords.Add(New RecordSplitter.RecordHelper(CStr(lobjReader(0))).getRecord(0))
+                    End While
+                End Using
+            End If
+        End If
+        Dim lstrNames, lstrTypes, lstrWidths, lstrPositions As New List(Of String)
+        For Each lobjField As ScreenField In lobjFields
+            lstrNames.Add(lobjField.DisplayName)
+            lstrTypes.Add(If(lobjField.DataType = 2 OrElse lobjField.DataType = 3, "SRNO", "SLAO"))
+            lstrWidths.Add(CStr(lobjField.Width))
+            lstrPositions.Add(CStr(lobjField.Position))
+        Next
+        Dim lobjBuilder As New System.Text.StringBuilder
+        lobjBuilder.Append("0||" & lobjRecords.Count & "|" & lobjFields.Count & "~")
+        lobjBuilder.Append(String.Join("|", lstrNames) & "~" & String.Join("|", lstrTypes) & "~" & String.Join("|", lstrWidths) & "~" & String.Join("|", lstrPositions))
+        For Each lstrRecord As String() In lobjRecords
+            Dim lstrRow As New List(Of String)
+            For Each lobjField As ScreenField In lobjFields
+                Dim lintIndex As Integer = -1
+                If NameLocationMap IsNot Nothing AndAlso NameLocationMap.Contains(lobjField.DisplayName.Trim.ToUpper) Then lintIndex = CInt(NameLocationMap(lobjField.DisplayName.Trim.ToUpper))
+                lstrRow.Add(If(lintIndex >= 0 AndAlso lintIndex < lstrRecord.Length, lstrRecord(lintIndex), "0"))
+            Next
+            lobjBuilder.Append("~" & String.Join("|", lstrRow))
+        Next
+        mstrFullData = lobjBuilder.ToString
+    End Sub
+
+    Private Class PositionComparer
+        Implements IComparer
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+            Return CType(x, ScreenField).Position.CompareTo(CType(y, ScreenField).Position)
+        End Function
+    End Class
+#End Region
 End Class

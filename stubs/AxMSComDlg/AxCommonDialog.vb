@@ -29,9 +29,3 @@ Namespace AxMSComDlg
 
 End Namespace
 
-' The type library namespace the chart's files import (Imports gobjCommonDialog = MSComDlg).
-Namespace MSComDlg
-    Public Enum FileOpenConstants
-        cdlOFNOverwritePrompt = 2
-    End Enum
-End Namespace

@@ -1167,7 +1167,8 @@ Namespace AxSTOCKCHARTXLib
             End Using
             If mDates.Count = 0 Then Exit Sub
             Dim stepBars As Integer = Math.Max(1, (last - first + 1) \ 8)
-            Dim intraday As Boolean = RealTimeXLabels OrElse (last > first AndAlso mDates(last) - mDates(first) < 2)
+            ' Times are shown when the records lie less than half a day apart (intraday bars).
+            Dim intraday As Boolean = last > first AndAlso (mDates(last) - mDates(first)) / (last - first) < 0.5
             For i As Integer = first To last Step stepBars
                 Dim label As String
                 If ShowRecordsForXLabels Then
@@ -1176,7 +1177,7 @@ Namespace AxSTOCKCHARTXLib
                     Dim d As DateTime = FromJulianDate(mDates(i))
                     label = If(intraday, d.ToString("dd/MM HH:mm"), d.ToString("dd/MM/yy"))
                 End If
-                g.DrawString(label, font, fore, XOf(i, first, last) - 20, y + 2)
+                g.DrawString(label, font, fore, Math.Max(0, XOf(i, first, last) - 20), y + 2)
             Next
         End Sub
 

@@ -1,26 +1,41 @@
 ' Stand-in for the Jet OLEDB 4.0 text driver ("text;HDR=YES;FMT=Delimited"), which Mono lacks.
 ' It runs the SELECT statements 008_Chart's LDB sends against a folder of comma-separated files
 ' whose first line names the columns:
-'   SELECT [DISTINCT] col | FORMAT(col,'fmt') As name | Max(col) | Count(*), ... FROM file.TXT
-'   [WHERE col BETWEEN #dd/MM/yyyy# AND #dd/MM/yyyy#]
-' A column whose every value reads as a date is typed as a date, as Jet guesses types.
+'   SELECT [DISTINCT] [TOP n] col | FORMAT(col,'fmt') As name | Max(col) | Count(*), ... FROM file.TXT
+'   [WHERE col BETWEEN #dd/MM/yyyy# AND #dd/MM/yyyy# | WHERE <condition>] [ORDER BY cols]
+' Any other condition is handed to DataTable.Select (Jet's =, <, LIKE 'x%', AND/OR and brackets read
+' the same there), after each ? is replaced by the next value as a quoted literal; UCASE(col) is
+' read as col, since DataTable comparisons ignore case. A column whose values (at least one) all
+' read as dates is typed as a date, as Jet guesses types.
 Public Class TextQuery
 
     Private Shared ReadOnly DateFormats() As String = {"yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd", "dd/MM/yyyy HH:mm:ss", "dd/MM/yyyy", "dd-MM-yyyy HH:mm:ss", "dd-MM-yyyy"}
 
-    Public Shared Function Execute(ByVal pstrFolder As String, ByVal pstrSql As String) As DataTable
-        Dim m As Match = Regex.Match(pstrSql.Trim, "^SELECT\s+(?<distinct>DISTINCT\s+)?(?<cols>.+?)\s+FROM\s+(?<table>\S+)(\s+WHERE\s+(?<where>.+))?$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+    Public Shared Function Execute(ByVal pstrFolder As String, ByVal pstrSql As String, ByVal ParamArray pobjValues() As Object) As DataTable
+        Dim m As Match = Regex.Match(pstrSql.Trim, "^SELECT\s+(?<distinct>DISTINCT\s+)?(TOP\s+(?<top>\d+)\s+)?(?<cols>.+?)\s+FROM\s+(?<table>\S+)(\s+WHERE\s+(?<where>.+?))?(\s+ORDER\s+BY\s+(?<order>.+?))?$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         If Not m.Success Then Throw New NotSupportedException("Query not understood: " & pstrSql)
         Dim source As DataTable = ReadFile(IO.Path.Combine(pstrFolder, m.Groups("table").Value))
-        Dim rows As New List(Of DataRow)(source.Select())
+        Dim order As String = If(m.Groups("order").Success, m.Groups("order").Value.Trim, "")
+        Dim rows As New List(Of DataRow)(source.Select("", order))
 
         If m.Groups("where").Success Then
             Dim w As Match = Regex.Match(m.Groups("where").Value.Trim, "^(?<col>\w+)\s+BETWEEN\s+#(?<from>[^#]+)#\s+AND\s+#(?<to>[^#]+)#$", RegexOptions.IgnoreCase)
-            If Not w.Success Then Throw New NotSupportedException("Condition not understood: " & m.Groups("where").Value)
-            Dim fromDate As Date = ParseDate(w.Groups("from").Value), toDate As Date = ParseDate(w.Groups("to").Value)
-            Dim col As String = w.Groups("col").Value
-            rows = rows.FindAll(Function(r) Not IsDBNull(r(col)) AndAlso CDate(r(col)) >= fromDate AndAlso CDate(r(col)) <= toDate)
+            If w.Success Then
+                Dim fromDate As Date = ParseDate(w.Groups("from").Value), toDate As Date = ParseDate(w.Groups("to").Value)
+                Dim col As String = w.Groups("col").Value
+                rows = rows.FindAll(Function(r) Not IsDBNull(r(col)) AndAlso CDate(r(col)) >= fromDate AndAlso CDate(r(col)) <= toDate)
+            Else
+                Dim filter As String = Regex.Replace(m.Groups("where").Value.Trim, "UCASE\s*\(\s*(\w+)\s*\)", "$1", RegexOptions.IgnoreCase)
+                Dim index As Integer = 0
+                filter = Regex.Replace(filter, "\?", Function(q As Match)
+                                                         Dim v As Object = pobjValues(index)
+                                                         index += 1
+                                                         Return "'" & CStr(v).Replace("'", "''") & "'"
+                                                     End Function)
+                rows = New List(Of DataRow)(source.Select(filter, order))
+            End If
         End If
+        If m.Groups("top").Success AndAlso rows.Count > CInt(m.Groups("top").Value) Then rows = rows.GetRange(0, CInt(m.Groups("top").Value))
 
         Dim result As New DataTable
         Dim cols As List(Of String) = SplitColumns(m.Groups("cols").Value)
@@ -122,7 +137,7 @@ Public Class TextQuery
         Next
         For c As Integer = 0 To header.Length - 1
             Dim index As Integer = c
-            Dim isDate As Boolean = cells.Count > 0 AndAlso cells.TrueForAll(Function(row) index >= row.Length OrElse row(index).Trim.Length = 0 OrElse IsDateText(row(index)))
+            Dim isDate As Boolean = cells.Exists(Function(row) index < row.Length AndAlso row(index).Trim.Length > 0) AndAlso cells.TrueForAll(Function(row) index >= row.Length OrElse row(index).Trim.Length = 0 OrElse IsDateText(row(index)))
             table.Columns.Add(header(c).Trim, If(isDate, GetType(Date), GetType(String)))
         Next
         For Each row As String() In cells

@@ -1,5 +1,6 @@
 -- Masters database (bin/Masters.db): the scrip masters in their plainest working form.
--- Securities: equities (NSE token NSCToken, BSE scrip code BSCScripCode; -1 = not listed there).
+-- Securities: equities (NSE token NSCToken, BSE scrip code BSCScripCode; -1 = not listed there). The row id SCID
+-- is the NSE token, so a security looked up without an exchange (Id = SCID) keys like the NSE one.
 -- Contract tables: columns as in 011 MyContractFieldController's MyContractFieldNameMap seed;
 -- expiry = seconds since 1 Jan 1980 (1 Jan 1970 for MCX and GBOT, as DerivativesOrderEntry counts), DisplayExpiryDate 'dd MMM yyyy', prices in paise, strike -1 for futures.
 CREATE TABLE SysInfo (ClientVersion INTEGER);
@@ -8,12 +9,12 @@ CREATE TABLE SecureServlets (ServletName TEXT);
 CREATE TABLE Securities (SCID INTEGER PRIMARY KEY, SCSymbol TEXT, SCSeries TEXT, SCCompanyName TEXT,
   NSCToken INTEGER, NSCBoardLotQuantity INTEGER, NSCTickSize INTEGER, NSCSequenceId INTEGER,
   BSCScripCode INTEGER, BSCScriptId TEXT, BSCScriptName TEXT, BSCGroupName TEXT, BSCBoardLot INTEGER, BSCTickSize INTEGER, BSCSequenceId INTEGER);
-INSERT INTO Securities VALUES (1, 'RELIANCE', 'EQ', 'Reliance Industries Ltd', 1001, 1, 5, 1, 500001, 'RELIANCE', 'RELIANCE INDUSTRIES LTD', 'A', 1, 5, 1);
-INSERT INTO Securities VALUES (2, 'INFY', 'EQ', 'Infosys Ltd', 1002, 1, 5, 2, 500002, 'INFY', 'INFOSYS LTD', 'A', 1, 5, 2);
-INSERT INTO Securities VALUES (3, 'TCS', 'EQ', 'Tata Consultancy Services Ltd', 1003, 1, 5, 3, 500003, 'TCS', 'TATA CONSULTANCY SERVICES LTD', 'A', 1, 5, 3);
-INSERT INTO Securities VALUES (4, 'SBIN', 'EQ', 'State Bank of India', 1004, 1, 5, 4, 500004, 'SBIN', 'STATE BANK OF INDIA', 'A', 1, 5, 4);
-INSERT INTO Securities VALUES (5, 'HDFCBANK', 'EQ', 'HDFC Bank Ltd', 1005, 1, 5, 5, 500005, 'HDFCBANK', 'HDFC BANK LTD', 'A', 1, 5, 5);
-INSERT INTO Securities VALUES (6, 'IDEA', 'BE', 'Vodafone Idea Ltd', 1006, 1, 5, 6, -1, '', '', '', 1, 5, 6);
+INSERT INTO Securities VALUES (1001, 'RELIANCE', 'EQ', 'Reliance Industries Ltd', 1001, 1, 5, 1, 500001, 'RELIANCE', 'RELIANCE INDUSTRIES LTD', 'A', 1, 5, 1);
+INSERT INTO Securities VALUES (1002, 'INFY', 'EQ', 'Infosys Ltd', 1002, 1, 5, 2, 500002, 'INFY', 'INFOSYS LTD', 'A', 1, 5, 2);
+INSERT INTO Securities VALUES (1003, 'TCS', 'EQ', 'Tata Consultancy Services Ltd', 1003, 1, 5, 3, 500003, 'TCS', 'TATA CONSULTANCY SERVICES LTD', 'A', 1, 5, 3);
+INSERT INTO Securities VALUES (1004, 'SBIN', 'EQ', 'State Bank of India', 1004, 1, 5, 4, 500004, 'SBIN', 'STATE BANK OF INDIA', 'A', 1, 5, 4);
+INSERT INTO Securities VALUES (1005, 'HDFCBANK', 'EQ', 'HDFC Bank Ltd', 1005, 1, 5, 5, 500005, 'HDFCBANK', 'HDFC BANK LTD', 'A', 1, 5, 5);
+INSERT INTO Securities VALUES (1006, 'IDEA', 'BE', 'Vodafone Idea Ltd', 1006, 1, 5, 6, -1, '', '', '', 1, 5, 6);
 CREATE TABLE Contracts (NCNID INTEGER, NCNTOKEN INTEGER, NCNINSTRUMENTNAME TEXT, NCNSYMBOL TEXT, NCNEXPIRYDATE INTEGER, NCNSTRIKEPRICE INTEGER, NCNOPTIONTYPE TEXT, DisplayExpiryDate TEXT, NCNBoardLotQuantity INTEGER, NCNTickSize INTEGER, NCNName TEXT, NCNSequenceId INTEGER);
 INSERT INTO Contracts (NCNID, NCNTOKEN, NCNINSTRUMENTNAME, NCNSYMBOL, NCNEXPIRYDATE, NCNSTRIKEPRICE, NCNOPTIONTYPE, DisplayExpiryDate, NCNBoardLotQuantity, NCNTickSize, NCNName, NCNSequenceId) VALUES (35001, 35001, 'FUTIDX', 'NIFTY', 1483142400, -1, 'XX', '31 Dec 2026', 50, 5, 'NIFTY', 1);
 INSERT INTO Contracts (NCNID, NCNTOKEN, NCNINSTRUMENTNAME, NCNSYMBOL, NCNEXPIRYDATE, NCNSTRIKEPRICE, NCNOPTIONTYPE, DisplayExpiryDate, NCNBoardLotQuantity, NCNTickSize, NCNName, NCNSequenceId) VALUES (35002, 35002, 'FUTIDX', 'NIFTY', 1485561600, -1, 'XX', '28 Jan 2027', 50, 5, 'NIFTY', 2);

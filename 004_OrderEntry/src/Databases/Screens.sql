@@ -1,7 +1,9 @@
 -- Screens database (bin/Screens.db): the list screens and the columns they show.
 -- SFDataType: 1 text, 2 integer, 3 double, 4 date, 5 date-time, 6 time. SFType: 7 flags (ScreensConstants.SFTypePosition).
 CREATE TABLE Screens (SCRID INTEGER PRIMARY KEY, SCRName TEXT);
+-- Screen 1 'Market Watch': one row per field of the broadcast 61 record, SFPosition = the field's index in it.
 CREATE TABLE ScreenFields (SFID INTEGER PRIMARY KEY, SFName TEXT, SFDisplayName TEXT, SFDataType INTEGER, SFType TEXT, SFWidth INTEGER, SFPrecision INTEGER, SFPosition INTEGER, SFSCRID INTEGER);
+INSERT INTO Screens VALUES (1, 'Market Watch');
 INSERT INTO Screens VALUES (80, 'List Orders');
 INSERT INTO Screens VALUES (81, 'List Trades');
 INSERT INTO Screens VALUES (82, 'Market Movement');
@@ -66,3 +68,39 @@ INSERT INTO ScreenFields VALUES (45, 'Symbol', 'Symbol', 1, '1111111', 90, 0, 1,
 INSERT INTO ScreenFields VALUES (46, 'Series', 'Series', 1, '1111111', 60, 0, 2, 87);
 INSERT INTO ScreenFields VALUES (47, 'LTP', 'LTP', 3, '1111111', 70, 2, 3, 87);
 INSERT INTO ScreenFields VALUES (48, 'PercentChange', '% Change', 3, '1111111', 70, 2, 4, 87);
+INSERT INTO ScreenFields VALUES (1001, 'Id', 'Id', 1, '1111111', 90, 0, 0, 1);
+INSERT INTO ScreenFields VALUES (1002, 'LogTime', 'Log Time', 1, '1111111', 90, 0, 1, 1);
+INSERT INTO ScreenFields VALUES (1003, 'Exchange', 'Exchange', 2, '1111111', 70, 0, 2, 1);
+INSERT INTO ScreenFields VALUES (1004, 'Market', 'Market', 2, '1111111', 70, 0, 3, 1);
+INSERT INTO ScreenFields VALUES (1005, 'Token', 'Token', 2, '1111111', 70, 0, 4, 1);
+INSERT INTO ScreenFields VALUES (1006, 'NSEToken', 'NSE Token', 2, '1111111', 70, 0, 5, 1);
+INSERT INTO ScreenFields VALUES (1007, 'BSEToken', 'BSE Token', 2, '1111111', 70, 0, 6, 1);
+INSERT INTO ScreenFields VALUES (1008, 'Volume', 'Volume', 2, '1111111', 70, 0, 7, 1);
+INSERT INTO ScreenFields VALUES (1009, 'LTP', 'LTP', 3, '1111111', 70, 2, 8, 1);
+INSERT INTO ScreenFields VALUES (1010, 'NetChangeInd', 'Net Change Ind', 1, '1111111', 90, 0, 9, 1);
+INSERT INTO ScreenFields VALUES (1011, 'NetChange', 'Net Change', 3, '1111111', 70, 2, 10, 1);
+INSERT INTO ScreenFields VALUES (1012, 'PctChange', '% Change', 3, '1111111', 70, 2, 11, 1);
+INSERT INTO ScreenFields VALUES (1013, 'LTQ', 'LTQ', 2, '1111111', 70, 0, 12, 1);
+INSERT INTO ScreenFields VALUES (1014, 'LTT', 'LTT', 1, '1111111', 90, 0, 13, 1);
+INSERT INTO ScreenFields VALUES (1015, 'ATP', 'ATP', 3, '1111111', 70, 2, 14, 1);
+INSERT INTO ScreenFields VALUES (1016, 'BuyQty', 'Buy Qty', 2, '1111111', 70, 0, 15, 1);
+INSERT INTO ScreenFields VALUES (1017, 'BuyPrice', 'Buy Price', 3, '1111111', 70, 2, 16, 1);
+INSERT INTO ScreenFields VALUES (1018, 'TotalBuyQty', 'Total Buy Qty', 2, '1111111', 70, 0, 17, 1);
+INSERT INTO ScreenFields VALUES (1019, 'SellQty', 'Sell Qty', 2, '1111111', 70, 0, 18, 1);
+INSERT INTO ScreenFields VALUES (1020, 'SellPrice', 'Sell Price', 3, '1111111', 70, 2, 19, 1);
+INSERT INTO ScreenFields VALUES (1021, 'TotalSellQty', 'Total Sell Qty', 2, '1111111', 70, 0, 20, 1);
+INSERT INTO ScreenFields VALUES (1022, 'Close', 'Close', 3, '1111111', 70, 2, 21, 1);
+INSERT INTO ScreenFields VALUES (1023, 'Open', 'Open', 3, '1111111', 70, 2, 22, 1);
+INSERT INTO ScreenFields VALUES (1024, 'High', 'High', 3, '1111111', 70, 2, 23, 1);
+INSERT INTO ScreenFields VALUES (1025, 'Low', 'Low', 3, '1111111', 70, 2, 24, 1);
+INSERT INTO ScreenFields VALUES (1026, 'YearLow', 'Year Low', 3, '1111111', 70, 2, 25, 1);
+INSERT INTO ScreenFields VALUES (1027, 'YearHigh', 'Year High', 3, '1111111', 70, 2, 26, 1);
+INSERT INTO ScreenFields VALUES (1028, 'Value', 'Value', 3, '1111111', 70, 2, 27, 1);
+INSERT INTO ScreenFields VALUES (1029, 'NoOfTrades', 'No Of Trades', 2, '1111111', 70, 0, 28, 1);
+INSERT INTO ScreenFields VALUES (1030, 'UpperCircuit', 'Upper Circuit', 3, '1111111', 70, 2, 29, 1);
+INSERT INTO ScreenFields VALUES (1031, 'LowerCircuit', 'Lower Circuit', 3, '1111111', 70, 2, 30, 1);
+INSERT INTO ScreenFields VALUES (1032, 'BuyExchange', 'Buy Exchange', 1, '1111111', 90, 0, 31, 1);
+INSERT INTO ScreenFields VALUES (1033, 'SellExchange', 'Sell Exchange', 1, '1111111', 90, 0, 32, 1);
+INSERT INTO ScreenFields VALUES (1034, 'AbsLTPDiff', 'Abs LTP Diff', 3, '1111111', 70, 2, 33, 1);
+INSERT INTO ScreenFields VALUES (1035, 'PctLTPDiff', '% LTP Diff', 3, '1111111', 70, 2, 34, 1);
+INSERT INTO ScreenFields VALUES (1036, 'SecurityKey', 'Security Key', 1, '1111111', 90, 0, 35, 1);

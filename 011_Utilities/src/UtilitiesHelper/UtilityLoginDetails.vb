@@ -19,8 +19,6 @@ Partial Public Class UtilitiesHelper
         Public Property UserId As Long
         Public Property UserLoginId As String = ""
         Public Property UserBackOfficeId As String = ""
-        Public Property UserFirstName As String = ""
-        Public Property UserLastName As String = ""
         Public Property UserType As String = ""
         Public Property LoginKeyValue As String = ""
         Public Property DefaultMWID As String = ""

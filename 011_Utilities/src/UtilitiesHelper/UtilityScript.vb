@@ -223,12 +223,10 @@ Partial Public Class UtilitiesHelper
             lobjSecurity.Id = ToLong(pobjRow("SCID"))
             lobjSecurity.Symbol = LocalDbUtility.GetStringValue(pobjRow("SCSymbol"))
             lobjSecurity.Series = LocalDbUtility.GetStringValue(pobjRow("SCSeries"))
-            lobjSecurity.CompanyName = LocalDbUtility.GetStringValue(pobjRow("SCCompanyName"))
             lobjSecurity.NSEToken = ToLong(pobjRow("NSCToken"))
             lobjSecurity.NSEBoardLotQuantity = ToLong(pobjRow("NSCBoardLotQuantity"))
             lobjSecurity.NSETickSize = ToLong(pobjRow("NSCTickSize"))
             lobjSecurity.BSEToken = ToLong(pobjRow("BSCScripCode"))
-            lobjSecurity.BSEScriptId = LocalDbUtility.GetStringValue(pobjRow("BSCScriptId"))
             lobjSecurity.BSEScriptName = LocalDbUtility.GetStringValue(pobjRow("BSCScriptName"))
             lobjSecurity.BSEGroupName = LocalDbUtility.GetStringValue(pobjRow("BSCGroupName"))
             lobjSecurity.BSEBoardLotQuantity = ToLong(pobjRow("BSCBoardLot"))
@@ -253,14 +251,11 @@ Partial Public Class UtilitiesHelper
             lobjContract.DisplayExpiryDate = GetFormatedExpiryDate(LocalDbUtility.GetStringValue(RowValue(pobjRow, pobjNames.DisplayExpiryDate)))
             lobjContract.StrikePrice = ToLong(RowValue(pobjRow, pobjNames.StrikePrice)) / 100
             lobjContract.OptionType = LocalDbUtility.GetStringValue(RowValue(pobjRow, pobjNames.OptionType)).Trim
-            lobjContract.Series = LocalDbUtility.GetStringValue(RowValue(pobjRow, pobjNames.SERIES)).Trim
             lobjContract.BoardLotQuantity = ToLong(RowValue(pobjRow, pobjNames.BoardLotQuantity))
             lobjContract.TickSize = ToLong(RowValue(pobjRow, pobjNames.TickSize))
             lobjContract.Name = LocalDbUtility.GetStringValue(RowValue(pobjRow, pobjNames.Name)).Trim
             lobjContract.PQFactor = ToLong(RowValue(pobjRow, pobjNames.PQFactor))
             lobjContract.TradingUnit = ToLong(RowValue(pobjRow, pobjNames.TradingUnit))
-            lobjContract.Numerator = ToLong(RowValue(pobjRow, pobjNames.Numerator))
-            lobjContract.Denominator = ToLong(RowValue(pobjRow, pobjNames.Denominator))
             lobjContract.ExchangeId = pintExchangeId
             lobjContract.MarketId = pintMarketId
             Return lobjContract

@@ -1,0 +1,12 @@
+''' <summary>
+''' Grab analysis window. Nothing in the program opens it yet; the popup switching (modMDI.4)
+''' skips it by name.
+''' </summary>
+Public Class frmGrabAnalysis
+    Inherits GUI.cmpForm
+
+    Public Sub New()
+        MyBase.New()
+        Me.Text = "Grab Analysis"
+    End Sub
+End Class

@@ -1,0 +1,15 @@
+''' <summary>
+''' Auto quote strategies. Nothing in the program opens it yet; TokenColl holds the scrips
+''' ("token^exchangeId^marketId") whose prices the strategies follow, which the market-by-price and
+''' net position subscriptions keep open (modMDI.3, frmListNetPosition.7).
+''' </summary>
+Public Class frmQuoteStrategies
+    Inherits GUI.cmpForm
+
+    Public Shared TokenColl As New Collection
+
+    Public Sub New()
+        MyBase.New()
+        Me.Text = "Quote Strategies"
+    End Sub
+End Class
