@@ -14,7 +14,7 @@ Imports Constants
 ''' 
 Partial Public Class frmAdminMarginSummary
     Inherits GUI.cmpForm
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
 
 #Region " Cases: Instance/Shared/NotInheritable/MustInherit "
@@ -616,7 +616,7 @@ Partial Public Class frmAdminMarginSummary
     ''' Returns Nothing for a blank name, for a missing key-map controller, for a name with no
     ''' column mapping, and for the KEY name. Exceptions are traced and Nothing is returned.
     ''' </summary>
-    Public Function GetValue(ByVal pstrName As String) As Object
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
 
         Dim pobjColumnMap As KeyMaps.FormColumnMap
 

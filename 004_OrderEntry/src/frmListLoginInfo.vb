@@ -1,7 +1,7 @@
 Imports System.Text
 
 Public Class frmListLoginInfo
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
     Private mstrSearch As String = String.Empty
     Private mintindex As Integer = 0
@@ -183,7 +183,7 @@ Public Class frmListLoginInfo
     End Sub
 
 
-    Public Function GetValue(ByVal pstrName As String) As Object Implements IBaseForm.GetValue
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         ' This returns Nothing for every name.
         Return Nothing
     End Function

@@ -15,7 +15,7 @@ Imports Utilities.UtilitiesHelper
 #Region "frmListMarketByMovement- To scroll through the scripts in the list view"
 Partial Public Class frmListMarketByMovement
     Inherits GUI.cmpForm
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
     Public Enum Parameters
         ExchangeId
@@ -368,7 +368,7 @@ Partial Public Class frmListMarketByMovement
         gobjUtilityEMS.OnMarketChanged(cboExchange, cboMarket, cboSegment, True, Nothing)
     End Sub
 
-    Public Function GetValue(ByVal pstrName As String) As Object Implements IBaseForm.GetValue
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Return pstrName
     End Function
 End Class

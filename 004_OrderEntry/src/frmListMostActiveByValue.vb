@@ -7,7 +7,7 @@ Imports Utilities
 Imports Search
 
 Public Class frmListMostActiveByValue
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
     Enum Parameters
         ExchangeId = 0
         SegmentId = 1
@@ -210,7 +210,7 @@ Public Class frmListMostActiveByValue
     ''' <summary>
     ''' Returns the requested name unchanged.
     ''' </summary>
-    Public Function GetValue(ByVal pstrName As String) As Object Implements IBaseForm.GetValue
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Return pstrName
     End Function
 End Class

@@ -4,7 +4,7 @@ Imports Search
 Imports Utilities
 
 Partial Public Class frmListMostActiveByVolume
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
     Enum Parameters
         ExchangeId
         SegmentId
@@ -195,7 +195,7 @@ Partial Public Class frmListMostActiveByVolume
     ''' <summary>
     ''' Returns the name it was given, unchanged.
     ''' </summary>
-    Public Overloads Function GetValue(ByVal pstrName As String) As Object Implements IBaseForm.GetValue
+    Public Overloads Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Return pstrName
     End Function
 

@@ -14,7 +14,6 @@ Imports Utilities.MiscellaneousFunctions
 Partial Public Class frmListNetPosition
 
    Inherits GUI.cmpForm
-   Implements GUI.IBaseForm
 
 #Region "ENUMERATORS AND CONSTANT"
 

@@ -6,7 +6,7 @@ Imports KeyMaps
 
 Partial Public Class frmListNetPosition
     Inherits GUI.cmpForm
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

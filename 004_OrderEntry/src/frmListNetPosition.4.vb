@@ -8,17 +8,13 @@ Imports System.Runtime.InteropServices
 Imports FastradeReports
 Imports Constants
 
-Partial Public Class frmListNetPosition : Inherits GUI.cmpForm : Implements IBaseForm
+Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
 #Region "Variables for server calls"
     'wrote this code for taking care of hiding the column details of all
     'rows if column present in other rows. This can occur when a record
     'is inserted and updated with hidden column
     '32 signifies that order is to be changed for given column
     'Windows messages
-    Const LVM_SETCOLUMN As Integer = &H1000 + 96
-    <DllImport("user32.dll", EntryPoint:="SendMessage", CharSet:=CharSet.Auto, SetLastError:=True)> _
-    Public Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal Message As Integer, ByVal wParam As Integer, ByRef objLVCOLUMN As LV_COLUMN) As Integer
-    End Function
 #End Region
 
 #Region "Form Events"

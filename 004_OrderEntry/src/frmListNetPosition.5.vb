@@ -20,7 +20,6 @@ Imports LoginBackOfficeIdControl
 
 Partial Public Class frmListNetPosition
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
     'Declare a array that stores original columns width at form level
 
@@ -314,7 +313,7 @@ Partial Public Class frmListNetPosition
         End If
     End Function
 
-    Public Overloads Function GetValue(ByVal pstrName As String) As Object
+    Public Overloads Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Dim lobjReturnValue As Object = Nothing
         Dim lvColMap As KeyMaps.FormColumnMap   ' This Variable is Declared of type FormColumnMap and will be used to store the values of Elements of FormColumnMaps Collection.
         Dim lstrActualColumnName As String = ""

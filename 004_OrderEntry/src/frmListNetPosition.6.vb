@@ -19,7 +19,6 @@ Imports DropDownDataGridView
 
 Partial Public Class frmListNetPosition
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 #Region "AutoRefresh Functions"
 

@@ -8,8 +8,7 @@ Imports Constants.FormNames
 Imports RecordSplitter
 
 Partial Public Class frmListNetPosition
-    Inherits cmpForm
-    Implements IBaseForm
+    Inherits GUI.cmpForm
 #Region "Defination Of Local Variables"
 
 

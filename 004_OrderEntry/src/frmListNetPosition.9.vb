@@ -8,7 +8,6 @@ Imports System.Text
 
 Partial Public Class frmListNetPosition
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 #Region "Variable declarations"
 

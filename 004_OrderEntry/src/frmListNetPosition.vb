@@ -7,7 +7,6 @@ Imports Constants.Order_State_ID
 
 Partial Public Class frmListNetPosition
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 
     ''' <summary>

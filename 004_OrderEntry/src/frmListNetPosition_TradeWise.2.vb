@@ -10,7 +10,7 @@ Imports System.Windows.Forms
 
 Partial Public Class frmListNetPosition_TradeWise
   Inherits GUI.cmpForm
-  Implements IBaseForm
+  Implements KeyMaps.IKeyMappedForm
 
 #Region "Member Variables"
 

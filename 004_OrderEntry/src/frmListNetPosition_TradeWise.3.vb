@@ -13,13 +13,9 @@ Imports Utilities
 
 Partial Public Class frmListNetPosition_TradeWise
     Inherits cmpForm
-    Implements IBaseForm
 
 #Region "Private Members"
 
-    Private Const LVCF_ORDER As Integer = 32
-
-    Private Const LVM_SETCOLUMN As Integer = 4192
 
 #End Region 'Private Members
 
@@ -671,7 +667,7 @@ Partial Public Class frmListNetPosition_TradeWise
 
 #End Region 'Setting Data
 
-    Public Sub RefreshControls() Implements IBaseForm.RefreshControls
+    Public Sub RefreshControls()
         scNetPosition.RefreshControls()
 
     End Sub

@@ -17,7 +17,6 @@ Imports commonFunctions.OrderValidationHelper.ValidateControlValues
 
 Partial Public Class frmListNetPosition_TradeWise
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 
 #Region "Private Global Variables"
@@ -37,7 +36,7 @@ Partial Public Class frmListNetPosition_TradeWise
 
 #Region "Overrides - Base Call"
 
-    Public Overloads Function GetValue(ByVal pstrName As String) As Object
+    Public Overloads Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Dim lstrKey As String = ""
         Dim lblnNameFound As Boolean = False
         Dim lstrRetval As Object = Nothing
@@ -358,7 +357,6 @@ Partial Public Class frmListNetPosition_TradeWise
     ''' Matches the ListNetPosition signature, so that method can be called again on the UI thread
     ''' through BeginInvoke.
     ''' </summary>
-    Delegate Sub del_ListNetPosition(ByVal pblnGetValuesFromControl As Boolean, ByVal pblnSetPrefix As Boolean, Optional ByVal pstrUsID As String = "", Optional ByVal pstrExch As String = "", Optional ByVal pstrToken As String = "", Optional ByVal pobjRecordHelper As RecordSplitter.RecordHelper = Nothing, Optional ByVal pstrData As String = "")
     Public Sub ListNetPosition(ByVal pblnGetValuesFromControl As Boolean, ByVal pblnSetPrefix As Boolean, _
                                 ByVal pstrUsID As String, _
                                 ByVal pstrExch As String, _

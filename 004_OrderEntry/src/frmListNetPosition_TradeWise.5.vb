@@ -15,7 +15,6 @@ Imports FasTradeHelper.HTTPRequestHelper
 Partial Public Class frmListNetPosition_TradeWise
     Inherits GUI.cmpForm
 
-    Implements IBaseForm
 
 #Region "Private Variables "
 

@@ -2,7 +2,6 @@ Imports KeyMaps
 
 Partial Public Class frmListNetPosition_TradeWise
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 
     ''' <summary>

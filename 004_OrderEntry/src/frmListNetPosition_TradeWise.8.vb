@@ -9,7 +9,6 @@ Imports ContractSelector
 Imports Utilities
 Partial Public Class frmListNetPosition_TradeWise
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 #Region " Enumerations "
 

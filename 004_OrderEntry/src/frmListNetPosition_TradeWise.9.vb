@@ -17,7 +17,6 @@ Partial Public Class frmListNetPosition_TradeWise
     Inherits GUI.cmpForm
 #Region "Objects/ Variables"
 
-    Private Property sbpNetMTM As ToolStripStatusLabel
 
     Public Structure LV_COLUMN
         Public mask As Integer

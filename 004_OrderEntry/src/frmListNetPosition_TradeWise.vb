@@ -22,7 +22,6 @@ Imports System.Runtime.InteropServices
 
 Partial Public Class frmListNetPosition_TradeWise
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
     Private components As System.ComponentModel.IContainer
     Friend WithEvents pnlSearchResult As GUI.cmpPanel

@@ -16,7 +16,7 @@ Imports HashtableHelper
 
 Partial Public Class frmListOrders
     Inherits GUI.cmpForm
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
 #Region " Form Constants"
 

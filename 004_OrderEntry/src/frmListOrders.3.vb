@@ -18,7 +18,6 @@ Imports Constants
 
 Partial Public Class frmListOrders
     Inherits cmpForm
-    Implements IBaseForm
 
 #Region "Trades List view(Inherited List View)"
 #End Region

@@ -504,6 +504,6 @@ Partial Public Class frmListOrders
 #Region "Designer Code"
 #End Region
 
-    Private WithEvents sbpQty, sbpPendingQty, sbpValue As System.Windows.Forms.ToolStripStatusLabel
+    Private WithEvents sbpQty As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents SplitterDtls As System.Windows.Forms.Splitter
 End Class

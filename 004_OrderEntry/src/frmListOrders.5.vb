@@ -28,7 +28,6 @@ Imports Constants
 
 Partial Public Class frmListOrders
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 #Region "Include shared variables of frmMDI"
 
@@ -218,7 +217,7 @@ Partial Public Class frmListOrders
     ''' <summary>
     ''' Builds the where clause for the local database from the order search parameters
     ''' </summary>
-    Public Overridable Function GetWhereClauseForLDB(Optional ByVal pstrOrdNum As String = "", Optional ByVal pstrUsId As String = "", Optional ByVal pstrExch As String = "", Optional ByVal pstrToken As String = "") As String Implements IBaseForm.GetWhereClauseForLDB
+    Public Overridable Function GetWhereClauseForLDB(Optional ByVal pstrOrdNum As String = "", Optional ByVal pstrUsId As String = "", Optional ByVal pstrExch As String = "", Optional ByVal pstrToken As String = "") As String
         Dim strWhereClause As New StringBuilder
         Try
 

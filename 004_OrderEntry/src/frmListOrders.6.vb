@@ -3,7 +3,6 @@ Imports RecordSplitter
 
 Partial Public Class frmListOrders
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
 #Region "Variable Declarations"
 

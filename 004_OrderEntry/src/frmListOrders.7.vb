@@ -5,8 +5,6 @@ Imports LDB
 
 Partial Public Class frmListOrders
     Inherits cmpForm
-    Implements IBaseForm
-    Implements KeyMaps.IKeyMappedForm
 
 #Region "Controls"
     Friend WithEvents cboBookType As GUI.cmpCombobox

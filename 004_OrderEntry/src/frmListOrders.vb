@@ -26,7 +26,6 @@ Imports BO.MWAccess
 
 Partial Public Class frmListOrders
     Inherits GUI.cmpForm
-    Implements IBaseForm
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()

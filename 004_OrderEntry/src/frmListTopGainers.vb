@@ -5,7 +5,7 @@ Imports Constants
 Imports KeyMaps
 
 Public Class frmListTopGainers
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
 #Region "Variables"
     Private mobjTempMW As TemporaryMW
@@ -205,7 +205,7 @@ Public Class frmListTopGainers
 
 #Region "IBaseForm Members"
 
-    Public Function GetValue(ByVal pstrName As String) As Object Implements IBaseForm.GetValue
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Return pstrName
     End Function
 

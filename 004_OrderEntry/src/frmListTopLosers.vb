@@ -9,7 +9,7 @@ Imports Constants.ScreenConstants
 
 Public Class frmListTopLosers
     Inherits GUI.cmpForm
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
 
 #Region "VARIABLES"
 
@@ -213,7 +213,7 @@ Public Class frmListTopLosers
     ''' <summary>
     ''' The given name is returned unchanged.
     ''' </summary>
-    Public Function GetValue(ByVal pstrName As String) As Object Implements IBaseForm.GetValue
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Return pstrName
     End Function
 

@@ -18,6 +18,7 @@ Imports GUI
 Partial Public Class frmMultiLegMW
     Inherits GUI.cmpForm
     Implements IBaseForm
+    Implements GUI.IBaseForm
 
 #Region " Windows Form Designer generated code "
 

@@ -301,7 +301,7 @@ Partial Public Class frmMultiLegMW
             ' hold no more entries than the hash; any unfilled slots stay 0 and sort first.
             Dim arrScreenFields(mobjMarketWatchController.ScreenFieldsHash.Count - 1) As Integer
             For intCounter As Integer = 0 To mobjMarketWatchController.ScreenFieldsArray.Count - 1
-                arrScreenFields(intCounter) = CType(mobjMarketWatchController.ScreenFieldsArray(intCounter), LDB.LocalDb.Screen.ScreenField).Position
+                arrScreenFields(intCounter) = CType(mobjMarketWatchController.ScreenFieldsArray(intCounter), LocalDb.Screen.ScreenField).Position
             Next
             Array.Sort(arrScreenFields)
             ' After the ascending sort the last element is the highest screen-field position; with
@@ -415,7 +415,7 @@ Partial Public Class frmMultiLegMW
 
             Dim arrScreenFields(mobjMarketWatchController.ScreenFieldsHash.Count - 1) As Integer
             For intCounter As Integer = 0 To mobjMarketWatchController.ScreenFieldsArray.Count - 1
-                arrScreenFields(intCounter) = CType(mobjMarketWatchController.ScreenFieldsArray(intCounter), LDB.LocalDb.Screen.ScreenField).Position
+                arrScreenFields(intCounter) = CType(mobjMarketWatchController.ScreenFieldsArray(intCounter), LocalDb.Screen.ScreenField).Position
             Next
             Array.Sort(arrScreenFields)
             Dim objPosition As Integer = arrScreenFields(arrScreenFields.Length - 1)
@@ -500,7 +500,7 @@ Partial Public Class frmMultiLegMW
     ''' <summary>
     ''' Returns a 15-slot pipe-joined column record, or "" on any exception.
     ''' </summary>
-    Private Function GetColumnInfo(ByRef pobjMWField As LDB.LocalMarketWatch.MarketWatchField, ByRef pobjScreenField As LDB.LocalDb.Screen.ScreenField, ByVal pintPosition As Integer) As String 'Just For Simplicity
+    Private Function GetColumnInfo(ByRef pobjMWField As LDB.LocalMarketWatch.MarketWatchField, ByRef pobjScreenField As LocalDb.Screen.ScreenField, ByVal pintPosition As Integer) As String 'Just For Simplicity
         Dim strValue(14) As String
         Try
 

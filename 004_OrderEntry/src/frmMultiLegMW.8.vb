@@ -26,6 +26,7 @@ Partial Public Class frmMultiLegMW
 
     Inherits cmpForm
     Implements IBaseForm
+    Implements Search.ISearchReceiver
 
     Private Function Get61MessageFromLocal(ByRef pobjMWToken As LDB.LocalMarketWatch.MarketWatchToken, Optional ByVal pblnAddBlankRow As Boolean = False) As String
         Dim lstrMessage As String = ""

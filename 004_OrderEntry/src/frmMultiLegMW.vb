@@ -108,8 +108,8 @@ Partial Public Class frmMultiLegMW
     ''' Shared events are raised on the class, not on an instance. A form that adds a handler stays
     ''' referenced by the event until it removes that handler, even after it closes.
     ''' </summary>
-    Public Shared Event HeaderDisplay(ByVal sender As Object, ByVal e As System.EventArgs)
-    Public Shared Event TitleBarDisplay(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Shared Event HeaderDisplay As HeaderDisplayEventHandler
+    Public Shared Event TitleBarDisplay As TitleBarDisplayEventHandler
 
 #End Region
 

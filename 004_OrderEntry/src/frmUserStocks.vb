@@ -7,7 +7,7 @@ Imports System.Configuration
 
 Partial Public Class frmUserStocks
     Inherits GUI.cmpForm
-    Implements IBaseForm
+    Implements KeyMaps.IKeyMappedForm
     ''' <summary>
     ''' The arrays hold 5 slots, but only the two UserStock indexes get names. The value slots are
     ''' blanked in SetUserStockValues on every call.
@@ -186,7 +186,7 @@ Partial Public Class frmUserStocks
         End If
         Me.Cursor = Windows.Forms.Cursors.Default
     End Sub
-    Public Function GetValue(ByVal pstrName As String) As Object
+    Public Function GetValue(ByVal pstrName As String) As Object Implements KeyMaps.IKeyMappedForm.GetValue
         Return Nothing
     End Function
 

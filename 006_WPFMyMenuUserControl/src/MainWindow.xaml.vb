@@ -3,7 +3,7 @@ Imports System
 Imports System.Windows.Controls
 Imports System.Windows
 Imports System.Windows.Input
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 
 #End Region
 
@@ -258,7 +258,7 @@ Partial Public Class UserControl1
             AddressOf CommandBinding_Executed_200}
 
         For Each executedHandler As ExecutedRoutedEventHandler In executedHandlers
-            Dim commandBindingItem As New CommandBinding()
+            Dim commandBindingItem As New CommandBinding(New RoutedCommand())
             AddHandler commandBindingItem.Executed, executedHandler
             Me.CommandBindings.Add(commandBindingItem)
         Next
@@ -499,6 +499,7 @@ Partial Public Class UserControl1
         MyRibbon.Items.Add(tabTools)
 
         Me.Content = MyRibbon
+        AssignMenuCommands()
     End Sub
 
     ''' <summary>

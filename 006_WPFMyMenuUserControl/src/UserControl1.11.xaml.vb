@@ -1,5 +1,5 @@
 Imports Constants
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports Utilities
 
 Partial Public Class UserControl1
@@ -356,7 +356,7 @@ Partial Public Class UserControl1
                     'CM Login 
                     'View/CTCL User Screen
                     For intCOunter As Integer = 0 To mntAdmin.Items.Count - 1
-                        mntAdmin.Items.Item(intCOunter).Visible = False
+                        mntAdmin.Items.Item(intCOunter).Visibility = Windows.Visibility.Collapsed
                     Next
                     mntAdminSendMessages.Visibility = Windows.Visibility.Visible
                     mntAdmin.Visibility = Windows.Visibility.Visible
@@ -428,7 +428,7 @@ Partial Public Class UserControl1
 
                         'View/CTCL User Screen
                         For intCOunter As Integer = 0 To mntAdmin.Items.Count - 1
-                            mntAdmin.Items.Item(intCOunter).Visible = False
+                            mntAdmin.Items.Item(intCOunter).Visibility = Windows.Visibility.Collapsed
                         Next
                         mntAdminSendMessages.Visibility = Windows.Visibility.Visible
                     End If

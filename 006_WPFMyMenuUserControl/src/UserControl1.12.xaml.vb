@@ -1,5 +1,5 @@
 Imports Microsoft.Windows.Controls
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports System.Windows.Threading
 Imports System.Windows
 Imports System.Windows.Controls

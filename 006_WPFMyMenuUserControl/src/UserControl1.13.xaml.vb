@@ -4,8 +4,8 @@ Imports System.Windows.Input
 Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports Microsoft.Windows.Controls
-Imports Microsoft.Windows.Controls.Ribbon.RibbonControl
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon.RibbonControl
+Imports System.Windows.Controls.Ribbon
 
 
 Partial Public Class UserControl1

@@ -3,7 +3,7 @@ Imports System.Windows
 Imports System.Windows.Forms
 Imports System.Windows.Controls
 
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports Constants
 Partial Public Class UserControl1
     Inherits System.Windows.Controls.UserControl

@@ -7,7 +7,7 @@ Imports System.Text
 Imports System.Windows
 Imports System.Windows.Controls
 Imports Microsoft.Windows.Controls
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 
 
 Partial Public Class UserControl1
@@ -398,7 +398,7 @@ Partial Public Class UserControl1
     ''' twice. It also sets pstrPath, which WriteLinkToFile depends on.
     ''' </summary>
     Public Sub CreateContexMenu(ByVal path As String)
-        Dim lobjRbMenuItem As New Microsoft.Windows.Controls.Ribbon.RibbonMenuItem()
+        Dim lobjRbMenuItem As New System.Windows.Controls.Ribbon.RibbonMenuItem()
         lobjRbMenuItem.Name = "cmiRemove"
         lobjRbMenuItem.Header = "Remove"
         AddHandler lobjRbMenuItem.Click, AddressOf Remove_OnClick
@@ -411,8 +411,8 @@ Partial Public Class UserControl1
     ''' calls.
     ''' </summary>
     Public Function CreateContexMenu() As RibbonContextMenu
-        Dim lcontext As New Microsoft.Windows.Controls.Ribbon.RibbonContextMenu()
-        Dim lobjRbMenuItem As New Microsoft.Windows.Controls.Ribbon.RibbonMenuItem()
+        Dim lcontext As New System.Windows.Controls.Ribbon.RibbonContextMenu()
+        Dim lobjRbMenuItem As New System.Windows.Controls.Ribbon.RibbonMenuItem()
         lobjRbMenuItem.Name = "cmiRemove"
         lobjRbMenuItem.Header = "Remove"
         AddHandler lobjRbMenuItem.Click, AddressOf Remove_OnClick
@@ -441,7 +441,7 @@ Partial Public Class UserControl1
         Try
             ' A target that is Nothing or is not a RibbonApplicationMenuItem throws here or on the
             ' next line. The Catch only clears the target.
-            lobjMenu = CType(Me.mobjappMenuItem, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
+            lobjMenu = CType(Me.mobjappMenuItem, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
             Dim lstrName As String
             ' Replace changes every "mnt" in the name, not only the prefix. The "QuickAccess"
             ' suffix keeps the quick access copy's name apart from a ribbon group copy of the same
@@ -494,7 +494,7 @@ Partial Public Class UserControl1
                 Exit Sub
             End If
 
-            lobjMenu = CType(Me.mobjappMenuItem, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
+            lobjMenu = CType(Me.mobjappMenuItem, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
             Dim lstrName As String
             lstrName = lobjMenu.Name.Replace("mnt", "rmi")
             Dim lobjRbMenuItem As New RibbonMenuItem

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Markup
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Partial Public Class UserControl1
     Inherits System.Windows.Controls.UserControl
 
@@ -270,9 +270,9 @@ Partial Public Class UserControl1
                 For l As Integer = 0 To obj.Items.Count() - 1
                     ' Children of a non-plain entry must be RibbonApplicationMenuItem, or this
                     ' assignment throws.
-                    Dim mntitems As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
-                    If DirectCast(mntitems, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntFile".ToUpper + pstrarray(1).Trim.ToUpper Then
-                        DirectCast(mntitems, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
+                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
+                    If DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntFile".ToUpper + pstrarray(1).Trim.ToUpper Then
+                        DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
                 Next
@@ -298,9 +298,9 @@ Partial Public Class UserControl1
                     Exit For
                 End If
                 For l As Integer = 0 To obj.Items.Count() - 1
-                    Dim mntitems As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
-                    If DirectCast(mntitems, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntView".ToUpper + pstrarray(1).Trim.ToUpper Then
-                        DirectCast(mntitems, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
+                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
+                    If DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntView".ToUpper + pstrarray(1).Trim.ToUpper Then
+                        DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
                 Next
@@ -326,9 +326,9 @@ Partial Public Class UserControl1
                     Exit For
                 End If
                 For l As Integer = 0 To obj.Items.Count() - 1
-                    Dim mntitems As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
-                    If DirectCast(mntitems, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntAdmin".ToUpper + pstrarray(1).Trim.ToUpper Then
-                        DirectCast(mntitems, Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
+                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
+                    If DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntAdmin".ToUpper + pstrarray(1).Trim.ToUpper Then
+                        DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
                 Next

@@ -1,5 +1,5 @@
 Imports System.Windows.Controls
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Partial Public Class UserControl1
     Inherits System.Windows.Controls.UserControl
 

@@ -1,4 +1,4 @@
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports System.Windows.Forms
 Imports Utilities
 
@@ -6,7 +6,6 @@ Imports Utilities
 <System.CodeDom.Compiler.GeneratedCode("PresentationBuildTasks", "4.0.0.0")>
 Partial Public Class UserControl1
     Inherits System.Windows.Controls.UserControl
-    Implements System.Windows.Markup.IComponentConnector
 
 #Region "Event Declarations"
 
@@ -218,11 +217,11 @@ Partial Public Class UserControl1
     '''<summary>
     '''mntToolsELRANIXFunds Name Field
     '''</summary>
-    Friend WithEvents mntToolsELRANIXFunds As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
+    Friend WithEvents mntToolsELRANIXFunds As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem
 
     '''<summary>
     '''mntToolsELRANIXStocks Name Field
     '''</summary>
-    Friend WithEvents mntToolsELRANIXStocks As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
+    Friend WithEvents mntToolsELRANIXStocks As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem
 
 End Class

@@ -182,7 +182,7 @@ Namespace OrderEntry
             End Set
         End Property
 
-        Public Property OrderInfo() As CashOrderInfo Implements IBuySellControl.OrderInfo
+        Public Property OrderInfo() As CashOrderInfo
             Get
                 Return mobjOrderEntry
             End Get

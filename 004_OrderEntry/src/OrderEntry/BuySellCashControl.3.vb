@@ -366,7 +366,7 @@ Namespace OrderEntry
         ''' Copies the control values into the entry object before validating. Error control 0 gives
         ''' an information dialog. Any other value gives an exclamation and focuses that control.
         ''' </summary>
-        Public Function ValidateOrder() As Boolean
+        Public Function ValidateOrder() As Boolean Implements IBuySellControl.ValidateOrder
             Dim strErrorMessage As String = ""
             Dim intErrorControl As Integer = 0
             Dim blnRetValue As Boolean
@@ -396,7 +396,7 @@ Namespace OrderEntry
         ''' Works only while mlbnOrderEntered is False. Once an order reaches INSERT_ORDER, later
         ''' calls return False and do nothing until AddOrder or AddArbitrageOrder resets the flag.
         ''' </summary>
-        Public Function SaveOrder() As Boolean
+        Public Function SaveOrder() As Boolean Implements IBuySellControl.SaveOrder
             Dim blnMaxConfirmed As Boolean
             Dim blnRetValue As Boolean
             Dim intErrorControl As Integer
@@ -683,7 +683,7 @@ Namespace OrderEntry
         ''' In GET_ORDER the order was already validated on the first pass, so the confirming pass
         ''' skips it.
         ''' </summary>
-        Public Function ValidateArbitrageOrder() As Boolean
+        Public Function ValidateArbitrageOrder() As Boolean Implements IBuySellControl.ValidateArbitrageOrder
 
             If mobjOrderEntry.OrderEntryState = cComboOrderType.GET_ORDER Then
                 Return True

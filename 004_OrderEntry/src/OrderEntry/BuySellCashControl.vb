@@ -61,7 +61,7 @@ Partial Public Class BuySellCashControl
     ''' </summary>
     Private mobjParameterNames(13) As String
     Private mobjParameterValues(13) As String
-    Private mobjOrderDetails As OrderEntry.frmOrderDetails
+    Private mobjOrderDetails As frmOrderDetails
     Public Shared mstrTempBackOfficeId As String = ""
 
 #End Region

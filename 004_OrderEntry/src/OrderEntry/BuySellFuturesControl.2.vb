@@ -13,7 +13,7 @@ Partial Public Class BuySellFuturesControl
 #Region "Common Properties and methods"
 #Region "Modified Properties"
 
-    Public ReadOnly Property CurrentKey() As String
+    Public ReadOnly Property CurrentKey() As String Implements IBuySellControl.CurrentKey
         Get
             ' Token, exchange id and market id joined by "^". For example, token 1234 with
             ' exchange id 2 and market id 3 gives "1234^2^3". Each read also stores the result in
@@ -26,7 +26,7 @@ Partial Public Class BuySellFuturesControl
     ' sets value in fields according to selected order 
     ' also used to book arbitrage orders
 
-    Public Sub setPriceNQty(ByVal pobjOrderInfo As OrderInfo)
+    Public Sub setPriceNQty(ByVal pobjOrderInfo As OrderInfo) Implements IBuySellControl.setPriceNQty
         mobjOrderEntry.Price = pobjOrderInfo.Price
         mobjOrderEntry.Volume = pobjOrderInfo.Volume
         mobjOrderEntry.BuySellIndicator = pobjOrderInfo.BuySellIndicator
@@ -144,7 +144,7 @@ Partial Public Class BuySellFuturesControl
 
     End Sub
 
-    Public Property BusinessLogic() As Utilities.BusinessLogic Implements Utilities.IBuySellControl.BusinessLogic
+    Public Property BusinessLogic() As Utilities.BusinessLogic Implements IBuySellControl.BusinessLogic
         Get
             Return mobjBusinessLogic
         End Get
@@ -171,7 +171,7 @@ Partial Public Class BuySellFuturesControl
     End Sub
 
 
-    Public Property OrderInfo() As DerivativesOrderInfo Implements Utilities.IBuySellControl.OrderInfo
+    Public Property OrderInfo() As DerivativesOrderInfo
         Get
             Return mobjOrderEntry
         End Get

@@ -422,7 +422,7 @@ Partial Public Class BuySellFuturesControl
 
     End Sub
 
-    Public Function InitializeControl() As Boolean Implements IBuySellControl.InitializeControl
+    Public Function InitializeControl() As Boolean
         'Method Description : To initialize the control.
         '********************************************************************************************************************
         ClearControls()

@@ -334,7 +334,7 @@ Partial Public Class BuySellFuturesControl
 
 #Region " Quantity Changed "
 
-    Public Sub ReceiveQuantityChange(ByVal pstrQuantity As String)
+    Public Sub ReceiveQuantityChange(ByVal pstrQuantity As String) Implements IBuySellControl.ReceiveQuantityChange
         txtVolume.Text = pstrQuantity
     End Sub
 
