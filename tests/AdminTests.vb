@@ -24,10 +24,11 @@ Public Class AdminTests
         Return lobjTimer
     End Function
 
+    ' <summary>Posts name/value pairs as the screens do: the last two slots carry the login key.</summary>
     Private Shared Function Post(ByVal pstrServlet As String, ByVal ParamArray parrPairs() As String) As RecordSplitter.RecordHelper
         Dim lintCount As Integer = parrPairs.Length \ 2
-        Dim lstrNames(lintCount - 1) As String
-        Dim lstrValues(lintCount - 1) As String
+        Dim lstrNames(lintCount + 1) As String
+        Dim lstrValues(lintCount + 1) As String
         For i As Integer = 0 To lintCount - 1
             lstrNames(i) = parrPairs(2 * i)
             lstrValues(i) = parrPairs(2 * i + 1)
@@ -35,14 +36,17 @@ Public Class AdminTests
         Return New RecordSplitter.RecordHelper(DataForStocks.GetDataForStocks.GetInstance().GetDataFromServer(pstrServlet, lstrNames, lstrValues, False, Nothing))
     End Function
 
-    ' The configuration typed into UserConfigurationDetails is sent by Save and kept by the server.
+    ' Opened for a user who has no configuration yet, UserConfigurationDetails saves what is typed
+    ' as that user's configuration.
     <Fact>
-    Public Sub UserConfigurationDetails_SaveSendsTheConfiguration()
+    Public Sub UserConfigurationDetails_SavesANewConfigurationForTheUser()
         Using lobjForm As New Form, lobjDetails As New UserConfiguration.UserConfigurationDetails
             lobjDetails.GetDataFromServer = DataForStocks.GetDataForStocks.GetInstance()
             lobjForm.Controls.Add(lobjDetails)
             lobjForm.Show()
-            lobjDetails.Controls.Find("txtUCUsId", True)(0).Text = "3"
+            lobjDetails.UserId = "3"
+            lobjDetails.BackofficeId = "DLR01"
+            lobjDetails.SetUserConfigurationDetails()
             lobjDetails.Controls.Find("txtUCServerURL", True)(0).Text = "127.0.0.1:18080"
             Using lobjTimer As Timer = CloseMessages()
                 CType(lobjDetails.Controls.Find("btnSave", True)(0), Button).PerformClick()
@@ -109,5 +113,124 @@ Public Class AdminTests
         Dim lobjRow As New MultiLegMW.MWRow
         lobjRow.FillRowData(0, Tick("100", "0"))
         Assert.Equal(0.0, New MultiLegMW.Evaluator(New String() {"0.LTP / 0.BuyPrice"}).Evaluate(lobjRow.FormulaContext)(0).DoubleValue)
+    End Sub
+    ' A market watch reply (header, columns, snapshots, rows) fills the grid: each leg's column
+    ' shows its instrument's field and the formula column the formula of the row's legs.
+    <Fact>
+    Public Sub MarketWatchHelper_FillsLegAndFormulaColumns()
+        Dim lobjSnapshots As New List(Of String)
+        For Each lobjLeg As String() In New String()() {New String() {"101", "100.5"}, New String() {"102", "103"}}
+            Dim lstrFields(35) As String
+            For i As Integer = 0 To 35
+                lstrFields(i) = "0"
+            Next
+            lstrFields(0) = "61" : lstrFields(2) = "2" : lstrFields(3) = "1" : lstrFields(4) = lobjLeg(0) : lstrFields(8) = lobjLeg(1)
+            lobjSnapshots.Add(String.Join("|", lstrFields))
+        Next
+        Dim lstrReply As String = String.Join("~", New String() {
+            "0|", "7|1|Spread|1|0||||||||A^2^1,B^2^1|1|0|N|2|2|-1",
+            "0|0|3", "1|A LTP|0|0|8|80|N|0|0|0||1", "2|B LTP|1|1|8|80|N|0|0|0||1", "3|Spread|0|2|-1|80|N|0|0|5|1.LTP - 0.LTP|1",
+            "0|0|2", lobjSnapshots(0), lobjSnapshots(1),
+            "0|0|1", "1|2|1|101|1|2|2|1|102|1"})
+        Using lobjGrid As New MultiLegMW.MultiLegMW
+            Dim lobjHelper As New MultiLegMW.MarketWatchHelper(lstrReply, lobjGrid)
+            Assert.Equal(1, lobjGrid.MaxRow)
+            Assert.Equal(100.5, CDbl(lobjGrid.GetCellData(0, 0)))
+            Assert.Equal(103.0, CDbl(lobjGrid.GetCellData(0, 1)))
+            Assert.Equal("2.50", lobjGrid.GetCellData(0, 2))
+        End Using
+    End Sub
+    Private Shared Function AllControls(ByVal pobjControl As Control) As IEnumerable(Of Control)
+        Return pobjControl.Controls.Cast(Of Control).SelectMany(Function(x) New Control() {x}.Concat(AllControls(x)))
+    End Function
+
+    ' A right, limit or margin added for a client through its editor is then listed by its list
+    ' screen under the client's back-office id.
+    <Theory>
+    <InlineData(GetType(UserConfiguration.TradingRights), 0, "btnSave", GetType(UserConfiguration.ListTradingRights))>
+    <InlineData(GetType(UserConfiguration.RightsLimits), -1, "btnSubmit", GetType(UserConfiguration.ListRightLimits))>
+    <InlineData(GetType(UserConfiguration.ContractMargin), -1, "btnSave", GetType(UserConfiguration.ListContractMargin))>
+    Public Sub Editor_AddsWhatTheListThenShows(ByVal pobjEditor As Type, ByVal pintAddId As Integer, ByVal pstrSave As String, ByVal pobjList As Type)
+        Using lobjForm As New Form, lobjTimer As Timer = CloseMessages()
+            Dim lobjEditor As Control = CType(Activator.CreateInstance(pobjEditor), Control)
+            pobjEditor.GetProperty("GetParentForm").SetValue(lobjEditor, lobjForm, Nothing)
+            lobjForm.Controls.Add(lobjEditor)
+            lobjForm.Show()
+            pobjEditor.GetProperty("Id").SetValue(lobjEditor, Convert.ChangeType(pintAddId, pobjEditor.GetProperty("Id").PropertyType), Nothing)
+            Dim lobjCheckMode As Reflection.MethodInfo = pobjEditor.GetMethod("CheckMode", Type.EmptyTypes)
+            If lobjCheckMode IsNot Nothing Then lobjCheckMode.Invoke(lobjEditor, Nothing)
+            ' As the user search fills them: login, back-office and user id of client "demo".
+            For Each lobjBox As Control In AllControls(lobjEditor)
+                Select Case lobjBox.Name
+                    Case "txtUSLOGINID" : lobjBox.Text = "demo"
+                    Case "txtUSBackOfficeId" : lobjBox.Text = "DEMO01"
+                    Case "txtTRGUSID", "txtRLUSID", "txtCMUSID" : lobjBox.Text = "2"
+                    Case "txtCMValue" : lobjBox.Text = "5"
+                    Case "cboCMMarginType", "cboTRGCategory", "cboRLCategory" : CType(lobjBox, ComboBox).SelectedIndex = 1
+                    Case "cboTRGExchange", "cboRLExchange", "cboCMEXID" : CType(lobjBox, ComboBox).SelectedIndex = 2
+                End Select
+            Next
+            CType(lobjEditor.Controls.Find(pstrSave, True)(0), Button).PerformClick()
+        End Using
+        Using lobjForm As New Form, lobjTimer As Timer = CloseMessages()
+            Dim lobjList As Control = CType(Activator.CreateInstance(pobjList), Control)
+            pobjList.GetProperty("GetParentForm").SetValue(lobjList, lobjForm, Nothing)
+            lobjForm.Controls.Add(lobjList)
+            lobjForm.Show()
+            CType(lobjList.Controls.Find("btnFind", True)(0), Button).PerformClick()
+            For i As Integer = 1 To 20
+                Application.DoEvents()
+                Threading.Thread.Sleep(25)
+            Next
+            Dim lobjGrid As ListView = CType(lobjList.Controls.Find("ctlInheritedList", True)(0), ListView)
+            Assert.Equal(1, lobjGrid.Items.Count)
+            Assert.Equal("DEMO01", lobjGrid.Items(0).SubItems(1).Text)
+        End Using
+    End Sub
+
+    ' The MTM list shows the warning percentages the server keeps in ten-thousandths as percents.
+    <Fact>
+    Public Sub ListMarkToMarket_ShowsWarningPercentsAsPercents()
+        Post(Constants.MTMPercentage.SERVLET_ADD_MTMPERCENTAGE, Constants.MTMPercentage.f_MTMPUSId, "2", Constants.MTMPercentage.f_MTMPWarningPercents, "500000,750000")
+        Using lobjForm As New Form, lobjList As New UserConfiguration.ListMarkToMarket
+            lobjList.GetParentForm = lobjForm
+            lobjForm.Controls.Add(lobjList)
+            lobjForm.Show()
+            CType(lobjList.Controls.Find("btnRefresh", True)(0), Button).PerformClick()
+            Dim lobjGrid As ListView = CType(lobjList.Controls.Find("ctlInheritedList", True)(0), ListView)
+            Assert.Equal("50,75", lobjGrid.Items(0).SubItems(8).Text)
+        End Using
+    End Sub
+    Private Shared Sub CheckLicences(ByVal pobjUserLicence As Control, ByVal ParamArray parrBits() As Integer)
+        Dim lobjList As CheckedListBox = CType(pobjUserLicence.Controls.Find("chklstUserLicence", True)(0), CheckedListBox)
+        For i As Integer = 0 To lobjList.Items.Count - 1
+            lobjList.SetItemChecked(i, parrBits.Contains(CInt(CType(lobjList.Items(i), UserConfiguration.MYListViewItem).BitValue)))
+        Next
+    End Sub
+
+    ' A licence saved for a user (NSE equity and derivatives) lists that user when users holding
+    ' NSE equity are searched.
+    <Fact>
+    Public Sub UserLicence_SavedLicenceIsFoundByExchangeMarket()
+        Using lobjForm As New Form, lobjTimer As Timer = CloseMessages(), lobjLicence As New UserConfiguration.UserLicence
+            lobjForm.Controls.Add(lobjLicence)
+            lobjForm.Show()
+            lobjLicence.InitializeControl()
+            lobjLicence.Controls.Find("txtBackOfficeId", True)(0).Text = "DEMO01"
+            CheckLicences(lobjLicence, 4, 5)
+            CType(lobjLicence.Controls.Find("btnSave", True)(0), Button).PerformClick()
+        End Using
+        Using lobjForm As New Form, lobjTimer As Timer = CloseMessages(), lobjList As New UserConfiguration.ListUserLicences
+            lobjForm.Controls.Add(lobjList)
+            lobjForm.Show()
+            lobjList.Initialize()
+            CType(lobjList.Controls.Find("radSearchByExMkt", True)(0), RadioButton).Checked = True
+            CheckLicences(lobjList.Controls.Find("ctlUserLicenceSearchControl", True)(0), 4)
+            CType(lobjList.Controls.Find("btnRefresh", True)(0), Button).PerformClick()
+            Dim lobjGrid As ListView = CType(lobjList.Controls.Find("lstListView", True)(0), ListView)
+            Assert.Equal(1, lobjGrid.Items.Count)
+            Assert.Equal("DEMO01", lobjGrid.Items(0).SubItems(1).Text)
+            Assert.Equal("48", lobjGrid.Items(0).SubItems(2).Text)
+        End Using
     End Sub
 End Class

@@ -94,6 +94,14 @@ namespace Constants
         public static String GOOD_TILL_CANCEL = "GTC";
         public static String GOOD_TILL_DATE = "GTD";
         public static String GOOD_TILL_DAYS = "GTDAYS";
+        // The "good for day" retention the derivatives leg selects for MCX (an item of its combo).
+        public static String RETENTION_GFD = "GFD";
+        /// <summary>Pro/client indicator sent with a cash order (OEProClientIndicator).</summary>
+        public enum ORDER_CATEGORY
+        {
+            CLIENT = 1,
+            PRO = 2
+        }
         // Client categories shown in the order entry combos.
         public static String CLIENT = "Client";
         public static String OWN = "Own";

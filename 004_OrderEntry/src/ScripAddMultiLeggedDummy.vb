@@ -9,7 +9,7 @@ Imports Utilities
 ''' AddRow, a refusal with ErrorOccured.
 ''' </summary>
 Public Class ScripAddMultiLeggedDummy
-    Inherits UserControl
+    Inherits GUI.cmpUserControl
 
     Public Event ValidationFinished()
     Public Event AddRow(ByVal pstrMessage As String)

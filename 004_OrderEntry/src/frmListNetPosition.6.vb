@@ -404,13 +404,13 @@ Partial Public Class frmListNetPosition
     'This function is used when there is request from UI to server
     Private Function getDataString(ByVal pobjRecHelper As RecordHelper) As String
         Dim iTemp As Integer
-        Dim lstrBuilder As Text.StringBuilder
+        Dim lstrBuilder As System.Text.StringBuilder
         Dim i As Short
         Try
             If mobjNetPosLocationMap Is Nothing Then
                 PopulateNetPosColMap()
             End If
-            lstrBuilder = New Text.StringBuilder
+            lstrBuilder = New System.Text.StringBuilder
             ' The output is "0||1|" + column count + "~ ~ ~ ~ ~" + pipe-separated columns; three
             ' columns give "0||1|3~ ~ ~ ~ ~a|b|c".
             lstrBuilder.Append("0||1|")

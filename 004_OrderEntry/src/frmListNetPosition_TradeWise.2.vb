@@ -411,7 +411,7 @@ Partial Public Class frmListNetPosition_TradeWise
     Me.cboReportType.SelectedIndex = 0
     SetRefreshOnCheckBoxClick()
     Me.sbarStatusStrip.Visible = True
-    ShowDockableMsgPnl(Me, Me.pnlSearch, "NetPosition(Trade Wise) Search.", Panel.Search, Me.pnlSearchResult, Me.dockmanger)
+    ShowDockableMsgPnl(Me, Me.pnlSearch, "NetPosition(Trade Wise) Search.", 3, Me.pnlSearchResult, Me.dockmanger)
 
     If FetchFromLocalDatabase(gobjUtilityLoginDetails.UserId, gobjUtilityLoginDetails.UserBackOfficeId) Then
       ' The tables are opened while holding the shared connection's lock. A failure here is only

@@ -299,7 +299,7 @@ Partial Public Class frmListNetPosition_TradeWise
         If lValue.ToString.IndexOf("frmMasters.pnlNet_Resize(Object sender, EventArgs e)") < 0 Then
             ' A thread blocked in Sleep or Wait reports WaitSleepJoin, not Running, so it counts
             ' as not running here and a new refresh is started.
-            If Me.Visible = True AndAlso (mobjCMPThread Is Nothing OrElse mobjCMPThread.ThreadState <> Threading.ThreadState.Running) Then
+            If Me.Visible = True AndAlso (mobjCMPThread Is Nothing OrElse mobjCMPThread.ThreadState <> System.Threading.ThreadState.Running) Then
                 InitializeCMP_AsynchOperation()
             Else
                 ' Stopping only sets a flag for the thread to see; it neither aborts nor joins the

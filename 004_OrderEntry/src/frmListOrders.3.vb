@@ -189,7 +189,7 @@ Partial Public Class frmListOrders
                                 ' The column index is looked up on every call through the
                                 ' TOTALVALUE key map entry, so it follows that column wherever it
                                 ' sits in the grid.
-                                Dim lintTotalTrdValueFromListCol As Integer = ctlTradeInheritedListview.GetColumnIndex(CType(GetValue(KeyMapConstants.TOTALVALUE, ""), FormColumnMap).ActualColumnName)
+                                Dim lintTotalTrdValueFromListCol As Integer = ctlTradeInheritedListview.GetColumnIndex(CType(MyBase.GetValue(KeyMapConstants.TOTALVALUE, ""), FormColumnMap).ActualColumnName)
                                 ' CDbl throws on a non-numeric cell. That is caught by ex1, and
                                 ' the status bar keeps its old text.
                                 lVal1 = CDbl(ctlTradeInheritedListview.GetItemAt(lintnCount, lintTotalTrdValueFromListCol))

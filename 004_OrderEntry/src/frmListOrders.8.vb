@@ -106,12 +106,12 @@ Partial Public Class frmListOrders
         If ctlInheritedList.CheckBoxes Then
             lngNoOfCheckedItems = ctlInheritedList.CheckedItems.Count
             If ctlInheritedList.CheckedItems.Count > 0 Then
-                lstSelectedItem = ctlInheritedList.CheckedItems.Item(0)
+                lstSelectedItem = CType(ctlInheritedList.CheckedItems.Item(0), ListViewItem)
             End If
         Else
             lngNoOfCheckedItems = ctlInheritedList.SelectedItems.Count
             If ctlInheritedList.SelectedItems.Count > 0 Then
-                lstSelectedItem = ctlInheritedList.SelectedItems.Item(0)
+                lstSelectedItem = CType(ctlInheritedList.SelectedItems.Item(0), ListViewItem)
             End If
         End If
 

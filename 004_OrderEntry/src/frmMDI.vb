@@ -164,11 +164,12 @@ Public Class frmMDI
     End Sub
 
     ''' <summary>
-    ''' Hosts 006's WPF ribbon menu and joins its *_Clicked events with AddHandler. The 006 part is
-    ''' not in the build yet, and Mono has no WPF: until then the window starts without the menu;
-    ''' its keys (frmMDI_KeyDown) and the market watch's own menus open the screens.
+    ''' Hosts 006's WPF ribbon menu (LoadWpfMenu, frmMDI.Menu.vb, the only method naming WPF types).
+    ''' Mono has no WPF: there the call throws, the caller's Try catches it and the window starts
+    ''' without the menu; its keys (frmMDI_KeyDown) and the market watch's own menus open the screens.
     ''' </summary>
     Private Sub LoadRibbonMenu()
+        LoadWpfMenu()
     End Sub
 
     Private Sub frmMDI_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
@@ -202,6 +203,10 @@ Public Class frmMDI
             gfrmExchangeTime.Show(Me)
         End If
 
+        Try
+            WpfMenuAfterLogin()
+        Catch ex As Exception
+        End Try
         If glngLockInterval > 0 Then tmrLock.Start()
         If glngLogOutInterval > 0 Then tmrLogOut.Start()
         SetStatus("Logged in as " & gobjUtilityLoginDetails.UserLoginId)
@@ -326,9 +331,9 @@ Public Class frmMDI
                     If e.MessageCode = CODE_MARKET_WATCH AndAlso gfrmPopupWinColl.ContainsKey("frmListNetPosition") Then
                         CType(gfrmPopupWinColl("frmListNetPosition"), frmListNetPosition).UpdateMTM(lstrMessage)
                     End If
-                    If Is_ChartsOpen() Then SendDataToChart(lstrMessage)
                 Case CODE_MBP
                     If gfrmMarketByPrice IsNot Nothing AndAlso gfrmMarketByPrice.Visible Then gfrmMarketByPrice.MessageArrived(lstrMessage)
+                    If Is_ChartsOpen() Then SendDataToChart(lstrMessage)
                     If Is_ExcelOpen() Then SendDataToExcel(e)
                 Case CODE_INDEX
                     UpdateIndices(lstrMessage)
@@ -808,9 +813,6 @@ Public Class frmMDI
                     SendKeys.Send("{F4}")
                 End If
             Case "ALERTS" : OpenChild(New frmListUserAlerts)
-            Case "USERSETTINGS"
-                Dim lfrmSettings As New frmUserSettings
-                lfrmSettings.ShowDialog(Me)
             Case "KEYMAPPING"
                 Dim lfrmKeys As New KeyMaps.frmFormMaster(gobjUtilityLoginDetails.UserId)
                 lfrmKeys.ShowDialog(Me)

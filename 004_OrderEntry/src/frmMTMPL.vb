@@ -7,14 +7,14 @@
 Public Class frmMTMPL
     Inherits GUI.cmpForm
 
-    Private mobjTokenColl As New Collection
+    Private mobjTokenColl As New ArrayList
 
     Public Sub New()
         MyBase.New()
         Me.Text = "Online MTM P/L"
     End Sub
 
-    Public ReadOnly Property TokenColl() As Collection
+    Public ReadOnly Property TokenColl() As ArrayList
         Get
             Return mobjTokenColl
         End Get

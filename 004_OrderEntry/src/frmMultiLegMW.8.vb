@@ -36,10 +36,10 @@ Partial Public Class frmMultiLegMW
         Dim lintCount As Integer
         Dim lstrExchangeName As String
         Dim lstrMarketName As String
-        Dim lobjMWField As LDB.LocalDb.Screen.ScreenField
+        Dim lobjMWField As LocalDb.Screen.ScreenField
 
         For lintCount = 0 To mobjMarketWatchController.ScreenFieldsArray.Count - 1
-            larrFieldSequence(lintCount) = CType(mobjMarketWatchController.ScreenFieldsArray(lintCount), LDB.LocalDb.Screen.ScreenField).Position
+            larrFieldSequence(lintCount) = CType(mobjMarketWatchController.ScreenFieldsArray(lintCount), LocalDb.Screen.ScreenField).Position
         Next
 
         ' After sorting, the last entry is the highest configured column position. Slots above it
@@ -61,7 +61,7 @@ Partial Public Class frmMultiLegMW
 
             'first set everything to blank
             For lintCount = 0 To mobjMarketWatchController.ScreenFieldsArray.Count - 1
-                lobjMWField = CType(mobjMarketWatchController.ScreenFieldsArray(lintCount), LDB.LocalDb.Screen.ScreenField)
+                lobjMWField = CType(mobjMarketWatchController.ScreenFieldsArray(lintCount), LocalDb.Screen.ScreenField)
 
                 If pblnAddBlankRow Then
                     larrInstrumenttype(lobjMWField.Position) = ""

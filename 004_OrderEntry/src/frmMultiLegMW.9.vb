@@ -245,7 +245,7 @@ Partial Public Class frmMultiLegMW
                 mobjTempMW = New TemporaryMW("MarketWatch For Symbol " & GetValue("SYMBOL"), mobjSearchEventArg)
             End If
         Else
-            MyMessage.Show("This is not a valid Contract.", gstrMyTitle, Me.Text, Global.CommonDialog.CustomDialogIcons.OK)
+            CommonDialog.MyMessage.Show("This is not a valid Contract.", gstrMyTitle, Me.Text, Global.CommonDialog.CustomDialogIcons.OK)
         End If
     End Sub
 

@@ -6,7 +6,7 @@
 Public Class frmQuoteStrategies
     Inherits GUI.cmpForm
 
-    Public Shared TokenColl As New Collection
+    Public Shared TokenColl As New ArrayList
 
     Public Sub New()
         MyBase.New()

@@ -53,7 +53,7 @@ Partial Module modMDI
     Public Sub SerializeBO()
         Try
             ' FileMode.Create truncates an existing file instead of appending to it.
-            Dim tgtFStream As New FileStream((Application.StartupPath & CHART_EXE_BO_FILE_NAME), FileMode.Create)
+            Dim tgtFStream As New FileStream((Application.StartupPath & CHART_EXE_BO_FILE_NAME.Replace("\"c, IO.Path.DirectorySeparatorChar)), FileMode.Create)
             Dim b As New Binary.BinaryFormatter()
             b.Serialize(tgtFStream, gobjBusinessLogic)
             tgtFStream.Close()
@@ -67,8 +67,8 @@ Partial Module modMDI
             ' Deleting first means that if SerializeBO fails before creating the file, the chart
             ' program never reads business data from an earlier run. SerializeBO swallows its own
             ' errors, so the launch goes ahead either way.
-            If File.Exists(Application.StartupPath & CHART_EXE_BO_FILE_NAME) Then
-                File.Delete(Application.StartupPath & CHART_EXE_BO_FILE_NAME)
+            If File.Exists(Application.StartupPath & CHART_EXE_BO_FILE_NAME.Replace("\"c, IO.Path.DirectorySeparatorChar)) Then
+                File.Delete(Application.StartupPath & CHART_EXE_BO_FILE_NAME.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End If
             SerializeBO()
             ' GetProcessById throws when no process has that id, so the catch resets the stored id
@@ -130,8 +130,8 @@ Partial Module modMDI
             End If
 
             ' The data file is removed even when no chart process was recorded or the kill failed.
-            If File.Exists(Application.StartupPath & CHART_EXE_BO_FILE_NAME) Then
-                File.Delete(Application.StartupPath & CHART_EXE_BO_FILE_NAME)
+            If File.Exists(Application.StartupPath & CHART_EXE_BO_FILE_NAME.Replace("\"c, IO.Path.DirectorySeparatorChar)) Then
+                File.Delete(Application.StartupPath & CHART_EXE_BO_FILE_NAME.Replace("\"c, IO.Path.DirectorySeparatorChar))
             End If
         Catch ex As Exception
 

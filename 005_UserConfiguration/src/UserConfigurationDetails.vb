@@ -590,7 +590,7 @@ Public Class UserConfigurationDetails
             pnlProfile.Enabled = False
         ElseIf Not mstrUserId Is Nothing AndAlso mstrUserId.Trim <> "" Then
             cboUserProfileLevel.Text = Constants.General.LEVEL_USER
-            txtUCUsId.Text = mstrUCId
+            txtUCUsId.Text = mstrUserId
             txtUSBackOfficeId.Text = mstrUSBackofficeId
             txtUSLOGINID.Text = mstrUSLoginId
             pnlProfile.Visible = False

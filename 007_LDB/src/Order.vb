@@ -30,6 +30,21 @@ Public Class Order
         Return "0|~" & String.Join("|", lstrNames) & "~" & String.Join("|", lstrValues)
     End Function
 
+    ''' <summary>
+    ''' The ids of the orders in the Orders table, each once, joined by commas for an IN list
+    ''' ("NULL" when there are none, so the list stays valid and matches nothing).
+    ''' </summary>
+    Public Shared Function GetOrderIdsToBeDisplayed(ByVal pobjConnection As SqlClient.SqlConnection) As String
+        Dim lstrIds As New Collections.Generic.List(Of String)
+        Using lobjReader As SqlClient.SqlDataReader = New SqlClient.SqlCommand("SELECT DISTINCT " & Constants.OrderBean.f_Id & " FROM Orders WHERE " & Constants.OrderBean.f_Id & " IS NOT NULL", pobjConnection).ExecuteReader()
+            While lobjReader.Read()
+                lstrIds.Add(lobjReader(0).ToString)
+            End While
+        End Using
+        If lstrIds.Count = 0 Then Return "NULL"
+        Return String.Join(",", lstrIds)
+    End Function
+
     ''' <summary>The values of the bean's f_ fields: the column names of its table.</summary>
     Friend Shared Function BeanFields(ByVal pobjBean As Type) As String()
         Dim lstrNames As New Collections.Generic.List(Of String)

@@ -1352,14 +1352,14 @@ Public Class MarketWatchHelper
             ''Now Instead of Fetching The Value from the Hash We can get the Mwcolumn Collection out of 
             '' marrLegWiseCols (MultiRowMarketWatch Level Property)
 
-            Dim lobjMWDataArray(-1) As Gui.MWData
+            Dim lobjMWDataArray(-1) As MWData
             Dim lobjMWRef As MWRef
 
             Dim lintI As Short
             Dim lintR As Short
 
             '' Take The Reference Of This Two Dimentional MW Data 2D Array ak TWOD Array
-            Dim lMW_TwoD_DataArray()() As Gui.MWData = mobjMarketWatchControl.MWData_2D_Array
+            Dim lMW_TwoD_DataArray()() As MWData = mobjMarketWatchControl.MWData_2D_Array
 
             '' Get the Reference Object of MWRef From hash
             '' In case of broadcast message the MWRef object is passed instead of the hash key
@@ -1409,14 +1409,14 @@ Public Class MarketWatchHelper
                                         ' shows the column name instead of tick data.
                                         If strMsgPosition <> -1 Then
                                             If lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) Is Nothing Then
-                                                lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New Gui.MWData()
+                                                lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New MWData()
                                             End If
                                             ' If the message position is beyond the instrument's
                                             ' data array, the grid cell stays a fresh empty
                                             ' MWData.
                                             If lobjMWDataArray.Length > Integer.Parse(strMsgPosition) Then
                                                 If lobjMWDataArray(CType(strMsgPosition, Integer)) Is Nothing Then
-                                                    lobjMWDataArray(CType(strMsgPosition, Integer)) = New Gui.MWData()
+                                                    lobjMWDataArray(CType(strMsgPosition, Integer)) = New MWData()
                                                 End If
                                                 lintMWColText = (lobjMWDataArray(CType(strMsgPosition, Integer)).Value)
                                                 ' The grid cell gets the same MWData object held in
@@ -1428,7 +1428,7 @@ Public Class MarketWatchHelper
 
                                         Else
                                             lintMWColText = lobjMWColumns.Name
-                                            lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New Gui.MWData(lintMWColText, GridConstants.DataType.Text)
+                                            lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New MWData(lintMWColText, GridConstants.DataType.Text)
 
                                         End If
 
@@ -1452,11 +1452,11 @@ Public Class MarketWatchHelper
                                     lintMWColText = String.Empty
                                     If strMsgPosition <> -1 Then
                                         If lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) Is Nothing Then
-                                            lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New Gui.MWData()
+                                            lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New MWData()
                                         End If
                                         If lobjMWDataArray.Length > Integer.Parse(strMsgPosition) Then
                                             If lobjMWDataArray(CType(strMsgPosition, Integer)) Is Nothing Then
-                                                lobjMWDataArray(CType(strMsgPosition, Integer)) = New Gui.MWData()
+                                                lobjMWDataArray(CType(strMsgPosition, Integer)) = New MWData()
                                             End If
 
                                             lintMWColText = (lobjMWDataArray(CType(strMsgPosition, Integer)).Value)
@@ -1469,7 +1469,7 @@ Public Class MarketWatchHelper
                                     Else
                                         lintMWColText = lobjMWColumns.Name
 
-                                        lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New Gui.MWData(lintMWColText, GridConstants.DataType.Text)
+                                        lMW_TwoD_DataArray(lobjMWRow.PositionOnScreen)(CType(lstrPos, Integer)) = New MWData(lintMWColText, GridConstants.DataType.Text)
 
                                     End If
 
@@ -1503,7 +1503,7 @@ Public Class MarketWatchHelper
                     lobjMWColumns = DirectCast(mFormulaCols(lintR), MWColumn)
                     ' Formula cells are reset to "0.00" here. The next evaluation therefore
                     ' colours its first result against zero: 12.5 shows Up and -3 shows Down.
-                    lMW_TwoD_DataArray(lobjMWRowsArray(lintI).PositionOnScreen)(lobjMWColumns.Position()) = New Gui.MWData("0.00", GridConstants.DataType.Number)
+                    lMW_TwoD_DataArray(lobjMWRowsArray(lintI).PositionOnScreen)(lobjMWColumns.Position()) = New MWData("0.00", GridConstants.DataType.Number)
 
                 Next
             Next
@@ -1686,7 +1686,7 @@ Public Class MarketWatchHelper
     Public Sub InitializeCellData()
         Dim lnoOfRows As Short = mobjMarketWatchControl.MaxRow
         Dim lnoOfCols As Short = mobjMarketWatchControl.MaxCol
-        Dim MarketWatchDataArray()() As Gui.MWData = mobjMarketWatchControl.MWData_2D_Array
+        Dim MarketWatchDataArray()() As MWData = mobjMarketWatchControl.MWData_2D_Array
         ' ReDim Preserve keeps existing cells while resizing to MaxRow by MaxCol. New rows start
         ' as Nothing and are created here, and shrinking drops trailing rows or columns.
         Dim liRows As Short

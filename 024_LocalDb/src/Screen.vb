@@ -15,6 +15,8 @@ Public Class Screen
         Public Property DataType() As Integer
         Public Property Width() As Integer
         Public Property Position() As Integer
+        ''' <summary>"R" or "L": the alignment flag of SFType (4th of its 7 flags, "1" = right).</summary>
+        Public Property Alignment() As String = "L"
     End Class
 
     Private mobjScreenFieldsArray As New ArrayList
@@ -27,7 +29,7 @@ Public Class Screen
             End If
             If pobjScreensCon.State <> ConnectionState.Open Then pobjScreensCon.Open()
             Dim lobjCommand As Finisar.SQLite.SQLiteCommand = pobjScreensCon.CreateCommand()
-            lobjCommand.CommandText = "SELECT SFID, SFName, SFDisplayName, SFDataType, SFWidth, SFPosition FROM " & General.TABLE_SCREEN_FIELDS & " WHERE SFSCRID = @ScrId ORDER BY SFPosition"
+            lobjCommand.CommandText = "SELECT SFID, SFName, SFDisplayName, SFDataType, SFWidth, SFPosition, SFType FROM " & General.TABLE_SCREEN_FIELDS & " WHERE SFSCRID = @ScrId ORDER BY SFPosition"
             Dim lobjParameter As Common.DbParameter = lobjCommand.CreateParameter()
             lobjParameter.ParameterName = "@ScrId"
             lobjParameter.Value = pintScreenId
@@ -41,6 +43,8 @@ Public Class Screen
                 lobjField.DataType = CInt(lobjReader(3))
                 lobjField.Width = If(IsDBNull(lobjReader(4)), 0, CInt(lobjReader(4)))
                 lobjField.Position = If(IsDBNull(lobjReader(5)), 0, CInt(lobjReader(5)))
+                Dim lstrType As String = If(IsDBNull(lobjReader(6)), "", CStr(lobjReader(6)))
+                If lstrType.Length > 3 AndAlso lstrType.Substring(3, 1) = "1" Then lobjField.Alignment = "R"
                 mobjScreenFieldsArray.Add(lobjField)
             End While
             lobjReader.Close()

@@ -29,11 +29,34 @@ Public Class ScreenSQL
         mintScreenId = pintScreenId
         mobjScreensCon = pobjScreensCon
         mobjUserScreenFieldsCon = pobjUserScreenFieldsCon
+        LoadFields()
+    End Sub
+
+    ''' <summary>Reads the screen's fields and the user's own positions again (after the user changed the columns).</summary>
+    Public Sub ColumnSettingChanged()
+        LoadFields()
+    End Sub
+
+    ''' <summary>The fields the user shows, in the user's order (every field of the screen while the user has none of his own).</summary>
+    Public ReadOnly Property GetUserScreenFields() As ArrayList
+        Get
+            Dim lobjFields As New ArrayList
+            For Each lobjField As ScreenField In mobjScreenFieldsArray
+                If mobjUserPositions.Count = 0 OrElse mobjUserPositions.Contains(lobjField.Id) Then lobjFields.Add(lobjField)
+            Next
+            lobjFields.Sort(New PositionComparer)
+            Return lobjFields
+        End Get
+    End Property
+
+    Private Sub LoadFields()
+        mobjScreenFieldsArray = New ArrayList
+        mobjUserPositions = New Hashtable
         Try
             If mobjScreensCon Is Nothing Then Exit Sub
             If mobjScreensCon.State <> ConnectionState.Open Then mobjScreensCon.Open()
             Dim lobjCommand As New SqlCommand("SELECT SFID, SFName, SFDisplayName, SFDataType, SFWidth, SFPosition FROM " & General.TABLE_SCREEN_FIELDS & " WHERE SFSCRID = @ScrId ORDER BY SFPosition", mobjScreensCon)
-            lobjCommand.Parameters.AddWithValue("@ScrId", pintScreenId)
+            lobjCommand.Parameters.AddWithValue("@ScrId", mintScreenId)
             Using lobjReader As SqlDataReader = lobjCommand.ExecuteReader()
                 While lobjReader.Read()
                     Dim lobjField As New ScreenField
@@ -49,8 +72,8 @@ Public Class ScreenSQL
             If mobjUserScreenFieldsCon Is Nothing Then Exit Sub
             If mobjUserScreenFieldsCon.State <> ConnectionState.Open Then mobjUserScreenFieldsCon.Open()
             lobjCommand = New SqlCommand("SELECT USFSFID, USFPosition FROM UserScreenFields WHERE USFUSID = @UsId AND USFSCRID = @ScrId", mobjUserScreenFieldsCon)
-            lobjCommand.Parameters.AddWithValue("@UsId", plngUserId)
-            lobjCommand.Parameters.AddWithValue("@ScrId", pintScreenId)
+            lobjCommand.Parameters.AddWithValue("@UsId", mlngUserId)
+            lobjCommand.Parameters.AddWithValue("@ScrId", mintScreenId)
             Using lobjReader As SqlDataReader = lobjCommand.ExecuteReader()
                 While lobjReader.Read()
                     mobjUserPositions(CLng(lobjReader(0))) = CInt(lobjReader(1))
@@ -60,7 +83,7 @@ Public Class ScreenSQL
                 If mobjUserPositions.Contains(lobjField.Id) Then lobjField.Position = CInt(mobjUserPositions(lobjField.Id))
             Next
         Catch ex As Exception
-            System.Diagnostics.Trace.WriteLine("Error while reading the screen fields of screen " & pintScreenId & ": " & ex.Message)
+            System.Diagnostics.Trace.WriteLine("Error while reading the screen fields of screen " & mintScreenId & ": " & ex.Message)
         End Try
     End Sub
 
@@ -123,7 +146,7 @@ Public Class ScreenSQL
 
 #Region "Net position (LDB mode)"
     ''' <summary>Asks the host for the connection of the transaction database that holds the net position view.</summary>
-    Public Event GetDatabaseConnection(ByRef pobjDatabaseConn As SqlConnection, ByVal pintScreenId As Integer)
+    Public Event GetDatabaseConnection(ByRef pobjDatabaseConn As SqlConnection, ByVal mintScreenId As Integer)
 
     ''' <summary>Column display name (upper case) -> field index in a net position record (-1: no field, shown as "0").</summary>
     Public Property NameLocationMap() As Hashtable

@@ -7,6 +7,30 @@ Namespace OrderEntry
 ''' </summary>
 Public Class CashOrderInfo
     Inherits OrderInfo
+    ''' <summary>What the cash leg is doing with the entry (OrderInfo.Mode): a new order, a change of an order, an arbitrage leg.</summary>
+    Public Enum Modes
+        AddMode = 1
+        QueryMode = 2
+        ArbitrageMode = 3
+    End Enum
+    ''' <summary>
+    ''' Field ids that CashOrderEntry.ValidateOrder returns for the field in error (3 exchange,
+    ''' 5 symbol, 7 volume, 8 price, 9 trigger, 10 disclosed volume, 11 back-office id); the leg
+    ''' keeps its controls at these indexes to focus the one in error.
+    ''' </summary>
+    Public Enum LastFieldBeforeValidate
+        ExchangeLastBeforeValidate = 3
+        SymbolLastBeforeValidate = 5
+        VolumeLastBeforeValidate = 7
+        PriceLastBeforeValidate = 8
+        TriggerPriceLastBeforeValidate = 9
+        DisclosedVolumeLastBeforeValidate = 10
+        BackOfficeIDLastBeforeValidate = 11
+        ProClientLastBeforeValidate = 12
+        ParticipantCodeLastBeforeValidate = 13
+        InstitutionalClientLastBeforeValidate = 14
+        Booktype = 15
+    End Enum
     Private mobjSecurities As Security
     Private mstrSymbol As String = ""
     Private mstrSeries As String = ""

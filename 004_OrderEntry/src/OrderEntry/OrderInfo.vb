@@ -8,6 +8,14 @@ Namespace OrderEntry
 ''' </summary>
 Public Class OrderInfo
 
+    ''' <summary>
+    ''' Ids of order fields that validation reports beyond the leg's own field ids; Price (90)
+    ''' makes the derivatives leg ask about an order above the maximum value.
+    ''' </summary>
+    Public Enum AddOrderPropertyId
+        Price = 90
+    End Enum
+
     Private mintMode As Integer
     Private mlngToken As Long
     Private mstrBuySellIndicator As String = ""

@@ -21,6 +21,8 @@ Public NotInheritable Class UserConfigurationServlets
         Public ReadOnly RowStateField As String
         ''' <summary>List columns (record field names); Nothing = the id then every field stored.</summary>
         Public ListColumns() As String
+        ''' <summary>Fields that together name one setting: a second record with the same values is refused.</summary>
+        Public UniqueFields() As String = New String() {}
         ''' <summary>Posted list filter name -> record field name.</summary>
         Public ReadOnly Filters As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Public ReadOnly Names As New List(Of String)
@@ -107,6 +109,7 @@ Public NotInheritable Class UserConfigurationServlets
         lobjTable.ListColumns = New String() {lobjTable.IdField, lstrBackOffice, lobjTable.UserIdField, "profile", "UCServerURL", "UCInteractiveIP", "UCBroadCastIP", "UCBroadcastMode", "UCMaximumMarketWatch", "UCTokensPerMarketWatch"}
         lobjTable.Filters(lstrBackOffice) = lstrBackOffice
         lobjTable.Filters(lstrProfile) = "profile"
+        lobjTable.UniqueFields = New String() {lobjTable.UserIdField, N("UserConfigurationBean", "f_PFId", "UCPFId")}
         AddTable(pobjRegistry, lobjTable, N("UserConfigurationBean", "SERVLET_NAME_LIST_USERCONFIGURATION", "ListUserConfiguration"), Nothing,
                  N("UserConfigurationBean", "SERVLET_NAME_EDIT_USERCONFIGURATION", "EditUserConfiguration"),
                  N("UserConfigurationBean", "SERVLET_NAME_PREEDIT_USERCONFIGURATION", "PreEditUserConfiguration"),
@@ -120,6 +123,7 @@ Public NotInheritable Class UserConfigurationServlets
         lobjTable.Filters(lstrSegment) = "TRGSegment"
         lobjTable.Filters(lstrBackOffice) = lstrBackOffice
         lobjTable.Filters(N("TradingRights", "f_Symbol", "TRGSymbol")) = "TRGSymbol"
+        lobjTable.UniqueFields = New String() {"TRGUSID", "TRGPFID", "TRGCategory", "TRGExchange", "TRGMarket", "TRGSegment", "TRGSymbol", "TRGSeries", "TRGInstrumentName", "TRGExpiryDate", "TRGStrikePrice", "TRGOptionType"}
         lobjTable.Filters(lstrInstrument) = "TRGInstrumentName"
         lobjTable.Filters(lstrSeries) = "TRGSeries"
         lobjTable.Filters(lstrOption) = "TRGOptionType"
@@ -146,6 +150,7 @@ Public NotInheritable Class UserConfigurationServlets
         lobjTable.Filters(lstrUser) = "RLUSID"
         lobjTable.Filters(lstrAccount) = lstrBackOffice
         lobjTable.Filters(N("RightLimitBean", "f_PfId", "RLPFID")) = "RLPFID"
+        lobjTable.UniqueFields = New String() {"RLUSID", "RLPFID", "RLCategory", "RLExchange", "RLMarket", "RLSegment", "RLSymbol", "RLSeries", "RLInstrumentName", "RLExpiryDate", "RLStrikePrice", "RLOptionType"}
         lobjTable.Filters(lobjTable.IdField) = lobjTable.IdField
         AddTable(pobjRegistry, lobjTable, "ListRightLimit",
                  N("RightsLimits", "SERVLET_NAME_ADD_RIGHTSLIMITS", "AddRightsLimits"),
@@ -166,6 +171,7 @@ Public NotInheritable Class UserConfigurationServlets
         lobjTable.Filters(lstrUser) = "CMUSID"
         lobjTable.Filters(lstrAccount) = lstrBackOffice
         lobjTable.Filters(N("ContractMarginBean", "f_PfId", "CMPFID")) = "CMPFID"
+        lobjTable.UniqueFields = New String() {"CMUSID", "CMPFID", "CMEXID", "CMMarketId", "CMSegmentId", "CMSymbol", "CMSeries", "CMInstrumentName", "CMExpiryDate", "CMStrikePrice", "CMOptionType"}
         lobjTable.Filters(lobjTable.IdField) = lobjTable.IdField
         AddTable(pobjRegistry, lobjTable, N("ContractMarginBean", "SERVLET_NAME_LIST_CONTRACT_MARGIN", "ListContractMargins"),
                  N("ContractMarginBean", "SERVLET_NAME_ADD_CONTRACT_MARGIN", "AddContractMargin"),
@@ -186,6 +192,7 @@ Public NotInheritable Class UserConfigurationServlets
         lobjTable.Filters(lstrSegment) = lobjTable.ListColumns(5)
         lobjTable.Filters(lstrAccount) = lstrBackOffice
         lobjTable.Filters(N("MTMPercentage", "f_MTMPPFID", "MTMPPFID")) = N("MTMPercentage", "f_MTMPPFID", "MTMPPFID")
+        lobjTable.UniqueFields = New String() {lobjTable.UserIdField, N("MTMPercentage", "f_MTMPPFID", "MTMPPFID"), lobjTable.ListColumns(3), lobjTable.ListColumns(4), lobjTable.ListColumns(5), lobjTable.ListColumns(6), lobjTable.ListColumns(9)}
         lobjTable.Filters(lobjTable.IdField) = lobjTable.IdField
         AddTable(pobjRegistry, lobjTable, N("MTMPercentage", "SERVLET_VIEW_MTMPERCENTAGE", "ListMTMPercentage"),
                  N("MTMPercentage", "SERVLET_ADD_MTMPERCENTAGE", "AddMTMPercentage"),
@@ -324,22 +331,41 @@ Public NotInheritable Class UserConfigurationServlets
         SyncLock r.Store.SyncRoot
             pobjTable.Load(r.Store)
             Dim lstrId As String = r(pobjTable.IdField).Trim()
-            Dim lobjRecord As Dictionary(Of String, String)
+            Dim lobjStored As Dictionary(Of String, String) = Nothing
             Dim lblnNew As Boolean = pblnAdd OrElse lstrId.Length = 0 OrElse lstrId = "-1" OrElse lstrId = "0"
-            If lblnNew Then
-                lobjRecord = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-            Else
-                lobjRecord = pobjTable.Find(lstrId)
-                If lobjRecord Is Nothing Then Return "1|Record " & lstrId & " does not exist|0"
+            If Not lblnNew Then
+                lobjStored = pobjTable.Find(lstrId)
+                If lobjStored Is Nothing Then Return "1|Record " & lstrId & " does not exist|0"
                 Dim lstrPostedState As String = r(pobjTable.RowStateField).Trim()
-                If lstrPostedState.Length > 0 AndAlso Value(lobjRecord, pobjTable.RowStateField).Length > 0 AndAlso lstrPostedState <> Value(lobjRecord, pobjTable.RowStateField) Then
+                If lstrPostedState.Length > 0 AndAlso Value(lobjStored, pobjTable.RowStateField).Length > 0 AndAlso lstrPostedState <> Value(lobjStored, pobjTable.RowStateField) Then
                     Return "1|Record has been changed by another user. Please refresh and try again|0"
                 End If
+            End If
+            ' The posted pairs over the stored record (or a new one).
+            Dim lobjRecord As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+            If lobjStored IsNot Nothing Then
+                For Each lobjPair As KeyValuePair(Of String, String) In lobjStored
+                    lobjRecord(lobjPair.Key) = lobjPair.Value
+                Next
             End If
             For Each lobjPair As KeyValuePair(Of String, String) In r.Values
                 If lobjPair.Key = ServerNames.LoginKeyName OrElse lobjPair.Key = ServerNames.ThickClientName Then Continue For
                 pobjTable.SetValue(lobjRecord, lobjPair.Key, lobjPair.Value)
             Next
+            ' The user id is kept as an id: a record posted with only a back-office or login id
+            ' gets the id of that user.
+            If Value(lobjRecord, pobjTable.UserIdField).Length = 0 Then
+                Dim lobjUser As TraderUser = UserOf(pobjTable, lobjRecord, r.Store)
+                If lobjUser IsNot Nothing Then pobjTable.SetValue(lobjRecord, pobjTable.UserIdField, CStr(lobjUser.UserId))
+            End If
+            ' One record per setting: the same user/profile and contract fields as another record
+            ' are refused with that record's id (the screens then offer to edit it).
+            Dim lobjTwin As Dictionary(Of String, String) = pobjTable.Records.FirstOrDefault(
+                Function(x) x IsNot lobjStored AndAlso pobjTable.UniqueFields.Length > 0 AndAlso
+                            pobjTable.UniqueFields.All(Function(f) String.Equals(Value(x, f), Value(lobjRecord, f), StringComparison.OrdinalIgnoreCase)))
+            If lobjTwin IsNot Nothing Then
+                Return "1|Record already exists|" & Value(lobjTwin, pobjTable.IdField)
+            End If
             If lblnNew Then
                 pobjTable.SetValue(lobjRecord, pobjTable.IdField, CStr(pobjTable.NextId()))
                 pobjTable.SetValue(lobjRecord, pobjTable.RowStateField, "1")
@@ -348,12 +374,7 @@ Public NotInheritable Class UserConfigurationServlets
                 Dim lintState As Integer
                 Integer.TryParse(Value(lobjRecord, pobjTable.RowStateField), lintState)
                 pobjTable.SetValue(lobjRecord, pobjTable.RowStateField, CStr(lintState + 1))
-            End If
-            ' The user id is kept as an id: a record posted with only a back-office or login id
-            ' gets the id of that user.
-            If Value(lobjRecord, pobjTable.UserIdField).Length = 0 Then
-                Dim lobjUser As TraderUser = UserOf(pobjTable, lobjRecord, r.Store)
-                If lobjUser IsNot Nothing Then pobjTable.SetValue(lobjRecord, pobjTable.UserIdField, CStr(lobjUser.UserId))
+                pobjTable.Records(pobjTable.Records.IndexOf(lobjStored)) = lobjRecord
             End If
             pobjTable.Save(r.Store)
             Return "0|Record " & If(lblnNew, "added", "updated") & " successfully (Id " & Value(lobjRecord, pobjTable.IdField) & ")|" & Value(lobjRecord, pobjTable.IdField)

@@ -1,0 +1,355 @@
+Imports System.Runtime.CompilerServices
+
+''' <summary>
+''' The main window's ribbon menu: 006's WPF control (WPFMyMenuUserControl.UserControl1) in an
+''' ElementHost, and the handlers of its *_Clicked events, each opening the screen the event names.
+''' Mono has no WPF and loads a class's field types with the class: so only LoadWpfMenu names a
+''' WPF or 006 type (its caller runs it inside Try), the menu is kept in an Object field, and the
+''' handlers, which name none, also serve where the menu cannot load.
+''' </summary>
+Partial Class frmMDI
+
+    ''' <summary>the WPF menu (UserControl1), Nothing where WPF is missing</summary>
+    Private mobjWpfMenu As Object
+
+#Region " Menu "
+    ''' <summary>creates the menu at the top of the window and joins its events</summary>
+    <MethodImpl(MethodImplOptions.NoInlining)>
+    Private Sub LoadWpfMenu()
+        Dim lctlMenu As New WPFMyMenuUserControl.UserControl1
+        Dim lctlHost As New System.Windows.Forms.Integration.ElementHost
+        lctlHost.Dock = DockStyle.Top
+        lctlHost.Height = 140
+        lctlHost.Child = lctlMenu
+        Me.Controls.Add(lctlHost)
+
+        AddHandler lctlMenu.MyOrderBook_Clicked, AddressOf ctlMenu_MyOrderBook_Clicked
+        AddHandler lctlMenu.Orders_Clicked, AddressOf ctlMenu_MyOrderBook_Clicked
+        AddHandler lctlMenu.MyTradeBook_Clicked, AddressOf ctlMenu_MyTradeBook_Clicked
+        AddHandler lctlMenu.Trades_Clicked, AddressOf ctlMenu_MyTradeBook_Clicked
+        AddHandler lctlMenu.MyNetPosition_Clicked, AddressOf ctlMenu_MyNetPosition_Clicked
+        AddHandler lctlMenu.MyTradeNetPosition_Clicked, AddressOf ctlMenu_MyTradeNetPosition_Clicked
+        AddHandler lctlMenu.AllOrdersandTradeMessages_Clicked, AddressOf ctlMenu_AllOrdersandTradeMessages_Clicked
+        AddHandler lctlMenu.MarketMovement_Clicked, AddressOf ctlMenu_MarketMovement_Clicked
+        AddHandler lctlMenu.TopGainers_Clicked, AddressOf ctlMenu_TopGainers_Clicked
+        AddHandler lctlMenu.TopLosers_Clicked, AddressOf ctlMenu_TopLosers_Clicked
+        AddHandler lctlMenu.MostActiveByVolume_Clicked, AddressOf ctlMenu_MostActiveByVolume_Clicked
+        AddHandler lctlMenu.MostActiveByValue_Clicked, AddressOf ctlMenu_MostActiveByValue_Clicked
+        AddHandler lctlMenu.MyMargins_Clicked, AddressOf ctlMenu_MarginSummary_Clicked
+        AddHandler lctlMenu.MarginSummary_Clicked, AddressOf ctlMenu_MarginSummary_Clicked
+        AddHandler lctlMenu.SpanMargin_Clicked, AddressOf ctlMenu_SpanMargin_Clicked
+        AddHandler lctlMenu.UserAlertDetails_Clicked, AddressOf ctlMenu_UserAlertDetails_Clicked
+        AddHandler lctlMenu.NewAlert_Clicked, AddressOf ctlMenu_NewAlert_Clicked
+        AddHandler lctlMenu.MarketDepth_Clicked, AddressOf ctlMenu_MarketDepth_Clicked
+        AddHandler lctlMenu.IndicesBoard_Clicked, AddressOf ctlMenu_IndicesBoard_Clicked
+        AddHandler lctlMenu.ExchangeTime_Clicked, AddressOf ctlMenu_ExchangeTime_Clicked
+        AddHandler lctlMenu.NSEAuctions_Clicked, AddressOf ctlMenu_NSEAuctions_Clicked
+        AddHandler lctlMenu.MyMarketWatch_Clicked, AddressOf ctlMenu_MyMarketWatch_Clicked
+        AddHandler lctlMenu.NewMarketWatch_Clicked, AddressOf ctlMenu_NewMarketWatch_Clicked
+        AddHandler lctlMenu.AddScript_Clicked, AddressOf ctlMenu_AddScript_Clicked
+        AddHandler lctlMenu.AddContract_Clicked, AddressOf ctlMenu_AddScript_Clicked
+        AddHandler lctlMenu.DeleteScrip_Clicked, AddressOf ctlMenu_DeleteScrip_Clicked
+        AddHandler lctlMenu.ListFormula_Clicked, AddressOf ctlMenu_ListFormula_Clicked
+        AddHandler lctlMenu.Charts_Clicked, AddressOf ctlMenu_Charts_Clicked
+        AddHandler lctlMenu.BroadcastMessages_Clicked, AddressOf ctlMenu_BroadcastMessages_Clicked
+        AddHandler lctlMenu.OpenBroadcastMessages_Clicked, AddressOf ctlMenu_BroadcastMessages_Clicked
+        AddHandler lctlMenu.AdminMessages_Clicked, AddressOf ctlMenu_AdminMessages_Clicked
+        AddHandler lctlMenu.OpenAdminMessages_Clicked, AddressOf ctlMenu_AdminMessages_Clicked
+        AddHandler lctlMenu.Buy_Clicked, AddressOf ctlMenu_Buy_Clicked
+        AddHandler lctlMenu.Sell_Clicked, AddressOf ctlMenu_Sell_Clicked
+        AddHandler lctlMenu.BuyOrderCM_Clicked, AddressOf ctlMenu_BuyOrderCM_Clicked
+        AddHandler lctlMenu.SellOrderCM_Clicked, AddressOf ctlMenu_SellOrderCM_Clicked
+        AddHandler lctlMenu.BuyOrderFNO_Clicked, AddressOf ctlMenu_BuyOrderFNO_Clicked
+        AddHandler lctlMenu.SellOrderFNO_Clicked, AddressOf ctlMenu_SellOrderFNO_Clicked
+        AddHandler lctlMenu.BuyOrderMCX_Clicked, AddressOf ctlMenu_BuyOrderCommodities_Clicked
+        AddHandler lctlMenu.SellOrderMCX_Clicked, AddressOf ctlMenu_SellOrderCommodities_Clicked
+        AddHandler lctlMenu.BuyOrderNMCE_Clicked, AddressOf ctlMenu_BuyOrderCommodities_Clicked
+        AddHandler lctlMenu.SellOrderNMCE_Clicked, AddressOf ctlMenu_SellOrderCommodities_Clicked
+        AddHandler lctlMenu.ChangePassword_Clicked, AddressOf ctlMenu_ChangePassword_Clicked
+        AddHandler lctlMenu.KeyMapping_Clicked, AddressOf ctlMenu_KeyMapping_Clicked
+        AddHandler lctlMenu.OpenKeyMap_Clicked, AddressOf ctlMenu_KeyMapping_Clicked
+        AddHandler lctlMenu.LDBSummary_Clicked, AddressOf ctlMenu_LDBSummary_Clicked
+        AddHandler lctlMenu.LockTerminal_Clicked, AddressOf ctlMenu_LockTerminal_Clicked
+        AddHandler lctlMenu.ReConnect_Clicked, AddressOf ctlMenu_ReConnect_Clicked
+        AddHandler lctlMenu.DisConnect_Clicked, AddressOf ctlMenu_DisConnect_Clicked
+        AddHandler lctlMenu.LogOut_Clicked, AddressOf ctlMenu_LogOut_Clicked
+        AddHandler lctlMenu.Exit_Clicked, AddressOf ctlMenu_Exit_Clicked
+        AddHandler lctlMenu.Close_Clicked, AddressOf ctlMenu_Exit_Clicked
+        AddHandler lctlMenu.Minimize_Clicked, AddressOf ctlMenu_Minimize_Clicked
+        AddHandler lctlMenu.TileHorizontal_Clicked, AddressOf ctlMenu_TileHorizontal_Clicked
+        AddHandler lctlMenu.TileVertical_Clicked, AddressOf ctlMenu_TileVertical_Clicked
+        AddHandler lctlMenu.Cascade_Clicked, AddressOf ctlMenu_Cascade_Clicked
+        AddHandler lctlMenu.HandleWindowActivate, AddressOf ctlMenu_HandleWindowActivate
+        AddHandler lctlMenu.RemoveSelectedLink_Clicked, AddressOf ctlMenu_RemoveSelectedLink_Clicked
+
+        ' before login the menu shows only what needs no session
+        lctlMenu.loadLogOutRibbon()
+        mobjWpfMenu = lctlMenu
+    End Sub
+
+    ''' <summary>
+    ''' After login: the full menu, the user's quick access items, the useful links and the
+    ''' menus the login's flags show or hide. Late bound (mobjWpfMenu is an Object), so nothing
+    ''' here names a WPF type. The item rights ids (Uid) of the lost markup are not known, so
+    ''' DynamicMenu is not called: with no Uid it would hide every menu.
+    ''' </summary>
+    Public Sub WpfMenuAfterLogin()
+        If mobjWpfMenu Is Nothing Then Exit Sub
+        mobjWpfMenu.loadOriginalRibbon()
+        mobjWpfMenu.CreateContexMenu(Application.StartupPath)
+        mobjWpfMenu.AddtoQuickAcessandToolBarMenu(CStr(gobjUtilityLoginDetails.UserId))
+        Dim lobjLinks As ArrayList = ReadUsefullLinks(UsefullLinksFile)
+        If lobjLinks IsNot Nothing Then
+            For Each lstrLink As String In lobjLinks
+                Dim lstrParts() As String = lstrLink.Split("|"c)
+                If lstrParts.Length > 1 Then mobjWpfMenu.AddUsefullLinks(lstrParts(0), lstrParts(1))
+            Next
+        End If
+        mobjWpfMenu.RuntimeNamingOfMenus(gobjUtilityEMS)
+        mobjWpfMenu.EnableDisableLDB(gblnLDBAll, gblnLDBSelf)
+        mobjWpfMenu.EnableDisableSetting(gblnProfiles, gblnRolesAndActions)
+        mobjWpfMenu.EnableDisableMenusWhenNCDEXPresent(gobjUtilityEMS)
+        mobjWpfMenu.setwidth(Me.ClientSize.Width)
+    End Sub
+#End Region
+
+#Region " Books and lists "
+    Public Sub ctlMenu_MyOrderBook_Clicked()
+        OpenOrderList(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_MyTradeBook_Clicked()
+        OpenTradeBook(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_MyNetPosition_Clicked()
+        OpenNetPosition(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_MyTradeNetPosition_Clicked()
+        OpenPopup("frmListNetPosition_TradeWise", GetType(frmListNetPosition_TradeWise))
+    End Sub
+
+    Public Sub ctlMenu_AllOrdersandTradeMessages_Clicked()
+        OpenChild(New frmListOrderTradeMessages)
+    End Sub
+
+    Public Sub ctlMenu_MarketMovement_Clicked()
+        ShowMarketMovement(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_TopGainers_Clicked()
+        OpenChild(New frmListTopGainers)
+    End Sub
+
+    Public Sub ctlMenu_TopLosers_Clicked()
+        OpenChild(New frmListTopLosers)
+    End Sub
+
+    Public Sub ctlMenu_MostActiveByVolume_Clicked()
+        OpenChild(New frmListMostActiveByVolume)
+    End Sub
+
+    Public Sub ctlMenu_MostActiveByValue_Clicked()
+        OpenChild(New frmListMostActiveByValue)
+    End Sub
+
+    Public Sub ctlMenu_MarginSummary_Clicked()
+        OpenChild(New frmAdminMarginSummary)
+    End Sub
+
+    Public Sub ctlMenu_SpanMargin_Clicked()
+        OpenChild(New frmExchangeSpanMargin)
+    End Sub
+
+    Public Sub ctlMenu_UserAlertDetails_Clicked()
+        OpenChild(New frmListUserAlerts)
+    End Sub
+
+    Public Sub ctlMenu_NewAlert_Clicked()
+        Dim lfrmAlert As New frmUserAlerts
+        lfrmAlert.UserAlertId = CStr(Constants.General.ADD_MODE)
+        OpenChild(lfrmAlert)
+    End Sub
+#End Region
+
+#Region " Market "
+    Public Sub ctlMenu_MarketDepth_Clicked()
+        ShowMarketByPrice(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_IndicesBoard_Clicked()
+        ShowFloatingIndicesPnl(True)
+    End Sub
+
+    Public Sub ctlMenu_ExchangeTime_Clicked()
+        If gfrmExchangeTime Is Nothing OrElse gfrmExchangeTime.IsDisposed Then gfrmExchangeTime = New frmExchangeTime
+        gfrmExchangeTime.Show(Me)
+        gfrmExchangeTime.Activate()
+    End Sub
+
+    Public Sub ctlMenu_NSEAuctions_Clicked()
+        OpenChild(New frmNSEAuctionMarketWatch)
+    End Sub
+
+    ''' <summary>the user's default market watch (else the first one of the login)</summary>
+    Public Sub ctlMenu_MyMarketWatch_Clicked()
+        Dim lstrMarketWatchId As String = gobjUtilityLoginDetails.DefaultMWID
+        If lstrMarketWatchId Is Nothing OrElse Not IsNumeric(lstrMarketWatchId) Then lstrMarketWatchId = FirstMarketWatchId
+        If IsNumeric(lstrMarketWatchId) Then OpenMarketWatch(CInt(lstrMarketWatchId))
+    End Sub
+
+    ''' <summary>defines a new market watch (name, legs, columns)</summary>
+    Public Sub ctlMenu_NewMarketWatch_Clicked()
+        Dim lfrmMarketWatch As New frmMaintainArbritrageMarketWatch
+        lfrmMarketWatch.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>the scrip add of the active market watch (its F4 key)</summary>
+    Public Sub ctlMenu_AddScript_Clicked()
+        If gfrmActiveMarketWatch IsNot Nothing AndAlso Not gfrmActiveMarketWatch.IsDisposed Then
+            gfrmActiveMarketWatch.Activate()
+            SendKeys.Send("{F4}")
+        End If
+    End Sub
+
+    Public Sub ctlMenu_DeleteScrip_Clicked()
+        If gfrmActiveMarketWatch IsNot Nothing AndAlso Not gfrmActiveMarketWatch.IsDisposed Then gfrmActiveMarketWatch.DeleteScrip()
+    End Sub
+
+    Public Sub ctlMenu_ListFormula_Clicked()
+        OpenChild(New MultiLegMW.frmFormulaBuilder)
+    End Sub
+
+    Public Sub ctlMenu_Charts_Clicked()
+        OpenChartWindow()
+    End Sub
+
+    Public Sub ctlMenu_BroadcastMessages_Clicked()
+        gfrmMessages(MSG_EXCHANGE).Show()
+        gfrmMessages(MSG_EXCHANGE).Activate()
+    End Sub
+
+    Public Sub ctlMenu_AdminMessages_Clicked()
+        gfrmMessages(MSG_ADMIN).Show()
+        gfrmMessages(MSG_ADMIN).Activate()
+    End Sub
+#End Region
+
+#Region " Orders "
+    ''' <summary>buy or sell in the segment of the selected scrip, as the F1/F2 keys do</summary>
+    Public Sub ctlMenu_Buy_Clicked()
+        Select Case gintCurrentSegment
+            Case Constants.General.MKT_DERIVATIVE_VALUE : FNOBuyOrder(Nothing)
+            Case Constants.General.MKT_COMMODITIES_VALUE : CommoditiesBuyOrder(Nothing)
+            Case Constants.General.MKT_CURRENCY_VALUE : CurrencyBuyOrder(Nothing)
+            Case Else : CMBuyOrder(Nothing)
+        End Select
+    End Sub
+
+    Public Sub ctlMenu_Sell_Clicked()
+        Select Case gintCurrentSegment
+            Case Constants.General.MKT_DERIVATIVE_VALUE : FNOSellOrder(Nothing)
+            Case Constants.General.MKT_COMMODITIES_VALUE : CommoditiesSellOrder(Nothing)
+            Case Constants.General.MKT_CURRENCY_VALUE : CurrencySellOrder(Nothing)
+            Case Else : CMSellOrder(Nothing)
+        End Select
+    End Sub
+
+    Public Sub ctlMenu_BuyOrderCM_Clicked()
+        CMBuyOrder(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_SellOrderCM_Clicked()
+        CMSellOrder(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_BuyOrderFNO_Clicked()
+        FNOBuyOrder(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_SellOrderFNO_Clicked()
+        FNOSellOrder(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_BuyOrderCommodities_Clicked()
+        CommoditiesBuyOrder(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_SellOrderCommodities_Clicked()
+        CommoditiesSellOrder(Nothing)
+    End Sub
+#End Region
+
+#Region " Tools "
+    Public Sub ctlMenu_ChangePassword_Clicked()
+        Dim lfrmChangePwd As New frmChangePwd
+        lfrmChangePwd.IsOpenAsDialog = False
+        lfrmChangePwd.ShowDialog(Me)
+    End Sub
+
+    Public Sub ctlMenu_KeyMapping_Clicked()
+        Dim lfrmKeys As New KeyMaps.frmFormMaster(gobjUtilityLoginDetails.UserId)
+        lfrmKeys.ShowDialog(Me)
+    End Sub
+
+    Public Sub ctlMenu_LDBSummary_Clicked()
+        OpenChild(New LDB.frmLDBSummary(gobjTransactionConn))
+    End Sub
+
+    Public Sub ctlMenu_LockTerminal_Clicked()
+        LockTerminal()
+    End Sub
+
+    Public Sub ctlMenu_ReConnect_Clicked()
+        DisconnectFromServer()
+        ConnectToServer()
+        SendOpenMessages()
+    End Sub
+
+    Public Sub ctlMenu_DisConnect_Clicked()
+        DisconnectFromServer()
+    End Sub
+
+    Public Sub ctlMenu_LogOut_Clicked()
+        LogOut(LOG_OUT.AFTER_LOGIN_SHOW_LOGIN, "", True)
+    End Sub
+
+    Public Sub ctlMenu_Exit_Clicked()
+        LogOut(LOG_OUT.AFTER_LOGIN_EXIT, "", True)
+    End Sub
+
+    Public Sub ctlMenu_RemoveSelectedLink_Clicked(ByVal pstrLinks As String)
+        WriteLinkToFile(UsefullLinksFile, pstrLinks, False)
+    End Sub
+#End Region
+
+#Region " Window "
+    Public Sub ctlMenu_Minimize_Clicked()
+        Me.WindowState = FormWindowState.Minimized
+    End Sub
+
+    Public Sub ctlMenu_TileHorizontal_Clicked()
+        Me.LayoutMdi(MdiLayout.TileHorizontal)
+    End Sub
+
+    Public Sub ctlMenu_TileVertical_Clicked()
+        Me.LayoutMdi(MdiLayout.TileVertical)
+    End Sub
+
+    Public Sub ctlMenu_Cascade_Clicked()
+        Me.LayoutMdi(MdiLayout.Cascade)
+    End Sub
+
+    ''' <summary>a window picked in the Window menu (its Name)</summary>
+    Public Sub ctlMenu_HandleWindowActivate(ByVal pstrWindowName As String, ByVal pstrHeader As String)
+        For Each lfrmChild As Form In Me.MdiChildren
+            If lfrmChild.Name = pstrWindowName Then
+                lfrmChild.Activate()
+                Exit For
+            End If
+        Next
+    End Sub
+#End Region
+
+End Class
