@@ -1,6 +1,7 @@
 ''' <summary>
-''' 005 administration screens against the stand-in server, and 014's formula evaluator on the
-''' market watch cells of a row.
+''' 005 administration screens (user configuration, trading rights, rights & limits, contract
+''' margins, MTM, user licences) against the stand-in server, and 014's market watch engine and
+''' formula evaluator.
 ''' </summary>
 Public Class AdminTests
     Implements IClassFixture(Of TradingServerFixture)
@@ -24,7 +25,7 @@ Public Class AdminTests
         Return lobjTimer
     End Function
 
-    ' <summary>Posts name/value pairs as the screens do: the last two slots carry the login key.</summary>
+    ''' <summary>Posts name/value pairs as the screens do: the last two slots carry the login key.</summary>
     Private Shared Function Post(ByVal pstrServlet As String, ByVal ParamArray parrPairs() As String) As RecordSplitter.RecordHelper
         Dim lintCount As Integer = parrPairs.Length \ 2
         Dim lstrNames(lintCount + 1) As String
@@ -166,9 +167,12 @@ Public Class AdminTests
                     Case "txtUSBackOfficeId" : lobjBox.Text = "DEMO01"
                     Case "txtTRGUSID", "txtRLUSID", "txtCMUSID" : lobjBox.Text = "2"
                     Case "txtCMValue" : lobjBox.Text = "5"
-                    Case "cboCMMarginType", "cboTRGCategory", "cboRLCategory" : CType(lobjBox, ComboBox).SelectedIndex = 1
-                    Case "cboTRGExchange", "cboRLExchange", "cboCMEXID" : CType(lobjBox, ComboBox).SelectedIndex = 2
+                    Case "cboCMMarginType" : CType(lobjBox, ComboBox).SelectedIndex = 1
+                    Case "cboTRGCategory", "cboRLCategory" : lobjBox.Text = Constants.General.CTGRY_SECURITIES
                 End Select
+            Next
+            For Each lobjBox As Control In AllControls(lobjEditor).Where(Function(c) c.Name = "cboTRGExchange" OrElse c.Name = "cboRLExchange" OrElse c.Name = "cboCMEXID")
+                lobjBox.Text = Constants.General.EX_NSE
             Next
             CType(lobjEditor.Controls.Find(pstrSave, True)(0), Button).PerformClick()
         End Using
@@ -231,6 +235,92 @@ Public Class AdminTests
             Assert.Equal(1, lobjGrid.Items.Count)
             Assert.Equal("DEMO01", lobjGrid.Items(0).SubItems(1).Text)
             Assert.Equal("48", lobjGrid.Items(0).SubItems(2).Text)
+        End Using
+    End Sub
+    ' A temporary market watch made from a list's scrips shows their symbols and follows their
+    ' ticks from the broadcast socket.
+    <Fact>
+    Public Sub TemporaryMW_FollowsTheScripsTicks()
+        Dim lobjLogin As RecordSplitter.RecordHelper = mobjServer.PostLogin("/LoginServlet", "admin", "admin123")
+        Dim lobjParameters As Utilities.UtilitiesHelper.UtilityConnParameters = DataForStocks.GetDataForStocks.GetInstance().ConnectionParameters
+        lobjParameters.UserId = CLng(lobjLogin.getField(1, 0))
+        lobjParameters.LoginKeyValue = lobjLogin.getField(1, 1)
+        Dim lobjSocket As New SocketConnection.SocketHelper()
+        Assert.True(lobjSocket.Connect("127.0.0.1", mobjServer.BroadcastPort))
+        Try
+            lobjSocket.send("CONNECT|" & lobjParameters.UserId & "|" & lobjParameters.LoginKeyValue & "|TCP|N|||Y|")
+            MultiLegMW.MarketWatchHelper.mobjReceiveSocket = lobjSocket
+            Dim lobjScripts As New Utilities.ScriptCollection
+            lobjScripts.Add(New Utilities.Security With {.Token = 1001, .ExchangeId = 2, .MarketId = 1, .Symbol = "RELIANCE"})
+            Using lobjWatch As New MultiLegMW.TemporaryMW("Orders", New Search.SearchEventArgs(lobjScripts, Nothing, ""))
+                Dim lobjGrid As MultiLegMW.MultiLegMW = lobjWatch.Controls.OfType(Of MultiLegMW.MultiLegMW)().First()
+                Assert.Equal("RELIANCE", lobjGrid.GetCellData(0, 0))
+                Dim ldtUntil As Date = Date.Now.AddSeconds(5)
+                Do While lobjGrid.GetCellData(0, 1) = "" AndAlso Date.Now < ldtUntil
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.True(CDbl(lobjGrid.GetCellData(0, 1)) > 0)
+            End Using
+        Finally
+            MultiLegMW.MarketWatchHelper.mobjReceiveSocket = Nothing
+            lobjSocket.Disconnect()
+        End Try
+    End Sub
+    ' The formula builder checks a formula against the market watch columns and hands a local
+    ' formula on with the number of legs it uses (legs 0 and 2: three legs).
+    <Fact>
+    Public Sub FormulaBuilder_SavesAValidLocalFormula()
+        Dim lobjSaved As MultiLegMW.FormulaData = Nothing
+        Dim lobjLogin As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.UtilitiesHelper.UtilityLoginDetails.GETInstance
+        Dim lstrOldType As String = lobjLogin.UserType
+        lobjLogin.UserType = "1"
+        Try
+            Using lobjTimer As Timer = CloseMessages(), lobjBuilder As New MultiLegMW.frmFormulaBuilder
+                lobjBuilder.LoadFromLocal = True
+                lobjBuilder.FormulaCollection = New ArrayList
+                AddHandler lobjBuilder.SaveLocal, Sub(f) lobjSaved = f
+                lobjBuilder.Show()
+                lobjBuilder.Controls.Find("txtFormulaName", True)(0).Text = "Spread"
+                lobjBuilder.Controls.Find("txtFormula", True)(0).Text = "2.Foo - 0.LTP"
+                CType(lobjBuilder.Controls.Find("btnSave", True)(0), Button).PerformClick()
+                Assert.Null(lobjSaved)
+                lobjBuilder.Controls.Find("txtFormula", True)(0).Text = "(2.BuyPrice - 0.LTP) / 2"
+                CType(lobjBuilder.Controls.Find("btnSave", True)(0), Button).PerformClick()
+            End Using
+        Finally
+            lobjLogin.UserType = lstrOldType
+        End Try
+        Assert.Equal("(2.BuyPrice - 0.LTP) / 2", lobjSaved.Formula)
+        Assert.Equal(3, lobjSaved.NoOfLegs)
+    End Sub
+    ' The scrip search opened from an editor's symbol button hands the picked security back to
+    ' that editor (its private ReceiveSelectedScript), which fills symbol and series.
+    <Fact>
+    Public Sub RightsLimits_ScripPickedInSearchFillsSymbolAndSeries()
+        Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
+        Using lobjMdi As New Form With {.IsMdiContainer = True}, lobjForm As New Form, lobjEditor As New UserConfiguration.RightsLimits
+            lobjMdi.Show()
+            lobjForm.MdiParent = lobjMdi
+            lobjEditor.GetParentForm = lobjForm
+            lobjForm.Controls.Add(lobjEditor)
+            lobjForm.Show()
+            lobjEditor.Controls.Find("cboRLCategory", True)(0).Text = Constants.General.CTGRY_SECURITIES
+            lobjEditor.Controls.Find("cboRLExchange", True)(0).Text = Constants.General.EX_NSE
+            lobjEditor.Controls.Find("cboRLSegment", True)(0).Text = Constants.General.SGT_EQUITY
+            lobjEditor.Controls.Find("txtRLSymbol", True)(0).Text = "RELI"
+            CType(lobjEditor.Controls.Find("btnFindSymbol", True)(0), Button).PerformClick()
+            Dim lobjSearch As Form = Application.OpenForms.OfType(Of Search.frmSearchContracts)().First()
+            Dim lobjFound As ListView = CType(lobjSearch.Controls.Find("lvwSearchedContracts", True)(0), ListView)
+            Dim ldtUntil As Date = Date.Now.AddSeconds(10)
+            Do While lobjFound.Items.Count = 0 AndAlso Date.Now < ldtUntil
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            lobjFound.Items(0).Selected = True
+            CType(lobjSearch.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+            Assert.Equal("RELIANCE", lobjEditor.Controls.Find("txtRLSymbol", True)(0).Text)
+            Assert.Equal("EQ", lobjEditor.Controls.Find("txtRLSeries", True)(0).Text)
         End Using
     End Sub
 End Class

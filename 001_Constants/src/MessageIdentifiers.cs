@@ -7,8 +7,8 @@ namespace Constants
     /// </summary>
     public class MessageIdentifiers
     {
-        public static String MESSAGE_MARKET_WATCH_TEXT = "70";
-        public static String MESSAGE_OPEN_INTEREST_TEXT = "71";
+        public static String MESSAGE_MARKET_WATCH_TEXT = "61";
+        public static String MESSAGE_OPEN_INTEREST_TEXT = "70";
         public static String MESSAGE_TRADE_STREAM = "76";
     }
 }

@@ -124,7 +124,7 @@ Partial Public Class frmLogin
     Private Sub SetLoginDetails(ByVal pobjReply As RecordHelper)
         Dim lstrParts() As String
 
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        gobjUtilityLoginDetails = Utilities.UtilitiesHelper.UtilityLoginDetails.GETInstance
         With gobjUtilityLoginDetails
             .UserId = CLng(pobjReply.getField(LOGIN_RESPONSE.LOGIN_DETAILS, LOGIN_DETAILS_RECD.UserId))
             .LoginKeyValue = pobjReply.getField(LOGIN_RESPONSE.LOGIN_DETAILS, LOGIN_DETAILS_RECD.LoginKeyValue)
@@ -141,6 +141,7 @@ Partial Public Class frmLogin
         gblnSpeculative = IsYes(pobjReply.getField(LOGIN_RESPONSE.LOGIN_DETAILS, LOGIN_DETAILS_RECD.Speculative))
         gblnProOrders = IsYes(pobjReply.getField(LOGIN_RESPONSE.LOGIN_DETAILS, LOGIN_DETAILS_RECD.ProOrders))
         gblnInstitutionalOrders = IsYes(pobjReply.getField(LOGIN_RESPONSE.LOGIN_DETAILS, LOGIN_DETAILS_RECD.InstitutionalOrders))
+        gobjUtilityLoginDetails.InstitutionalClient = gblnInstitutionalOrders
         gstrPassword = txtPassword.Text.Trim
         If txtTranPassword.Text.Trim.Length > 0 Then gstrTransactionPwd = txtTranPassword.Text.Trim
 

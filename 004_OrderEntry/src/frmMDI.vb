@@ -128,7 +128,8 @@ Public Class frmMDI
     Private Sub frmMDI_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         gfrmMDIMain = Me
         gblnMDIClosing = False
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        gobjUtilityLoginDetails = Utilities.UtilitiesHelper.UtilityLoginDetails.GETInstance
+        gobjUtilityLoginDetails.LoginDone = False
         gfrmPopupWinColl = New Hashtable
         gfrmSwitchPopupWinColl = New Hashtable
         gfrmMstrChilds = New Hashtable
@@ -252,6 +253,9 @@ Public Class frmMDI
             mobjHeartBeat.mobjSocketHelper = gobjHBSocket
         End If
         mobjHeartBeat.LVHeartBeat(CStr(gobjUtilityLoginDetails.UserId), gobjUtilityConnParameters.LoginKeyValue, HEARTBEAT_INTERVAL)
+        ' The market watch helper (014) sends its subscriptions on these sockets itself.
+        MultiLegMW.MarketWatchHelper.mobjReceiveSocket = gobjReceiveSocket
+        MultiLegMW.MarketWatchHelper.mobjHBSocket = gobjHBSocket
 
         gblnConnectedToServerEntered = gobjReceiveSocket.ConnectedToServer
         If gobjReceiveSocket.ConnectedToServer Then

@@ -104,6 +104,7 @@ Partial Public Class TradingRights
                                     Me, Me.mobjGetControlParent.MdiParent, "ReceiveSelectedScript", Me.ctlContractSelector.Symbol, _
                                     Me.ctlContractSelector.InstrumentName, Me.ctlContractSelector.OptionType, Me.ctlContractSelector.ExpiryDate, "", True)
             End If
+            mobjSearchedScriptSearchForm = CType(lFrmScriptSearchFormName, Search.frmSearchContracts)
         Catch ex As Exception
             Me.mobjGetControlParent.Parent.Cursor = Cursors.Default
             CommonDialog.MyMessage.Show(ex.Message, "", mobjGetControlParent.Text, CommonDialog.CustomDialogIcons.Error)

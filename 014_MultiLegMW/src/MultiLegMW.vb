@@ -81,6 +81,8 @@ Public Class MultiLegMW
     Public Property GridFont As Font = New Font("Microsoft Sans Serif", 8.25!)
     Public Property FillStyle As GridConstants.FillStyleBorder = GridConstants.FillStyleBorder.stgFillRow
     Public Property ColumnHeaderImage As Boolean
+    ''' <summary>True: every other row is drawn on a lighter shade of the grid background.</summary>
+    Public Property AlternateColor As Boolean
     Public Property ColumnHeaderSpacing As Integer = 20
     ''' <summary>Decimals shown for numbers (0 = two).</summary>
     Public Property HighlightedDecimal As Integer
@@ -529,6 +531,7 @@ Public Class MultiLegMW
     Private Sub PaintCell(ByVal g As Graphics, ByVal pobjRect As Rectangle, ByVal pobjCell As MWData, ByVal pintRow As Integer, ByVal pintCol As Integer)
         Dim lobjBack As Color = GridBGColor
         Dim lobjFore As Color = GridFGColor
+        If AlternateColor AndAlso pintRow Mod 2 = 1 Then lobjBack = If(GridBGColor.GetBrightness > 0.8, ControlPaint.Dark(GridBGColor, 0.05!), ControlPaint.Light(GridBGColor, 0.5!))
         If pintRow = mintCurRow Then lobjBack = If(pintCol = mintCurCol, CellSelectBGColor, RowSelectBGColor)
         If pobjCell IsNot Nothing AndAlso Not StopAllChangeEffect Then
             Dim lblnUp As Boolean = pobjCell.State = GridConstants.CellState.CELL_STATE_GREEN

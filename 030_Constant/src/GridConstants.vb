@@ -22,6 +22,12 @@ Public Class GridConstants
         INTEGER_TYPE = 1
         DATE_TYPE = 2
         TYPE_INDEXED = 3
+        dtBool = 4
+        Cellgif = 5
+        Cellddc = 6
+        dtString = STRING_TYPE
+        dtNumber = DOUBLE_TYPE
+        dtDate = DATE_TYPE
         Text = STRING_TYPE
         CellText = STRING_TYPE
         TYPE_STRING = STRING_TYPE

@@ -11,6 +11,8 @@ Public Class PriceFeed
     Private ReadOnly mintInterval As Integer
     Private ReadOnly mintMaxTicks As Integer
     Private mobjTimer As Timer
+    ''' <summary>Raised after each move, under Store.SyncRoot, with the instruments that traded (resting orders are checked here).</summary>
+    Public Event Moved(ByVal pobjMoved As List(Of Instrument))
 
     Public Sub New(ByVal pobjStore As DataStore, ByVal pobjSockets As SocketServer, ByVal pintInterval As Integer, ByVal pintSeed As Integer)
         mobjStore = pobjStore
@@ -58,6 +60,7 @@ Public Class PriceFeed
                 lobjMovedIndices.Add(lobjIndex)
             Next
             mobjSockets.Publish(lobjMoved, lobjMovedIndices)
+            RaiseEvent Moved(lobjMoved)
         End SyncLock
         Return lobjMoved
     End Function

@@ -1,17 +1,27 @@
-' To be moved to tests/StartTests.vb once 004_OrderEntry/src/App.vbproj compiles and joins the solution
-' (with a ProjectReference to it in tests/Tests.vbproj). Checked against a build of the start path: both
-' tests pass (xunit console, -parallel none).
 ''' <summary>
 ''' Start path of the main program (004): the login form, owned by the main window, logs in
 ''' against the stand-in server through its own handler (cmdLogin_Click).
 ''' </summary>
 Public Class StartTests
-    Implements IClassFixture(Of TradingServerFixture)
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
 
     Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mintValidMarkets(,) As Integer
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
         mobjServer = pobjServer
+        mintValidMarkets = CType(Utilities.UtilitiesHelper.UtilityEMS.GetInstance.ValidMarketIDs.Clone(), Integer(,))
+    End Sub
+
+    ''' <summary>a login narrows the shared exchange/market list to the user's: the other tests get it back</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim lobjPairs As New List(Of String)
+        For lintExchange As Integer = 0 To mintValidMarkets.GetUpperBound(0)
+            For lintMarket As Integer = 0 To mintValidMarkets.GetUpperBound(1)
+                If mintValidMarkets(lintExchange, lintMarket) <> 0 Then lobjPairs.Add(lintExchange & "^" & lintMarket)
+            Next
+        Next
+        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(lobjPairs.ToArray)
     End Sub
 
     ''' <summary>
@@ -20,9 +30,13 @@ Public Class StartTests
     ''' so the shipped databases are copied there first.
     ''' </summary>
     Private Function ShowLogin(ByVal pstrLoginId As String, ByVal pstrPassword As String) As frmLogin
+        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
+            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
         For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
             Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, lstrName), lstrTarget)
+            If Not IO.File.Exists(lstrTarget) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget)
         Next
         gfrmMDIMain = New frmMDI
         gfrmPopupWinColl = New Hashtable

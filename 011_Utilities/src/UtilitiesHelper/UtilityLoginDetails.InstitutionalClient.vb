@@ -1,0 +1,13 @@
+' Added by the 004 (main program) helper after 011 was done: the member the order legs read.
+Partial Public Class UtilitiesHelper
+
+    Partial Public Class UtilityLoginDetails
+        ''' <summary>
+        ''' True when the logged-in user places institutional orders (the login reply's
+        ''' InstitutionalOrders flag); the order legs preset their institutional-client choice from it
+        ''' (004 BuySellCashControl.2.vb:176, BuySellFuturesControl.2.vb:165).
+        ''' </summary>
+        Public Property InstitutionalClient As Boolean
+    End Class
+
+End Class
