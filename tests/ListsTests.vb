@@ -72,6 +72,8 @@ Public Class ListsTests
         Directory.CreateDirectory(Path.Combine(lstrFolder, "0"))
         File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), "frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "|" & vbLf)
         InheritedList.InheritedList.ListColorController = New MyColorConfiguration.ColorController(0, lstrFolder, False)
+        Dim lblnUseColors As Boolean = InheritedList.InheritedList.USE_COLORS
+        InheritedList.InheritedList.USE_COLORS = True
         Dim lvwList As New InheritedList.InheritedList
         Try
             Using Host(lvwList)
@@ -82,6 +84,7 @@ Public Class ListsTests
             End Using
         Finally
             InheritedList.InheritedList.ListColorController = Nothing
+            InheritedList.InheritedList.USE_COLORS = lblnUseColors
         End Try
     End Sub
 

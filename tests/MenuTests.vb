@@ -17,6 +17,8 @@ Public Class MenuTests
         Dim lfrmMain As New frmMDI
         GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lfrmMain, New Object() {EventArgs.Empty})
         Application.RemoveMessageFilter(lfrmMain)
+        gobjUtilityEMS = Utilities.UtilitiesHelper.UtilityEMS.GetInstance
+        gobjUtilityConnParameters = Utilities.UtilitiesHelper.UtilityConnParameters.GetInstance
         gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
         Return lfrmMain
     End Function
@@ -34,21 +36,21 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub OrderBookItem_OpensOneOrderList()
+    Public Sub NetPositionItem_OpensOneNetPosition()
         Using lfrmMain As frmMDI = NewMainWindow()
-            lfrmMain.ctlMenu_MyOrderBook_Clicked()
-            Dim lfrmFirst As Object = gfrmPopupWinColl("frmListOrders")
-            Assert.IsType(Of frmListOrders)(lfrmFirst)
-            lfrmMain.ctlMenu_MyOrderBook_Clicked()
-            Assert.Same(lfrmFirst, gfrmPopupWinColl("frmListOrders"))
+            lfrmMain.ctlMenu_MyNetPosition_Clicked()
+            Dim lfrmFirst As Object = gfrmPopupWinColl("frmListNetPosition")
+            Assert.IsType(Of frmListNetPosition)(lfrmFirst)
+            lfrmMain.ctlMenu_MyNetPosition_Clicked()
+            Assert.Same(lfrmFirst, gfrmPopupWinColl("frmListNetPosition"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub TopGainersItem_OpensItsListInTheMainWindow()
+    Public Sub AlertsItem_OpensTheAlertListInTheMainWindow()
         Using lfrmMain As frmMDI = NewMainWindow()
-            lfrmMain.ctlMenu_TopGainers_Clicked()
-            Assert.True(HasChild(lfrmMain, GetType(frmListTopGainers)))
+            lfrmMain.ctlMenu_UserAlertDetails_Clicked()
+            Assert.True(HasChild(lfrmMain, GetType(frmListUserAlerts)))
         End Using
     End Sub
 

@@ -7,13 +7,16 @@ Public Class StartTests
 
     Private ReadOnly mobjServer As TradingServerFixture
     Private ReadOnly mintValidMarkets(,) As Integer
+    Private ReadOnly mobjLoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.BusinessLogic.GetInstance.LoginDetails
+    Private ReadOnly mobjEMS As Utilities.UtilitiesHelper.UtilityEMS = Utilities.BusinessLogic.GetInstance.EMS
+    Private ReadOnly mobjScriptDetails As Utilities.UtilitiesHelper.UtilityScript = Utilities.BusinessLogic.GetInstance.ScriptDetails
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
         mobjServer = pobjServer
         mintValidMarkets = CType(Utilities.UtilitiesHelper.UtilityEMS.GetInstance.ValidMarketIDs.Clone(), Integer(,))
     End Sub
 
-    ''' <summary>a login narrows the shared exchange/market list to the user's: the other tests get it back</summary>
+    ''' <summary>a login sets the shared session objects to the user's: the other tests get theirs back</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim lobjPairs As New List(Of String)
         For lintExchange As Integer = 0 To mintValidMarkets.GetUpperBound(0)
@@ -22,6 +25,9 @@ Public Class StartTests
             Next
         Next
         Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(lobjPairs.ToArray)
+        Utilities.BusinessLogic.GetInstance.LoginDetails = mobjLoginDetails
+        Utilities.BusinessLogic.GetInstance.EMS = mobjEMS
+        Utilities.BusinessLogic.GetInstance.ScriptDetails = mobjScriptDetails
     End Sub
 
     ''' <summary>
@@ -36,7 +42,7 @@ Public Class StartTests
         Loop
         For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
             Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget)
+            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
         Next
         gfrmMDIMain = New frmMDI
         gfrmPopupWinColl = New Hashtable

@@ -38,6 +38,9 @@ Partial Class frmMDI
         AddHandler lctlMenu.MyMargins_Clicked, AddressOf ctlMenu_MarginSummary_Clicked
         AddHandler lctlMenu.MarginSummary_Clicked, AddressOf ctlMenu_MarginSummary_Clicked
         AddHandler lctlMenu.SpanMargin_Clicked, AddressOf ctlMenu_SpanMargin_Clicked
+        AddHandler lctlMenu.BhavCopy_Clicked, AddressOf ctlMenu_BhavCopy_Clicked
+        AddHandler lctlMenu.MarkToMarket_Clicked, AddressOf ctlMenu_MarkToMarket_Clicked
+        AddHandler lctlMenu.ListLoginInfo_Clicked, AddressOf ctlMenu_ListLoginInfo_Clicked
         AddHandler lctlMenu.UserAlertDetails_Clicked, AddressOf ctlMenu_UserAlertDetails_Clicked
         AddHandler lctlMenu.NewAlert_Clicked, AddressOf ctlMenu_NewAlert_Clicked
         AddHandler lctlMenu.MarketDepth_Clicked, AddressOf ctlMenu_MarketDepth_Clicked
@@ -66,6 +69,7 @@ Partial Class frmMDI
         AddHandler lctlMenu.BuyOrderNMCE_Clicked, AddressOf ctlMenu_BuyOrderCommodities_Clicked
         AddHandler lctlMenu.SellOrderNMCE_Clicked, AddressOf ctlMenu_SellOrderCommodities_Clicked
         AddHandler lctlMenu.ChangePassword_Clicked, AddressOf ctlMenu_ChangePassword_Clicked
+        AddHandler lctlMenu.ChangeTransactionPassword_Clicked, AddressOf ctlMenu_ChangeTransactionPassword_Clicked
         AddHandler lctlMenu.KeyMapping_Clicked, AddressOf ctlMenu_KeyMapping_Clicked
         AddHandler lctlMenu.OpenKeyMap_Clicked, AddressOf ctlMenu_KeyMapping_Clicked
         AddHandler lctlMenu.LDBSummary_Clicked, AddressOf ctlMenu_LDBSummary_Clicked
@@ -160,6 +164,18 @@ Partial Class frmMDI
 
     Public Sub ctlMenu_SpanMargin_Clicked()
         OpenChild(New frmExchangeSpanMargin)
+    End Sub
+
+    Public Sub ctlMenu_BhavCopy_Clicked()
+        OpenChild(New frmBhavCopy)
+    End Sub
+
+    Public Sub ctlMenu_MarkToMarket_Clicked()
+        OpenChild(New frmMarkToMarket)
+    End Sub
+
+    Public Sub ctlMenu_ListLoginInfo_Clicked()
+        OpenChild(New frmListLoginInfo)
     End Sub
 
     Public Sub ctlMenu_UserAlertDetails_Clicked()
@@ -286,6 +302,11 @@ Partial Class frmMDI
         Dim lfrmChangePwd As New frmChangePwd
         lfrmChangePwd.IsOpenAsDialog = False
         lfrmChangePwd.ShowDialog(Me)
+    End Sub
+
+    Public Sub ctlMenu_ChangeTransactionPassword_Clicked()
+        Dim lfrmChangeTransPwd As New frmChangeTransPwd
+        lfrmChangeTransPwd.ShowDialog(Me)
     End Sub
 
     Public Sub ctlMenu_KeyMapping_Clicked()

@@ -6,6 +6,7 @@ Namespace FasTradeListview
 
     Public Class ObjectListView
         Inherits ListView
+        Implements System.ComponentModel.ISupportInitialize
 
         ''' <summary>Colour rules of ListColorController are applied to the rows when set.</summary>
         Public Shared UseColor As Boolean = True
@@ -70,6 +71,15 @@ Namespace FasTradeListview
                 Return mlblEmptyListMsg IsNot Nothing AndAlso Me.Columns.Count > 0 AndAlso GetItemCount() = 0 AndAlso mlblEmptyListMsg.Text.Length > 0
             End Get
         End Property
+
+        ''' <summary>The designer's initialisation bracket: layout waits until EndInit.</summary>
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+            Me.SuspendLayout()
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+            Me.ResumeLayout()
+        End Sub
 
         Public Overridable Sub SetObjects(ByVal pobjCollection As IEnumerable)
             mobjModelObjects = New ArrayList

@@ -1,6 +1,0 @@
-Public Class TemporaryMW
-End Class
-Namespace MultiLegMW
-Public Class TemporaryMW
-End Class
-End Namespace
