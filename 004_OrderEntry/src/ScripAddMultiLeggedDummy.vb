@@ -104,7 +104,7 @@ Public Class ScripAddMultiLeggedDummy
                 lobjExchanges.AddRange(gobjUtilityEMS.GetValidExchanges(False))
             End If
             lctlLeg.SetExchanges(lobjExchanges)
-            If lintLeg < mobjMarkets.Count Then lctlLeg.Market = CStr(mobjMarkets(lintLeg)) Else lctlLeg.Market = General.MKT_EQUITY
+            If lintLeg < mobjMarkets.Count AndAlso CStr(mobjMarkets(lintLeg)).Length > 0 Then lctlLeg.Market = CStr(mobjMarkets(lintLeg)) Else lctlLeg.Market = General.MKT_EQUITY
             If lintLeg < mobjLegNames.Count Then lctlLeg.LegName = CStr(mobjLegNames(lintLeg))
             Me.Controls.Add(lctlLeg)
         Next

@@ -55,7 +55,7 @@ Public Class frmProfileSearch
     Private Sub btnFind_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFind.Click
         Dim lstrResult As String
         Try
-            lstrResult = DataForStocks.GetDataForStocks.GetInstance.GetDataFromServer(SERVLET_NAME_SEARCH_PROFILES, New String() {Constants.SearchConstants.PARAMPROFILENAME}, New String() {txtProfile.Text.Trim}, False, Nothing)
+            lstrResult = DataForStocks.GetDataForStocks.GetInstance.GetDataFromServer(SERVLET_NAME_SEARCH_PROFILES, New String() {Constants.SearchConstants.PARAMPROFILENAME, "", ""}, New String() {txtProfile.Text.Trim, "", ""}, False, Nothing)
         Catch ex As Exception
             CommonDialog.MyMessage.Show(ex.Message, "", GUI.Constants.MY_TITLE, CommonDialog.CustomDialogIcons.Error)
             Exit Sub
