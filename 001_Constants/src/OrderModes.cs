@@ -3,12 +3,10 @@ using System;
 namespace Constants
 {
     /// <summary>
-    /// Mode of a cash order entry.
+    /// Mode of a cash order entry, compared with CashOrderEntry.Mode (MODES: 3 = Arbitrage).
     /// </summary>
     public enum OrderModes
     {
-        AddMode,
-        ArbitrageMode,
-        QueryMode
+        ArbitrageMode = 3
     }
 }

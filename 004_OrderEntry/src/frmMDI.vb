@@ -891,7 +891,9 @@ Public Class frmMDI
         DisConnectSQLLiteScreens()
         SetGlobalValuesToDefault()
         Application.RemoveMessageFilter(Me)
-        Application.Exit()
+        ' End, as MainProcess ends: Application.Exit would raise Closing again on a modal form
+        ' that called LogOut from its own Closing (frmLockTerminal), asking once more.
+        End
     End Sub
 
     Private Sub frmMDI_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
