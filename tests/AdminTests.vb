@@ -299,6 +299,7 @@ Public Class AdminTests
     <Fact>
     Public Sub RightsLimits_ScripPickedInSearchFillsSymbolAndSeries()
         Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Using lobjMdi As New Form With {.IsMdiContainer = True}, lobjForm As New Form, lobjEditor As New UserConfiguration.RightsLimits
             lobjMdi.Show()
             lobjForm.MdiParent = lobjMdi

@@ -89,6 +89,8 @@ Public Class ListsTests
     End Sub
 
     Private Shared Function NewScripSearch() As Search.frmSearchContracts
+        ' The search reports through a BackgroundWorker: its events must come back to this thread, which pumps them.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Utilities.LocalDbUtility.DatabaseFolder = BIN
         Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(New String() {"2^1", "1^1", "2^2"})
         Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
