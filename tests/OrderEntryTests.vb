@@ -87,5 +87,10 @@ Public Class OrderEntryTests
         Assert.Equal(1500D, lobjOrder.Price)
         Assert.Equal(TradingServer.TradeOrder.BUY, lobjOrder.BuySell)
         Assert.False(gfrmFloatingOrder.Visible)
+        ' Mono finalizes a form that still has an owner by laying the owner out after its fonts are gone,
+        ' which ends the runner: the forms this test opened are let go of their owners here.
+        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            lfrmOpen.Owner = Nothing
+        Next
     End Sub
 End Class
