@@ -11,7 +11,7 @@ rm -f tests/bin/results-*.xml
 for class in $(sed -n 's/^Public Class \([A-Za-z]*Tests\)\b.*/\1/p' tests/*.vb); do
   for attempt in 1 2; do
     rm -f "tests/bin/results-$class.xml"
-    timeout 150 xvfb-run -a mono "$RUNNER" tests/bin/Tests.dll -parallel none -class "Tests.$class" -xml "tests/bin/results-$class.xml" > "tests/bin/run-$class.log" 2>&1
+    timeout 150 xvfb-run -a mono "$RUNNER" tests/bin/Tests.dll -noshadow -parallel none -class "Tests.$class" -xml "tests/bin/results-$class.xml" > "tests/bin/run-$class.log" 2>&1
     rc=$?
     grep -E "\[FAIL\]|Total:" "tests/bin/run-$class.log"
     [ $rc -eq 0 ] && [ -s "tests/bin/results-$class.xml" ] && break
