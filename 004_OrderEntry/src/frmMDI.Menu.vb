@@ -39,6 +39,10 @@ Partial Class frmMDI
         AddHandler lctlMenu.MarginSummary_Clicked, AddressOf ctlMenu_MarginSummary_Clicked
         AddHandler lctlMenu.SpanMargin_Clicked, AddressOf ctlMenu_SpanMargin_Clicked
         AddHandler lctlMenu.BhavCopy_Clicked, AddressOf ctlMenu_BhavCopy_Clicked
+        AddHandler lctlMenu.CorporateInformation_Clicked, AddressOf ctlMenu_CorporateInformation_Clicked
+        AddHandler lctlMenu.HandleUsefullMenuClicks, AddressOf ctlMenu_HandleUsefullMenuClicks
+        AddHandler lctlMenu.Myhome_Clicked, AddressOf ctlMenu_Myhome_Clicked
+        AddHandler lctlMenu.SingleSingOn_Clicked, AddressOf ctlMenu_SingleSingOn_Clicked
         AddHandler lctlMenu.MarkToMarket_Clicked, AddressOf ctlMenu_MarkToMarket_Clicked
         AddHandler lctlMenu.ListLoginInfo_Clicked, AddressOf ctlMenu_ListLoginInfo_Clicked
         AddHandler lctlMenu.UserAlertDetails_Clicked, AddressOf ctlMenu_UserAlertDetails_Clicked
@@ -342,6 +346,29 @@ Partial Class frmMDI
 
     Public Sub ctlMenu_RemoveSelectedLink_Clicked(ByVal pstrLinks As String)
         WriteLinkToFile(UsefullLinksFile, pstrLinks, False)
+    End Sub
+#End Region
+
+#Region " Web "
+    Public Sub ctlMenu_CorporateInformation_Clicked()
+        OpenChild(New frmCorporateInfo)
+    End Sub
+
+    ''' <summary>a useful link picked in the menu: its name and address</summary>
+    Public Sub ctlMenu_HandleUsefullMenuClicks(ByVal pstrLinkName As String, ByVal pstrLinkUrl As String)
+        OpenChild(New frmUseFullLinks(pstrLinkUrl, pstrLinkName))
+    End Sub
+
+    Public Sub ctlMenu_Myhome_Clicked()
+        Dim lfrmWebSite As New frmWebSite
+        OpenChild(lfrmWebSite)
+        lfrmWebSite.OpenReport()
+    End Sub
+
+    Public Sub ctlMenu_SingleSingOn_Clicked()
+        Dim lfrmSingleSignOn As New frmSingleSignOn
+        OpenChild(lfrmSingleSignOn)
+        lfrmSingleSignOn.OpenReport()
     End Sub
 #End Region
 

@@ -66,7 +66,7 @@ Public Class frmSingleSignOn
             lngAsciiValue = Asc(Mid(pstrClientCode, lngCount, 1))
             lngAsciiValue = lngAsciiValue Xor 111
             strHex = Hex(lngAsciiValue)
-            EncryptedClientCode = EncryptedClientCode & Right("0" & strHex, 2)
+            EncryptedClientCode = EncryptedClientCode & Strings.Right("0" & strHex, 2)
         Next
     End Function
 

@@ -318,7 +318,7 @@ Partial Public Class UtilitiesHelper
         ''' parameterized property: C# calls get_GetScriptSymbols).
         ''' </summary>
         Public ReadOnly Property GetScriptSymbols(ByVal pintExchangeId As Integer, ByVal pintMarketId As Integer, _
-                                                  ByVal pstrInstrumentName As String, ByVal pstrCompanyName As String) As String()
+                                                  Optional ByVal pstrInstrumentName As String = "", Optional ByVal pstrCompanyName As String = "") As String()
             Get
                 Dim lintMarket As Integer = ResolveMarket(pintExchangeId, pintMarketId)
                 If If(pstrInstrumentName, "").Trim.Length = 0 AndAlso If(pstrCompanyName, "").Trim.Length = 0 Then
