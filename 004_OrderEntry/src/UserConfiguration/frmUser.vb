@@ -1,5 +1,4 @@
 Imports GUI
-Namespace UserConfiguration
 Partial Public Class frmUser
     Inherits GUI.cmpForm
 
@@ -796,4 +795,3 @@ Partial Public Class frmUser
     End Sub
 
 End Class
-End Namespace
