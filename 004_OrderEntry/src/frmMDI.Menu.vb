@@ -41,6 +41,11 @@ Partial Class frmMDI
         AddHandler lctlMenu.BhavCopy_Clicked, AddressOf ctlMenu_BhavCopy_Clicked
         AddHandler lctlMenu.MarkToMarket_Clicked, AddressOf ctlMenu_MarkToMarket_Clicked
         AddHandler lctlMenu.ListLoginInfo_Clicked, AddressOf ctlMenu_ListLoginInfo_Clicked
+        AddHandler lctlMenu.Users_Clicked, AddressOf ctlMenu_Users_Clicked
+        AddHandler lctlMenu.TradingRights_Clicked, AddressOf ctlMenu_TradingRights_Clicked
+        AddHandler lctlMenu.Limits_Clicked, AddressOf ctlMenu_Limits_Clicked
+        AddHandler lctlMenu.UserConfigurations_Clicked, AddressOf ctlMenu_UserConfigurations_Clicked
+        AddHandler lctlMenu.SendMessages_Clicked, AddressOf ctlMenu_SendMessages_Clicked
         AddHandler lctlMenu.UserAlertDetails_Clicked, AddressOf ctlMenu_UserAlertDetails_Clicked
         AddHandler lctlMenu.NewAlert_Clicked, AddressOf ctlMenu_NewAlert_Clicked
         AddHandler lctlMenu.MarketDepth_Clicked, AddressOf ctlMenu_MarketDepth_Clicked
@@ -170,13 +175,50 @@ Partial Class frmMDI
         OpenChild(New frmBhavCopy)
     End Sub
 
+    ''' <summary>the MTM editor; the list it refreshes after a save is the one of User Details' Mark To Market tab</summary>
     Public Sub ctlMenu_MarkToMarket_Clicked()
-        OpenChild(New frmMarkToMarket)
+        Dim lfrmMarkToMarket As New frmMarkToMarket
+        lfrmMarkToMarket.ListMarkToMarket = OpenUserDetails("tapMarkToMarket").ctlListMarkToMarket
+        OpenChild(lfrmMarkToMarket)
     End Sub
 
     Public Sub ctlMenu_ListLoginInfo_Clicked()
         OpenChild(New frmListLoginInfo)
     End Sub
+
+    Public Sub ctlMenu_Users_Clicked()
+        OpenChild(New frmUser)
+    End Sub
+
+    Public Sub ctlMenu_TradingRights_Clicked()
+        OpenUserDetails("tapTradingRights")
+    End Sub
+
+    Public Sub ctlMenu_Limits_Clicked()
+        OpenUserDetails("tapRightsLimits")
+    End Sub
+
+    Public Sub ctlMenu_UserConfigurations_Clicked()
+        OpenChild(New frmListUserConfiguration)
+    End Sub
+
+    ''' <summary>the message window for the users ticked in the logged-in users list (that list first, when it is not open)</summary>
+    Public Sub ctlMenu_SendMessages_Clicked()
+        Dim lfrmLoginInfo As frmListLoginInfo = Me.MdiChildren.OfType(Of frmListLoginInfo)().FirstOrDefault()
+        If lfrmLoginInfo Is Nothing Then
+            OpenChild(New frmListLoginInfo)
+        Else
+            lfrmLoginInfo.SendMessageToUsers()
+        End If
+    End Sub
+
+    ''' <summary>User Details (frmUser, the only host of 005's lists) opened on one of its tabs</summary>
+    Private Function OpenUserDetails(ByVal pstrTab As String) As frmUser
+        Dim lfrmUser As New frmUser
+        OpenChild(lfrmUser)
+        lfrmUser.tabUserDetails.SelectTab(pstrTab)
+        Return lfrmUser
+    End Function
 
     Public Sub ctlMenu_UserAlertDetails_Clicked()
         OpenChild(New frmListUserAlerts)
