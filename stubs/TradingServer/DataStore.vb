@@ -15,6 +15,7 @@ Public Class DataStore
     Public Actions As New List(Of String())
     Public Parameters As Dictionary(Of String, String)
     Private ReadOnly mobjSessions As New Dictionary(Of String, TraderSession)
+    Private mlngLastLoginLogId As Long
     Private ReadOnly mobjRandom As New Random
 
     Public Sub New(ByVal pstrDataFolder As String)
@@ -86,6 +87,8 @@ Public Class DataStore
         lobjSession.LastSeen = Date.Now
         SyncLock mobjSessions
             lobjSession.LoginKey = Guid.NewGuid().ToString("N").Substring(0, 16).ToUpperInvariant()
+            mlngLastLoginLogId += 1
+            lobjSession.LoginLogId = mlngLastLoginLogId
             mobjSessions(lobjSession.LoginKey) = lobjSession
         End SyncLock
         Return lobjSession

@@ -16,12 +16,12 @@ Public NotInheritable Class ServerNames
         Try
             Dim lobjType As Type = Type.GetType("Constants." & pstrClass & ", Constants", False)
             If lobjType IsNot Nothing Then
-                Dim lobjField As FieldInfo = lobjType.GetField(pstrMember, BindingFlags.Public Or BindingFlags.Static)
+                Dim lobjField As FieldInfo = lobjType.GetField(pstrMember, BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy)
                 If lobjField IsNot Nothing Then
                     Dim lobjValue As Object = lobjField.GetValue(Nothing)
                     If lobjValue IsNot Nothing Then Return CStr(lobjValue)
                 End If
-                Dim lobjProperty As PropertyInfo = lobjType.GetProperty(pstrMember, BindingFlags.Public Or BindingFlags.Static)
+                Dim lobjProperty As PropertyInfo = lobjType.GetProperty(pstrMember, BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy)
                 If lobjProperty IsNot Nothing Then
                     Dim lobjValue As Object = lobjProperty.GetValue(Nothing, Nothing)
                     If lobjValue IsNot Nothing Then Return CStr(lobjValue)

@@ -84,6 +84,9 @@ Public NotInheritable Class UserConfigurationServlets
         End Function
     End Class
 
+    ''' <summary>The permission boxes of TradingRights by their bit (their Tag), named as the list's columns.</summary>
+    Private Shared ReadOnly PERMISSION_BITS() As String = {"BuyAllowed", "SellAllowed", "ModificationAllowed", "CancellationAllowed", "SquareOffAllowed",
+        "BuyForOtherAllowed", "SellForOtherAllowed", "ModificationForOtherAllowed", "CancelForOtherAllowed", "SquareOffForOtherAllowed", "ProOrdersAllowed", "BroadcastAllowed"}
     Private Shared ReadOnly mobjTables As New Dictionary(Of String, AdminTable)(StringComparer.OrdinalIgnoreCase)
     Private Shared ReadOnly mobjLicences As New AdminTable("userlicences", "USID", "USID", Nothing)
 
@@ -248,11 +251,16 @@ Public NotInheritable Class UserConfigurationServlets
             Dim lobjUser As TraderUser = UserOf(pobjTable, pobjRecord, pobjStore)
             Return If(lobjUser Is Nothing, Value(pobjRecord, pstrName), lobjUser.LoginId)
         End If
-        If pstrName = "*Permissions" Then
+        ' A trading right keeps its permissions as one bitmask (TradingRights sends 2 ^ Tag of each
+        ' ticked box): the list's *Allowed columns and its permission class are read from it.
+        Dim lintBit As Integer = Array.IndexOf(PERMISSION_BITS, pstrName)
+        If lintBit >= 0 OrElse pstrName = "*Permissions" Then
+            Dim llngPermissions As Long
+            Long.TryParse(Value(pobjRecord, N("TradingRights", "f_Permissions", "TRGPermissions")), llngPermissions)
+            If lintBit >= 0 Then Return If((llngPermissions >> lintBit And 1) = 1, "Y", "N")
             ' Trading right permission class: 1 all blocked, 3 all granted, 2 partly blocked.
-            Dim lobjFlags As List(Of String) = pobjRecord.Where(Function(p) p.Key.EndsWith("Allowed", StringComparison.OrdinalIgnoreCase)).Select(Function(p) p.Value.Trim().ToUpperInvariant()).ToList()
-            If lobjFlags.Count = 0 OrElse lobjFlags.All(Function(f) f <> "Y") Then Return "1"
-            If lobjFlags.All(Function(f) f = "Y") Then Return "3"
+            If llngPermissions = 0 Then Return "1"
+            If llngPermissions = (1L << PERMISSION_BITS.Length) - 1 Then Return "3"
             Return "2"
         End If
         Return Value(pobjRecord, pstrName)
