@@ -166,8 +166,7 @@ Public Class AdminScreensTests
     Private Shared Function FillMarkToMarket(ByVal pfrmMain As frmMDI, ByVal pintLevel As Integer) As UserConfiguration.MarkToMarket
         Dim lctlEditor As UserConfiguration.MarkToMarket = pfrmMain.MdiChildren.OfType(Of frmMarkToMarket)().Last().MarkToMarket
         Child(Of ComboBox)(lctlEditor, "cboLevel").SelectedIndex = pintLevel
-        Fill(lctlEditor, "txtBackOfficeID", "DEMO01", "txtLoginID", "demo", "txtCutOffPercentage", "2.5", "cboExchange", Constants.General.EX_NSE,
-             "cboMarket", Constants.General.MKT_EQUITY, "cboSegment", Constants.General.SGT_EQUITY)
+        Fill(lctlEditor, "txtBackOfficeID", "DEMO01", "txtLoginID", "demo", "txtCutOffPercentage", "2.5")
         Child(Of ComboBox)(lctlEditor, "cboWarningPercentage").SelectedIndex = 0
         Fill(lctlEditor, "txtWarningLevel1", "50")
         Return lctlEditor

@@ -228,14 +228,16 @@ Partial Public Class UtilitiesHelper
             Return CType(lobjList.ToArray(GetType(String)), String())
         End Function
 
-        ''' <summary>"" when exchange, segment and market go together, else the message to show.</summary>
+        ''' <summary>
+        ''' "" when exchange, segment and market go together, else the message to show. One left at
+        ''' ALL or blank restricts nothing (the MTM editor hides them and saves them blank).
+        ''' </summary>
         Public Function ValidEMSCombination(ByVal pstrExchange As String, ByVal pstrSegment As String, ByVal pstrMarket As String) As String
             Dim lintExchange As Integer = CInt(GetExchangeId(pstrExchange))
             Dim lintMarket As Integer = CInt(GetMarketId(pstrMarket))
             Dim lintSegment As Integer = CInt(GetSegmentId(pstrSegment))
-            If lintExchange <= 0 Then Return "Please select a valid Exchange"
-            If lintMarket <= 0 OrElse mintValidMarketIDs(lintExchange, lintMarket) = 0 Then Return "Market " & pstrMarket & " is not valid for Exchange " & pstrExchange
-            If lintSegment <= 0 OrElse Array.IndexOf(mintMarketSegments(lintMarket), lintSegment) < 0 Then Return "Segment " & pstrSegment & " is not valid for Market " & pstrMarket
+            If lintExchange > 0 AndAlso lintMarket > 0 AndAlso mintValidMarketIDs(lintExchange, lintMarket) = 0 Then Return "Market " & pstrMarket & " is not valid for Exchange " & pstrExchange
+            If lintMarket > 0 AndAlso lintSegment > 0 AndAlso Array.IndexOf(mintMarketSegments(lintMarket), lintSegment) < 0 Then Return "Segment " & pstrSegment & " is not valid for Market " & pstrMarket
             Return ""
         End Function
 
