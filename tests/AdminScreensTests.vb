@@ -40,7 +40,7 @@ Public Class AdminScreensTests
         Return lfrmMain
     End Function
 
-    ''' <summary>Closes the message boxes the screens show, keeping their texts.</summary>
+    ''' <summary>Answers the message boxes the screens show with their first button (OK, Yes), keeping their texts.</summary>
     Private Function CloseMessages() As Timer
         Dim lobjTimer As New Timer With {.Interval = 100}
         AddHandler lobjTimer.Tick, Sub()
@@ -51,7 +51,7 @@ Public Class AdminScreensTests
                                                Exit For
                                            ElseIf lobjOpen.Name = "frmMyMessage" Then
                                                mobjMessages.Add(lobjOpen.Controls.OfType(Of Label)().First().Text)
-                                               lobjOpen.Close()
+                                               lobjOpen.Controls.OfType(Of Button)().First().PerformClick()
                                                Exit For
                                            End If
                                        Next
@@ -163,9 +163,9 @@ Public Class AdminScreensTests
     End Sub
 
     ''' <summary>The MTM editor the menu opened, filled for demo: cut-off and one warning level.</summary>
-    Private Shared Function FillMarkToMarket(ByVal pfrmMain As frmMDI, ByVal pintLevel As Integer) As UserConfiguration.MarkToMarket
+    Private Shared Function FillMarkToMarket(ByVal pfrmMain As frmMDI) As UserConfiguration.MarkToMarket
         Dim lctlEditor As UserConfiguration.MarkToMarket = pfrmMain.MdiChildren.OfType(Of frmMarkToMarket)().Last().MarkToMarket
-        Child(Of ComboBox)(lctlEditor, "cboLevel").SelectedIndex = pintLevel
+        Child(Of ComboBox)(lctlEditor, "cboLevel").SelectedIndex = 0
         Fill(lctlEditor, "txtBackOfficeID", "DEMO01", "txtLoginID", "demo", "txtCutOffPercentage", "2.5")
         Child(Of ComboBox)(lctlEditor, "cboWarningPercentage").SelectedIndex = 0
         Fill(lctlEditor, "txtWarningLevel1", "50")
@@ -178,7 +178,7 @@ Public Class AdminScreensTests
     Public Sub MarkToMarket_SavedLimitIsListedAgain()
         Using lfrmMain As frmMDI = NewMainWindow()
             lfrmMain.ctlMenu_MarkToMarket_Clicked()
-            Click(FillMarkToMarket(lfrmMain, 0), "btnSave")
+            Click(FillMarkToMarket(lfrmMain), "btnSave")
             Dim lobjGrid As ListView = Child(Of ListView)(UserDetails(lfrmMain).ctlListMarkToMarket, "ctlInheritedList")
             Assert.Contains(lobjGrid.Items.Cast(Of ListViewItem), Function(r) r.SubItems(2).Text = "DEMO01" AndAlso r.SubItems(8).Text = "50")
             UserDetails(lfrmMain).Close()
@@ -192,7 +192,7 @@ Public Class AdminScreensTests
     Public Sub MarkToMarket_RefusesASaveWithoutLevel()
         Using lfrmMain As frmMDI = NewMainWindow()
             lfrmMain.ctlMenu_MarkToMarket_Clicked()
-            Dim lctlEditor As UserConfiguration.MarkToMarket = FillMarkToMarket(lfrmMain, 0)
+            Dim lctlEditor As UserConfiguration.MarkToMarket = FillMarkToMarket(lfrmMain)
             Child(Of ComboBox)(lctlEditor, "cboLevel").SelectedIndex = -1
             Click(lctlEditor, "btnSave")
             Assert.Equal("Please Select a  Level(User/ Group)", mobjMessages.Last())
@@ -232,6 +232,23 @@ Public Class AdminScreensTests
             Dim lobjGrid As ListView = lfrmMain.MdiChildren.OfType(Of frmListLoginInfo)().Last().ctlLoggedUsers
             Assert.Contains(lobjGrid.Items.Cast(Of ListViewItem), Function(r) r.SubItems(1).Text = "demo")
             Assert.Contains(lobjGrid.Items.Cast(Of ListViewItem), Function(r) r.SubItems(1).Text = "admin")
+        End Using
+    End Sub
+
+    ' Force log-off of demo's login (ticked in the list, confirmed) ends it at the server: the
+    ' refreshed list no longer shows it.
+    <Fact>
+    Public Sub ListLoginInfo_ForceLogOffEndsTheLogin()
+        mobjServer.PostLogin("/LoginServlet", "demo", "demo123")
+        Using lfrmMain As frmMDI = NewMainWindow()
+            lfrmMain.ctlMenu_ListLoginInfo_Clicked()
+            Dim lfrmList As frmListLoginInfo = lfrmMain.MdiChildren.OfType(Of frmListLoginInfo)().Last()
+            Dim lobjRow As ListViewItem = lfrmList.ctlLoggedUsers.Items.Cast(Of ListViewItem).Last(Function(r) r.SubItems(1).Text = "demo")
+            Dim lstrLoginLogId As String = lobjRow.Text
+            lobjRow.Checked = True
+            lfrmList.ForceLogOffUser()
+            Assert.Equal("User Logged Off", mobjMessages.Last())
+            Assert.DoesNotContain(lfrmList.ctlLoggedUsers.Items.Cast(Of ListViewItem), Function(r) r.Text = lstrLoginLogId)
         End Using
     End Sub
 
