@@ -68,7 +68,6 @@ Public Class IndexInfoControl
     End Sub
 
     Private Sub mntRemoveIndex_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mntRemoveIndex.Click
-        Dim strSendMsg As String
         Dim strIndexID As String
 
         ' The strip leaves its parent before the server is told. The close request and the
@@ -76,23 +75,28 @@ Public Class IndexInfoControl
         Me.Parent.Controls.Remove(Me)
         If Not gobjIndicesByName(Me.IndiceNameTag.Trim.ToUpper()) Is Nothing Then
             strIndexID = CType(gobjIndicesByName(Me.IndiceNameTag.Trim.ToUpper()), Indices).Id
-            ' The message format is CLOSECONCISEINDEX|userId|loginKey|indexId.
-            strSendMsg = "CLOSECONCISEINDEX|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityLoginDetails.LoginKeyValue & "|" & strIndexID
-            ' Over HTTP the message goes through SendMSGOverHTTP. Otherwise UDP and MULTICAST use
-            ' the heartbeat socket and every other mode uses the receive socket. If that socket is
-            ' Nothing, the message is not sent.
-            If gblnConnectOnHTTP = False Then
-                If gstrBroadcastMode = "UDP" Or gstrBroadcastMode = "MULTICAST" Then
-                    If Not gobjHBSocket Is Nothing Then gobjHBSocket.send(strSendMsg)
-                Else
-                    If Not gobjReceiveSocket Is Nothing Then gobjReceiveSocket.send(strSendMsg)
-                End If
-            Else
-                SendMSGOverHTTP(strSendMsg)
-            End If
+            SendConciseIndexMessage("CLOSECONCISEINDEX", strIndexID)
             SaveSettings()
         End If
 
+    End Sub
+
+    Private Sub SendConciseIndexMessage(ByVal pstrCommand As String, ByVal pstrIndexID As String)
+        Dim strSendMsg As String
+        ' The message format is CLOSECONCISEINDEX|userId|loginKey|indexId (OPENCONCISEINDEX alike).
+        strSendMsg = pstrCommand & "|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityLoginDetails.LoginKeyValue & "|" & pstrIndexID
+        ' Over HTTP the message goes through SendMSGOverHTTP. Otherwise UDP and MULTICAST use
+        ' the heartbeat socket and every other mode uses the receive socket. If that socket is
+        ' Nothing, the message is not sent.
+        If gblnConnectOnHTTP = False Then
+            If gstrBroadcastMode = "UDP" Or gstrBroadcastMode = "MULTICAST" Then
+                If Not gobjHBSocket Is Nothing Then gobjHBSocket.send(strSendMsg)
+            Else
+                If Not gobjReceiveSocket Is Nothing Then gobjReceiveSocket.send(strSendMsg)
+            End If
+        Else
+            SendMSGOverHTTP(strSendMsg)
+        End If
     End Sub
 
     Private Sub OpenIndiceFormByName(ByVal pstrIndiceName As String)
@@ -169,6 +173,10 @@ Public Class IndexInfoControl
             Dim lobjChangedIndice As IndiceContextMenuItem = CType(sender, IndiceContextMenuItem)
             Dim lobjParent As Control = lobjChangedIndice.MenuParent
             If Not lobjParent Is Nothing Then
+                ' The server stops the index the strip showed and sends the picked one.
+                Dim lobjOldIndice As Indices = CType(gobjIndicesByName(CStr(lobjParent.Tag).Trim.ToUpper()), Indices)
+                If lobjOldIndice IsNot Nothing Then SendConciseIndexMessage("CLOSECONCISEINDEX", lobjOldIndice.Id)
+                SendConciseIndexMessage("OPENCONCISEINDEX", lobjChangedIndice.Indice.Id)
                 ' The picked index is written onto the clicked control, with its label as text and
                 ' its name as tag. The refresh below then reads that tag.
                 lobjParent.Text = lobjChangedIndice.Indice.Label

@@ -240,8 +240,8 @@ Partial Public Class frmNSEAuctionMarketWatch
         Dim objRecordHelper As RecordHelper
         Try
             objRecordHelper = New RecordHelper(pstrMsg)
-            ' Stops at MaxRow - 2 so the header row is not treated as data.
-            For intR = 0 To (ctlNSEAuctionMarketWatch.MaxRow - 2)
+            ' MaxRow counts the data rows only.
+            For intR = 0 To (ctlNSEAuctionMarketWatch.MaxRow - 1)
                 ' The row is matched by comparing the Market column with field 3 of the update,
                 ' ignoring case. Only the first matching row is updated.
                 If ctlNSEAuctionMarketWatch.GetCellData(intR, NSEAuctionMarketWatch.Market).ToUpper = objRecordHelper.getField(0, 3).ToUpper Then

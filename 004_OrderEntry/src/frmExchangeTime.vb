@@ -2,6 +2,10 @@ Imports System.ComponentModel
 
 Public Class frmExchangeTime
 
+    ''' <summary>the exchanges' normal trading session, which the start and end countdowns count to</summary>
+    Private Shared ReadOnly TRADING_START As New TimeSpan(9, 15, 0)
+    Private Shared ReadOnly TRADING_END As New TimeSpan(15, 30, 0)
+
     ''' <summary>
     ''' Closing only disables the timer, so it is turned back on each time the window is shown
     ''' again.
@@ -11,9 +15,12 @@ Public Class frmExchangeTime
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Pins the window to the top-right corner of the primary screen, 15 pixels above the top
-        ' edge.
-        Location = New Point(Screen.PrimaryScreen.Bounds.Width - Me.Width, -15)
+        ' Pins the window to the top-right corner of the primary screen.
+        Location = New Point(Screen.PrimaryScreen.Bounds.Width - Me.Width, 0)
+        ' One row per exchange of the login, its clock running from the time the window opens.
+        For Each lstrExchange As String In gobjUtilityEMS.GetValidExchanges(True)
+            CtlTime1.StartTimeDisplay(lstrExchange, Now, Today.Add(TRADING_START), Today.Add(TRADING_END))
+        Next
     End Sub
 
     Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize

@@ -69,9 +69,9 @@ Partial Class frmNSEAuctionMarketWatch
         Me.Controls.Add(Me.ctlNSEAuctionMarketWatch)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
-        Me.MyText = "BSE Indices"
+        Me.MyText = "NSE Auctions"
         Me.Name = "frmNSEAuctionMarketWatch"
-        Me.Text = "BSE Indices"
+        Me.Text = "NSE Auctions"
         Me.Controls.SetChildIndex(Me.ctlNSEAuctionMarketWatch, 0)
         Me.ResumeLayout(False)
 

@@ -253,13 +253,14 @@ Public Class MultiLegMW
         Return GetKeys(mintCurRow, -1)
     End Function
 
-    ''' <summary>The key of the current column's leg in the current row.</summary>
+    ''' <summary>The key of the current column's leg in the current row; a row without keys (a list row, as the auctions) is known by its first column.</summary>
     Public Function GetCurrentKey() As String
         Dim lobjColumn As MWColumn = GetCurrentColumnInfo()
         Dim lintLeg As Integer = 0
         If lobjColumn IsNot Nothing AndAlso lobjColumn.LegID > 0 Then lintLeg = lobjColumn.LegID
         Dim lstrKey As String = GetKeys(mintCurRow, lintLeg)
         If lstrKey = "" Then lstrKey = GetKeys(mintCurRow, 0)
+        If lstrKey = "" Then lstrKey = GetCellData(mintCurRow, 0)
         Return lstrKey
     End Function
 

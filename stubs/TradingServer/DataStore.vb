@@ -1,6 +1,6 @@
 ' Stand-in trading server: everything it holds, read from (and written back to) its data folder.
 ''' <summary>
-''' Users, sessions, instruments, indices, market watches, action rights and server parameters.
+''' Users, sessions, instruments, indices, market watches, auctions, action rights and server parameters.
 ''' Files are "|"-separated lines; lines starting with "#" are comments. Changes to users are
 ''' written back to users.txt.
 ''' </summary>
@@ -11,6 +11,7 @@ Public Class DataStore
     Public Instruments As New Dictionary(Of String, Instrument)
     Public Indices As New List(Of MarketIndex)
     Public MarketWatches As New List(Of MarketWatchDef)
+    Public Auctions As New List(Of Auction)
     ''' <summary>ActionId -> (name, user types allowed; "*" = all).</summary>
     Public Actions As New List(Of String())
     Public Parameters As Dictionary(Of String, String)
@@ -32,6 +33,9 @@ Public Class DataStore
         Next
         For Each lstrLine As String In ReadData("marketwatches.txt")
             MarketWatches.Add(MarketWatchDef.Parse(lstrLine))
+        Next
+        For Each lstrLine As String In ReadData("auctions.txt")
+            Auctions.Add(Auction.Parse(lstrLine))
         Next
         For Each lstrLine As String In ReadData("actions.txt")
             Actions.Add(lstrLine.Split("|"c).Select(Function(s) s.Trim()).ToArray())
@@ -77,6 +81,16 @@ Public Class DataStore
             lobjLines.Add("# " & String.Join("|", TraderUser.Columns))
             lobjLines.AddRange(Users.Select(Function(u) u.ToLine()))
             File.WriteAllLines(Path.Combine(DataFolder, "users.txt"), lobjLines)
+        End SyncLock
+    End Sub
+
+    ''' <summary>Writes auctions.txt back.</summary>
+    Public Sub SaveAuctions()
+        SyncLock SyncRoot
+            Dim lobjLines As New List(Of String)
+            lobjLines.Add("# AuctionId|InstrumentKey|Market|AuctionNumber|SettlementNumber|NoticeNumber|BuySell|Quantity|Price|Status")
+            lobjLines.AddRange(Auctions.Select(Function(a) a.ToLine()))
+            File.WriteAllLines(Path.Combine(DataFolder, "auctions.txt"), lobjLines)
         End SyncLock
     End Sub
 

@@ -125,6 +125,7 @@ Public Class SocketServer
         Dim lobjNewKeys As New List(Of String)
         Dim lobjNewMbp As New List(Of String)
         Dim lobjNewSources As New List(Of String)
+        Dim lobjNewIndexIds As New List(Of String)
 
         SyncLock lobjSubs
             Select Case lstrCommand
@@ -168,12 +169,20 @@ Public Class SocketServer
                     If lobjSubs.IndexSources.Add(lstrSource) Then lobjNewSources.Add(lstrSource)
                 Case "CLOSEINDEX"
                     If Field(f, 3) = "" Then lobjSubs.IndexSources.Clear() Else lobjSubs.IndexSources.Remove(Field(f, 3))
+                Case "OPENCONCISEINDEX"
+                    If lobjSubs.ConciseIndexIds.Add(Field(f, 3)) Then lobjNewIndexIds.Add(Field(f, 3))
+                Case "CLOSECONCISEINDEX"
+                    lobjSubs.ConciseIndexIds.Remove(Field(f, 3))
+                Case "OPENAUCTION"
+                    lobjSubs.Auctions = True
+                Case "CLOSEAUCTION"
+                    lobjSubs.Auctions = False
                 Case Else
                     Console.WriteLine("TradingServer: command not served: " & lstrCommand)
             End Select
         End SyncLock
 
-        If lobjNewKeys.Count + lobjNewMbp.Count + lobjNewSources.Count = 0 Then Exit Sub
+        If lobjNewKeys.Count + lobjNewMbp.Count + lobjNewSources.Count + lobjNewIndexIds.Count = 0 Then Exit Sub
         Dim lobjTargets As List(Of ClientConnection) = TargetsOf(lstrUserId, pobjConnection)
         SyncLock mobjStore.SyncRoot
             For Each lstrKey As String In lobjNewKeys
@@ -185,7 +194,7 @@ Public Class SocketServer
                 If lobjInstrument IsNot Nothing Then SendAll(lobjTargets, BroadcastRecords.MarketByPrice(lobjInstrument))
             Next
             For Each lobjIndex As MarketIndex In mobjStore.Indices
-                If lobjNewSources.Any(Function(s) IndexMatches(s, lobjIndex)) Then SendAll(lobjTargets, BroadcastRecords.IndexUpdate(lobjIndex))
+                If lobjNewSources.Any(Function(s) IndexMatches(s, lobjIndex)) OrElse lobjNewIndexIds.Contains(lobjIndex.Id) Then SendAll(lobjTargets, BroadcastRecords.IndexUpdate(lobjIndex))
             Next
         End SyncLock
     End Sub
@@ -222,12 +231,16 @@ Public Class SocketServer
             Dim lobjWatched As HashSet(Of String)
             Dim lobjMbp As HashSet(Of String)
             Dim lobjSources As List(Of String)
+            Dim lobjIndexIds As HashSet(Of String)
+            Dim lblnAuctions As Boolean
             SyncLock lobjEntry.Value
                 lobjWatched = lobjEntry.Value.WatchedKeys()
                 lobjMbp = New HashSet(Of String)(lobjEntry.Value.MarketByPrice)
                 lobjSources = lobjEntry.Value.IndexSources.ToList()
+                lobjIndexIds = New HashSet(Of String)(lobjEntry.Value.ConciseIndexIds)
+                lblnAuctions = lobjEntry.Value.Auctions
             End SyncLock
-            If lobjWatched.Count + lobjMbp.Count + lobjSources.Count = 0 Then Continue For
+            If lobjWatched.Count + lobjMbp.Count + lobjSources.Count + lobjIndexIds.Count = 0 AndAlso Not lblnAuctions Then Continue For
             Dim lobjTargets As List(Of ClientConnection) = TargetsOf(lobjEntry.Key, Nothing)
             If lobjTargets.Count = 0 Then
                 ' No CONNECT yet: fall back to the connections the user's commands came on.
@@ -237,9 +250,14 @@ Public Class SocketServer
             For Each lobjInstrument As Instrument In pobjMoved
                 If lobjWatched.Contains(lobjInstrument.Key) Then SendAll(lobjTargets, BroadcastRecords.MarketWatch(lobjInstrument))
                 If lobjMbp.Contains(lobjInstrument.Key) Then SendAll(lobjTargets, BroadcastRecords.MarketByPrice(lobjInstrument))
+                If lblnAuctions Then
+                    For Each lobjAuction As Auction In mobjStore.Auctions.Where(Function(a) a.InstrumentKey = lobjInstrument.Key)
+                        SendAll(lobjTargets, lobjAuction.Record(lobjInstrument))
+                    Next
+                End If
             Next
             For Each lobjIndex As MarketIndex In pobjMovedIndices
-                If lobjSources.Any(Function(s) IndexMatches(s, lobjIndex)) Then SendAll(lobjTargets, BroadcastRecords.IndexUpdate(lobjIndex))
+                If lobjSources.Any(Function(s) IndexMatches(s, lobjIndex)) OrElse lobjIndexIds.Contains(lobjIndex.Id) Then SendAll(lobjTargets, BroadcastRecords.IndexUpdate(lobjIndex))
             Next
         Next
     End Sub

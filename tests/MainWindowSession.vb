@@ -1,0 +1,53 @@
+''' <summary>
+''' The main window as the program shows it, logged in through its own login dialog against the
+''' stand-in server (sockets included); Dispose ends the session's sockets before the window, as
+''' a logout does.
+''' </summary>
+Public Class MainWindowSession
+    Implements IDisposable
+
+    Public ReadOnly MainWindow As frmMDI
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture, ByVal pstrLoginId As String, ByVal pstrPassword As String)
+        Utilities.LocalDbUtility.DatabaseFolder = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
+        Dim lobjLogin As New Timer With {.Interval = 100}
+        AddHandler lobjLogin.Tick, Sub()
+                                       Dim lfrmLogin As Form = Application.OpenForms.OfType(Of frmLogin).FirstOrDefault()
+                                       If lfrmLogin Is Nothing OrElse Not lfrmLogin.Visible Then Exit Sub
+                                       lobjLogin.Stop()
+                                       gobjUtilityConnParameters.SERVER = pobjServer.HttpAddress
+                                       gstrConnectionMode = "LOCALLAN"
+                                       gstrBroadcastMode = "TCP"
+                                       gstrInteractiveIP = "127.0.0.1:" & pobjServer.BroadcastPort
+                                       gstrBroadcastServerIP = gstrInteractiveIP
+                                       lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
+                                       lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
+                                       CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
+                                   End Sub
+        lobjLogin.Start()
+        MainWindow = New frmMDI
+        MainWindow.Show()
+        Application.RemoveMessageFilter(MainWindow)
+        WaitFor(Function() gobjUtilityLoginDetails.LoginDone)
+    End Sub
+
+    ''' <summary>the first child window of the type, Nothing if none is open</summary>
+    Public Function Child(Of T As Form)() As T
+        Return MainWindow.MdiChildren.OfType(Of T).FirstOrDefault()
+    End Function
+
+    ''' <summary>pumps the window's events until the condition holds (at most 20 s)</summary>
+    Public Shared Function WaitFor(ByVal pobjCondition As Func(Of Boolean)) As Boolean
+        Dim ldtmEnd As Date = Now.AddSeconds(20)
+        Do Until pobjCondition() OrElse Now > ldtmEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return pobjCondition()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        MainWindow.ctlMenu_DisConnect_Clicked()
+        MainWindow.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,65 @@
+''' <summary>
+''' Market information on the main window against the stand-in server: the index strip, the NSE
+''' auctions (list, live 80 records, modify) and the exchange clocks.
+''' </summary>
+Public Class MarketInfoTests
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
+
+    Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mobjSession As MainWindowSession
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjSession.Dispose()
+    End Sub
+
+    ' The strip subscribes its indices (OPENCONCISEINDEX) and shows the values the server pushes.
+    <Fact>
+    Public Sub IndexStrip_FollowsTheServersIndexValues()
+        Dim lctlStrip As IndexInfoControl = mobjSession.MainWindow.pnlIndices.Controls.OfType(Of IndexInfoControl).First()
+        Dim lobjIndex As TradingServer.MarketIndex = mobjServer.Host.Store.Indices.First(Function(x) x.Name.ToUpper = lctlStrip.IndiceNameTag.ToUpper)
+        Dim lstrAtLogin As String = lctlStrip.IndiceNameValue
+        Assert.True(MainWindowSession.WaitFor(Function() lctlStrip.IndiceNameValue <> lstrAtLogin))
+        Assert.StartsWith(lobjIndex.Value.ToString("0.00", Globalization.CultureInfo.InvariantCulture).Substring(0, 3), lctlStrip.IndiceNameValue)
+    End Sub
+
+    ' The auction list shows the stand-in's auctions and follows their 80 records; an auction
+    ' picked in it (double-click) and changed in frmModifyAuction is kept by the server.
+    <Fact>
+    Public Sub Auctions_ListFollowAndModify()
+        mobjSession.MainWindow.ctlMenu_NSEAuctions_Clicked()
+        Dim lfrmAuctions As frmNSEAuctionMarketWatch = mobjSession.Child(Of frmNSEAuctionMarketWatch)()
+        Dim lctlGrid As MultiLegMW.MultiLegMW = lfrmAuctions.ctlNSEAuctionMarketWatch
+        Assert.Equal(mobjServer.Host.Store.Auctions.Count, lctlGrid.MaxRow)
+        Dim lstrLast As String = lctlGrid.GetCellData(lctlGrid.MaxRow - 1, 22)
+        Assert.True(MainWindowSession.WaitFor(Function() lctlGrid.GetCellData(lctlGrid.MaxRow - 1, 22) <> lstrLast))
+
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lctlGrid, New Object() {EventArgs.Empty})
+        Dim lfrmModify As frmModifyAuction = mobjSession.Child(Of frmModifyAuction)()
+        Dim lobjBoxes() As TextBox = lfrmModify.Controls.OfType(Of TextBox).ToArray()
+        lobjBoxes(0).Text = "75"
+        lobjBoxes(1).Text = "1540.50"
+        Using lobjAnswer As New Timer With {.Interval = 100}
+            AddHandler lobjAnswer.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "frmMyMessage")?.Close()
+            lobjAnswer.Start()
+            lfrmModify.Controls.OfType(Of Button).First().PerformClick()
+        End Using
+        Dim lobjAuction As TradingServer.Auction = mobjServer.Host.Store.Auctions.First(Function(a) CStr(a.Id) = lctlGrid.GetCellData(0, 0))
+        Assert.Equal(75L, lobjAuction.Quantity)
+        Assert.Equal(1540.5D, lobjAuction.Price)
+    End Sub
+
+    ' The exchange time window lists each exchange of the login with its running clock.
+    <Fact>
+    Public Sub ExchangeTime_ShowsAClockPerExchange()
+        mobjSession.MainWindow.ctlMenu_ExchangeTime_Clicked()
+        Dim lobjClocks As IEnumerable(Of Label) = gfrmExchangeTime.CtlTime1.PnlTime.Controls.OfType(Of Panel).Select(Function(p) CType(p.Controls(0), Label))
+        Assert.Equal(gobjUtilityEMS.GetValidExchanges(True), lobjClocks.Select(Function(l) l.Name).ToArray())
+        Assert.True(MainWindowSession.WaitFor(Function() lobjClocks.All(Function(l) l.Text Like l.Name & ":##:##:##*")))
+        gfrmExchangeTime.Close()
+    End Sub
+End Class
