@@ -117,10 +117,10 @@ Public Class frmChangePwd
 
         If mblnIsDialog Then
             If mstrResult <> "OK" Then
-                ' In dialog mode an unsuccessful close asks first. Yes keeps the form open;
-                ' otherwise the caller receives DialogResult.Abort.
+                ' In dialog mode an unsuccessful close asks first. No keeps the form open;
+                ' Yes gives the caller DialogResult.Abort.
                 If MyMessage.Show("Are you sure you want to exit the Application?", gstrMyTitle, Me.Text, _
-                                CustomDialogButtons.YesNo, CustomDialogIcons.Question) = CustomDialogResults.Yes Then
+                                CustomDialogButtons.YesNo, CustomDialogIcons.Question) <> CustomDialogResults.Yes Then
                     e.Cancel = True
                     Exit Sub
                 End If
