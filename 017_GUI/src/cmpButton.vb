@@ -7,11 +7,24 @@ Public Class cmpButton
 
     Public Sub New()
         MyBase.New()
+        ShowCaptionInLowButton()
     End Sub
 
     Public Sub New(ByVal container As IContainer)
         MyBase.New()
         If container IsNot Nothing Then container.Add(Me)
+        ShowCaptionInLowButton()
+    End Sub
+
+    ''' <summary>
+    ''' Mono draws a button's caption with TextFormatFlags.TextBoxControl (whole lines only) in the
+    ''' client area less 4 pixels a side, so in the screens' buttons under 22 pixels high (51x20
+    ''' Login, 47x19 Exit ...) it drew no caption at all. Without that flag the caption is drawn.
+    ''' .NET has no such field, and its buttons stay as they are.
+    ''' </summary>
+    Private Sub ShowCaptionInLowButton()
+        Dim lobjFlags As Reflection.FieldInfo = GetType(ButtonBase).GetField("text_format_flags", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If lobjFlags IsNot Nothing Then lobjFlags.SetValue(Me, CType(lobjFlags.GetValue(Me), TextFormatFlags) And Not TextFormatFlags.TextBoxControl)
     End Sub
 
     ''' <summary>Set by the designer: True when the button's background image may be changed at run time.</summary>
