@@ -867,8 +867,10 @@ Public Class frmMDI
 
     ''' <summary>
     ''' Ends the session. pintType is a LOG_OUT value (1 before login: exit at once). After login
-    ''' the settings and window locations are saved, the connections closed and the program ends.
-    ''' pstrMessage, when given, is shown first; with pblnConfirm the user is asked first.
+    ''' the settings and window locations are saved and the connections closed; then
+    ''' AFTER_LOGIN_SHOW_LOGIN and AFTER_LOGIN_EXIT_ELSE_LOGIN show the login again, the other
+    ''' types end the program. pstrMessage, when given, is shown first; with pblnConfirm the user
+    ''' is asked first.
     ''' </summary>
     Public Sub LogOut(ByVal pintType As Integer, ByVal pstrMessage As String, ByVal pblnConfirm As Boolean)
         If pblnConfirm AndAlso MyMessage.Show("Are You Sure You want to exit the Application", gstrMyTitle, Me.Text, CustomDialogButtons.YesNo, CustomDialogIcons.Question) <> CustomDialogResults.Yes Then Exit Sub
@@ -876,8 +878,14 @@ Public Class frmMDI
         gblnMDIClosing = True
         tmrLock.Stop()
         tmrLogOut.Stop()
+        Dim lobjForms As New List(Of Form)(Me.MdiChildren)
+        lobjForms.AddRange(Me.OwnedForms)
         If pintType <> LOG_OUT.BEFORE_LOGIN AndAlso gobjUtilityLoginDetails IsNot Nothing Then
             Try
+                ' The windows still open, and the books that hide instead of closing, keep their places too.
+                For Each lfrmForm As Form In lobjForms
+                    If TypeOf lfrmForm Is GUI.cmpForm Then CType(lfrmForm, GUI.cmpForm).SaveWindowLocation()
+                Next
                 SaveSettings()
                 saveWindowLocations()
                 If gfrmFloatingOrder IsNot Nothing AndAlso Not gfrmFloatingOrder.IsDisposed Then gfrmFloatingOrder.SaveWinSizenLoc()
@@ -890,9 +898,40 @@ Public Class frmMDI
         DisConnectSQLLiteMasters()
         DisConnectSQLLiteScreens()
         SetGlobalValuesToDefault()
+        If pintType = LOG_OUT.AFTER_LOGIN_SHOW_LOGIN OrElse pintType = LOG_OUT.AFTER_LOGIN_EXIT_ELSE_LOGIN Then
+            ' The session's windows go (the message windows stay, hidden); the next login starts afresh.
+            For Each lfrmForm As Form In lobjForms
+                If TypeOf lfrmForm Is frmMessages OrElse lfrmForm Is gfrmClientMessages Then lfrmForm.Hide() Else lfrmForm.Dispose()
+            Next
+            gfrmPopupWinColl.Clear()
+            gfrmSwitchPopupWinColl.Clear()
+            gfrmScripAdd = Nothing
+            GUI.FormDetails.WindowsLocationAndSize = Nothing
+            gobjUtilityLoginDetails.LoginDone = False
+            ShowFloatingIndicesPnl(False)
+            TabMenu.TabPages.Clear()
+            TabMenu.Visible = False
+            Me.Text = gstrMyTitle
+            SetStatus("")
+            gblnMDIClosing = False
+            Me.BeginInvoke(New MethodInvoker(AddressOf ShowLogin))
+            Exit Sub
+        End If
         Application.RemoveMessageFilter(Me)
         ' End, as MainProcess ends: Application.Exit would raise Closing again on a modal form
-        ' that called LogOut from its own Closing (frmLockTerminal), asking once more.
+        ' that called LogOut from its own Closing (frmLockTerminal), asking once more. The windows
+        ' are disposed, and those already let go finalized, while the display and GDI+ are still
+        ' there: Mono finalizes what is left after they are gone, and a window finalized then
+        ' ends the process with status 255.
+        For Each lfrmForm As Form In Application.OpenForms
+            lobjForms.Add(lfrmForm)
+        Next
+        For Each lfrmForm As Form In lobjForms
+            lfrmForm.Dispose()
+        Next
+        Me.Dispose()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         End
     End Sub
 

@@ -141,7 +141,15 @@ Public Class cmpForm
 
     Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
-        If Not e.Cancel AndAlso mblnAllowWinStateSave AndAlso FormDetails.SaveWindowsLocationAndSize AndAlso Me.WindowState = FormWindowState.Normal Then
+        If Not e.Cancel Then SaveWindowLocation()
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the screen's location and size in FormDetails when they are kept between runs: on
+    ''' closing, and at logout for the screens still open or only hidden.
+    ''' </summary>
+    Public Sub SaveWindowLocation()
+        If mblnAllowWinStateSave AndAlso FormDetails.SaveWindowsLocationAndSize AndAlso Me.WindowState = FormWindowState.Normal Then
             If FormDetails.WindowsLocationAndSize Is Nothing Then FormDetails.WindowsLocationAndSize = New Hashtable
             FormDetails.WindowsLocationAndSize(Me.Name.ToUpper) = New WindowLocationAndSize(Me.Name.ToUpper, Me.Left, Me.Top, Me.Width, Me.Height)
         End If
