@@ -851,14 +851,29 @@ Public Class frmMDI
         End If
     End Sub
 
-    ''' <summary>hides the screens behind frmLockTerminal until the password is given again</summary>
+    ''' <summary>
+    ''' Hides the screens behind frmLockTerminal until the password is given again: the market
+    ''' watches are hidden too, unless gblnDoNotCloseMWonLock keeps them, and come back on unlock.
+    ''' </summary>
     Public Sub LockTerminal()
         If gblnTerminalLocked Then Exit Sub
         gblnTerminalLocked = True
+        Dim lobjHidden As New List(Of Form)
         Try
+            If Not gblnDoNotCloseMWonLock Then
+                For Each lfrmChild As Form In Me.MdiChildren
+                    If TypeOf lfrmChild Is frmMultiLegMW AndAlso lfrmChild.Visible Then
+                        lobjHidden.Add(lfrmChild)
+                        lfrmChild.Hide()
+                    End If
+                Next
+            End If
             mfrmLockTerminal = New frmLockTerminal
             mfrmLockTerminal.ShowDialog(Me)
         Finally
+            For Each lfrmChild As Form In lobjHidden
+                If Not lfrmChild.IsDisposed Then lfrmChild.Show()
+            Next
             gblnTerminalLocked = False
             gdteLastTime = DateTime.Now
             Me.Activate()
