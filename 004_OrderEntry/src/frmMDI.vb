@@ -859,6 +859,7 @@ Public Class frmMDI
         If gblnTerminalLocked Then Exit Sub
         gblnTerminalLocked = True
         Dim lobjHidden As New List(Of Form)
+        Dim lfrmActive As Form = Me.ActiveMdiChild
         Try
             If Not gblnDoNotCloseMWonLock Then
                 For Each lfrmChild As Form In Me.MdiChildren
@@ -874,6 +875,8 @@ Public Class frmMDI
             For Each lfrmChild As Form In lobjHidden
                 If Not lfrmChild.IsDisposed Then lfrmChild.Show()
             Next
+            ' Mono makes a child shown again the active one without bringing it to the front.
+            If lobjHidden.Count > 0 AndAlso lfrmActive IsNot Nothing AndAlso Not lfrmActive.IsDisposed Then lfrmActive.Activate()
             gblnTerminalLocked = False
             gdteLastTime = DateTime.Now
             Me.Activate()
