@@ -901,8 +901,11 @@ Public Class frmMDI
         If pintType <> LOG_OUT.BEFORE_LOGIN AndAlso gobjUtilityLoginDetails IsNot Nothing Then
             Try
                 ' The windows still open, and the books that hide instead of closing, keep their places too.
+                ' Under a maximized child the other children are maximized with it (Mono reports them
+                ' Normal, at the size they never had): their places are not kept.
+                Dim lblnChildrenMaximized As Boolean = Me.ActiveMdiChild IsNot Nothing AndAlso Me.ActiveMdiChild.WindowState = FormWindowState.Maximized
                 For Each lfrmForm As Form In lobjForms
-                    If TypeOf lfrmForm Is GUI.cmpForm Then CType(lfrmForm, GUI.cmpForm).SaveWindowLocation()
+                    If TypeOf lfrmForm Is GUI.cmpForm AndAlso Not (lblnChildrenMaximized AndAlso lfrmForm.IsMdiChild) Then CType(lfrmForm, GUI.cmpForm).SaveWindowLocation()
                 Next
                 SaveSettings()
                 saveWindowLocations()
