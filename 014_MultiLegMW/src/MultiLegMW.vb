@@ -468,9 +468,19 @@ Public Class MultiLegMW
         ShowMW()
     End Sub
 
-    ''' <summary>Repaints a cell; False when it is outside the grid.</summary>
+    ''' <summary>
+    ''' Repaints a cell, and writes it to the Excel sheet the grid was exported to (rows from 2, the
+    ''' shown columns from 3, as frmMultiLegMW's export lays them out); False when it is outside the grid.
+    ''' </summary>
     Public Function RePaintCell(ByVal pintRow As Integer, ByVal pintCol As Integer) As Boolean
         If mobjColumns Is Nothing OrElse pintRow < 0 OrElse pintRow >= MaxRow OrElse pintCol < 0 OrElse pintCol >= mobjColumns.Length Then Return False
+        If mobjExcelWorkSheet IsNot Nothing AndAlso mobjColumns(pintCol) IsNot Nothing AndAlso mobjColumns(pintCol).Width > 0 Then
+            Try
+                mobjExcelWorkSheet.Cells(pintRow + 2, 3 + mobjColumns.Take(pintCol).Count(Function(c) c IsNot Nothing AndAlso c.Width > 0)).Value = GetCellData(pintRow, pintCol)
+            Catch ex As Exception
+                Trace.WriteLine("MultiLegMW: cell not written to Excel : " & ex.Message)
+            End Try
+        End If
         If IsHandleCreated Then
             If InvokeRequired Then
                 BeginInvoke(New MethodInvoker(Sub() Invalidate(CellBounds(pintRow, pintCol))))
