@@ -134,6 +134,11 @@ Public Class frmMDI
         gfrmSwitchPopupWinColl = New Hashtable
         gfrmMstrChilds = New Hashtable
         gobjSync_ExcelAndChartMsgQueue = Queue.Synchronized(New Queue)
+        gobjExcelAndChartMsgMessagePumpThread = New Threading.Thread(AddressOf PumpExcelAndChartMessages)
+        gobjExcelAndChartMsgMessagePumpThread.IsBackground = True
+        gobjExcelAndChartMsgMessagePumpThread.Name = "Excel and chart message pump"
+        RemoveHandler ForceFullExcelOrderSent, AddressOf SendAsynchDataToExcel
+        AddHandler ForceFullExcelOrderSent, AddressOf SendAsynchDataToExcel
         gobjTickerNSE.Name = Constants.General.EX_NSE
         gobjTickerNSE.Visible = True
         gobjTickerBSE.Name = Constants.General.EX_BSE
@@ -162,6 +167,21 @@ Public Class frmMDI
 
         Application.AddMessageFilter(Me)
         tmrClock.Start()
+    End Sub
+
+    ''' <summary>
+    ''' The thread InitializeServerSocket starts: sends what is queued in gobjSync_ExcelAndChartMsgQueue
+    ''' (order, net position and order status rows) to the Excel clients of the local server socket.
+    ''' </summary>
+    Private Sub PumpExcelAndChartMessages()
+        Do
+            Dim lobjQueue As Queue = gobjSync_ExcelAndChartMsgQueue
+            If lobjQueue IsNot Nothing AndAlso lobjQueue.Count > 0 Then
+                SendDataToExcel(CType(lobjQueue.Dequeue(), SocketConnection.MessageArrivedEventArgs))
+            Else
+                Threading.Thread.Sleep(20)
+            End If
+        Loop
     End Sub
 
     ''' <summary>

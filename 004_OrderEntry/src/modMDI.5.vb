@@ -473,8 +473,7 @@ Partial Friend Module modMDI
     End Sub
 
     Private Sub PumpExcelOrder(ByVal pstrMessage As Object)
-        Dim objExcelOrderEntry As OrderEntry.ExcelOrderEntry = New OrderEntry.ExcelOrderEntry(CStr(pstrMessage))
-        AddHandler objExcelOrderEntry.ForceFullOrderSent, AddressOf ForceFullExcelOrderSentHandler
+        Dim objExcelOrderEntry As OrderEntry.ExcelOrderEntry = New OrderEntry.ExcelOrderEntry(CStr(pstrMessage), AddressOf ForceFullExcelOrderSentHandler)
     End Sub
 
 

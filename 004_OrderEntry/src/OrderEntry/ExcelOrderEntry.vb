@@ -69,10 +69,12 @@ Public Class ExcelOrderEntry
     End Enum
 
     ''' <summary>
-    ''' All work happens here, so one instance handles one spreadsheet message. Verbs are matched
-    ''' after trimming and uppercasing, and an unknown verb does nothing.
+    ''' All work happens here, so one instance handles one spreadsheet message; its results go to
+    ''' pobjOrderSent, joined before the work. Verbs are matched after trimming and uppercasing, and
+    ''' an unknown verb does nothing.
     ''' </summary>
-    Sub New(ByVal pstrMessage As String)
+    Sub New(ByVal pstrMessage As String, ByVal pobjOrderSent As ForceFullOrderSentEventHandler)
+        AddHandler ForceFullOrderSent, pobjOrderSent
         Dim arrStringSplit() As String = Nothing
         arrStringSplit = pstrMessage.Split("|"c)
         If (arrStringSplit(0).Trim.ToUpper = "ADDORDER") Then

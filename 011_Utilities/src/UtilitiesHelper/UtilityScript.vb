@@ -559,11 +559,13 @@ Partial Public Class UtilitiesHelper
 
         ''' <summary>
         ''' The contract of a symbol, instrument, long expiry, strike (paise) and option type;
-        ''' a blank or -1 strike and a blank option type are not filtered.
+        ''' a blank or -1 strike and a blank option type are not filtered. In the equity market, the
+        ''' security of the symbol and series.
         ''' </summary>
         Public Function GetScript(ByVal pintExchangeId As Integer, ByVal pintMarketId As Integer, ByVal pstrSymbol As String, _
                                   ByVal pstrInstrumentName As String, ByVal pstrExpiryDate As String, ByVal pstrStrikePrice As String, _
                                   ByVal pstrOptionType As String, Optional ByVal pstrSeries As String = "") As IScript
+            If pintMarketId = MKT_EQUITY Then Return GetScript(pintExchangeId, pintMarketId, pstrSymbol, pstrSeries)
             Dim lobjNames As MyContractFieldName = Nothing
             Dim lobjTable As DataTable = QueryContracts(pintExchangeId, pintMarketId, pstrSymbol, pstrInstrumentName, pstrExpiryDate, _
                                                         pstrStrikePrice, pstrOptionType, pstrSeries, lobjNames)
