@@ -85,6 +85,10 @@ Partial Class frmMDI
         AddHandler lctlMenu.Cascade_Clicked, AddressOf ctlMenu_Cascade_Clicked
         AddHandler lctlMenu.HandleWindowActivate, AddressOf ctlMenu_HandleWindowActivate
         AddHandler lctlMenu.RemoveSelectedLink_Clicked, AddressOf ctlMenu_RemoveSelectedLink_Clicked
+        AddHandler lctlMenu.ManualQuoteEntry_Clicked, AddressOf ctlMenu_ManualQuoteEntry_Clicked
+        AddHandler lctlMenu.AutoQuoteEntry_Clicked, AddressOf ctlMenu_AutoQuoteEntry_Clicked
+        AddHandler lctlMenu.MTMUser_Clicked, AddressOf ctlMenu_MTMUser_Clicked
+        AddHandler lctlMenu.MyDP_Clicked, AddressOf ctlMenu_MyDP_Clicked
 
         ' before login the menu shows only what needs no session
         lctlMenu.loadLogOutRibbon()
@@ -180,6 +184,16 @@ Partial Class frmMDI
 
     Public Sub ctlMenu_UserAlertDetails_Clicked()
         OpenChild(New frmListUserAlerts)
+    End Sub
+
+    ''' <summary>the users blocked by their MTM loss (admin surveillance)</summary>
+    Public Sub ctlMenu_MTMUser_Clicked()
+        OpenChild(New FrmMTMBlockedUser)
+    End Sub
+
+    ''' <summary>the client's DP (demat) holdings</summary>
+    Public Sub ctlMenu_MyDP_Clicked()
+        OpenChild(New frmUserStocks)
     End Sub
 
     Public Sub ctlMenu_NewAlert_Clicked()
@@ -294,6 +308,14 @@ Partial Class frmMDI
 
     Public Sub ctlMenu_SellOrderCommodities_Clicked()
         CommoditiesSellOrder(Nothing)
+    End Sub
+
+    Public Sub ctlMenu_ManualQuoteEntry_Clicked()
+        OpenChild(New frmQuoteOrderEntry)
+    End Sub
+
+    Public Sub ctlMenu_AutoQuoteEntry_Clicked()
+        OpenChild(New frmQuoteStrategies)
     End Sub
 #End Region
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Quote order entry. Nothing in the program opens it yet; it holds the order-entry settings the
+''' Quote order entry, opened by the menu's Manual Quote Entry; it holds the order-entry settings the
 ''' user settings give it (retain client, confirm-before-send control, last back-office id).
 ''' </summary>
 Public Class frmQuoteOrderEntry

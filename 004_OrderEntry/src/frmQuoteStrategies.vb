@@ -1,5 +1,5 @@
 ''' <summary>
-''' Auto quote strategies. Nothing in the program opens it yet; TokenColl holds the scrips
+''' Auto quote strategies, opened by the menu's Auto Quote Entry; TokenColl holds the scrips
 ''' ("token^exchangeId^marketId") whose prices the strategies follow, which the market-by-price and
 ''' net position subscriptions keep open (modMDI.3, frmListNetPosition.7).
 ''' </summary>
