@@ -20,5 +20,6 @@ namespace Constants
         public static String f_Market = "TRGMarket";
         public static String f_Segment = "TRGSegment";
         public static String f_Permissions = "TRGPermissions";
+        public static String f_Type = "TRGType";
     }
 }

@@ -56,7 +56,7 @@ Public Class FrmMTMBlockedUser
                 End If
 
 
-                With Constants.TradingRights
+                With New Constants.TradingRights
 
                     strKey(0) = .f_Id
                     ' Drops the trailing comma, e.g. "12,15," becomes "12,15". sb is non-null
@@ -128,7 +128,7 @@ Public Class FrmMTMBlockedUser
                 End If
 
 
-                With Constants.TradingRights
+                With New Constants.TradingRights
 
                     strKey(0) = .f_Type
                     strValue(0) = "1"

@@ -133,7 +133,7 @@ Partial Public Class frmUserStocks
             If pblnGetValuesFromControl Then
                 Call SetValueParametersFromControl()
             End If
-            strStatus = MainModule.GetDataFromServer(Constants.UserConstants.URL_LIST_USER_STOCKS, mstrNameParameters, mstrValueParameters, False, Nothing, False, "")
+            strStatus = modMDI.GetDataFromServer(Constants.UserConstants.URL_LIST_USER_STOCKS, mstrNameParameters, mstrValueParameters, False, Nothing, False, "")
 
         Catch ex As Exception
             Me.Cursor = Windows.Forms.Cursors.Default
