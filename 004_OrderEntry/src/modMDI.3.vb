@@ -719,6 +719,7 @@ Partial Module modMDI
         frmExchangeSpanMargin.NSE_EQ_Symbols = gobjNSE_EQ_Symbols
         frmExchangeSpanMargin.BSE_EQ_CompanyNames = gobjBSE_EQ_CompanyNames
         frmExchangeSpanMargin.NSE_EQ_CompanyNames = gobjNSE_EQ_CompanyNames
+        frmExchangeSpanMargin.BusinessLogic = gobjBusinessLogic
     End Sub
 
     Public Function ConnectToSQLExpressMasters() As Boolean

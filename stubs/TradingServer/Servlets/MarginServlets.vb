@@ -30,10 +30,14 @@ Public NotInheritable Class MarginServlets
         Return OrderServlets.Fits(r("exchange"), CStr(i.ExchangeId)) AndAlso OrderServlets.Fits(r("market"), CStr(i.MarketId))
     End Function
 
-    ''' <summary>Users under the logged-in user (itself included) that fit the posted id, login id and back-office id.</summary>
+    ''' <summary>
+    ''' Users under the logged-in user (itself included) that fit the posted id, login id and back-office
+    ''' id. The login id may come as the back-office id: the terminal's back-office box gives that for
+    ''' both when the user has no sub-users.
+    ''' </summary>
     Private Shared Function UsersOf(ByVal r As ServletRequest, ByVal pobjBook As OrderBook, ByVal pobjViewer As TraderUser) As List(Of TraderUser)
         Return r.Store.Users.Where(Function(u) pobjBook.IsVisibleTo(u, pobjViewer) AndAlso OrderServlets.Fits(r(ServerNames.Get("UserBean", "f_Id", "USID")), CStr(u.UserId)) AndAlso
-            OrderServlets.Fits(r(ServerNames.Get("UserBean", "f_LoginId", "USLoginId")), u.LoginId) AndAlso OrderServlets.Fits(r(ServerNames.Get("UserBean", "f_BackOfficeId", "USBackOfficeId")), u("BackOfficeId"))).ToList()
+            (OrderServlets.Fits(r(ServerNames.Get("UserBean", "f_LoginId", "USLoginId")), u.LoginId) OrElse OrderServlets.Fits(r(ServerNames.Get("UserBean", "f_LoginId", "USLoginId")), u("BackOfficeId"))) AndAlso OrderServlets.Fits(r(ServerNames.Get("UserBean", "f_BackOfficeId", "USBackOfficeId")), u("BackOfficeId"))).ToList()
     End Function
 
     Public Shared Function MarginSummary(ByVal r As ServletRequest) As String
