@@ -1,0 +1,257 @@
+''' <summary>
+''' Logs in through frmLogin against the stand-in server (as OrderBookTests does) and gives the
+''' shared session objects back afterwards.
+''' </summary>
+Public MustInherit Class LoggedInSession
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
+
+    Protected ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mintValidMarkets(,) As Integer
+    Private ReadOnly mobjLoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.BusinessLogic.GetInstance.LoginDetails
+    Private ReadOnly mobjEMS As Utilities.UtilitiesHelper.UtilityEMS = Utilities.BusinessLogic.GetInstance.EMS
+    Private ReadOnly mobjScriptDetails As Utilities.UtilitiesHelper.UtilityScript = Utilities.BusinessLogic.GetInstance.ScriptDetails
+
+    Protected Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+        mintValidMarkets = CType(Utilities.UtilitiesHelper.UtilityEMS.GetInstance.ValidMarketIDs.Clone(), Integer(,))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().Concat(If(gfrmMDIMain Is Nothing, New Form() {}, gfrmMDIMain.OwnedForms)).ToArray()
+            lfrmOpen.Owner = Nothing
+        Next
+        Dim lobjPairs As New List(Of String)
+        For lintExchange As Integer = 0 To mintValidMarkets.GetUpperBound(0)
+            For lintMarket As Integer = 0 To mintValidMarkets.GetUpperBound(1)
+                If mintValidMarkets(lintExchange, lintMarket) <> 0 Then lobjPairs.Add(lintExchange & "^" & lintMarket)
+            Next
+        Next
+        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(lobjPairs.ToArray)
+        Utilities.BusinessLogic.GetInstance.LoginDetails = mobjLoginDetails
+        Utilities.BusinessLogic.GetInstance.EMS = mobjEMS
+        Utilities.BusinessLogic.GetInstance.ScriptDetails = mobjScriptDetails
+    End Sub
+
+    Protected Sub Login(ByVal pstrLoginId As String, ByVal pstrPassword As String)
+        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
+            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
+            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
+            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
+        Next
+        gfrmMDIMain = New frmMDI
+        GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(gfrmMDIMain, New Object() {EventArgs.Empty})
+        Application.RemoveMessageFilter(gfrmMDIMain)
+        gfrmPopupWinColl = New Hashtable
+        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        Dim lfrmLogin As New frmLogin
+        lfrmLogin.Owner = gfrmMDIMain
+        lfrmLogin.Show()
+        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
+        gstrConnectionMode = "LOCALLAN"
+        gstrBroadcastMode = "TCP"
+        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
+        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
+        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
+        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
+        lfrmLogin.Controls.Find("txtTranPassword", True)(0).Text = "trans123"
+        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
+        Assert.True(gobjUtilityLoginDetails.LoginDone)
+    End Sub
+
+    ''' <summary>Answers the screens' message boxes with Yes (else OK) and keeps their texts.</summary>
+    Protected Shared Function AnswerYes(ByVal pobjShown As List(Of String)) As Timer
+        Dim lobjTimer As New Timer With {.Interval = 200}
+        AddHandler lobjTimer.Tick, Sub()
+                                       For Each lobjOpen As Form In Application.OpenForms
+                                           If lobjOpen.Name <> "frmMyMessage" Then Continue For
+                                           pobjShown.Add(lobjOpen.Controls.OfType(Of Label)().Select(Function(l) l.Text).FirstOrDefault())
+                                           Dim lobjButtons() As Control = lobjOpen.Controls.Find("btnYes", True)
+                                           CType(If(lobjButtons.Length > 0, lobjButtons(0), lobjOpen.Controls.Find("btnOK", True)(0)), Button).PerformClick()
+                                           Exit For
+                                       Next
+                                   End Sub
+        lobjTimer.Start()
+        Return lobjTimer
+    End Function
+
+    Protected Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
+        Dim ldtmEnd As Date = Now.AddSeconds(20)
+        While Not pobjCondition() AndAlso Now < ldtmEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+End Class
+
+''' <summary>
+''' The menu items joined to the quote, MTM user and DP screens, and the risk screens (span margin,
+''' margin summary, DP stocks, MTM blocked users) against the stand-in server.
+''' </summary>
+Public Class RiskTests
+    Inherits LoggedInSession
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        MyBase.New(pobjServer)
+    End Sub
+
+    <Fact>
+    Public Sub MenuItems_OpenTheQuoteMtmUserAndDpScreens()
+        gfrmMDIMain = New frmMDI
+        GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(gfrmMDIMain, New Object() {EventArgs.Empty})
+        Application.RemoveMessageFilter(gfrmMDIMain)
+        gfrmMDIMain.ctlMenu_ManualQuoteEntry_Clicked()
+        gfrmMDIMain.ctlMenu_AutoQuoteEntry_Clicked()
+        gfrmMDIMain.ctlMenu_MTMUser_Clicked()
+        gfrmMDIMain.ctlMenu_MyDP_Clicked()
+        Assert.Equal({GetType(frmQuoteOrderEntry), GetType(frmQuoteStrategies), GetType(FrmMTMBlockedUser), GetType(frmUserStocks)}, gfrmMDIMain.MdiChildren.Select(Function(f) f.GetType()).ToArray())
+    End Sub
+
+    ' The back-office box gives a user without sub-users its back-office id as login id too.
+    <Fact>
+    Public Sub SpanMarginAndMarginSummary_ShowDemosMargins()
+        Login("demo", "demo123")
+        Using lfrmSpan As New frmExchangeSpanMargin
+            lfrmSpan.Show()
+            Assert.Equal("BSE", lfrmSpan.cboExchange.Text)
+            Assert.Equal(mobjServer.Host.Store.Instruments.Values.Where(Function(i) i.ExchangeId = 1 AndAlso i.MarketId = 1).Count(), lfrmSpan.ctlInheritedList.Items.Count)
+            Assert.True(CDbl(lfrmSpan.ctlInheritedList.Items(0).SubItems(10).Text) > 0)
+        End Using
+        Using lfrmSummary As New frmAdminMarginSummary
+            lfrmSummary.Show()
+            lfrmSummary.btnFind.PerformClick()
+            WaitFor(Function() lfrmSummary.ctlInheritedList.GetItemCount() > 0)
+            Assert.Equal(1, lfrmSummary.ctlInheritedList.GetItemCount())
+            Assert.Equal("demo", lfrmSummary.ctlInheritedList.GetItemAt(0, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DpStocks_ListDemosHoldingsAndSellOpensTheOrderWindow()
+        Login("demo", "demo123")
+        Using lfrmStocks As New frmUserStocks
+            lfrmStocks.Show()
+            lfrmStocks.btnFind.PerformClick()
+            Dim lobjRows As List(Of ListViewItem) = lfrmStocks.ctlInheritedList.Items.Cast(Of ListViewItem)().ToList()
+            Assert.Equal({"RELIANCE", "INFY", "SBIN"}, lobjRows.Select(Function(x) x.Text).ToArray())
+            Assert.Equal("75", lobjRows(1).SubItems(lfrmStocks.ctlInheritedList.GetColumnIndex("Net Available")).Text)
+            Assert.NotEqual("", lfrmStocks.lblHoldingsAsOn.Text)
+            lobjRows(1).Checked = True
+            lfrmStocks.btnSquareOff.PerformClick()
+            Assert.True(gfrmFloatingOrder.Visible)
+            Assert.Equal("INFY", gfrmFloatingOrder.Controls.Find("txtSymbol", True)(0).Text)
+            Assert.Equal("75", gfrmFloatingOrder.Controls.Find("txtVolume", True)(0).Text)
+            Assert.Equal("&Sell", gfrmFloatingOrder.Controls.Find("btnSaveOrder", True)(0).Text)
+            gfrmFloatingOrder.Hide()
+        End Using
+    End Sub
+
+    ' client1 is held as blocked (data/mtmblocks.txt); it is given a position first.
+    <Fact>
+    Public Sub MtmBlockedUsers_ListsSquaresOffAndUnblocksTheBlockedUser()
+        Login("admin", "admin123")
+        Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.Of(mobjServer.Host)
+        SyncLock mobjServer.Host.Store.SyncRoot
+            lobjBook.Place(New TradingServer.TradeOrder With {.PlacedBy = mobjServer.Host.Store.FindUser("admin"), .Account = mobjServer.Host.Store.FindUser("client1"),
+                .Instrument = mobjServer.Host.Store.Instruments("1002^2^1"), .BuySell = TradingServer.TradeOrder.BUY, .Quantity = 20})
+        End SyncLock
+        Dim lintBefore As Integer = lobjBook.Orders.Count
+        Dim lobjShown As New List(Of String)
+        Using lfrmBlocked As New FrmMTMBlockedUser, lobjTimer As Timer = AnswerYes(lobjShown)
+            lfrmBlocked.Show()
+            Dim lobjList As InheritedList.InheritedList = lfrmBlocked.ctlInheritedList
+            Assert.Equal("client1", lobjList.Items.Cast(Of ListViewItem)().Single().SubItems(lobjList.GetColumnIndex("Login Id")).Text)
+            lobjList.Items(0).Checked = True
+            lfrmBlocked.btnsq.PerformClick()
+            Assert.Equal("SquareOff Request Sent", lobjShown.Last())
+            Dim lobjClose As TradingServer.TradeOrder = lobjBook.Orders.Skip(lintBefore).Single()
+            Assert.Equal("client1", lobjClose.Account.LoginId)
+            Assert.Equal(TradingServer.TradeOrder.SELL, lobjClose.BuySell)
+            Assert.Equal(20L, lobjClose.Quantity)
+            lfrmBlocked.btnUnblock.PerformClick()
+            Assert.Equal("Checked Users are unblocked", lobjShown.Last())
+            Assert.Empty(lobjList.Items)
+            lfrmBlocked.btnBlockedUsers.PerformClick()
+            Assert.Empty(lobjList.Items)
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' The market watch's Excel export into the Excel stand-in (stubs/Excel, found by CreateObject), and
+''' order lines an Excel add-in sends to the terminal's local server socket.
+''' </summary>
+Public Class ExcelTests
+    Inherits LoggedInSession
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        MyBase.New(pobjServer)
+    End Sub
+
+    <Fact>
+    Public Sub ExportedMarketWatch_HoldsItsRowsAndFollowsAPriceChange()
+        Login("demo", "demo123")
+        Dim lobjWatch As LDB.LocalMarketWatch.MarketWatch = gobjMarketWatchColl.Cast(Of LDB.LocalMarketWatch.MarketWatch)().First()
+        Using lfrmWatch As New frmMultiLegMW With {.MarketWatchId = lobjWatch.Id, .Text = lobjWatch.Name}
+            lfrmWatch.Show()
+            Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+            WaitFor(Function() lobjGrid.MaxRow > 0)
+            lfrmWatch.mntExportAsCSVViewOnly_Click(Nothing, EventArgs.Empty)
+            WaitFor(Function() lobjGrid.getExcelWorkSheet IsNot Nothing)
+            Dim lobjSheet As Object = lobjGrid.getExcelWorkSheet
+            Assert.StartsWith("Market Watch - ", CStr(lobjSheet.Name))
+            Dim lintLtp As Integer = Array.FindIndex(lobjGrid.MW_Columns_Array, Function(c) c.Name.EndsWith("LTP"))
+            Dim lintLtpColumn As Integer = 3 + lobjGrid.MW_Columns_Array.Take(lintLtp).Count(Function(c) c.Width > 0)
+            For lintRow As Integer = 0 To lobjGrid.MaxRow - 1
+                Assert.Equal(lobjGrid.GetCellData(lintRow, 0), lobjSheet.Cells(lintRow + 2, 3).Value)
+            Next
+            Assert.Equal("LTP", CStr(lobjSheet.Cells(1, lintLtpColumn).Value).Split("."c).Last())
+
+            ' The first row's price moves on the server; its tick reaches the watch as the main window hands it on.
+            Dim lobjInstrument As TradingServer.Instrument = mobjServer.Host.Store.Instruments(lobjGrid.GetKeys(0, 0))
+            Dim lstrTick As String
+            SyncLock mobjServer.Host.Store.SyncRoot
+                lobjInstrument.Move(40, 5)
+                lstrTick = TradingServer.BroadcastRecords.MarketWatch(lobjInstrument)
+            End SyncLock
+            Dim lstrBefore As String = CStr(lobjSheet.Cells(2, lintLtpColumn).Value)
+            lfrmWatch.MessageArrived(lstrTick)
+            WaitFor(Function() CStr(lobjSheet.Cells(2, lintLtpColumn).Value) <> lstrBefore)
+            Assert.Equal(CDbl(Val(lstrTick.Split("|"c)(8))), CDbl(lobjSheet.Cells(2, lintLtpColumn).Value))
+        End Using
+    End Sub
+
+    ' An Excel add-in connects to the local server socket (here on a free port in place of the fixed
+    ' 2222, which another program may hold) and sends one equity and one derivative order line.
+    <Fact>
+    Public Sub OrderLinesFromExcel_ArePlacedAndTheirResultsComeBack()
+        Login("demo", "demo123")
+        Dim lobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        lobjListener.Start()
+        gstrServerSocketPort = CType(lobjListener.LocalEndpoint, Net.IPEndPoint).Port
+        lobjListener.Stop()
+        InitializeServerSocket()
+        Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.Of(mobjServer.Host)
+        Dim lintBefore As Integer = lobjBook.Orders.Count
+        Using lobjExcel As New Net.Sockets.TcpClient("127.0.0.1", gstrServerSocketPort), lobjReader As New IO.StreamReader(lobjExcel.GetStream())
+            lobjExcel.ReceiveTimeout = 20000
+            Dim lobjWriter As New IO.StreamWriter(lobjExcel.GetStream()) With {.AutoFlush = True}
+            lobjWriter.Write("ExcelId" & vbCrLf)
+            WaitFor(Function() Is_ExcelOpen())
+            lobjWriter.Write("EXCEL~1~AddOrder|BUY|NSE|Equity|INFY|EQ||||3|1500|DEMO01|False" & vbCrLf)
+            Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
+            WaitFor(Function() lobjBook.Orders.Count > lintBefore)
+            Dim lobjEquity As TradingServer.TradeOrder = lobjBook.Orders.Last()
+            Assert.Equal("INFY", lobjEquity.Instrument.Symbol)
+            Assert.Equal(3L, lobjEquity.Quantity)
+            lobjWriter.Write("EXCEL~2~AddOrder|SELL|NSE|Derivatives|NIFTY|FUTIDX|31 Dec 2026|XX|-1|2|21000|DEMO01|False" & vbCrLf)
+            Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
+            WaitFor(Function() lobjBook.Orders.Count > lintBefore + 1)
+            Dim lobjFuture As TradingServer.TradeOrder = lobjBook.Orders.Last()
+            Assert.Equal(35001L, CLng(lobjFuture.Instrument.Token))
+            Assert.Equal(100L, lobjFuture.Quantity)
+        End Using
+    End Sub
+End Class
