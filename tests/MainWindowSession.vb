@@ -15,11 +15,7 @@ Public Class MainWindowSession
                                        Dim lfrmLogin As Form = Application.OpenForms.OfType(Of frmLogin).FirstOrDefault()
                                        If lfrmLogin Is Nothing OrElse Not lfrmLogin.Visible Then Exit Sub
                                        lobjLogin.Stop()
-                                       gobjUtilityConnParameters.SERVER = pobjServer.HttpAddress
-                                       gstrConnectionMode = "LOCALLAN"
-                                       gstrBroadcastMode = "TCP"
-                                       gstrInteractiveIP = "127.0.0.1:" & pobjServer.BroadcastPort
-                                       gstrBroadcastServerIP = gstrInteractiveIP
+                                       PointAtServer(pobjServer)
                                        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
                                        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
                                        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
@@ -29,6 +25,15 @@ Public Class MainWindowSession
         MainWindow.Show()
         Application.RemoveMessageFilter(MainWindow)
         WaitFor(Function() gobjUtilityLoginDetails.LoginDone)
+    End Sub
+
+    ''' <summary>the connection settings the login form reads (ConnSettings.txt, ports.txt), pointed at the stand-in</summary>
+    Public Shared Sub PointAtServer(ByVal pobjServer As TradingServerFixture)
+        gobjUtilityConnParameters.SERVER = pobjServer.HttpAddress
+        gstrConnectionMode = "LOCALLAN"
+        gstrBroadcastMode = "TCP"
+        gstrInteractiveIP = pobjServer.Host.Settings.InteractiveAddress
+        gstrBroadcastServerIP = "127.0.0.1:" & pobjServer.BroadcastPort
     End Sub
 
     ''' <summary>the first child window of the type, Nothing if none is open</summary>

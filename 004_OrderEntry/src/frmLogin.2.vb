@@ -65,6 +65,7 @@ Partial Public Class frmLogin
             End If
 
             SetLoginDetails(lobjReply)
+            If txtTranPassword.Text.Trim.Length > 0 AndAlso Not TransactionPasswordAccepted() Then Exit Sub
 
             If lobjReply.getField(LOGIN_RESPONSE.PASSWORD_EXPIRY, 0) = Constants.General.YESNO_Y Then
                 If Not OpenChangePasswordDialog() Then Exit Sub
@@ -105,6 +106,22 @@ Partial Public Class frmLogin
             Me.Cursor = Cursors.Default
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The typed transaction password checked at the server (ValidateTransactionPassword), as the
+    ''' lock window checks it for the order window; a refused one is not kept and its message shown.
+    ''' </summary>
+    Private Function TransactionPasswordAccepted() As Boolean
+        Dim lstrNames() As String = {"usertransactionpassword", "", ""}
+        Dim lstrValues() As String = {txtTranPassword.Text.Trim, "", ""}
+        Dim lobjReply As New RecordHelper(GetDataFromServer("ValidateTransactionPassword", lstrNames, lstrValues, False, Nothing, False, ""))
+        If lobjReply.getField(0, 0) = Constants.General.SUCCESS_FLAG Then Return True
+        gstrTransactionPwd = ""
+        MyMessage.Show(lobjReply.getField(0, 1), gstrMyTitle, Me.Text, CustomDialogIcons.Error)
+        txtTranPassword.Text = ""
+        txtTranPassword.Focus()
+        Return False
+    End Function
 
     ''' <summary>highest sequence id of a local master table, "0" when it cannot be read</summary>
     Private Function GetMaxSequenceId(ByVal pstrTable As String, ByVal pstrColumn As String) As String

@@ -147,8 +147,16 @@ Partial Class frmMDI
         OpenPopup("frmListNetPosition_TradeWise", GetType(frmListNetPosition_TradeWise))
     End Sub
 
+    ''' <summary>
+    ''' the order and trade messages of the session (the 75/76 records, as RouteMessage keeps them),
+    ''' and the list of the local database where the login keeps one
+    ''' </summary>
     Public Sub ctlMenu_AllOrdersandTradeMessages_Clicked()
-        OpenChild(New frmListOrderTradeMessages)
+        For Each lintWindow As Integer In New Integer() {MSG_ORDER, MSG_TRADE}
+            gfrmMessages(lintWindow).Show()
+            gfrmMessages(lintWindow).Activate()
+        Next
+        If FetchFromLocalDatabase(gobjUtilityLoginDetails.UserId, "") Then OpenChild(New frmListOrderTradeMessages)
     End Sub
 
     Public Sub ctlMenu_MarketMovement_Clicked()

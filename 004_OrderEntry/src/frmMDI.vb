@@ -824,7 +824,7 @@ Public Class frmMDI
             Case "MBP" : ShowMarketByPrice(e)
             Case "LOCK" : LockTerminal()
             Case "NETPOSITIONTRADEWISE" : OpenPopup("frmListNetPosition_TradeWise", GetType(frmListNetPosition_TradeWise))
-            Case "ORDERTRADEMESSAGES" : OpenChild(New frmListOrderTradeMessages)
+            Case "ORDERTRADEMESSAGES" : ctlMenu_AllOrdersandTradeMessages_Clicked()
             Case "MARKETMOVEMENT" : ShowMarketMovement(e)
             Case "TOPGAINERS" : OpenChild(New frmListTopGainers)
             Case "TOPLOSERS" : OpenChild(New frmListTopLosers)

@@ -446,7 +446,8 @@ Partial Public Class BuySellFuturesControl
 #Region " Public subs of the form "
     ''' <summary>
     ''' An empty exchange clears the expiry dates and the exchange/market, and the method still goes
-    ''' on to the lookup below. With no gobjUtilitySQLScript it exits without loading any dates.
+    ''' on to the lookup below. In local-database mode with no gobjUtilitySQLScript it exits without
+    ''' loading any dates.
     ''' </summary>
     Private Sub SetExpiryDates(ByVal pstrExchangeString As String, ByVal pstrMarketString As String)
         'To set the Expiry dates of the Scrip
@@ -459,8 +460,8 @@ Partial Public Class BuySellFuturesControl
         If Not mobjBusinessLogic Is Nothing Then
             If Not mobjBusinessLogic.ScriptDetails Is Nothing Then
 
-                'Not fetching data from local database
-                If gobjUtilitySQLScript Is Nothing Then Exit Sub
+                'Not fetching data from local database when it is not open
+                If (gblnLDBSelf OrElse gblnLDBAll) AndAlso gobjUtilitySQLScript Is Nothing Then Exit Sub
                 ctlContractSelector.SetExchangeMarket(mobjBusinessLogic.EMS.GetExchangeId(pstrExchangeString), mobjBusinessLogic.EMS.GetMarketId(pstrMarketString))
                 ' With either local-database option set, expiry dates come from the local
                 ' database. Otherwise they come from the script details.
@@ -494,6 +495,8 @@ Partial Public Class BuySellFuturesControl
                 RemoveHandler mobjOrderEntry.OrderSent, AddressOf OrderSentToServer
                 AddHandler mobjOrderEntry.OrderSent, AddressOf OrderSentToServer
                 mobjOrderEntry.BusinessLogic = mobjBusinessLogic
+                ' An order given by its token alone (a market watch row) takes its contract's details.
+                If mobjOrderEntry.ContractInfo Is Nothing Then PopulateOrderEntrObjWithStaticData()
                 ' Copies this control's shared flag into the order entry's shared flag before the
                 ' form is populated.
                 DerivativesOrderEntry.CONTROL_ON_ORDER_ENTRY = CONTROL_ON_ORDER_ENTRY

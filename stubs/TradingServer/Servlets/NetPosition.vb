@@ -10,17 +10,20 @@ Public Class NetPosition
     Public SellQuantity As Long
     Public SellValue As Decimal
 
-    ''' <summary>Field positions of the net position record (frmListNetPosition.PopulateNetPosColMap), by column caption.</summary>
+    ''' <summary>
+    ''' Field positions of the net position record (frmListNetPosition.PopulateNetPosColMap), by column
+    ''' caption; the token (Select) first, the column the screen's square off reads and ticks.
+    ''' </summary>
     Public Shared ReadOnly Columns() As KeyValuePair(Of String, Integer) = {
-        Col("Client", 5), Col("Exchange", 9), Col("Symbol", 49), Col("Ser", 50), Col("Inst Name", 48), Col("Expiry Date", 51),
+        Col("Select", 7), Col("Client", 5), Col("Exchange", 9), Col("Symbol", 49), Col("Ser", 50), Col("Inst Name", 48), Col("Expiry Date", 51),
         Col("Strike Price", 52), Col("Opt.Type", 53), Col("B. Qty", 21), Col("B. Val", 22), Col("Av B. Pr", 10),
         Col("S. Qty.", 23), Col("S. Val", 24), Col("Av S. Pr", 11), Col("C/F Qty", 29), Col("C/F Av Pr", 30), Col("C/F Val", 31),
         Col("CMP", 60), Col("P/L", 33), Col("M2M", 61), Col("M2M+PL", 62), Col("Delv/Intra Day", 25), Col("Dealer", 59),
-        Col("Select", 7), Col("Exch", 3), Col("Mkt", 6), Col("Seg", 8), Col("UserId", 4)}
+        Col("Exch", 3), Col("Mkt", 6), Col("Seg", 8), Col("UserId", 4)}
     Public Shared ReadOnly ColumnTypes() As String = {
-        "SLA", "SLA", "SLA", "SLA", "SLA", "SLA", "SRN", "SLA", "SRN", "SRN", "SRN",
+        "SRN", "SLA", "SLA", "SLA", "SLA", "SLA", "SLA", "SRN", "SLA", "SRN", "SRN", "SRN",
         "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SLA", "SLA",
-        "HLN", "HLN", "HLN", "HLN", "HLN"}
+        "HLN", "HLN", "HLN", "HLN"}
     Public Const RECORD_FIELDS As Integer = 67
     Public Const CODE As String = "82"
 
