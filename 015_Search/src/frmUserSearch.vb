@@ -2,7 +2,8 @@
 ''' User search: finds users by login or back-office id (part of it; blank lists all) on the server
 ''' and hands the picked users (SearchedUser: Id, LoginId, BackOfficeId) to the caller through
 ''' SelectionFinished. The reply is a list reply whose columns "Id", "Login Id" and
-''' "BackOffice Id" are read by name. Closing only hides the window, so the caller can reuse it.
+''' "BackOffice Id" are read by name. Closing only hides the window, so the caller can reuse it;
+''' shown with ShowDialog it ends as a dialog does (DialogResult), which gives the other windows back.
 ''' </summary>
 Public Class frmUserSearch
     Inherits GUI.cmpForm
@@ -87,16 +88,16 @@ Public Class frmUserSearch
             If lintBackOfficeId >= 0 Then lobjUser.BackOfficeId = lobjItem.SubItems(lintBackOfficeId).Text
             lobjUsers.Add(lobjUser)
         Next
-        Me.Hide()
+        If Me.Modal Then Me.DialogResult = DialogResult.OK Else Me.Hide()
         RaiseEvent SelectionFinished(Me, New UserSearchEventArgs(lobjUsers))
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
-        Me.Hide()
+        If Me.Modal Then Me.DialogResult = DialogResult.Cancel Else Me.Hide()
     End Sub
 
     Private Sub frmUserSearch_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Not Me.Modal Then
             e.Cancel = True
             Me.Hide()
         End If
