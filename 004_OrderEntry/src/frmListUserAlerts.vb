@@ -177,6 +177,8 @@ Partial Public Class frmListUserAlerts
         AddHandler objUserAlerts.AlertSaved, AddressOf Me.FillListView
         ' ADD_MODE as the id opens the alert form for a new alert.
         objUserAlerts.UserAlertId = CStr(Constants.General.ADD_MODE)
+        objUserAlerts.UserID = CStr(gobjUtilityLoginDetails.UserId)
+        objUserAlerts.UserLogin = gobjUtilityLoginDetails.UserLoginId
         objUserAlerts.ListUserAlertsForm = Me
         If gblnMDIChild = True Then
             objUserAlerts.MdiParent = Me.MdiParent

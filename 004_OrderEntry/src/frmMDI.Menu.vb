@@ -185,6 +185,8 @@ Partial Class frmMDI
     Public Sub ctlMenu_NewAlert_Clicked()
         Dim lfrmAlert As New frmUserAlerts
         lfrmAlert.UserAlertId = CStr(Constants.General.ADD_MODE)
+        lfrmAlert.UserID = CStr(gobjUtilityLoginDetails.UserId)
+        lfrmAlert.UserLogin = gobjUtilityLoginDetails.UserLoginId
         OpenChild(lfrmAlert)
     End Sub
 #End Region
