@@ -15,6 +15,7 @@ Public Class ServerHost
         Feed = New PriceFeed(Store, Sockets, pobjSettings.TickInterval, pobjSettings.RandomSeed)
         mobjHttp = New HttpServer(Me)
         RegisterServletGroups()
+        AlertWatch.Watch(Me)
     End Sub
 
     ''' <summary>

@@ -24,7 +24,7 @@ Public NotInheritable Class AlertServlets
         pobjRegistry.Register(ServerNames.Get("UserAlertBean", "SERVLET_DELETE_USERALERT", "DeleteUserAlert"), AddressOf Delete)
     End Sub
 
-    Private Shared Function IdName() As String
+    Public Shared Function IdName() As String
         Return ServerNames.Get("UserAlertBean", "f_Id", "UAID")
     End Function
 
@@ -34,8 +34,12 @@ Public NotInheritable Class AlertServlets
 
     ''' <summary>All alerts: one line each, "name=value" pairs URL-encoded and joined by "&amp;"; USID is the owner.</summary>
     Private Shared Function Load(ByVal r As ServletRequest) As List(Of Dictionary(Of String, String))
+        Return Load(r.Store)
+    End Function
+
+    Private Shared Function Load(ByVal pobjStore As DataStore) As List(Of Dictionary(Of String, String))
         Dim lobjAlerts As New List(Of Dictionary(Of String, String))
-        Dim lstrPath As String = Path.Combine(r.Store.DataFolder, FILE_NAME)
+        Dim lstrPath As String = Path.Combine(pobjStore.DataFolder, FILE_NAME)
         If Not File.Exists(lstrPath) Then Return lobjAlerts
         For Each lstrLine As String In File.ReadAllLines(lstrPath)
             If lstrLine.Trim().Length = 0 OrElse lstrLine.StartsWith("#") Then Continue For
@@ -49,20 +53,27 @@ Public NotInheritable Class AlertServlets
         Return lobjAlerts
     End Function
 
+    ''' <summary>Every stored alert, as Load reads it (for AlertWatch).</summary>
+    Public Shared Function Stored(ByVal pobjStore As DataStore) As List(Of Dictionary(Of String, String))
+        SyncLock mobjFileLock
+            Return Load(pobjStore)
+        End SyncLock
+    End Function
+
     Private Shared Sub Store(ByVal r As ServletRequest, ByVal pobjAlerts As List(Of Dictionary(Of String, String)))
         Dim lobjLines As New List(Of String) From {"# user alerts as posted (AlertServlets)"}
         lobjLines.AddRange(pobjAlerts.Select(Function(a) String.Join("&", a.Select(Function(p) Net.WebUtility.UrlEncode(p.Key) & "=" & Net.WebUtility.UrlEncode(p.Value)))))
         File.WriteAllLines(Path.Combine(r.Store.DataFolder, FILE_NAME), lobjLines)
     End Sub
 
-    Private Shared Function Value(ByVal pobjAlert As Dictionary(Of String, String), ByVal pstrName As String) As String
+    Public Shared Function Value(ByVal pobjAlert As Dictionary(Of String, String), ByVal pstrName As String) As String
         Dim lstrValue As String = Nothing
         If pobjAlert.TryGetValue(pstrName, lstrValue) Then Return lstrValue
         Return ""
     End Function
 
     ''' <summary>The index of a condition field ("UADValue2" -> 2), or -1 for an alert field.</summary>
-    Private Shared Function DetailIndex(ByVal pstrName As String) As Integer
+    Public Shared Function DetailIndex(ByVal pstrName As String) As Integer
         If Not pstrName.StartsWith(DetailPrefix(), StringComparison.OrdinalIgnoreCase) Then Return -1
         Dim lstrDigits As String = New String(pstrName.Reverse().TakeWhile(Function(c) Char.IsDigit(c)).Reverse().ToArray())
         If lstrDigits.Length = 0 Then Return -1
