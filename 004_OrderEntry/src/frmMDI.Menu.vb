@@ -58,6 +58,7 @@ Partial Class frmMDI
         AddHandler lctlMenu.OpenBroadcastMessages_Clicked, AddressOf ctlMenu_BroadcastMessages_Clicked
         AddHandler lctlMenu.AdminMessages_Clicked, AddressOf ctlMenu_AdminMessages_Clicked
         AddHandler lctlMenu.OpenAdminMessages_Clicked, AddressOf ctlMenu_AdminMessages_Clicked
+        AddHandler lctlMenu.OpenAlertMessages_Clicked, AddressOf ctlMenu_OpenAlertMessages_Clicked
         AddHandler lctlMenu.Buy_Clicked, AddressOf ctlMenu_Buy_Clicked
         AddHandler lctlMenu.Sell_Clicked, AddressOf ctlMenu_Sell_Clicked
         AddHandler lctlMenu.BuyOrderCM_Clicked, AddressOf ctlMenu_BuyOrderCM_Clicked
@@ -251,6 +252,12 @@ Partial Class frmMDI
     Public Sub ctlMenu_AdminMessages_Clicked()
         gfrmMessages(MSG_ADMIN).Show()
         gfrmMessages(MSG_ADMIN).Activate()
+    End Sub
+
+    ''' <summary>the market alerts log (gfrmMarketAlerts): the alerts triggered so far</summary>
+    Public Sub ctlMenu_OpenAlertMessages_Clicked()
+        gfrmMarketAlerts.Show()
+        gfrmMarketAlerts.Activate()
     End Sub
 #End Region
 

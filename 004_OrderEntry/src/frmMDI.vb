@@ -55,6 +55,8 @@ Public Class frmMDI
     Private Const CODE_NET_POSITION As String = "82"
     Private Const CODE_MESSAGE As String = "90"
     Private Const CODE_ADMIN_MESSAGE As String = "91"
+    ''' <summary>a triggered user alert: 1 time, 2 the alert's text (for the market alerts log)</summary>
+    Private Const CODE_ALERT As String = "73"
 #End Region
 
 #Region " Properties "
@@ -153,6 +155,8 @@ Public Class frmMDI
         Next
         gfrmClientMessages = New frmClientMessages
         Me.AddOwnedForm(gfrmClientMessages)
+        gfrmMarketAlerts = New frmMarketAlerts
+        Me.AddOwnedForm(gfrmMarketAlerts)
 
         Try
             LoadRibbonMenu()
@@ -368,6 +372,9 @@ Public Class frmMDI
                     End If
                 Case CODE_ADMIN_MESSAGE
                     AddMessage(MSG_ADMIN, MessageText(New RecordHelper(lstrMessage)), Color.Red)
+                Case CODE_ALERT
+                    gfrmMarketAlerts.AddMessages(MessageText(New RecordHelper(lstrMessage)))
+                    gfrmMarketAlerts.Show()
                 Case Else
                     AddMessage(MSG_EXCHANGE, MessageText(New RecordHelper(lstrMessage)), Color.Black)
             End Select

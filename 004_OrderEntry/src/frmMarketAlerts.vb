@@ -4,6 +4,11 @@ Imports Utilities
 
 Public Class frmMarketAlerts
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     Public Sub AddMessages(ByVal pstrText As String)
 
         ctlRichTextBox.AddLineToRichTextBox(pstrText)
