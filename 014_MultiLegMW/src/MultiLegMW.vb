@@ -350,6 +350,8 @@ Public Class MultiLegMW
                 If pintOldRow > pintNewRow AndAlso lobjRow.PositionOnScreen >= pintNewRow AndAlso lobjRow.PositionOnScreen < pintOldRow Then lobjRow.PositionOnScreen += 1
             Next
             If lobjMoved IsNot Nothing Then lobjMoved.PositionOnScreen = pintNewRow
+            ' The rows array keeps the screen order: the saves post and the keys index rows by it.
+            mobjRows = mobjRows.OrderBy(Function(r) If(r Is Nothing, Integer.MaxValue, r.PositionOnScreen)).ToArray()
         End If
         If mobjCells IsNot Nothing Then
             Dim lobjCells As List(Of MWData()) = mobjCells.ToList()
