@@ -78,6 +78,7 @@ Partial Public Class frmLogin
             ConnectToSQLLiteMasters()
             ConnectToSQLLiteScreens()
             gobjBusinessLogic.ScriptDetails = gobjUtilityScript
+            Search.frmSearchContracts.BusinessLogic = gobjBusinessLogic
 
             If gblnLDBAll OrElse gblnLDBSelf Then
                 ConnectToSQLExpressMasters()
