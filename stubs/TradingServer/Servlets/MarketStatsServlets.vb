@@ -9,7 +9,10 @@
 Public NotInheritable Class MarketStatsServlets
     Private Const NOT_LOGGED_IN As String = "1|Session expired. Please login again|0"
     Private Const QUARTER_MINUTES As Integer = 15
-    ''' <summary>Columns of the statistics lists; Token, Exch (exchange id) and Segment (market id) are what the key maps read.</summary>
+    ''' <summary>
+    ''' Columns of the statistics lists; Token, Exch (exchange name) and Segment (segment name) are
+    ''' what the key maps read, and the screens turn the names into ids (UtilityEMS).
+    ''' </summary>
     Private Shared ReadOnly mstrStatNames() As String = {"Symbol", "Series", "Inst Type", "Expiry Dt", "LTP", "Change", "% Change", "Volume", "Value", "Open", "High", "Low", "Close", "Token", "Exch", "Segment"}
     Private Shared ReadOnly mstrStatTypes() As String = {"SLA", "SLA", "SLA", "SLA", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "HLN", "HLN", "HLN"}
 
@@ -52,9 +55,17 @@ Public NotInheritable Class MarketStatsServlets
                     i.Symbol, i.Series, i.InstrumentName, i.Expiry, TradeOrder.Num(i.LastPrice), TradeOrder.Num(i.LastPrice - i.ClosePrice),
                     TradeOrder.Num(If(i.ClosePrice = 0, 0D, PercentChange(i))), CStr(i.Volume), TradeOrder.Num(i.TradedValue),
                     TradeOrder.Num(i.OpenPrice), TradeOrder.Num(i.HighPrice), TradeOrder.Num(i.LowPrice), TradeOrder.Num(i.ClosePrice),
-                    CStr(i.Token), CStr(i.ExchangeId), CStr(i.MarketId)}).ToList()
+                    CStr(i.Token), NetPosition.ExchangeName(i.ExchangeId), SegmentName(i)}).ToList()
             Return ListLayout.Build(mstrStatNames, mstrStatTypes, lobjRows)
         End SyncLock
+    End Function
+
+    ''' <summary>The segment of an instrument by the terminal's names: Equity, Futures, Options, or Comm Cash / Futures / Options.</summary>
+    Private Shared Function SegmentName(ByVal i As Instrument) As String
+        Dim lstrKind As String = If(i.InstrumentName, "").ToUpperInvariant()
+        Dim lstrSegment As String = If(lstrKind.StartsWith("FUT"), "Futures", If(lstrKind.StartsWith("OPT"), "Options", ""))
+        If i.MarketId = 3 Then Return "Comm " & If(lstrSegment = "", "Cash", lstrSegment)
+        Return If(lstrSegment = "", "Equity", lstrSegment)
     End Function
 
     ''' <summary>Open, high, low, close and volume of each quarter-hour of the instrument's trades today.</summary>
