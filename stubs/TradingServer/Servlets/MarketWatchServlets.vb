@@ -17,7 +17,7 @@ Public NotInheritable Class MarketWatchServlets
     Private Shared ReadOnly mobjKeysById As New Dictionary(Of Integer, String)
 
     ''' <summary>The columns of a watch: name, position in the 61 record / snapshot, width, type.</summary>
-    Private Shared ReadOnly mobjColumns()() As String = {
+    Friend Shared ReadOnly mobjColumns()() As String = {
         New String() {"Symbol", "37", "90", "A"}, New String() {"Series", "36", "45", "A"},
         New String() {"LTP", "8", "70", "N"}, New String() {"Net Change", "10", "70", "N"},
         New String() {"% Change", "11", "60", "N"}, New String() {"Volume", "7", "80", "N"},
@@ -38,7 +38,7 @@ Public NotInheritable Class MarketWatchServlets
     End Sub
 
     ''' <summary>The logged-in user's watch of the posted id, or Nothing.</summary>
-    Private Shared Function FindWatch(ByVal r As ServletRequest, ByVal pobjSession As TraderSession, ByVal pstrId As String) As MarketWatchDef
+    Friend Shared Function FindWatch(ByVal r As ServletRequest, ByVal pobjSession As TraderSession, ByVal pstrId As String) As MarketWatchDef
         Dim llngId As Long
         If Not Long.TryParse(pstrId, llngId) Then Return Nothing
         Return r.Store.MarketWatches.FirstOrDefault(Function(w) w.Id = llngId AndAlso w.UserId = pobjSession.User.UserId)
@@ -70,13 +70,14 @@ Public NotInheritable Class MarketWatchServlets
         Return pobjWatch.Keys.IndexOf(f(2))
     End Function
 
-    Private Shared Sub Save(ByVal r As ServletRequest)
-        Dim lobjLines As New List(Of String) From {"# MWId|UserId|Name|Keys (Token^ExchangeId^MarketId joined by ~)"}
+    Friend Shared Sub Save(ByVal r As ServletRequest)
+        Dim lobjLines As New List(Of String) From {"# MWId|UserId|Name|Keys (Token^ExchangeId^MarketId joined by ~)|NoOfLegs|Legs (FIELD4)|Columns (FieldId^LegId^FormulaId^Width^SortOrder^SortSequence joined by ~)"}
         lobjLines.AddRange(r.Store.MarketWatches.Select(Function(w) w.ToLine()))
         File.WriteAllLines(Path.Combine(r.Store.DataFolder, FILE_NAME), lobjLines)
     End Sub
 
-    Private Shared Function Legs(ByVal pobjWatch As MarketWatchDef) As Integer
+    Friend Shared Function Legs(ByVal pobjWatch As MarketWatchDef) As Integer
+        If pobjWatch.NoOfLegs > 0 Then Return pobjWatch.NoOfLegs
         If pobjWatch.Keys.Count = 0 Then Return 1
         Return pobjWatch.Keys.Max(Function(k) k.Split(","c).Length)
     End Function
@@ -146,18 +147,11 @@ Public NotInheritable Class MarketWatchServlets
             Dim lobjWatch As MarketWatchDef = FindWatch(r, lobjSession, r("MWID"))
             If lobjWatch Is Nothing Then Return "1|Market watch " & r("MWID") & " not found|0"
             Dim lintLegs As Integer = Legs(lobjWatch)
-            ' FIELD4 name^exchange^market per leg; blank exchange/market: the leg takes any scrip.
-            Dim lstrLegs As String = String.Join(",", Enumerable.Range(1, lintLegs).Select(Function(i) If(lintLegs = 1, "", "Leg" & i) & "^^"))
             lobjRecords.Add("0|")
-            lobjRecords.Add(String.Join("|", New String() {CStr(lobjWatch.Id), CStr(lobjWatch.UserId), lobjWatch.Name, "0", "0", CStr(lobjWatch.UserId), "", "", "", "", "", "", lstrLegs, "1", "0", "N", CStr(lintLegs), "0", "-1"}))
-            lobjRecords.Add("0|0|" & mobjColumns.Length * lintLegs)
-            For lintLeg As Integer = 0 To lintLegs - 1
-                For i As Integer = 0 To mobjColumns.Length - 1
-                    Dim c() As String = mobjColumns(i)
-                    Dim lintPosition As Integer = lintLeg * mobjColumns.Length + i
-                    lobjRecords.Add(String.Join("|", New String() {CStr(lintPosition + 1), If(lintLegs = 1, c(0), (lintLeg + 1) & "." & c(0)), CStr(lintLeg), CStr(lintPosition), c(1), c(2), c(3), "0", "0", "0", "", "1"}))
-                Next
-            Next
+            lobjRecords.Add(ArbitrageMarketWatchServlets.Header(lobjWatch, lintLegs))
+            Dim lobjColumns As List(Of String) = ArbitrageMarketWatchServlets.ColumnRecords(r, lobjWatch, lintLegs)
+            lobjRecords.Add("0|0|" & lobjColumns.Count)
+            lobjRecords.AddRange(lobjColumns)
             AddRows(r, lobjWatch, 0, lobjRecords, False)
         End SyncLock
         Return String.Join("~", lobjRecords)
