@@ -98,13 +98,14 @@ Public Class ScripAddMultiLeggedDummy
             lctlLeg.LegID = lintLeg
             lctlLeg.Dock = DockStyle.Top
             Dim lobjExchanges As New ArrayList
-            If lintLeg < mobjExchanges.Count AndAlso CStr(mobjExchanges(lintLeg)).Length > 0 Then
-                lobjExchanges.Add(CStr(mobjExchanges(lintLeg)))
+            ' The legs' exchanges and markets are ids (the watch's FIELD4); none given: any exchange, equity.
+            If lintLeg < mobjExchanges.Count AndAlso gobjUtilityEMS.GetExchangeString(CStr(mobjExchanges(lintLeg))).Length > 0 Then
+                lobjExchanges.Add(gobjUtilityEMS.GetExchangeString(CStr(mobjExchanges(lintLeg))))
             Else
                 lobjExchanges.AddRange(gobjUtilityEMS.GetValidExchanges(False))
             End If
             lctlLeg.SetExchanges(lobjExchanges)
-            If lintLeg < mobjMarkets.Count AndAlso CStr(mobjMarkets(lintLeg)).Length > 0 Then lctlLeg.Market = CStr(mobjMarkets(lintLeg)) Else lctlLeg.Market = General.MKT_EQUITY
+            If lintLeg < mobjMarkets.Count AndAlso gobjUtilityEMS.GetMarketString(CStr(mobjMarkets(lintLeg))).Length > 0 Then lctlLeg.Market = gobjUtilityEMS.GetMarketString(CStr(mobjMarkets(lintLeg))) Else lctlLeg.Market = General.MKT_EQUITY
             If lintLeg < mobjLegNames.Count Then lctlLeg.LegName = CStr(mobjLegNames(lintLeg))
             Me.Controls.Add(lctlLeg)
         Next
