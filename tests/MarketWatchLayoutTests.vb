@@ -1,0 +1,191 @@
+''' <summary>
+''' The market watch and market information screens as demo uses them against the stand-in: a
+''' watch's saved row order and column widths, a new two-leg watch with a formula column, a watch
+''' made from the top gainers, and the scrip search adding to the watch. Each test starts the main
+''' window, logs in through its login form and answers the message boxes with their first button.
+''' </summary>
+Public Class MarketWatchLayoutTests
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
+
+    Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mobjTimer As New Timer With {.Interval = 200}
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
+            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
+            IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), IO.Path.Combine(Application.StartupPath, lstrName), True)
+        Next
+        ' The main window shows the login as it starts; demo logs in there, pointed at the stand-in.
+        AddHandler mobjTimer.Tick, Sub()
+                                       For Each lfrmOpen As Form In Application.OpenForms
+                                           If lfrmOpen.Name = "frmMyMessage" Then
+                                               CType(lfrmOpen.AcceptButton, Button).PerformClick()
+                                               Exit For
+                                           ElseIf TypeOf lfrmOpen Is frmLogin AndAlso lfrmOpen.Visible AndAlso lfrmOpen.Controls.Find("txtPassword", True)(0).Text = "" Then
+                                               gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
+                                               gstrConnectionMode = "LOCALLAN"
+                                               gstrBroadcastMode = "TCP"
+                                               gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
+                                               gstrBroadcastServerIP = gstrInteractiveIP
+                                               lfrmOpen.Controls.Find("txtUserId", True)(0).Text = "demo"
+                                               lfrmOpen.Controls.Find("txtPassword", True)(0).Text = "demo123"
+                                               CType(lfrmOpen.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+        mobjTimer.Start()
+        gfrmMDIMain = New frmMDI
+        gfrmMDIMain.Show()
+        WaitFor(Function() gobjUtilityLoginDetails.LoginDone AndAlso gfrmMarketWatch.OfType(Of frmMultiLegMW).Any())
+    End Sub
+
+    ''' <summary>Mono ends the runner when it finalizes a form that still has an owner.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each lfrmWatch As frmMultiLegMW In gfrmMarketWatch.OfType(Of frmMultiLegMW)().ToArray()
+            lfrmWatch.Close()
+        Next
+        mobjTimer.Dispose()
+        gblnMDIClosing = True
+        gfrmMDIMain.Close()
+        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            lfrmOpen.Owner = Nothing
+        Next
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
+        Dim ldtmUntil As Date = Date.Now.AddSeconds(15)
+        Do Until pobjCondition() OrElse Date.Now > ldtmUntil
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Assert.True(pobjCondition())
+    End Sub
+
+    Private Shared Sub PressKey(ByVal pobjControl As Control, ByVal penmKeys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKeys)})
+    End Sub
+
+    Private Shared Function OpenWatch(ByVal pintId As Integer) As frmMultiLegMW
+        modMDI.OpenMarketWatch(pintId)
+        Return gfrmMarketWatch.OfType(Of frmMultiLegMW)().First(Function(f) f.MarketWatchId = pintId)
+    End Function
+
+    Private Shared Function Keys(ByVal pobjGrid As MultiLegMW.MultiLegMW) As String()
+        Return pobjGrid.MW_Rows_Array.Select(Function(r) String.Join(",", r.KeysTEM)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub MovedRowAndColumnWidthComeBackWhenTheWatchOpensAgain()
+        Dim lfrmWatch As frmMultiLegMW = OpenWatch(2)
+        Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+        Dim lstrMoved As String = Keys(lobjGrid)(0)
+        lobjGrid.OnItemClicked(0, 1)
+        PressKey(lfrmWatch, Windows.Forms.Keys.Control Or Windows.Forms.Keys.X)
+        lobjGrid.OnItemClicked(2, 1)
+        PressKey(lfrmWatch, Windows.Forms.Keys.Control Or Windows.Forms.Keys.V)
+        lobjGrid.MW_Columns_Array(0).Width = 150
+        lfrmWatch.mntSaveSymbolSettings.PerformClick()
+        lfrmWatch.mntSaveScreenSettings.PerformClick()
+        lfrmWatch.Close()
+
+        ' As a restarted stand-in reads its data, and as the terminal opens the watch again.
+        Assert.Equal(lstrMoved, New TradingServer.DataStore(mobjServer.Host.Store.DataFolder).MarketWatches.First(Function(w) w.Id = 2).Keys(2))
+        lobjGrid = OpenWatch(2).ctlMarketWatchControl
+        Assert.Equal(lstrMoved, Keys(lobjGrid)(2))
+        Assert.Equal(150, lobjGrid.MW_Columns_Array(0).Width)
+    End Sub
+
+    <Fact>
+    Public Sub NewTwoLegWatchShowsItsFormulaOfTheLegs()
+        Using lfrmBuilder As New MultiLegMW.frmFormulaBuilder
+            lfrmBuilder.Show()
+            lfrmBuilder.Controls.Find("txtFormulaName", True)(0).Text = "Spread"
+            lfrmBuilder.Controls.Find("txtFormula", True)(0).Text = "0.LTP - 1.LTP"
+            CType(lfrmBuilder.Controls.Find("btnSave", True)(0), Button).PerformClick()
+        End Using
+        Dim lfrmEditor As New frmMaintainArbritrageMarketWatch
+        lfrmEditor.Show()
+        lfrmEditor.txtMWName.Text = "Arbitrage"
+        lfrmEditor.txtNoOfLegs.Text = "2"
+        GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lfrmEditor.txtNoOfLegs, New Object() {EventArgs.Empty})
+        For lintLeg As Integer = 0 To 1
+            lfrmEditor.Controls.Find("cboExchange" & lintLeg, True)(0).Text = {"NSE", "BSE"}(lintLeg)
+            lfrmEditor.Controls.Find("ltxtName" & lintLeg, True)(0).Text = {"NSE", "BSE"}(lintLeg)
+        Next
+        lfrmEditor.lvwFormulaColumns.Items(0).Checked = True
+        ' Saved, and "open this Market Watch?" answered Yes.
+        lfrmEditor.cmdSave.PerformClick()
+
+        Dim lfrmWatch As frmMultiLegMW = OpenWatch(CInt(lfrmEditor.MarketWatchId))
+        PressKey(lfrmWatch, Windows.Forms.Keys.F4)
+        For Each lctlLeg As ScriptAddControl In gfrmScripAdd.getctlScript.Controls.OfType(Of ScriptAddControl)()
+            lctlLeg.txtSymbol.Text = "RELIANCE"
+        Next
+        gfrmScripAdd.getctlScript.validateNReturn()
+        Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+        Assert.Equal(New String() {"1001^2^1,500001^1^1"}, Keys(lobjGrid))
+
+        ' The stand-in moves leg 1 well away: the formula follows the legs' last prices.
+        Dim lobjValues As Func(Of Double()) = Function() {"Formula.Spread", "NSE.LTP", "BSE.LTP"}.Select(Function(c) Val(lobjGrid.GetCellData(0, lobjGrid.GetColumnIndexFromName(c)))).ToArray()
+        WaitFor(Function() lobjValues()(1) > 0 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001)
+        Dim ldblBefore As Double = lobjValues()(0)
+        SyncLock mobjServer.Host.Store.SyncRoot
+            mobjServer.Host.Store.Instruments("1001^2^1").Move(60, 5)
+        End SyncLock
+        WaitFor(Function() lobjValues()(0) > ldblBefore + 1 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001)
+    End Sub
+
+    <Fact>
+    Public Sub CreateMarketWatchOpensAWatchOfTheListedGainers()
+        SyncLock mobjServer.Host.Store.SyncRoot
+            mobjServer.Host.Store.Instruments("1002^2^1").Move(200, 5)
+            mobjServer.Host.Store.Instruments("1005^2^1").Move(200, 5)
+        End SyncLock
+        Dim lfrmGainers As New frmListTopGainers With {.MdiParent = gfrmMDIMain}
+        lfrmGainers.Show()
+        Dim lobjList As InheritedList.InheritedVirtualListfast = lfrmGainers.ctlInheritedList
+        WaitFor(Function() lobjList.GetItemCount > 1)
+        Dim lintToken As Integer = lobjList.GetColumnIndex("Token")
+        Dim lstrListed() As String = Enumerable.Range(0, lobjList.GetItemCount).Select(Function(i) lobjList.GetItemAt(i, lintToken) & "^2^1").ToArray()
+        lfrmGainers.btnCreateMW.PerformClick()
+
+        Dim lfrmWatch As MultiLegMW.TemporaryMW = Application.OpenForms.OfType(Of MultiLegMW.TemporaryMW)().Single()
+        Assert.Equal(lstrListed, Keys(lfrmWatch.Controls.OfType(Of MultiLegMW.MultiLegMW)().Single()))
+        Assert.Contains("1002^2^1", lstrListed)
+        Assert.Contains("1005^2^1", lstrListed)
+        lfrmWatch.Close()
+        lfrmGainers.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ScripSearchAddsRelianceAndRefusesAnUnknownSymbol()
+        SyncLock mobjServer.Host.Store.SyncRoot
+            mobjServer.Host.Store.MarketWatches.First(Function(w) w.Id = 2).Keys.Remove("1001^2^1")
+        End SyncLock
+        OpenWatch(2).Close()
+        Dim lfrmWatch As frmMultiLegMW = OpenWatch(2)
+        Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+        Dim lintRows As Integer = lobjGrid.MaxRow
+        gintCurrentSegment = Constants.General.MKT_EQUITY_VALUE
+        lfrmWatch.mntGetContractList.PerformClick()
+        Dim lfrmSearch As Search.frmSearchContracts = Application.OpenForms.OfType(Of Search.frmSearchContracts)().Single()
+        Dim lobjFound As InheritedList.InheritedVirtualListfast = CType(lfrmSearch.Controls.Find("lvwSearchedContracts", True)(0), InheritedList.InheritedVirtualListfast)
+
+        lfrmSearch.FindScrip("ZZZNOTLISTED", , , , "EQ")
+        WaitFor(Function() lobjFound.Columns.Count > 0 AndAlso lobjFound.IsEmptyListMsgShown)
+        Assert.Equal("No records found", lobjFound.EmptyListMsg)
+
+        lfrmSearch.FindScrip("RELIANCE", , , , "EQ")
+        WaitFor(Function() lobjFound.GetItemCount = 1)
+        lobjFound.Items(0).Selected = True
+        CType(lfrmSearch.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+        WaitFor(Function() lobjGrid.MaxRow = lintRows + 1)
+        Assert.Equal("1001^2^1", Keys(lobjGrid).Last())
+        lfrmSearch.Dispose()
+    End Sub
+End Class
