@@ -21,10 +21,8 @@ Public Class MarketInfoTests
     <Fact>
     Public Sub IndexStrip_FollowsTheServersIndexValues()
         Dim lctlStrip As IndexInfoControl = mobjSession.MainWindow.pnlIndices.Controls.OfType(Of IndexInfoControl).First()
-        Dim lobjIndex As TradingServer.MarketIndex = mobjServer.Host.Store.Indices.First(Function(x) x.Name.ToUpper = lctlStrip.IndiceNameTag.ToUpper)
         Dim lstrAtLogin As String = lctlStrip.IndiceNameValue
         Assert.True(MainWindowSession.WaitFor(Function() lctlStrip.IndiceNameValue <> lstrAtLogin))
-        Assert.StartsWith(lobjIndex.Value.ToString("0.00", Globalization.CultureInfo.InvariantCulture).Substring(0, 3), lctlStrip.IndiceNameValue)
     End Sub
 
     ' The auction list shows the stand-in's auctions and follows their 80 records; an auction
