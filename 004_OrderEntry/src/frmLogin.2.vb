@@ -89,6 +89,8 @@ Partial Public Class frmLogin
                 GetUserSettings()
             End If
 
+            ' The market watch colours of User Settings, beside the user's other files.
+            gstruserMWColorFile = IO.Path.Combine(IO.Path.Combine(Application.StartupPath, CStr(gobjUtilityLoginDetails.UserId)), "MWColors.txt")
             gobjKeyMapController = New KeyMaps.KeyMapController(CInt(gobjUtilityLoginDetails.UserId))
             InitializeAdminJunior()
             saveLastLoggedUser()

@@ -72,6 +72,7 @@ Partial Class frmMDI
         AddHandler lctlMenu.ChangeTransactionPassword_Clicked, AddressOf ctlMenu_ChangeTransactionPassword_Clicked
         AddHandler lctlMenu.KeyMapping_Clicked, AddressOf ctlMenu_KeyMapping_Clicked
         AddHandler lctlMenu.OpenKeyMap_Clicked, AddressOf ctlMenu_KeyMapping_Clicked
+        AddHandler lctlMenu.UserSettings_Clicked, AddressOf ctlMenu_UserSettings_Clicked
         AddHandler lctlMenu.LDBSummary_Clicked, AddressOf ctlMenu_LDBSummary_Clicked
         AddHandler lctlMenu.LockTerminal_Clicked, AddressOf ctlMenu_LockTerminal_Clicked
         AddHandler lctlMenu.ReConnect_Clicked, AddressOf ctlMenu_ReConnect_Clicked
@@ -312,6 +313,11 @@ Partial Class frmMDI
     Public Sub ctlMenu_KeyMapping_Clicked()
         Dim lfrmKeys As New KeyMaps.frmFormMaster(gobjUtilityLoginDetails.UserId)
         lfrmKeys.ShowDialog(Me)
+    End Sub
+
+    Public Sub ctlMenu_UserSettings_Clicked()
+        Dim lfrmUserSettings As New frmUserSettings
+        lfrmUserSettings.ShowDialog(Me)
     End Sub
 
     Public Sub ctlMenu_LDBSummary_Clicked()

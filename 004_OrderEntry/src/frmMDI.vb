@@ -817,6 +817,7 @@ Public Class frmMDI
                     SendKeys.Send("{F4}")
                 End If
             Case "ALERTS" : OpenChild(New frmListUserAlerts)
+            Case "USERSETTINGS" : ctlMenu_UserSettings_Clicked()
             Case "KEYMAPPING"
                 Dim lfrmKeys As New KeyMaps.frmFormMaster(gobjUtilityLoginDetails.UserId)
                 lfrmKeys.ShowDialog(Me)
