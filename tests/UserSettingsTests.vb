@@ -1,0 +1,162 @@
+''' <summary>
+''' User Settings (004 frmUserSettings) as the key mapped to USERSETTINGS opens it from the main
+''' window, after a login through frmLogin against the stand-in: its own Save, Apply Defaults and
+''' account prefix check.
+''' </summary>
+Public Class UserSettingsTests
+    Implements IClassFixture(Of TradingServerFixture)
+
+    Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mstrKeysFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "UserSettingsKeys_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+    End Sub
+
+    ''' <summary>demo logged in as frmLogin does it, with F12 mapped to User Settings as the key-mapping dialog saves it</summary>
+    Private Sub LoginWithSettingsKey()
+        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
+            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
+            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
+            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
+        Next
+        IO.Directory.CreateDirectory(mstrKeysFolder)
+        KeyMaps.KeyMapController.FilePath = mstrKeysFolder
+        gfrmMDIMain = New frmMDI
+        gfrmPopupWinColl = New Hashtable
+        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        Dim lfrmLogin As New frmLogin
+        lfrmLogin.Owner = gfrmMDIMain
+        lfrmLogin.Show()
+        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
+        gstrConnectionMode = "LOCALLAN"
+        gstrBroadcastMode = "TCP"
+        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
+        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
+        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
+        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
+        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
+        Assert.True(gobjUtilityLoginDetails.LoginDone)
+        Dim lobjMapping As KeyMaps.FormKeyMapping = gobjKeyMapController.FormKeyMappingCollection.First(Function(m) m.ActionCode = 19)
+        lobjMapping.KeyData = Keys.F12
+        lobjMapping.KeyCode = "F12"
+        gobjKeyMapController.SaveFormKeyMapping(lobjMapping)
+    End Sub
+
+    ''' <summary>
+    ''' Presses F12 on the main window; pobjAction runs on the settings window once it shows, and the
+    ''' message boxes are answered OK. Returns their texts.
+    ''' </summary>
+    Private Function PressSettingsKey(ByVal pobjAction As Action(Of Form)) As List(Of String)
+        Dim lobjShown As New List(Of String)
+        Dim lblnActed As Boolean
+        Dim lstrCurrentFile As String = IO.Path.GetFullPath(CURRENT_SETTINGS_FILE)
+        Dim lblnHadCurrentFile As Boolean = IO.File.Exists(lstrCurrentFile)
+        Dim lobjTimer As New Timer With {.Interval = 200}
+        AddHandler lobjTimer.Tick, Sub()
+                                       Dim lfrmOpen() As Form = Application.OpenForms.Cast(Of Form)().ToArray()
+                                       Dim lfrmMessage As Form = lfrmOpen.FirstOrDefault(Function(f) f.Name = "frmMyMessage")
+                                       If lfrmMessage IsNot Nothing Then
+                                           lobjShown.Add(String.Join(" ", lfrmMessage.Controls.OfType(Of Label)().Select(Function(l) l.Text)))
+                                           CType(lfrmMessage.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                       ElseIf Not lblnActed AndAlso lfrmOpen.Any(Function(f) TypeOf f Is frmUserSettings) Then
+                                           lblnActed = True
+                                           ' Run from the message loop, not inside Tick, so the timer goes on answering the messages.
+                                           Dim lfrmSettings As Form = lfrmOpen.First(Function(f) TypeOf f Is frmUserSettings)
+                                           lfrmSettings.BeginInvoke(pobjAction, lfrmSettings)
+                                       End If
+                                   End Sub
+        lobjTimer.Start()
+        gfrmMDIMain.frmMDI_KeyDown(gfrmMDIMain, New KeyEventArgs(Keys.F12))
+        lobjTimer.Dispose()
+        ' Save writes the current connection profile's name beside the working folder: not left in the checkout.
+        If Not lblnHadCurrentFile Then IO.File.Delete(lstrCurrentFile)
+        Assert.True(lblnActed)
+        Return lobjShown
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal pfrmSettings As Form, ByVal pstrName As String) As T
+        Return CType(pfrmSettings.Controls.Find(pstrName, True)(0), T)
+    End Function
+
+    Private Sub ReleaseForms()
+        IO.Directory.Delete(mstrKeysFolder, True)
+        ' Mono finalizes a form that still has an owner by laying the owner out after its fonts are gone.
+        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            lfrmOpen.Owner = Nothing
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SaveStoresTheOrderDefaultAndTheWatchColoursForTheNextLogin()
+        LoginWithSettingsKey()
+        Dim lobjFont As New Drawing.Font(Drawing.FontFamily.GenericMonospace, 10.0!, Drawing.FontStyle.Bold)
+        Try
+            Dim lobjShown As List(Of String) = PressSettingsKey(Sub(f)
+                                                                    Find(Of CheckBox)(f, "chkUseOrderDefaultQuantity").Checked = True
+                                                                    Find(Of TextBox)(f, "txtDefaultQty").Text = "7"
+                                                                    Find(Of Label)(f, "lblUp_Fill_BackColor").BackColor = Drawing.Color.Green
+                                                                    Find(Of Label)(f, "lblFont").Font = lobjFont
+                                                                    Find(Of Button)(f, "btnSave").PerformClick()
+                                                                End Sub)
+            Assert.Contains("Successfully saved the record", lobjShown.Last())
+            Assert.False(Application.OpenForms.OfType(Of frmUserSettings)().Any())
+
+            ' As the next login reads them.
+            gblnUseDefaultQuantity = False
+            glngDefaultQuantity = 0
+            GetUserSettings()
+            Assert.True(gblnUseDefaultQuantity)
+            Assert.Equal(7L, glngDefaultQuantity)
+            Dim lobjColors As New MultiLegMW.clsReadColors(IO.File.ReadAllLines(gstruserMWColorFile)(0))
+            Assert.Equal(Drawing.Color.Green.ToArgb, lobjColors.CellUpFillBGColor.ToArgb)
+            Assert.Equal(lobjFont.Name, lobjColors.GridFont.Name)
+            Assert.Equal(10.0!, lobjColors.GridFont.Size)
+            Assert.True(lobjColors.GridFont.Bold)
+        Finally
+            UserSettings.SetValueForKey(gobjSQLLiteUserScreenFieldsCon, gobjUtilityLoginDetails.UserId, UserSettings.UseDefaultOrderQuantity, "False")
+            If gstruserMWColorFile IsNot Nothing Then IO.File.Delete(gstruserMWColorFile)
+            ReleaseForms()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ApplyDefaultsPutsBackTheDefaultWatchColours()
+        LoginWithSettingsKey()
+        Dim lintUpFill As Integer
+        Dim lsngFontSize As Single
+        PressSettingsKey(Sub(f)
+                             Find(Of Label)(f, "lblUp_Fill_BackColor").BackColor = Drawing.Color.Green
+                             Find(Of Label)(f, "lblFont").Font = New Drawing.Font(Drawing.FontFamily.GenericMonospace, 20.0!)
+                             Dim ltabSettings As TabControl = Find(Of TabControl)(f, "tabUserSettings")
+                             ltabSettings.SelectedTab = ltabSettings.TabPages("tapMWColorSettings")
+                             Find(Of Button)(f, "btnApplyDefaults").PerformClick()
+                             lintUpFill = Find(Of Label)(f, "lblUp_Fill_BackColor").BackColor.ToArgb
+                             lsngFontSize = Find(Of Label)(f, "lblFont").Font.Size
+                             f.Close()
+                         End Sub)
+        ReleaseForms()
+        ' CellUpFillBGColor and GridFont of the form's DEFAULT_COLORS.
+        Assert.Equal(-8355585, lintUpFill)
+        Assert.Equal(12.0!, lsngFontSize)
+    End Sub
+
+    <Fact>
+    Public Sub SaveRefusesATickedAccountPrefixLeftBlank()
+        LoginWithSettingsKey()
+        Dim lblnStillOpen As Boolean
+        Dim lobjShown As List(Of String) = PressSettingsKey(Sub(f)
+                                                                Find(Of CheckBox)(f, "chkAccountPrefix").Checked = True
+                                                                Find(Of TextBox)(f, "txtAccountPrefix").Text = "  "
+                                                                Find(Of Button)(f, "btnSave").PerformClick()
+                                                                lblnStillOpen = f.Visible
+                                                                f.Close()
+                                                            End Sub)
+        ReleaseForms()
+        Assert.Contains("Please enter value for AccountPrefix", Assert.Single(lobjShown))
+        Assert.True(lblnStillOpen)
+    End Sub
+End Class
