@@ -53,8 +53,10 @@ Public Class UserSettingsTests
     Private Function PressSettingsKey(ByVal pobjAction As Action(Of Form)) As List(Of String)
         Dim lobjShown As New List(Of String)
         Dim lblnActed As Boolean
-        Dim lstrCurrentFile As String = IO.Path.GetFullPath(CURRENT_SETTINGS_FILE)
-        Dim lblnHadCurrentFile As Boolean = IO.File.Exists(lstrCurrentFile)
+        ' Save also writes the connection profile (its files beside the program, its name in the working
+        ' folder): those it adds are taken away again.
+        Dim lstrWritten() As String = {IO.Path.GetFullPath(CURRENT_SETTINGS_FILE), ConnSettings.GetFileName("LAN"), IO.Path.Combine(Application.StartupPath, "ports.txt")}
+        Dim lstrAdded() As String = lstrWritten.Where(Function(pstrFile) Not IO.File.Exists(pstrFile)).ToArray()
         Dim lobjTimer As New Timer With {.Interval = 200}
         AddHandler lobjTimer.Tick, Sub()
                                        Dim lfrmOpen() As Form = Application.OpenForms.Cast(Of Form)().ToArray()
@@ -72,8 +74,9 @@ Public Class UserSettingsTests
         lobjTimer.Start()
         gfrmMDIMain.frmMDI_KeyDown(gfrmMDIMain, New KeyEventArgs(Keys.F12))
         lobjTimer.Dispose()
-        ' Save writes the current connection profile's name beside the working folder: not left in the checkout.
-        If Not lblnHadCurrentFile Then IO.File.Delete(lstrCurrentFile)
+        For Each lstrFile As String In lstrAdded
+            IO.File.Delete(lstrFile)
+        Next
         Assert.True(lblnActed)
         Return lobjShown
     End Function

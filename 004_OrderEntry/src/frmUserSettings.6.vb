@@ -1,7 +1,3 @@
-Imports System.IO
-Imports GUI
-Imports MyColorConfiguration
-
 Partial Public Class frmUserSettings
     Inherits GUI.cmpForm
 
@@ -56,11 +52,11 @@ Partial Public Class frmUserSettings
         cdlgColorDialog.Color = lblColor.BackColor
         If cdlgColorDialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         lblColor.BackColor = cdlgColorDialog.Color
-        If TypeOf lblColor.Tag Is ColorInfo Then
+        If TypeOf lblColor.Tag Is MyColorConfiguration.ColorInfo Then
             If lblColor.Name = "lblRuleForeColor" Then
-                CType(lblColor.Tag, ColorInfo).ForeColor = cdlgColorDialog.Color
+                CType(lblColor.Tag, MyColorConfiguration.ColorInfo).ForeColor = cdlgColorDialog.Color
             Else
-                CType(lblColor.Tag, ColorInfo).BackColor = cdlgColorDialog.Color
+                CType(lblColor.Tag, MyColorConfiguration.ColorInfo).BackColor = cdlgColorDialog.Color
             End If
         End If
         RefreshDisplay()
@@ -158,7 +154,7 @@ Partial Public Class frmUserSettings
     ''' list screens; selecting one shows its rules.
     ''' </summary>
     Private Sub FillColorInfoCollection()
-        mobjColorController = New ColorController(mlngUserId, Application.StartupPath, gblnLDBAll OrElse gblnLDBSelf)
+        mobjColorController = New MyColorConfiguration.ColorController(mlngUserId, Application.StartupPath, gblnLDBAll OrElse gblnLDBSelf)
         lstFormName.Items.Clear()
         lstFormName.Items.AddRange(LIST_FORMS)
         lstFormName.SelectedIndex = 0
@@ -182,8 +178,8 @@ Partial Public Class frmUserSettings
         mobjColorInfoCollection = mobjColorController.ColorInfoCollection(CStr(lstFormName.SelectedItem))
         Dim lintSelected As Integer = tabColorCustomization.SelectedIndex
         tabColorCustomization.TabPages.Clear()
-        For Each lobjRule As ColorInfo In mobjColorInfoCollection
-            Dim tapRule As New cmpTabPage
+        For Each lobjRule As MyColorConfiguration.ColorInfo In mobjColorInfoCollection
+            Dim tapRule As New GUI.cmpTabPage
             tapRule.Text = "Rule " & lobjRule.Priority
             Dim lblRule As New Label
             lblRule.SetBounds(10, 12, 300, 24)
@@ -197,7 +193,7 @@ Partial Public Class frmUserSettings
             tabColorCustomization.TabPages.Add(tapRule)
         Next
         If tabColorCustomization.TabPages.Count = 0 Then
-            Dim tapNone As New cmpTabPage
+            Dim tapNone As New GUI.cmpTabPage
             tapNone.Text = "No Rules"
             Dim lblNone As New Label
             lblNone.SetBounds(10, 12, 300, 24)
@@ -216,7 +212,7 @@ Partial Public Class frmUserSettings
     End Sub
 
     Private Sub AddRuleSwatch(ByVal ptapRule As TabPage, ByVal pstrName As String, ByVal pstrCaption As String, ByVal pintTop As Integer, _
-                              ByVal pobjColor As Color, ByVal pobjRule As ColorInfo)
+                              ByVal pobjColor As Color, ByVal pobjRule As MyColorConfiguration.ColorInfo)
         Dim lblCaption As New Label
         lblCaption.SetBounds(10, pintTop + 2, 100, 18)
         lblCaption.Text = pstrCaption
@@ -247,7 +243,7 @@ Partial Public Class frmUserSettings
             Next
         End If
         For Each lstrForm As String In LIST_FORMS
-            For Each lobjRule As ColorInfo In mobjColorController.ColorInfoCollection(lstrForm)
+            For Each lobjRule As MyColorConfiguration.ColorInfo In mobjColorController.ColorInfoCollection(lstrForm)
                 lstrLines.Add(String.Join("|", New String() {lstrForm, CStr(lobjRule.Priority), lobjRule.ColumnIdentifier, If(lobjRule.ColumnId, "1", "0"), _
                     lobjRule.ComparisonCondition, lobjRule.CompareValue, If(lobjRule.BackColor.IsEmpty, "", CStr(lobjRule.BackColor.ToArgb)), _
                     If(lobjRule.ForeColor.IsEmpty, "", CStr(lobjRule.ForeColor.ToArgb))}))
