@@ -845,6 +845,7 @@ Public Class frmMDI
                 End If
             Case "ALERTS" : OpenChild(New frmListUserAlerts)
             Case "INDICES" : ShowFloatingIndicesPnl(True)
+            Case "USERSETTINGS" : ctlMenu_UserSettings_Clicked()
             Case "KEYMAPPING"
                 Dim lfrmKeys As New KeyMaps.frmFormMaster(gobjUtilityLoginDetails.UserId)
                 lfrmKeys.ShowDialog(Me)
