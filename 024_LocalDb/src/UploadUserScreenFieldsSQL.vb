@@ -4,7 +4,6 @@ Imports System.Text
 Imports System.Diagnostics
 Imports Utilities
 
-Namespace LocalDb
 ''' <summary>
 ''' Drops and recreates the user's screen-field table on the given connection, refills it from
 ''' fetched records, and raises progress and summary messages as it goes.
@@ -399,4 +398,3 @@ Public Class UploadUserScreenFieldsSQL
 #End Region
 
 End Class
-End Namespace

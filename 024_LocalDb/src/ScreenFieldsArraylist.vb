@@ -1,4 +1,3 @@
-Namespace LocalDb
 Public Class ScreenFieldsArraylist
     Inherits ArrayList
 
@@ -25,4 +24,3 @@ Public Class ScreenFieldsArraylist
     End Function
 
 End Class
-End Namespace

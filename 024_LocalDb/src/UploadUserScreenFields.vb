@@ -2,7 +2,6 @@ Imports System.Data.Odbc
 Imports Finisar.SQLite
 Imports DataGetBase
 
-Namespace LocalDb
 ''' <summary>
 ''' Recreates the local UserScreenFields table for one user and fills it from the fetched rows.
 ''' Errors go out through DisplayMessage and progress goes out through
@@ -374,4 +373,3 @@ Public Class UploadUserScreenFields
 
 
 End Class
-End Namespace

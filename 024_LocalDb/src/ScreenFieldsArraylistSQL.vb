@@ -1,4 +1,3 @@
-Namespace LocalDb
 Public Class ScreenFieldsArraylistSQL
     Inherits ArrayList
 
@@ -26,4 +25,3 @@ Public Class ScreenFieldsArraylistSQL
         Return 0
     End Function
 End Class
-End Namespace
