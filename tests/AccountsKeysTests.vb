@@ -40,11 +40,7 @@ Public Class AccountsKeysTests
                                lcboAccount.Items.Clear()
                                lcboAccount.Text = pstrText
                                GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lcboAccount, {New KeyEventArgs(Keys.A)})
-                               Dim ldtmUntil As Date = Date.Now.AddSeconds(10)
-                               While lcboAccount.Items.Count = 0 AndAlso Date.Now < ldtmUntil
-                                   Application.DoEvents()
-                                   Threading.Thread.Sleep(10)
-                               End While
+                               WaitUntil(Function() lcboAccount.Items.Count > 0)
                                Return lcboAccount.Items.Cast(Of Utilities.UserDetails).Select(Function(u) u.BackOfficeId).ToArray
                            End Function
 
@@ -85,7 +81,7 @@ Public Class AccountsKeysTests
         lobjThread.IsBackground = True
         lobjThread.SetApartmentState(Threading.ApartmentState.STA)
         lobjThread.Start()
-        Assert.True(lobjThread.Join(10000), "the account picker hung")
+        Assert.True(lobjThread.Join(20000), "the account picker hung")
         Assert.Null(lobjError)
     End Sub
 

@@ -40,11 +40,11 @@ Public Class ChartTests
             Dim lintBars As Integer = lobjChartX.RecordCount
 
             lobjMain.BroadCastMsgArrived(Tick("11:00:05", "5000", "104.50"))
-            Application.DoEvents()
+            WaitUntil(Function() lobjChartX.RecordCount > lintBars)
             Assert.Equal(lintBars + 1, lobjChartX.RecordCount)
 
             lobjMain.BroadCastMsgArrived(Tick("11:00:40", "5600", "105.25") & vbCrLf)
-            Application.DoEvents()
+            WaitUntil(Function() lobjChartX.GetValue("ACC.close", lobjChartX.RecordCount) = 105.25)
             Assert.Equal(lintBars + 1, lobjChartX.RecordCount)
             Assert.Equal(104.5, lobjChartX.GetValue("ACC.open", lobjChartX.RecordCount))
             Assert.Equal(105.25, lobjChartX.GetValue("ACC.close", lobjChartX.RecordCount))

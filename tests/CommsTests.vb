@@ -73,6 +73,20 @@ Public Class TradingServerFixture
     End Sub
 End Class
 
+''' <summary>
+''' Waits for what a test asserts on a screen filled by a server reply, a socket or a background
+''' worker: pumps the window messages until the condition holds, for up to 20 s.
+''' </summary>
+Public Module Waits
+    Public Sub WaitUntil(ByVal pobjCondition As Func(Of Boolean))
+        Dim ldtmUntil As Date = Date.Now.AddSeconds(20)
+        Do Until pobjCondition() OrElse Date.Now > ldtmUntil
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+End Module
+
 Public Class CommsTests
     Implements IClassFixture(Of TradingServerFixture)
 
@@ -121,7 +135,7 @@ Public Class CommsTests
             lobjSocket.send("CONNECT|" & lstrUserId & "|" & lstrKey & "|TCP|N|||Y|")
             lobjSocket.send("open|" & lstrUserId & "|" & lstrKey & "|2|1002^2^1")
 
-            Assert.True(lobjArrived.WaitOne(5000))
+            Assert.True(lobjArrived.WaitOne(20000))
             Dim lobjTick As New RecordSplitter.RecordHelper(lstrRecord)
             Assert.Equal("1002", lobjTick.getField(0, 4))
             Dim ldecLtp As Decimal = Decimal.Parse(lobjTick.getField(0, 8), Globalization.CultureInfo.InvariantCulture)

@@ -20,14 +20,6 @@ Public Class ListsTests
         Return lfrmHost
     End Function
 
-    Private Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
-        Dim ldtmEnd As Date = Now.AddSeconds(20)
-        While Not pobjCondition() AndAlso Now < ldtmEnd
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
     <Fact>
     Public Sub FastGrid_ShowsReplyRowsInTheScreensColumns()
         Dim lvwList As New InheritedList.InheritedVirtualListfast With {.ScreenId = "80"}
@@ -117,7 +109,7 @@ Public Class ListsTests
                                                  End Sub
         lfrmSearch.FindScrip("RELIANCE", , , , "EQ")
         Dim lvwFound As InheritedList.InheritedVirtualListfast = SearchGrid(lfrmSearch)
-        WaitFor(Function() lvwFound.GetItemCount > 0)
+        WaitUntil(Function() lvwFound.GetItemCount > 0)
         Assert.Equal(1, lvwFound.GetItemCount)
         lvwFound.Items(0).Selected = True
         CType(lfrmSearch.Controls.Find("btnAdd", True)(0), Button).PerformClick()
@@ -130,7 +122,7 @@ Public Class ListsTests
         Dim lfrmSearch As Search.frmSearchContracts = NewScripSearch()
         lfrmSearch.FindScrip("ZZZNOTLISTED", , , , "EQ")
         Dim lvwFound As InheritedList.InheritedVirtualListfast = SearchGrid(lfrmSearch)
-        WaitFor(Function() lvwFound.Columns.Count > 0 AndAlso lvwFound.IsEmptyListMsgShown)
+        WaitUntil(Function() lvwFound.Columns.Count > 0 AndAlso lvwFound.IsEmptyListMsgShown)
         Assert.Equal(0, lvwFound.GetItemCount)
         Assert.True(lvwFound.IsEmptyListMsgShown)
         lfrmSearch.Dispose()

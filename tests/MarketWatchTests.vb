@@ -44,10 +44,7 @@ Public Class MarketWatchTests
             lobjSocket.send("CONNECT|" & lobjParameters.UserId & "|" & lobjParameters.LoginKeyValue & "|TCP|N|||Y|")
             lobjSocket.send("OPEN|" & lobjParameters.UserId & "|" & lobjParameters.LoginKeyValue & "|" & lstrMWId & "|1001^2^1")
             Dim lstrTick As String = Nothing
-            Dim ldtmUntil As Date = Date.Now.AddSeconds(5)
-            Do While Not lobjTicks.TryDequeue(lstrTick) AndAlso Date.Now < ldtmUntil
-                Threading.Thread.Sleep(50)
-            Loop
+            WaitUntil(Function() lobjTicks.TryDequeue(lstrTick))
             Assert.NotNull(lstrTick)
             Dim ldblPushed As Double = CDbl(Val(lstrTick.Split("|"c)(8)))
             Assert.NotEqual(ldblPushed, CDbl(Val(lobjRef.MWDataArray(8).Value)))

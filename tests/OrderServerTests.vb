@@ -62,7 +62,7 @@ Public Class OrderServerTests
         Assert.True(lobjSocket.Connect("127.0.0.1", CInt(lstrInteractive.Substring(lstrInteractive.LastIndexOf(":"c) + 1))))
         Try
             lobjSocket.send("CONNECT|" & lobjParameters.UserId & "|" & lobjParameters.LoginKeyValue & "|TCP|N|||Y|")
-            Threading.Thread.Sleep(300)
+            WaitUntil(Function() mobjServer.Host.Sockets.InteractiveTargetsOf(CStr(lobjParameters.UserId)).Count > 0)
             Dim lobjReply As RecordSplitter.RecordHelper = AddCashOrder("1003", Constants.General.BUY_VALUE, "5", "0", "DEMO01")
             Assert.Equal("0", lobjReply.getField(0, 0))
 
@@ -75,10 +75,7 @@ Public Class OrderServerTests
             Assert.Equal("TCS", lobjNet.getFieldByName(5, "Symbol", 1))
             Assert.True(CLng(lobjNet.getFieldByName(5, "C/F Qty", 1)) >= 5)
 
-            Dim ldtmUntil As Date = Date.Now.AddSeconds(5)
-            Do While lobjCodes.Count < 3 AndAlso Date.Now < ldtmUntil
-                Threading.Thread.Sleep(50)
-            Loop
+            WaitUntil(Function() lobjCodes.Count >= 3)
             Assert.Equal(New String() {"75", "76", "82"}, lobjCodes.Take(3).ToArray())
         Finally
             lobjSocket.Disconnect()

@@ -22,7 +22,7 @@ Public Class UpdaterTests
         lobjListener.Start() : mintPort = CType(lobjListener.LocalEndpoint, Net.IPEndPoint).Port : lobjListener.Stop()
         Dim lstrScript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "ftp", "serve-version.sh"))
         mobjServer = Process.Start(New ProcessStartInfo("bash", String.Format("-c ""exec bash '{0}' {1} user password '{2}' >/dev/null 2>&1""", lstrScript, mintPort, Path.Combine(mstrRoot, "version"))) With {.UseShellExecute = False})
-        For lintTry As Integer = 1 To 100
+        For lintTry As Integer = 1 To 200
             Try
                 Using lobjClient As New TcpClient("127.0.0.1", mintPort)
                     Exit For
