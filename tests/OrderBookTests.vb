@@ -67,11 +67,9 @@ Public Class OrderBookTests
         Using lfrmBook As New frmListOrders
             lfrmBook.Show()
             Dim lobjList As InheritedList.InheritedVirtualListfast = lfrmBook.ctlInheritedList
-            Dim ldtmUntil As Date = Date.Now.AddSeconds(10)
-            Do While lobjList.GetItemCount() = 0 AndAlso Date.Now < ldtmUntil
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Loop
+            ' The listing's last step writes the order count in the status bar. The reply's thread
+            ' holds the form until then (SyncLock Me): disposing it earlier deadlocks the runner.
+            WaitUntil(Function() lfrmBook.sbarTotal.Text.StartsWith("Tot.Ords"))
             Assert.Contains(Enumerable.Range(0, lobjList.GetItemCount()), Function(i)
                                                                                Dim lobjRow As Object = lobjList.GetModelObject(i)
                                                                                Return lobjRow.GetType().GetFields().Any(Function(f) CStr(f.GetValue(lobjRow)) = lstrExOrderNo)
