@@ -11,25 +11,14 @@ Public Class OrderEntryTests
         mobjServer = pobjServer
     End Sub
 
-    ''' <summary>The key as the leg's controls get it (their KeyDown handlers are joined in the leg's Load).</summary>
+    ''' <summary>The key as the leg's controls get it (their KeyDown handlers are joined in the leg's Load), once the leg's 200 ms debounce of order keys is over.</summary>
     Private Shared Sub PressKey(ByVal pobjControl As Control, ByVal penmKey As Keys)
         Threading.Thread.Sleep(250)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKey)})
     End Sub
 
-    ''' <summary>The key the leg's Load reads from FasTradePlus.exe.config, put into the test host's config.</summary>
-    Private Shared Sub SetIsSorSetting()
-        Dim lobjMap As New Configuration.ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}
-        Dim lobjConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenMappedExeConfiguration(lobjMap, Configuration.ConfigurationUserLevel.None)
-        lobjConfig.AppSettings.Settings.Remove("ISSOR")
-        lobjConfig.AppSettings.Settings.Add("ISSOR", "False")
-        lobjConfig.Save()
-        Configuration.ConfigurationManager.RefreshSection("appSettings")
-    End Sub
-
     <Fact>
     Public Sub CtrlConfirmsTheValidatedOrderAndItReachesTheBook()
-        SetIsSorSetting()
         Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
             lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
@@ -76,11 +65,7 @@ Public Class OrderEntryTests
             ' Once sent, the leg gives focus back to gfrmMDIMain.ActiveMdiChild: none here, the main window is never shown.
         End Try
 
-        Dim ldtmUntil As Date = Date.Now.AddSeconds(5)
-        Do While TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count = lintBefore AndAlso Date.Now < ldtmUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
+        WaitUntil(Function() TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count > lintBefore)
         Dim lobjOrder As TradingServer.TradeOrder = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Last()
         Assert.Equal("INFY", lobjOrder.Instrument.Symbol)
         Assert.Equal(4L, lobjOrder.Quantity)
