@@ -182,11 +182,9 @@ Public Class AdminTests
             lobjForm.Controls.Add(lobjList)
             lobjForm.Show()
             CType(lobjList.Controls.Find("btnFind", True)(0), Button).PerformClick()
-            For i As Integer = 1 To 20
-                Application.DoEvents()
-                Threading.Thread.Sleep(25)
-            Next
             Dim lobjGrid As ListView = CType(lobjList.Controls.Find("ctlInheritedList", True)(0), ListView)
+            ' ListContractMargin fills its grid from the reply's thread.
+            WaitUntil(Function() lobjGrid.Items.Count > 0)
             Assert.Equal(1, lobjGrid.Items.Count)
             Assert.Equal("DEMO01", lobjGrid.Items(0).SubItems(1).Text)
         End Using
@@ -255,11 +253,7 @@ Public Class AdminTests
             Using lobjWatch As New MultiLegMW.TemporaryMW("Orders", New Search.SearchEventArgs(lobjScripts, Nothing, ""))
                 Dim lobjGrid As MultiLegMW.MultiLegMW = lobjWatch.Controls.OfType(Of MultiLegMW.MultiLegMW)().First()
                 Assert.Equal("RELIANCE", lobjGrid.GetCellData(0, 0))
-                Dim ldtUntil As Date = Date.Now.AddSeconds(5)
-                Do While lobjGrid.GetCellData(0, 1) = "" AndAlso Date.Now < ldtUntil
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(50)
-                Loop
+                WaitUntil(Function() lobjGrid.GetCellData(0, 1) <> "")
                 Assert.True(CDbl(lobjGrid.GetCellData(0, 1)) > 0)
             End Using
         Finally
@@ -299,8 +293,12 @@ Public Class AdminTests
     <Fact>
     Public Sub RightsLimits_ScripPickedInSearchFillsSymbolAndSeries()
         Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
+        ' The search and the scrip it hands back are read from the masters beside the program: under the runner, the shipped ones in bin/.
+        Utilities.LocalDbUtility.DatabaseFolder = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin")
+        Utilities.UtilitiesHelper.UtilityScript.MastersConnection = Nothing
+        Search.frmSearchContracts.mobjSQLLiteCon = New Finisar.SQLite.SQLiteConnection("Data Source=" & IO.Path.Combine(Utilities.LocalDbUtility.DatabaseFolder, "Masters.db") & ";New=False")
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        Using lobjMdi As New Form With {.IsMdiContainer = True}, lobjForm As New Form, lobjEditor As New UserConfiguration.RightsLimits
+        Using lobjTimer As Timer = CloseMessages(), lobjMdi As New Form With {.IsMdiContainer = True}, lobjForm As New Form, lobjEditor As New UserConfiguration.RightsLimits
             lobjMdi.Show()
             lobjForm.MdiParent = lobjMdi
             lobjEditor.GetParentForm = lobjForm
@@ -313,15 +311,12 @@ Public Class AdminTests
             CType(lobjEditor.Controls.Find("btnFindSymbol", True)(0), Button).PerformClick()
             Dim lobjSearch As Form = Application.OpenForms.OfType(Of Search.frmSearchContracts)().First()
             Dim lobjFound As ListView = CType(lobjSearch.Controls.Find("lvwSearchedContracts", True)(0), ListView)
-            Dim ldtUntil As Date = Date.Now.AddSeconds(10)
-            Do While lobjFound.Items.Count = 0 AndAlso Date.Now < ldtUntil
-                Application.DoEvents()
-                Threading.Thread.Sleep(50)
-            Loop
+            WaitUntil(Function() lobjFound.Items.Count > 0)
             lobjFound.Items(0).Selected = True
             CType(lobjSearch.Controls.Find("btnAdd", True)(0), Button).PerformClick()
             Assert.Equal("RELIANCE", lobjEditor.Controls.Find("txtRLSymbol", True)(0).Text)
             Assert.Equal("EQ", lobjEditor.Controls.Find("txtRLSeries", True)(0).Text)
+            lobjSearch.Dispose()
         End Using
     End Sub
 End Class
