@@ -1,5 +1,6 @@
 ' Stand-in for Crownwood.Magic.Docking.DockingManager (Magic library, served by no registry):
-' docks each added content's control at one side of the container, beside the inner control.
+' docks each added content's control at one side of the container, beside the inner control, or
+' auto-hides it: a strip at that side holds its tab and the inner control fills the rest.
 Namespace Crownwood.Magic.Docking
     Public Class DockingManager
         Public Delegate Sub ContextMenuHandler(ByVal pm As Crownwood.Magic.Menus.PopupMenu, ByVal cea As CancelEventArgs)
@@ -10,6 +11,7 @@ Namespace Crownwood.Magic.Docking
 
         Private mobjContainer As ContainerControl
         Private mobjContents As New List(Of Content)
+        Private mobjAutoHidePanels As New Dictionary(Of State, AutoHidePanel)
 
         Public InnerControl As Control
 
@@ -44,6 +46,8 @@ Namespace Crownwood.Magic.Docking
 
         Friend Sub Place(ByVal c As Content)
             If c.Control Is Nothing OrElse mobjContainer Is Nothing Then Return
+            If c.AutoHidePanel IsNot Nothing Then c.AutoHidePanel.RemoveTab(c)
+            c.AutoHidePanel = Nothing
             If c.Control.Parent IsNot mobjContainer Then mobjContainer.Controls.Add(c.Control)
             Select Case c.State
                 Case State.DockTop
@@ -70,6 +74,32 @@ Namespace Crownwood.Magic.Docking
             End If
             c.Control.Visible = True
             c.Docked = (c.State <> State.Floating)
+        End Sub
+
+        ''' <summary>
+        ''' Hides the content into the strip at its side (made on first use); the inner control
+        ''' fills what the strip leaves. The strip's BringContentIntoView shows it again.
+        ''' </summary>
+        Friend Sub AutoHide(ByVal c As Content)
+            If c.Control Is Nothing OrElse mobjContainer Is Nothing Then Return
+            If c.State = State.Floating Then c.State = State.DockLeft
+            Dim lobjStrip As AutoHidePanel = Nothing
+            If Not mobjAutoHidePanels.TryGetValue(c.State, lobjStrip) Then
+                lobjStrip = New AutoHidePanel(c.State)
+                mobjAutoHidePanels(c.State) = lobjStrip
+                mobjContainer.Controls.Add(lobjStrip)
+            End If
+            If c.AutoHidePanel IsNot Nothing AndAlso c.AutoHidePanel IsNot lobjStrip Then c.AutoHidePanel.RemoveTab(c)
+            lobjStrip.AddTab(c)
+            c.AutoHidePanel = lobjStrip
+            If c.Control.Parent IsNot mobjContainer Then mobjContainer.Controls.Add(c.Control)
+            c.Control.Visible = False
+            lobjStrip.SendToBack()
+            If InnerControl IsNot Nothing AndAlso InnerControl.Parent Is mobjContainer Then
+                InnerControl.Dock = DockStyle.Fill
+                InnerControl.BringToFront()
+            End If
+            c.Docked = True
         End Sub
     End Class
 End Namespace

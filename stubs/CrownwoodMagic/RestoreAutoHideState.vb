@@ -1,5 +1,5 @@
 ' Stand-in for Crownwood.Magic.Docking.RestoreAutoHideState (Magic library, served by no registry):
-' puts a content back, shown, at the given side of its manager's container.
+' puts a content into the auto-hidden state at the given side of its manager's container.
 Namespace Crownwood.Magic.Docking
     Public Class RestoreAutoHideState
         Private mState As State
@@ -12,8 +12,7 @@ Namespace Crownwood.Magic.Docking
 
         Public Sub PerformRestore(ByVal dm As DockingManager)
             mobjContent.State = mState
-            mobjContent.AutoHidePanel = Nothing
-            dm.Place(mobjContent)
+            dm.AutoHide(mobjContent)
         End Sub
     End Class
 End Namespace
