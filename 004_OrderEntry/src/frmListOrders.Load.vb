@@ -1,18 +1,19 @@
 ' The order book's Load: no piece of frmListOrders had one, so nothing was listed. It does what the
 ' form's own code expects before a listing: the parameter and filter arrays, the status and book
-' type tables behind cboStatus / cboBookType, the handlers the form has but never joined, then one
-' listing.
+' type tables behind cboStatus / cboBookType, the handlers the form has but never joined, the search
+' panel docked (auto-hidden, F5 shows it) as the other books dock theirs, then one listing.
 Partial Public Class frmListOrders
 
     Private Sub frmListOrders_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Slot counts as SetNameParameters and the filter checks need them: 21, 19 and 2 slots,
-        ' and filter slots 0 to 6.
-        ReDim mstrNameParameters(20)
-        ReDim mstrValueParameters(20)
-        ReDim mstrTradeNameParameters(18)
-        ReDim mstrTradeValueParameters(18)
-        ReDim mstrUnsentOrdersNameParameters(1)
-        ReDim mstrUnsentOrdersValueParameters(1)
+        ' each with the two spare slots GetDataFromServer writes the login key into, and filter
+        ' slots 0 to 6.
+        ReDim mstrNameParameters(22)
+        ReDim mstrValueParameters(22)
+        ReDim mstrTradeNameParameters(20)
+        ReDim mstrTradeValueParameters(20)
+        ReDim mstrUnsentOrdersNameParameters(3)
+        ReDim mstrUnsentOrdersValueParameters(3)
         ReDim mstrFilterParam(6)
 
         SetNameParameters()
@@ -21,7 +22,7 @@ Partial Public Class frmListOrders
         PopulateTradeNameLocationMapColl()
 
         ' Column 0 is the code sent in the filter (blank/0 = all), column 1 the text shown.
-        mStrStatus = New String(,) {{"0", "All"}, {"1", "Pending"}, {"2", "Traded"}, {"3", "Cancelled"}, {"4", "Rejected"}}
+        mStrStatus = New String(,) {{"0", "All"}, {"1", "Pending"}, {"2", "Traded"}, {"3", "Cancelled"}, {"4", "Rejected"}, {"6", "Unsent Orders"}}
         mStrBookType = New String(,) {{"0", "All"}, {General.ORDER_TYPE_RL_VALUE, General.ORDER_TYPE_RL}, {General.ORDER_TYPE_SL_VALUE, General.ORDER_TYPE_SL}}
         cboStatus.Items.Clear()
         For lintRow As Integer = 0 To mStrStatus.GetUpperBound(0)
@@ -46,10 +47,17 @@ Partial Public Class frmListOrders
         AddHandler chkShowCombinedBook.CheckedChanged, AddressOf chkShowCombinedBook_CheckedChanged
         AddHandler ctlInheritedList.GotFocus, AddressOf ctlInheritedList_GotFocus
         AddHandler ctlInheritedList.LostFocus, AddressOf ctlInheritedList_LostFocus
+        ' The form's KeyDown takes the keys of its lists and buttons (Escape, F5, Ctrl+Tab, the rest
+        ' to the main window), so it sees them first.
+        Me.KeyPreview = True
         AddHandler Me.KeyDown, AddressOf frmListOrders_KeyDown
         AddHandler Me.Closing, AddressOf frmListOrders_Closing
         AddHandler Me.Activated, AddressOf frmListOrders_Activated
         AddHandler Me.GotFocus, AddressOf frmListOrders_GotFocus
+        AddHandler EditOrderEvent, AddressOf gfrmMDIMain.EditOrder
+
+        ShowDockableMsgPnl(Me, pnlSearch, "Order Search.", 3, pnlSearchResult, dockmanger)
+        ShowHideSearchPnl(dockmanger, mblnDockpnlstate)
 
         mblnLoadComplete = True
         ListOrder(True, True)
