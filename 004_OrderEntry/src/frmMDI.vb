@@ -347,15 +347,11 @@ Public Class frmMDI
                     Next
                 Case CODE_ORDER
                     Dim lobjRecord As New RecordHelper(lstrMessage)
-                    If gfrmPopupWinColl.ContainsKey("frmListOrders") Then
-                        CType(gfrmPopupWinColl("frmListOrders"), frmListOrders).ListOrder(False, False, "", "", "", "", "", "", lobjRecord)
-                    End If
+                    RouteToBooks(lobjRecord, lobjRecord.getField(0, 8), "")
                     AddMessage(MSG_ORDER, MessageText(lobjRecord), Color.FromName(gstrBUYConfirmMsgColor))
                 Case Constants.MessageIdentifiers.MESSAGE_TRADE_STREAM
                     Dim lobjRecord As New RecordHelper(lstrMessage)
-                    If gfrmPopupWinColl.ContainsKey("frmListOrders") Then
-                        CType(gfrmPopupWinColl("frmListOrders"), frmListOrders).ListOrder(False, False, "", "", "", "", "", "", lobjRecord)
-                    End If
+                    RouteToBooks(lobjRecord, lobjRecord.getField(0, 11), lobjRecord.getField(0, 8))
                     If gfrmPopupWinColl.ContainsKey("frmListNetPosition") Then
                         CType(gfrmPopupWinColl("frmListNetPosition"), frmListNetPosition).AutoRefreshNetBook("", "", "", lobjRecord, lstrMessage)
                     End If
@@ -633,12 +629,18 @@ Public Class frmMDI
         lfrmMovement.FillControlsUsingCurrentlySelectedScript()
     End Sub
 
+    ''' <summary>the order book; one that was closed (only hidden, its list emptied) is listed again</summary>
     Public Sub OpenOrderList(ByVal e As KeyEventArgs)
+        Dim lblnReopened As Boolean = gfrmPopupWinColl.ContainsKey("frmListOrders")
         OpenPopup("frmListOrders", GetType(frmListOrders))
+        If lblnReopened Then CType(gfrmPopupWinColl("frmListOrders"), frmListOrders).ListOrder(True, True)
     End Sub
 
+    ''' <summary>the trade book; one that was closed (only hidden, its lists emptied) is listed again</summary>
     Public Sub OpenTradeBook(ByVal e As KeyEventArgs)
+        Dim lblnReopened As Boolean = gfrmPopupWinColl.ContainsKey("frmListTrades")
         OpenPopup("frmListTrades", GetType(frmListTrades))
+        If lblnReopened Then CType(gfrmPopupWinColl("frmListTrades"), frmListTrades).FindTrade(True, True, "", "", "", "", "", Nothing)
     End Sub
 
     Public Sub OpenNetPosition(ByVal e As KeyEventArgs)

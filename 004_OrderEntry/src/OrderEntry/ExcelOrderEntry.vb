@@ -257,7 +257,7 @@ Public Class ExcelOrderEntry
         End Try
     End Sub
 
-    Private Function GetOrderImage(ByVal plngOrderId As Long) As String
+    Friend Shared Function GetOrderImage(ByVal plngOrderId As Long) As String
 
         Dim mstrPreEditOrderDetails As String = ""
         Dim mstrParameterNames(3) As String
