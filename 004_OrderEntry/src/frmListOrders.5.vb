@@ -622,6 +622,9 @@ Partial Public Class frmListOrders
                         ' SetDelegatedMessage, because AsynchronousCancellALL binds to this method
                         ' by name.
                         GetLablelNSetFocus(objRecordSplitter)
+                        ' ClearStatusStrip above also emptied the trade totals, and the trade list's reply
+                        ' may already have come in: they are set again from that list.
+                        If chkShowCombinedBook.Checked Then GetTradeLablelNSetFocus(Nothing)
 
                     End Try
                 End SyncLock

@@ -3,7 +3,8 @@
 ''' Record 0 is the header "status|message|rowCount|...". A single-record (pre-edit) reply has its
 ''' field names at General.ROW_COLUMN_NAME and its values at General.ROW_DATA_START; a list reply has
 ''' names at 1, types, widths and positions at 2-4 and data from 5.
-''' A record or field outside the reply reads as Nothing; writing one is ignored.
+''' A record or field outside the reply reads as Nothing; writing a field past a record's end
+''' lengthens the record, writing to a missing record is ignored.
 ''' </summary>
 <Serializable()> _
 Public Class RecordHelper
@@ -48,9 +49,20 @@ Public Class RecordHelper
         Return records(pintRecord)(pintField)
     End Function
 
+    ''' <summary>
+    ''' Writes a field; one past the end of the record lengthens it with blank fields (the order
+    ''' book marks the totals row in field 4 of a header that has four).
+    ''' </summary>
     Public Sub setField(ByVal pintRecord As Integer, ByVal pintField As Integer, ByVal pstrValue As String)
         If pintRecord < 0 OrElse pintRecord >= records.Length Then Return
-        If pintField < 0 OrElse pintField >= records(pintRecord).Length Then Return
+        If pintField < 0 Then Return
+        If pintField >= records(pintRecord).Length Then
+            Dim lintLength As Integer = records(pintRecord).Length
+            ReDim Preserve records(pintRecord)(pintField)
+            For lintBlank As Integer = lintLength To pintField
+                records(pintRecord)(lintBlank) = ""
+            Next
+        End If
         records(pintRecord)(pintField) = pstrValue
     End Sub
 
