@@ -132,7 +132,7 @@ Public Class OrderServerTests
         Assert.Equal("1", lobjOddLot.getField(0, 0))
         Assert.Contains("lot size", lobjOddLot.getField(0, 1))
         Dim lobjBook As RecordSplitter.RecordHelper = Post(Constants.OrderConstants.URL_LIST_ORDER, Constants.SearchConstants.PARAMSYMBOL, "NIFTY")
-        Assert.Equal("0", lobjBook.getField(0, 2))
+        Assert.Equal("1", lobjBook.getField(0, 2)) ' the totals row only
     End Sub
     ' Square off (frmListNetPosition's row names) closes the client's position with a market order
     ' placed by the dealer, so the net quantity returns to zero.

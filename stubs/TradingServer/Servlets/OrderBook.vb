@@ -4,7 +4,8 @@
 ''' when they cross it (a market order at once, a limit or a triggered stop-loss when the price
 ''' reaches it; resting ones on later moves), modified or cancelled. Each change is pushed to the
 ''' interactive connections of the placing user and of the account as a "75" order record, each
-''' fill as a "76" trade record followed by the account's "82" net position record.
+''' fill as a "76" trade record, the account's "82" net position record, then the order's "75"
+''' (now traded).
 ''' Everything is held in memory under Store.SyncRoot.
 ''' </summary>
 Public Class OrderBook
@@ -127,6 +128,7 @@ Public Class OrderBook
         Push(pobjOrder, TRADE_CODE, lobjTrade.ToRecord(TRADE_CODE))
         Dim lobjPosition As NetPosition = Positions(False).FirstOrDefault(Function(p) p.Account Is pobjOrder.Account AndAlso p.Instrument Is pobjOrder.Instrument AndAlso p.Delivery = pobjOrder.Delivery)
         If lobjPosition IsNot Nothing Then Push(pobjOrder, NetPosition.CODE, lobjPosition.ToRecord(NetPosition.CODE))
+        Push(pobjOrder, ORDER_CODE, pobjOrder.ToRecord(ORDER_CODE))
     End Sub
 
     ''' <summary>

@@ -253,7 +253,7 @@ Public NotInheritable Class OrderServlets
     Public Shared Function UnsentOrders(ByVal r As ServletRequest) As String
         If r.Session() Is Nothing Then Return NOT_LOGGED_IN
         If r("whattodo").Trim().ToLowerInvariant() = "listunsent" Then
-            Return ListLayout.FromRecords(TradeOrder.Columns, TradeOrder.ColumnTypes, New List(Of String())())
+            Return ListLayout.FromRecords(TradeOrder.Columns, TradeOrder.ColumnTypes, New List(Of String())(), TradeOrder.Totalled)
         End If
         Return "1|There are no unsent orders|0"
     End Function
@@ -301,7 +301,7 @@ Public NotInheritable Class OrderServlets
         SyncLock r.Store.SyncRoot
             Dim lobjRows As IEnumerable(Of String()) = lobjBook.Orders.Where(Function(o) lobjBook.IsVisibleTo(o.Account, lobjSession.User) AndAlso FitsSearch(r, o) AndAlso
                 Fits(r(N("f_Status", "OEStatus")), CStr(o.Status)) AndAlso Fits(r(N("f_BookType", "OEBookType")), o.BookType)).Reverse().Select(Function(o) o.ToRecord(OrderBook.ORDER_CODE))
-            Return ListLayout.FromRecords(TradeOrder.Columns, TradeOrder.ColumnTypes, lobjRows.ToList())
+            Return ListLayout.FromRecords(TradeOrder.Columns, TradeOrder.ColumnTypes, lobjRows.ToList(), TradeOrder.Totalled)
         End SyncLock
     End Function
 
@@ -313,7 +313,7 @@ Public NotInheritable Class OrderServlets
         SyncLock r.Store.SyncRoot
             Dim lobjRows As IEnumerable(Of String()) = lobjBook.Trades.Where(Function(t) lobjBook.IsVisibleTo(t.Order.Account, lobjSession.User) AndAlso FitsSearch(r, t.Order) AndAlso
                 Fits(r(ServerNames.Get("TradeBean", "f_BookType", "TRBookType")), t.Order.BookType)).Reverse().Select(Function(t) t.ToRecord(OrderBook.TRADE_CODE))
-            Return ListLayout.FromRecords(TradeFill.Columns, TradeFill.ColumnTypes, lobjRows.ToList())
+            Return ListLayout.FromRecords(TradeFill.Columns, TradeFill.ColumnTypes, lobjRows.ToList(), TradeFill.Totalled)
         End SyncLock
     End Function
 End Class

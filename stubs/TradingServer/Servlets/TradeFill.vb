@@ -17,6 +17,8 @@ Public Class TradeFill
         "HLN", "SLA", "SLA", "SLA", "SLN", "SLN", "HLN", "SLA", "SLA", "SLA", "SLA", "SRN", "SLA",
         "SLA", "SRN", "SRN", "SRN", "SLA", "SRN", "SLA", "SLD", "SLA"}
     Public Const RECORD_FIELDS As Integer = 47
+    ''' <summary>Columns summed in the list's totals row.</summary>
+    Public Shared ReadOnly Totalled() As String = {"Qty", "Value"}
     Public Const TRADE_CONFIRMATION As String = "2222"
 
     Private Shared Function Col(ByVal pstrName As String, ByVal pintField As Integer) As KeyValuePair(Of String, Integer)

@@ -51,6 +51,8 @@ Public Class TradeOrder
         "SLA", "SRN", "SRN", "SRN", "SRN", "SRN", "SRN", "SLA", "SLA", "SLA", "SLA", "SLA",
         "SLA", "SLA", "SLD", "SLD", "SLA"}
     Public Const RECORD_FIELDS As Integer = 71
+    ''' <summary>Columns summed in the list's totals row (the book's TOTALQTY, TOTALPENDINGQTY, TOTALVALUE).</summary>
+    Public Shared ReadOnly Totalled() As String = {"Qty", "Pending Qty", "Value"}
 
     Private Shared Function Col(ByVal pstrName As String, ByVal pintField As Integer) As KeyValuePair(Of String, Integer)
         Return New KeyValuePair(Of String, Integer)(pstrName, pintField)
