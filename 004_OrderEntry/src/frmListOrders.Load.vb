@@ -45,6 +45,9 @@ Partial Public Class frmListOrders
         AddHandler btnReleaseAll.Click, AddressOf btnReleaseAll_Click
         AddHandler btnCancel.Click, AddressOf btnCancel_Click
         AddHandler chkShowCombinedBook.CheckedChanged, AddressOf chkShowCombinedBook_CheckedChanged
+        ' The box may have been set before its handler was joined (the trade book's New checks it):
+        ' the order and trade panes are laid out as it stands.
+        ShowBookPanels(chkShowCombinedBook.Checked)
         AddHandler ctlInheritedList.GotFocus, AddressOf ctlInheritedList_GotFocus
         AddHandler ctlInheritedList.LostFocus, AddressOf ctlInheritedList_LostFocus
         ' The form's KeyDown takes the keys of its lists and buttons (Escape, F5, Ctrl+Tab, the rest

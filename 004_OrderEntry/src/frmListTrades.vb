@@ -9,8 +9,7 @@ Public Class frmListTrades
     Public Sub New()
         MyBase.New()
         Me.Text = "Trade Book"
-        ' Load joins CheckedChanged only later, so the trade pane is laid out here as well.
-        showCombinedBook(True)
+        chkShowCombinedBook.Checked = True
     End Sub
 
     ''' <summary>lists the orders and trades for the search fields (see frmListOrders.ListOrder)</summary>
