@@ -271,9 +271,8 @@ Public Class ScriptSearch
             If Me.txtSymbol.Text = "" Then
                 Exit Sub
             End If
-            ' The equity lookup always passes 0 as the exchange id, so the selected exchange plays
-            ' no part in finding the security. It only travels out with the event.
-            objSecurity = mobjBusinessLogic.ScriptDetails.GetScript(0, CInt(Constants.General.MKT_EQUITY_VALUE), mstrSymbol, mstrSeries)
+            ' The lookup takes the selected exchange, so the security carries that exchange's token.
+            objSecurity = mobjBusinessLogic.ScriptDetails.GetScript(CInt(mobjBusinessLogic.EMS.GetExchangeId(mstrExchange)), CInt(Constants.General.MKT_EQUITY_VALUE), mstrSymbol, mstrSeries)
 
             If objSecurity Is Nothing Then
                 MessageBox.Show("Select valid symbol", "Script Search", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -7,7 +7,9 @@ Imports System.Configuration
 Module modStartUp
 
     Public mobjSocketHelper As SocketHelper
-    Public mobjBusinessLogic As BusinessLogic
+    ' Replaced by the one the main program writes to BusinessLogic.data (its server and login);
+    ' without that file the filter still finds scrips in the masters, but no server sends bars.
+    Public mobjBusinessLogic As BusinessLogic = BusinessLogic.GetInstance
     Public mstrDataFile As String = IO.Path.DirectorySeparatorChar & "BusinessLogic.data"
     Public Const CHARTBASEDBFILE As String = "\ChartBaseDB.db"
     Public Const INTRADAYBASEDBFILE As String = "\IntraDayData.db"
