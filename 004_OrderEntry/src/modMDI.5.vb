@@ -166,7 +166,8 @@ Partial Friend Module modMDI
                 Dim i As Integer
                 For i = 0 To gobjServerSocket.gobjList.Count - 1
                     If ((Not gobjServerSocket.gobjList.Item(i) Is Nothing) AndAlso (Not gobjServerSocket.gobjList.Item(i).sTag Is Nothing)) AndAlso (gobjServerSocket.gobjList.Item(i).sTag = "CHART") Then
-                        gobjServerSocket.Send(pstrData, gobjServerSocket.gobjList.Item(i).intIndex)
+                        ' One record a line: the chart splits what it reads on line ends.
+                        gobjServerSocket.Send(pstrData & vbCrLf, gobjServerSocket.gobjList.Item(i).intIndex)
                     End If
                 Next
             End If
