@@ -94,6 +94,7 @@ Partial Class frmMDI
         AddHandler lctlMenu.Cascade_Clicked, AddressOf ctlMenu_Cascade_Clicked
         AddHandler lctlMenu.HandleWindowActivate, AddressOf ctlMenu_HandleWindowActivate
         AddHandler lctlMenu.RemoveSelectedLink_Clicked, AddressOf ctlMenu_RemoveSelectedLink_Clicked
+        AddHandler lctlMenu.DownloadUpdates_Clicked, AddressOf ctlMenu_DownloadUpdates_Clicked
 
         ' before login the menu shows only what needs no session
         lctlMenu.loadLogOutRibbon()
@@ -388,6 +389,14 @@ Partial Class frmMDI
 
     Public Sub ctlMenu_RemoveSelectedLink_Clicked(ByVal pstrLinks As String)
         WriteLinkToFile(UsefullLinksFile, pstrLinks, False)
+    End Sub
+
+    ''' <summary>
+    ''' Starts the updater (found, as Chart.exe is, from the current folder) with the FTP server the
+    ''' login read, in the one argument its Main splits: "server|user|password".
+    ''' </summary>
+    Public Sub ctlMenu_DownloadUpdates_Clicked()
+        Process.Start(DOWNLOAD_APP_EXE_NAME, """" & gstrFtpServer & "|" & gstrFtpUserName & "|" & gstrFtpPassword & """")
     End Sub
 #End Region
 
