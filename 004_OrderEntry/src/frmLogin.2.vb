@@ -72,9 +72,10 @@ Partial Public Class frmLogin
 
             ReadServerParameters()
             ReadUserRights()
+            If chkbscriptmaster.Checked Then DownloadMasters()
 
-            ' Masters and screens are the shipped databases beside the exe; the EMS read above
-            ' decides which exchanges and markets they are read for.
+            ' Masters and screens are the databases beside the exe (shipped, or just downloaded);
+            ' the EMS read above decides which exchanges and markets they are read for.
             ConnectToSQLLiteMasters()
             ConnectToSQLLiteScreens()
             gobjBusinessLogic.ScriptDetails = gobjUtilityScript
@@ -220,6 +221,30 @@ Partial Public Class frmLogin
     End Sub
 
     Private mstrFirstMarketWatchId As String = ""
+
+    ''' <summary>
+    ''' "Script Master" ticked: the masters and screens zips named in the FTP settings are
+    ''' downloaded through gobjMstrsFTP and unzipped beside the exe over the shipped databases,
+    ''' which stay closed meanwhile. A file that cannot be downloaded leaves its database as it was.
+    ''' </summary>
+    Private Sub DownloadMasters()
+        gblnMastersDownloadInprocess = True
+        Try
+            DisConnectSQLLiteMasters()
+            DisConnectSQLLiteScreens()
+            gobjMstrsFTP = New Downloads.clsFTP(gstrFtpServer, gstrFtpUserName, gstrFtpPassword, gstrFtpPath)
+            AddHandler gobjMstrsFTP.DownloadStatus, AddressOf DownloadStausHandler
+            For Each lstrFile As String In New String() {gstrFtpMastersFileName, gstrFtpScreensFileName}
+                If gobjMstrsFTP.DownloadFile(lstrFile, Application.StartupPath) Then
+                    Downloads.clsFTP.UnZip(IO.Path.Combine(Application.StartupPath, lstrFile), Application.StartupPath)
+                Else
+                    MyMessage.Show("Unable to download " & lstrFile & " : " & gobjMstrsFTP.ErrorMessage, gstrMyTitle, Me.Text, CustomDialogIcons.Warning)
+                End If
+            Next
+        Finally
+            gblnMastersDownloadInprocess = False
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Reply of URL_SERVER_PARAMETERS, record 1 by UserSettingsEnum. A blank field keeps the local
