@@ -3,7 +3,7 @@
 Public Class ChartTests
 
     ' An intraday chart window of ACC with three one-minute bars, shown so that it can be invoked.
-    Private Function OpenChart() As Chart.frmChart
+    Friend Shared Function OpenChart() As Chart.frmChart
         Dim lobjBars As New ArrayList
         For i As Integer = 0 To 2
             Dim lobjBar As New Chart.modStartUp.BarData
@@ -22,7 +22,7 @@ Public Class ChartTests
     End Function
 
     ' A broadcast record in the layout of frmChartsExe.BroadCastPosition for the key 7^2^1.
-    Private Function Tick(ByVal pstrTime As String, ByVal pstrVolume As String, ByVal pstrLtp As String) As String
+    Friend Shared Function Tick(ByVal pstrTime As String, ByVal pstrVolume As String, ByVal pstrLtp As String) As String
         Dim f(56) As String
         f(0) = "60" : f(1) = pstrTime : f(2) = "2" : f(3) = "1" : f(4) = "7"
         f(7) = "1" : f(8) = "1" : f(13) = pstrVolume : f(14) = pstrLtp

@@ -1,0 +1,179 @@
+Imports System.IO
+
+' Chart.exe started alone, live ticks relayed to it, the updater started from the terminal, and the
+' masters downloaded at login from the FTP stand-in (stubs/ftp/serve-version.sh).
+Public Class ChartAndDownloadsTests
+    Implements IClassFixture(Of TradingServerFixture)
+
+    Private ReadOnly mobjServer As TradingServerFixture
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+    End Sub
+
+    ''' <summary>the build output folder (bin) beside the tests, with the shipped databases copied beside the runner</summary>
+    Friend Shared Function BinFolder() As String
+        Dim lstrRoot As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(lstrRoot, "bin", "Masters.db"))
+            lstrRoot = Path.GetDirectoryName(lstrRoot.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
+            File.Copy(Path.Combine(lstrRoot, "bin", lstrName), Path.Combine(Application.StartupPath, lstrName), True)
+        Next
+        Return Path.Combine(lstrRoot, "bin")
+    End Function
+
+    Friend Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
+        Dim ldtmEnd As Date = Now.AddSeconds(20)
+        Do Until pobjCondition() OrElse Now > ldtmEnd
+            Application.DoEvents() : Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ' Started alone (no BusinessLogic.data), the filter picks BSE equity RELIANCE and Go charts it
+    ' under the BSE scrip's own token.
+    <Fact>
+    Public Sub ChartAlone_ChartsBseEquityByItsOwnToken()
+        BinFolder()
+        Chart.modStartUp.mobjBusinessLogic.ConnectionParameters.SERVER = mobjServer.HttpAddress
+        Using lfrmMain As New Chart.frmChartsExe
+            lfrmMain.Show()
+            Dim lctlSearch As Control = lfrmMain.Controls.Find("pnlFilter", True)(0).Controls(0)
+            lctlSearch.Controls.Find("cboExchange", True)(0).Text = "BSE"
+            lctlSearch.Controls.Find("cboMarket", True)(0).Text = "Equity"
+            lctlSearch.Controls("pnlSymbol").Controls("txtSymbol").Text = "RELIANCE"
+            CType(lctlSearch.Controls.Find("btnGo", True)(0), Button).PerformClick()
+            WaitFor(Function() Chart.modStartUp.gobjChartsColl.Count > 0)
+            Assert.True(Chart.modStartUp.gobjChartsColl.ContainsKey("500001^1^1"))
+            lfrmMain.Close()
+        End Using
+    End Sub
+
+    ' Three ticks relayed within one second (one read of the chart's socket) all reach the live bar.
+    <Fact>
+    Public Sub EveryRecordRelayedInASecondMovesTheChart()
+        InitializeServerSocket()
+        Chart.modStartUp.gobjChartsColl = New Hashtable
+        Dim lobjSocket As New Chart.SocketHelper
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart(), lobjMain As New Chart.frmChartsExe
+            Chart.modStartUp.gobjChartsColl.Add("7^2^1", lobjChart)
+            AddHandler lobjSocket.MessageArrived, AddressOf lobjMain.BroadCastMsgArrived
+            lobjSocket.initialize()
+            lobjSocket.startReceiving()
+            lobjSocket.SendData("CHART~OPENMBP|2|key|7^2^1")
+            WaitFor(Function() Is_ChartsOpen())
+            SendDataToChart(ChartTests.Tick("11:00:05", "5000", "104.50"))
+            SendDataToChart(ChartTests.Tick("11:00:20", "5300", "106.00"))
+            SendDataToChart(ChartTests.Tick("11:00:40", "5600", "105.25"))
+            Dim lobjChartX As AxSTOCKCHARTXLib.AxStockChartX = lobjChart.StockChartX1
+            WaitFor(Function() lobjChartX.GetValue("ACC.close", lobjChartX.RecordCount) = 105.25)
+            Assert.Equal(106.0, lobjChartX.GetValue("ACC.high", lobjChartX.RecordCount))
+            lobjSocket.setStopValue = True
+            lobjSocket.DisconnectSocket()
+            gobjServerSocket.DisconnectSocket()
+            gobjServerSocket = Nothing
+        End Using
+    End Sub
+
+    ' Download Updates starts the updater from the current folder with the login's FTP settings in
+    ' the one argument its Main splits (its log, VERSIONLOG.txt beside it, shows what it read).
+    <Fact>
+    Public Sub DownloadUpdatesStartsTheUpdaterWithTheFtpSettings()
+        Dim lstrBin As String = BinFolder()
+        Dim lstrLog As String = Path.Combine(lstrBin, "VERSIONLOG.txt")
+        Dim lstrServer As String = "127.0.0.1:" & New Random().Next(30000, 40000)
+        Dim lstrFolder As String = Environment.CurrentDirectory
+        gstrFtpServer = lstrServer : gstrFtpUserName = "user" : gstrFtpPassword = "pass word"
+        File.Delete(lstrLog)
+        Try
+            Environment.CurrentDirectory = lstrBin
+            Using lfrmMain As New frmMDI
+                lfrmMain.ctlMenu_DownloadUpdates_Clicked()
+            End Using
+            WaitFor(Function() File.Exists(lstrLog) AndAlso File.ReadAllText(lstrLog).Contains("gstrFtpUserName = user"))
+            Dim lstrRead As String = File.ReadAllText(lstrLog)
+            Assert.Contains("args = 1", lstrRead)
+            Assert.Contains("gstrFtpServer = " & lstrServer, lstrRead)
+        Finally
+            Environment.CurrentDirectory = lstrFolder
+            For Each lstrProcess As String In Directory.GetDirectories("/proc")
+                Try
+                    If File.ReadAllText(Path.Combine(lstrProcess, "cmdline")).Contains(lstrServer) Then Process.GetProcessById(CInt(Path.GetFileName(lstrProcess))).Kill()
+                Catch
+                End Try
+            Next
+        End Try
+    End Sub
+End Class
+
+' "Script Master" ticked at login: the masters come from the FTP stand-in and replace the shipped ones.
+Public Class MastersDownloadTests
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
+
+    Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mstrFolder As String = Path.Combine(Path.GetTempPath(), "masters-" & Guid.NewGuid().ToString("N"))
+    Private mobjFtp As Process
+    Private mintPort As Integer
+
+    Public Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+    End Sub
+
+    <Fact>
+    Public Sub LoginWithScriptMasterMakesTheServedScripSearchable()
+        Dim lstrBin As String = ChartAndDownloadsTests.BinFolder()
+        Directory.CreateDirectory(mstrFolder)
+        For Each lstrName As String In New String() {"Masters.db", "Screens.db"}
+            File.Copy(Path.Combine(lstrBin, lstrName), Path.Combine(mstrFolder, lstrName))
+        Next
+        Using lobjDb As New Finisar.SQLite.SQLiteConnection("Data Source=" & Path.Combine(mstrFolder, "Masters.db"))
+            lobjDb.Open()
+            Using lobjCommand As Finisar.SQLite.SQLiteCommand = lobjDb.CreateCommand()
+                lobjCommand.CommandText = "INSERT INTO Securities VALUES (1099, 'ZENSAR', 'EQ', 'Zensar Technologies Ltd', 1099, 1, 5, 99, 500099, 'ZENSAR', 'ZENSAR TECHNOLOGIES LTD', 'B', 1, 5, 99)"
+                lobjCommand.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim lobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        lobjListener.Start() : mintPort = CType(lobjListener.LocalEndpoint, Net.IPEndPoint).Port : lobjListener.Stop()
+        mobjFtp = Process.Start(New ProcessStartInfo("bash", String.Format("-c ""exec bash '{0}' {1} user password '{2}' >/dev/null 2>&1""", _
+            Path.Combine(lstrBin, "..", "stubs", "ftp", "serve-version.sh"), mintPort, mstrFolder)) With {.UseShellExecute = False})
+        ChartAndDownloadsTests.WaitFor(Function()
+                                           Try
+                                               Using lobjClient As New Net.Sockets.TcpClient("127.0.0.1", mintPort)
+                                                   Return True
+                                               End Using
+                                           Catch ex As Net.Sockets.SocketException
+                                               Return False
+                                           End Try
+                                       End Function)
+
+        gfrmMDIMain = New frmMDI
+        gfrmPopupWinColl = New Hashtable
+        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        Dim lfrmLogin As New frmLogin
+        lfrmLogin.Owner = gfrmMDIMain
+        lfrmLogin.Show()
+        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
+        gstrConnectionMode = "LOCALLAN" : gstrBroadcastMode = "TCP"
+        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort : gstrBroadcastServerIP = gstrInteractiveIP
+        gstrFtpServer = "127.0.0.1:" & mintPort : gstrFtpUserName = "user" : gstrFtpPassword = "password"
+        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
+        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
+        CType(lfrmLogin.Controls.Find("chkbscriptmaster", True)(0), CheckBox).Checked = True
+        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
+
+        Assert.True(gobjUtilityLoginDetails.LoginDone)
+        Assert.Contains("ZENSAR", gobjNSE_EQ_Symbols)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If mobjFtp IsNot Nothing Then
+            mobjFtp.Kill() : mobjFtp.WaitForExit()
+            Directory.Delete(Path.Combine(Path.GetTempPath(), "ftp-version-" & mintPort), True)
+        End If
+        DisConnectSQLLiteMasters()
+        DisConnectSQLLiteScreens()
+        ChartAndDownloadsTests.BinFolder()
+        Directory.Delete(mstrFolder, True)
+    End Sub
+End Class
