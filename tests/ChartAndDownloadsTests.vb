@@ -68,10 +68,10 @@ Public Class ChartAndDownloadsTests
             Dim lobjChartX As AxSTOCKCHARTXLib.AxStockChartX = lobjChart.StockChartX1
             WaitFor(Function() lobjChartX.GetValue("ACC.close", lobjChartX.RecordCount) = 105.25)
             Assert.Equal(106.0, lobjChartX.GetValue("ACC.high", lobjChartX.RecordCount))
-            lobjSocket.setStopValue = True
+            ' As the chart window closes: the terminal then drops its listener when no client is left.
+            lobjSocket.stopBroadCastRcvThread()
             lobjSocket.DisconnectSocket()
-            gobjServerSocket.DisconnectSocket()
-            gobjServerSocket = Nothing
+            WaitFor(Function() gobjServerSocket Is Nothing)
         End Using
     End Sub
 
