@@ -7,11 +7,19 @@ set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build TradingTerminal.sln -c Debug -v q -nologo || exit 1
 RUNNER="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net48"
-# The runner runs from a copy beside the tests, with the tests in its own AppDomain (-noappdomain), so:
-# the screens read and write beside the running exe (Application.StartupPath) in this checkout, not in the
-# package folder all checkouts share; the tests' config is the runner's; and no AppDomain unload after
-# the class aborts Mono's timer thread (aborted inside a sort of its timers, it left a runner that never exited).
-cp "$RUNNER"/xunit.console.exe "$RUNNER"/xunit.runner.*.dll tests/bin/ && cp tests/bin/Tests.dll.config tests/bin/xunit.console.exe.config || exit 1
+# Each class runs from a folder of its own, tests/run, made afresh from the build for every class (beside
+# tests/bin, so that what the tests find from their folder, ../../stubs, is still there). The runner is
+# copied there and runs the tests in its own AppDomain (-noappdomain), so Application.StartupPath, where the
+# screens read and write (the shipped databases and settings files, copied there; the users' own databases
+# and settings, made there), is that folder: a class finds what ships, never what another class left. The
+# tests' config is the runner's; and no AppDomain unload after the class aborts Mono's timer thread
+# (aborted inside a sort of its timers, it left a runner that never exited). mono --debug gives the stack
+# traces in the logs their line numbers.
+fresh_run_folder() {
+  rm -rf tests/run && mkdir tests/run &&
+  cp tests/bin/*.dll tests/bin/*.exe tests/bin/*.pdb tests/bin/*.config bin/*.db 004_OrderEntry/src/*.txt tests/run/ &&
+  cp "$RUNNER"/xunit.console.exe "$RUNNER"/xunit.runner.*.dll tests/run/ && cp tests/bin/Tests.dll.config tests/run/xunit.console.exe.config
+}
 # One virtual display for the run (a new one should it end), on a random high number: an X server that
 # starts on the number of a running one (as xvfb-run -a or -displayfd may, from 99 or 0 up) can make
 # that one refuse a connection, and the screens of a class would then all fail.
@@ -30,10 +38,13 @@ start_display() {
   echo "Xvfb did not start"; exit 1
 }
 rm -f tests/bin/results-*.xml
-for class in $(sed -n 's/^Public Class \([A-Za-z]*Tests\)\b.*/\1/p' tests/*.vb); do
+# Classes named on the command line run alone (bash build-and-test.sh StartTests ...).
+CLASSES="${*:-$(sed -n 's/^Public Class \([A-Za-z]*Tests\)\b.*/\1/p' tests/*.vb)}"
+for class in $CLASSES; do
   for attempt in 1 2; do
     { [ -n "$XVFB" ] && kill -0 $XVFB 2>/dev/null; } || start_display
-    timeout 150 mono tests/bin/xunit.console.exe tests/bin/Tests.dll -noshadow -noappdomain -parallel none -class "Tests.$class" -xml "tests/bin/results-$class.xml" > "tests/bin/run-$class.$attempt.log" 2>&1
+    fresh_run_folder || exit 1
+    timeout 150 mono --debug tests/run/xunit.console.exe tests/run/Tests.dll -noshadow -noappdomain -parallel none -class "Tests.$class" -xml "tests/bin/results-$class.xml" > "tests/bin/run-$class.$attempt.log" 2>&1
     rc=$?
     grep -E "\[FAIL\]|Total:" "tests/bin/run-$class.$attempt.log"
     if [ -s "tests/bin/results-$class.xml" ]; then
@@ -43,9 +54,9 @@ for class in $(sed -n 's/^Public Class \([A-Za-z]*Tests\)\b.*/\1/p' tests/*.vb);
     echo "$class: runner exited $rc without results (attempt $attempt)"
   done
 done
-python3 - <<'PY'
+python3 - $CLASSES <<'PY'
 import glob, re, sys, xml.etree.ElementTree as ET
-classes = re.findall(r"^Public Class ([A-Za-z]*Tests)\b", "".join(open(f).read() for f in glob.glob("tests/*.vb")), re.M)
+classes = sys.argv[1:] or re.findall(r"^Public Class ([A-Za-z]*Tests)\b", "".join(open(f).read() for f in glob.glob("tests/*.vb")), re.M)
 passed = failed = skipped = 0
 for c in classes:
     try:

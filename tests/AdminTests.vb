@@ -293,8 +293,6 @@ Public Class AdminTests
     <Fact>
     Public Sub RightsLimits_ScripPickedInSearchFillsSymbolAndSeries()
         Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
-        ' The search and the scrip it hands back are read from the masters beside the program: under the runner, the shipped ones in bin/.
-        Utilities.LocalDbUtility.DatabaseFolder = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin")
         Utilities.UtilitiesHelper.UtilityScript.MastersConnection = Nothing
         Search.frmSearchContracts.mobjSQLLiteCon = New Finisar.SQLite.SQLiteConnection("Data Source=" & IO.Path.Combine(Utilities.LocalDbUtility.DatabaseFolder, "Masters.db") & ";New=False")
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())

@@ -24,76 +24,38 @@ Public Class AlertTests
         Return lobjTimer
     End Function
 
-    Private Shared Function WaitFor(ByVal pobjCondition As Func(Of Boolean)) As Boolean
-        Dim ldtmUntil As Date = Date.Now.AddSeconds(15)
-        Do Until pobjCondition() OrElse Date.Now > ldtmUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return pobjCondition()
-    End Function
-
     ' Nifty 50 Index >= a value above the stand-in's; once the index passes it, the log opens with
     ' the alert's line.
     <Fact>
     Public Sub IndexAlertSavedByTheForm_ReachesTheMarketAlertsLogWhenTheIndexPassesIt()
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
-        Dim lfrmMain As New frmMDI
-        GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lfrmMain, New Object() {EventArgs.Empty})
-        Application.RemoveMessageFilter(lfrmMain)
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = lfrmMain
-        lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN"
-        gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = mobjServer.Host.Settings.InteractiveAddress
-        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
-        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-        Assert.True(gobjUtilityLoginDetails.LoginDone)
-        Assert.NotEqual(IntPtr.Zero, lfrmMain.Handle)
-        lfrmMain.ConnectToServer()
+        Using New MainWindowSession(mobjServer, "demo", "demo123")
+            ' the alert list's Add (in a window of its own: gblnMDIChild is off)
+            Dim lfrmList As New frmListUserAlerts
+            lfrmList.Show()
+            CType(lfrmList.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+            Dim lfrmAlert As frmUserAlerts = Application.OpenForms.OfType(Of frmUserAlerts)().Single()
+            Dim lcboIndices As ComboBox = CType(lfrmAlert.Controls.Find("cboUAIndexName", True)(0), ComboBox)
+            Assert.True(MainWindowSession.WaitFor(Function() lcboIndices.Items.Count > 0))
+            Assert.Equal("demo", lfrmAlert.Controls.Find("txtUserID", True)(0).Text)
+            CType(lfrmAlert.Controls.Find("rbnUAIndex", True)(0), RadioButton).Checked = True
+            lcboIndices.SelectedItem = lcboIndices.Items.Cast(Of IndexItem)().First(Function(x) x.IndexName = "Nifty 50")
+            CType(lfrmAlert.Controls.Find("chkIndex", True)(0), CheckBox).Checked = True
+            CType(lfrmAlert.Controls.Find("cboIndex", True)(0), ComboBox).SelectedItem = Constants.UserAlertDetailBean.TYPE_GREATER_EQUAL
+            Dim lobjNifty As TradingServer.MarketIndex = mobjServer.Host.Store.Indices.First(Function(x) x.Name = "Nifty 50")
+            Dim ldecValue As Decimal = Math.Round(lobjNifty.Value + 30D)
+            lfrmAlert.Controls.Find("txtIndex", True)(0).Text = CStr(ldecValue)
+            Using lobjTimer As Timer = CloseMessages()
+                CType(lfrmAlert.Controls.Find("btnSave", True)(0), Button).PerformClick()
+            End Using
+            Assert.True(lfrmAlert.IsDisposed OrElse Not lfrmAlert.Visible)
 
-        ' the alert list's Add (outside the main window, which is not shown here: gblnMDIChild is off)
-        Dim lfrmList As New frmListUserAlerts
-        lfrmList.Show()
-        CType(lfrmList.Controls.Find("btnAdd", True)(0), Button).PerformClick()
-        Dim lfrmAlert As frmUserAlerts = Application.OpenForms.OfType(Of frmUserAlerts)().Single()
-        Dim lcboIndices As ComboBox = CType(lfrmAlert.Controls.Find("cboUAIndexName", True)(0), ComboBox)
-        Assert.True(WaitFor(Function() lcboIndices.Items.Count > 0))
-        Assert.Equal("demo", lfrmAlert.Controls.Find("txtUserID", True)(0).Text)
-        CType(lfrmAlert.Controls.Find("rbnUAIndex", True)(0), RadioButton).Checked = True
-        lcboIndices.SelectedItem = lcboIndices.Items.Cast(Of IndexItem)().First(Function(x) x.IndexName = "Nifty 50")
-        CType(lfrmAlert.Controls.Find("chkIndex", True)(0), CheckBox).Checked = True
-        CType(lfrmAlert.Controls.Find("cboIndex", True)(0), ComboBox).SelectedItem = Constants.UserAlertDetailBean.TYPE_GREATER_EQUAL
-        Dim lobjNifty As TradingServer.MarketIndex = mobjServer.Host.Store.Indices.First(Function(x) x.Name = "Nifty 50")
-        Dim ldecValue As Decimal = Math.Round(lobjNifty.Value + 30D)
-        lfrmAlert.Controls.Find("txtIndex", True)(0).Text = CStr(ldecValue)
-        Using lobjTimer As Timer = CloseMessages()
-            CType(lfrmAlert.Controls.Find("btnSave", True)(0), Button).PerformClick()
+            SyncLock mobjServer.Host.Store.SyncRoot
+                lobjNifty.Value = ldecValue + 40D
+            End SyncLock
+            Dim lobjLog As Control = gfrmMarketAlerts.Controls.Find("ctlRichTextBox", True)(0)
+            Assert.True(MainWindowSession.WaitFor(Function() lobjLog.Text.Contains("Nifty 50 Index >= " & ldecValue.ToString("0.00", Globalization.CultureInfo.InvariantCulture))), lobjLog.Text)
+            Assert.True(gfrmMarketAlerts.Visible)
         End Using
-        Assert.True(lfrmAlert.IsDisposed OrElse Not lfrmAlert.Visible)
-
-        SyncLock mobjServer.Host.Store.SyncRoot
-            lobjNifty.Value = ldecValue + 40D
-        End SyncLock
-        Dim lobjLog As Control = gfrmMarketAlerts.Controls.Find("ctlRichTextBox", True)(0)
-        Assert.True(WaitFor(Function() lobjLog.Text.Contains("Nifty 50 Index >= " & ldecValue.ToString("0.00", Globalization.CultureInfo.InvariantCulture))), lobjLog.Text)
-        Assert.True(gfrmMarketAlerts.Visible)
-        ' Mono finalizes a form that still has an owner by laying the owner out after its fonts are
-        ' gone, which ends the runner: the forms opened here are let go of their owners.
-        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().Concat(lfrmMain.OwnedForms).ToArray()
-            lfrmOpen.Owner = Nothing
-        Next
     End Sub
 
     ' frmUserAlerts opens the user search with ShowDialog: Select ends it as a dialog ends (OK), so

@@ -1,11 +1,12 @@
 ''' <summary>
-''' Logs in through frmLogin against the stand-in server (as OrderBookTests does) and gives the
-''' shared session objects back afterwards.
+''' Logs in through the main window's login dialog against the stand-in server (MainWindowSession)
+''' and gives the shared session objects back afterwards.
 ''' </summary>
 Public MustInherit Class LoggedInSession
     Implements IClassFixture(Of TradingServerFixture), IDisposable
 
     Protected ReadOnly mobjServer As TradingServerFixture
+    Private mobjSession As MainWindowSession
     Private ReadOnly mintValidMarkets(,) As Integer
     Private ReadOnly mobjLoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.BusinessLogic.GetInstance.LoginDetails
     Private ReadOnly mobjEMS As Utilities.UtilitiesHelper.UtilityEMS = Utilities.BusinessLogic.GetInstance.EMS
@@ -17,6 +18,7 @@ Public MustInherit Class LoggedInSession
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If mobjSession IsNot Nothing Then mobjSession.Dispose()
         For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().Concat(If(gfrmMDIMain Is Nothing, New Form() {}, gfrmMDIMain.OwnedForms)).ToArray()
             lfrmOpen.Owner = Nothing
         Next
@@ -33,32 +35,7 @@ Public MustInherit Class LoggedInSession
     End Sub
 
     Protected Sub Login(ByVal pstrLoginId As String, ByVal pstrPassword As String)
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
-        gfrmMDIMain = New frmMDI
-        GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(gfrmMDIMain, New Object() {EventArgs.Empty})
-        Application.RemoveMessageFilter(gfrmMDIMain)
-        gfrmPopupWinColl = New Hashtable
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = gfrmMDIMain
-        lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN"
-        gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
-        lfrmLogin.Controls.Find("txtTranPassword", True)(0).Text = "trans123"
-        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-        Assert.True(gobjUtilityLoginDetails.LoginDone)
+        mobjSession = New MainWindowSession(mobjServer, pstrLoginId, pstrPassword, "trans123")
     End Sub
 
     ''' <summary>Answers the screens' message boxes with Yes (else OK) and keeps their texts.</summary>
@@ -76,14 +53,6 @@ Public MustInherit Class LoggedInSession
         lobjTimer.Start()
         Return lobjTimer
     End Function
-
-    Protected Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
-        Dim ldtmEnd As Date = Now.AddSeconds(20)
-        While Not pobjCondition() AndAlso Now < ldtmEnd
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
 End Class
 
 ''' <summary>
@@ -122,7 +91,7 @@ Public Class RiskTests
         Using lfrmSummary As New frmAdminMarginSummary
             lfrmSummary.Show()
             lfrmSummary.btnFind.PerformClick()
-            WaitFor(Function() lfrmSummary.ctlInheritedList.GetItemCount() > 0)
+            MainWindowSession.WaitFor(Function() lfrmSummary.ctlInheritedList.GetItemCount() > 0)
             Assert.Equal(1, lfrmSummary.ctlInheritedList.GetItemCount())
             Assert.Equal("demo", lfrmSummary.ctlInheritedList.GetItemAt(0, 1))
         End Using
@@ -197,9 +166,9 @@ Public Class ExcelTests
         Using lfrmWatch As New frmMultiLegMW With {.MarketWatchId = lobjWatch.Id, .Text = lobjWatch.Name}
             lfrmWatch.Show()
             Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
-            WaitFor(Function() lobjGrid.MaxRow > 0)
+            MainWindowSession.WaitFor(Function() lobjGrid.MaxRow > 0)
             lfrmWatch.mntExportAsCSVViewOnly_Click(Nothing, EventArgs.Empty)
-            WaitFor(Function() lobjGrid.getExcelWorkSheet IsNot Nothing)
+            MainWindowSession.WaitFor(Function() lobjGrid.getExcelWorkSheet IsNot Nothing)
             Dim lobjSheet As Object = lobjGrid.getExcelWorkSheet
             Assert.StartsWith("Market Watch - ", CStr(lobjSheet.Name))
             Dim lintLtp As Integer = Array.FindIndex(lobjGrid.MW_Columns_Array, Function(c) c.Name.EndsWith("LTP"))
@@ -218,7 +187,7 @@ Public Class ExcelTests
             End SyncLock
             Dim lstrBefore As String = CStr(lobjSheet.Cells(2, lintLtpColumn).Value)
             lfrmWatch.MessageArrived(lstrTick)
-            WaitFor(Function() CStr(lobjSheet.Cells(2, lintLtpColumn).Value) <> lstrBefore)
+            MainWindowSession.WaitFor(Function() CStr(lobjSheet.Cells(2, lintLtpColumn).Value) <> lstrBefore)
             Assert.Equal(CDbl(Val(lstrTick.Split("|"c)(8))), CDbl(lobjSheet.Cells(2, lintLtpColumn).Value))
         End Using
     End Sub
@@ -239,16 +208,16 @@ Public Class ExcelTests
             lobjExcel.ReceiveTimeout = 20000
             Dim lobjWriter As New IO.StreamWriter(lobjExcel.GetStream()) With {.AutoFlush = True}
             lobjWriter.Write("ExcelId" & vbCrLf)
-            WaitFor(Function() Is_ExcelOpen())
+            MainWindowSession.WaitFor(Function() Is_ExcelOpen())
             lobjWriter.Write("EXCEL~1~AddOrder|BUY|NSE|Equity|INFY|EQ||||3|1500|DEMO01|False" & vbCrLf)
             Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
-            WaitFor(Function() lobjBook.Orders.Count > lintBefore)
+            MainWindowSession.WaitFor(Function() lobjBook.Orders.Count > lintBefore)
             Dim lobjEquity As TradingServer.TradeOrder = lobjBook.Orders.Last()
             Assert.Equal("INFY", lobjEquity.Instrument.Symbol)
             Assert.Equal(3L, lobjEquity.Quantity)
             lobjWriter.Write("EXCEL~2~AddOrder|SELL|NSE|Derivatives|NIFTY|FUTIDX|31 Dec 2026|XX|-1|2|21000|DEMO01|False" & vbCrLf)
             Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
-            WaitFor(Function() lobjBook.Orders.Count > lintBefore + 1)
+            MainWindowSession.WaitFor(Function() lobjBook.Orders.Count > lintBefore + 1)
             Dim lobjFuture As TradingServer.TradeOrder = lobjBook.Orders.Last()
             Assert.Equal(35001L, CLng(lobjFuture.Instrument.Token))
             Assert.Equal(100L, lobjFuture.Quantity)

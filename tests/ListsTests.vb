@@ -9,10 +9,7 @@ Public Class ListsTests
     ' Header: ok, 2 rows, 3 columns; names; types (the third column hidden); widths; positions; rows.
     Private Const REPLY As String = "0||2|3~Order No|Qty|Hidden~SLAO|SRNO|HRNO~90|60|50~1|2|3~A1|5|x~A2|7|y"
 
-    Private Shared ReadOnly BIN As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
-
     Private Shared Function Host(ByVal pobjControl As Control) As Form
-        Utilities.LocalDbUtility.DatabaseFolder = BIN
         Dim lfrmHost As New Form With {.Name = "frmListTest"}
         pobjControl.Dock = DockStyle.Fill
         lfrmHost.Controls.Add(pobjControl)
@@ -83,11 +80,8 @@ Public Class ListsTests
     Private Shared Function NewScripSearch() As Search.frmSearchContracts
         ' The search reports through a BackgroundWorker: its events must come back to this thread, which pumps them.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        Utilities.LocalDbUtility.DatabaseFolder = BIN
         Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(New String() {"2^1", "1^1", "2^2"})
         Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
-        ' The search opens the masters beside the program; under the test runner that is the runner's folder.
-        Search.frmSearchContracts.mobjSQLLiteCon = New Finisar.SQLite.SQLiteConnection("Data Source=" & Path.Combine(BIN, "Masters.db") & ";New=False")
         Dim lfrmSearch As New Search.frmSearchContracts
         lfrmSearch.Show()
         lfrmSearch.ExchangeId = 2

@@ -3,12 +3,17 @@
 ''' the program starts it: the main window shown, its login form logging demo in against the stand-in.
 ''' </summary>
 Public Class LogOutTests
-    Implements IClassFixture(Of TradingServerFixture)
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
 
-    Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mobjSession As MainWindowSession
 
+    ''' <summary>the main window shown; its login form logs demo in and the session opens the market watch</summary>
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
+        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjSession.Dispose()
     End Sub
 
     ''' <summary>runs pobjAction on the first visible form of type T once one shows (also inside a modal loop)</summary>
@@ -24,38 +29,6 @@ Public Class LogOutTests
         Return lobjTimer
     End Function
 
-    ''' <summary>the main window shown; its login form logs demo in and the session opens the market watch</summary>
-    Private Function StartSession() As frmMDI
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
-        Dim lfrmMain As New frmMDI
-        Using lobjTimer As Timer = WhenShown(Of frmLogin)(Sub(lfrmLogin)
-                                                              gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-                                                              gstrConnectionMode = "LOCALLAN"
-                                                              gstrBroadcastMode = "TCP"
-                                                              gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
-                                                              gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
-                                                              lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
-                                                              lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
-                                                              CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-                                                          End Sub)
-            lfrmMain.Show()
-            Dim ldtmUntil As Date = Date.Now.AddSeconds(20)
-            Do Until lfrmMain.MdiChildren.Length > 0 OrElse Date.Now > ldtmUntil
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Loop
-        End Using
-        Assert.True(gobjUtilityLoginDetails.LoginDone)
-        Return lfrmMain
-    End Function
-
     ''' <summary>LogOut(pintType); the login form it shows again is closed as the main window closes it</summary>
     Private Shared Function LogOutToLogin(ByVal pfrmMain As frmMDI, ByVal pintType As Integer) As frmLogin
         Dim lfrmLoginAgain As frmLogin = Nothing
@@ -65,11 +38,7 @@ Public Class LogOutTests
                                                               lfrmLogin.Close()
                                                           End Sub)
             pfrmMain.LogOut(pintType, "", False)
-            Dim ldtmUntil As Date = Date.Now.AddSeconds(10)
-            Do Until lfrmLoginAgain IsNot Nothing OrElse Date.Now > ldtmUntil
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Loop
+            MainWindowSession.WaitFor(Function() lfrmLoginAgain IsNot Nothing)
         End Using
         gblnMDIClosing = False
         Return lfrmLoginAgain
@@ -79,18 +48,14 @@ Public Class LogOutTests
     <InlineData(LOG_OUT.AFTER_LOGIN_SHOW_LOGIN)>
     <InlineData(LOG_OUT.AFTER_LOGIN_EXIT_ELSE_LOGIN)>
     Public Sub LogOut_KeepsTheHiddenBooksPlaceAndShowsTheLoginAgain(ByVal pintType As Integer)
-        Dim lfrmMain As frmMDI = StartSession()
+        Dim lfrmMain As frmMDI = mobjSession.MainWindow
         Dim lobjConnection As Finisar.SQLite.SQLiteConnection = Nothing
         Try
             gblnSaveWindowLocationAndState = True
             GUI.FormDetails.SaveWindowsLocationAndSize = True
             lfrmMain.OpenOrderList(Nothing)
             Dim lfrmBook As frmListOrders = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders)
-            Dim ldtmUntil As Date = Date.Now.AddSeconds(10)
-            Do Until lfrmBook.cmdFind.Enabled OrElse Date.Now > ldtmUntil
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Loop
+            MainWindowSession.WaitFor(Function() lfrmBook.cmdFind.Enabled)
             Dim lintLeft As Integer = 100 + Environment.TickCount Mod 200
             lfrmBook.Location = New Drawing.Point(lintLeft, 60)
             lfrmBook.Close()
@@ -106,34 +71,26 @@ Public Class LogOutTests
             Assert.Equal(lintLeft, lobjSaved.X)
         Finally
             If lobjConnection IsNot Nothing Then UserSettings.SetValueForKey(lobjConnection, 2, UserSettings.SaveWindowLocationAndState, "False") : lobjConnection.Close()
-            Application.RemoveMessageFilter(lfrmMain)
-            lfrmMain.Dispose()
         End Try
     End Sub
 
     <Fact>
     Public Sub Lock_HidesTheMarketWatchesUntilThePasswordIsGiven()
-        Dim lfrmMain As frmMDI = StartSession()
-        Try
-            Dim lfrmWatch As Form = lfrmMain.MdiChildren.First(Function(f) TypeOf f Is frmMultiLegMW)
-            Assert.True(lfrmWatch.Visible)
-            Dim lblnWatchShownWhileLocked As Boolean = True
-            Using lobjTimer As Timer = WhenShown(Of frmLockTerminal)(Sub(lfrmLock)
-                                                                         lblnWatchShownWhileLocked = lfrmWatch.Visible
-                                                                         lfrmLock.txtPassword.Text = "demo123"
-                                                                         lfrmLock.btnLogin.PerformClick()
-                                                                     End Sub)
-                lfrmMain.LockTerminal()
-            End Using
+        Dim lfrmMain As frmMDI = mobjSession.MainWindow
+        Dim lfrmWatch As Form = lfrmMain.MdiChildren.First(Function(f) TypeOf f Is frmMultiLegMW)
+        Assert.True(lfrmWatch.Visible)
+        Dim lblnWatchShownWhileLocked As Boolean = True
+        Using lobjTimer As Timer = WhenShown(Of frmLockTerminal)(Sub(lfrmLock)
+                                                                     lblnWatchShownWhileLocked = lfrmWatch.Visible
+                                                                     lfrmLock.txtPassword.Text = "demo123"
+                                                                     lfrmLock.btnLogin.PerformClick()
+                                                                 End Sub)
+            lfrmMain.LockTerminal()
+        End Using
 
-            Assert.False(lblnWatchShownWhileLocked)
-            Assert.True(lfrmWatch.Visible)
-            ' The lock window's Exit logs out as an exit after login, which saves the settings first.
-            Assert.Equal(CInt(LOG_OUT.AFTER_LOGIN_EXIT), CInt(Constants.LOGOUT_TYPE.LOGOUT_AUTOSTOP))
-        Finally
-            LogOutToLogin(lfrmMain, LOG_OUT.AFTER_LOGIN_SHOW_LOGIN)
-            Application.RemoveMessageFilter(lfrmMain)
-            lfrmMain.Dispose()
-        End Try
+        Assert.False(lblnWatchShownWhileLocked)
+        Assert.True(lfrmWatch.Visible)
+        ' The lock window's Exit logs out as an exit after login, which saves the settings first.
+        Assert.Equal(CInt(LOG_OUT.AFTER_LOGIN_EXIT), CInt(Constants.LOGOUT_TYPE.LOGOUT_AUTOSTOP))
     End Sub
 End Class

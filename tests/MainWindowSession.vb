@@ -1,15 +1,15 @@
 ''' <summary>
 ''' The main window as the program shows it, logged in through its own login dialog against the
-''' stand-in server (sockets included); Dispose ends the session's sockets before the window, as
-''' a logout does.
+''' stand-in server (sockets connected, the default market watch open); Dispose ends the session's
+''' sockets before the window, as a logout does. The one login of the tests that need a session.
 ''' </summary>
 Public Class MainWindowSession
     Implements IDisposable
 
     Public ReadOnly MainWindow As frmMDI
 
-    Public Sub New(ByVal pobjServer As TradingServerFixture, ByVal pstrLoginId As String, ByVal pstrPassword As String)
-        Utilities.LocalDbUtility.DatabaseFolder = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
+    ''' <summary>logs in; a transaction password given is typed in the login form too</summary>
+    Public Sub New(ByVal pobjServer As TradingServerFixture, ByVal pstrLoginId As String, ByVal pstrPassword As String, Optional ByVal pstrTransactionPassword As String = "")
         Dim lobjLogin As New Timer With {.Interval = 100}
         AddHandler lobjLogin.Tick, Sub()
                                        Dim lfrmLogin As Form = Application.OpenForms.OfType(Of frmLogin).FirstOrDefault()
@@ -18,13 +18,14 @@ Public Class MainWindowSession
                                        PointAtServer(pobjServer)
                                        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
                                        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
+                                       lfrmLogin.Controls.Find("txtTranPassword", True)(0).Text = pstrTransactionPassword
                                        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
                                    End Sub
         lobjLogin.Start()
         MainWindow = New frmMDI
         MainWindow.Show()
         Application.RemoveMessageFilter(MainWindow)
-        WaitFor(Function() gobjUtilityLoginDetails.LoginDone)
+        Assert.True(WaitFor(Function() gobjUtilityLoginDetails.LoginDone))
     End Sub
 
     ''' <summary>the connection settings the login form reads (ConnSettings.txt, ports.txt), pointed at the stand-in</summary>

@@ -2,59 +2,29 @@
 ''' The market watch and market information screens as demo uses them against the stand-in: a
 ''' watch's saved row order and column widths, a new two-leg watch with a formula column, a watch
 ''' made from the top gainers, and the scrip search adding to the watch. Each test starts the main
-''' window, logs in through its login form and answers the message boxes with their first button.
+''' window, logs in through its login dialog and answers the message boxes with their default button.
 ''' </summary>
 Public Class MarketWatchLayoutTests
     Implements IClassFixture(Of TradingServerFixture), IDisposable
 
     Private ReadOnly mobjServer As TradingServerFixture
     Private ReadOnly mobjTimer As New Timer With {.Interval = 200}
+    Private ReadOnly mobjSession As MainWindowSession
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
         mobjServer = pobjServer
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), IO.Path.Combine(Application.StartupPath, lstrName), True)
-        Next
-        ' The main window shows the login as it starts; demo logs in there, pointed at the stand-in.
         AddHandler mobjTimer.Tick, Sub()
-                                       For Each lfrmOpen As Form In Application.OpenForms
-                                           If lfrmOpen.Name = "frmMyMessage" Then
-                                               CType(lfrmOpen.AcceptButton, Button).PerformClick()
-                                               Exit For
-                                           ElseIf TypeOf lfrmOpen Is frmLogin AndAlso lfrmOpen.Visible AndAlso lfrmOpen.Controls.Find("txtPassword", True)(0).Text = "" Then
-                                               gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-                                               gstrConnectionMode = "LOCALLAN"
-                                               gstrBroadcastMode = "TCP"
-                                               gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
-                                               gstrBroadcastServerIP = gstrInteractiveIP
-                                               lfrmOpen.Controls.Find("txtUserId", True)(0).Text = "demo"
-                                               lfrmOpen.Controls.Find("txtPassword", True)(0).Text = "demo123"
-                                               CType(lfrmOpen.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-                                               Exit For
-                                           End If
-                                       Next
+                                       Dim lfrmMessage As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmMyMessage")
+                                       If lfrmMessage IsNot Nothing Then CType(lfrmMessage.AcceptButton, Button).PerformClick()
                                    End Sub
         mobjTimer.Start()
-        gfrmMDIMain = New frmMDI
-        gfrmMDIMain.Show()
-        WaitFor(Function() gobjUtilityLoginDetails.LoginDone AndAlso gfrmMarketWatch.OfType(Of frmMultiLegMW).Any())
+        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
+        WaitFor(Function() gfrmMarketWatch.OfType(Of frmMultiLegMW).Any())
     End Sub
 
-    ''' <summary>Mono ends the runner when it finalizes a form that still has an owner.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each lfrmWatch As frmMultiLegMW In gfrmMarketWatch.OfType(Of frmMultiLegMW)().ToArray()
-            lfrmWatch.Close()
-        Next
         mobjTimer.Dispose()
-        gblnMDIClosing = True
-        gfrmMDIMain.Close()
-        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            lfrmOpen.Owner = Nothing
-        Next
+        mobjSession.Dispose()
     End Sub
 
     Private Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))

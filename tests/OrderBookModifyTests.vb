@@ -4,61 +4,20 @@
 ''' the trade book's pane, the search panel's F5.
 ''' </summary>
 Public Class OrderBookModifyTests
-    Implements IClassFixture(Of TradingServerFixture)
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
 
     Private ReadOnly mobjServer As TradingServerFixture
+    Private ReadOnly mobjSession As MainWindowSession
 
+    ''' <summary>demo logged in through the main window, with the transaction password the order window sends</summary>
     Public Sub New(ByVal pobjServer As TradingServerFixture)
         mobjServer = pobjServer
+        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123", "trans123")
     End Sub
 
-    ''' <summary>logs demo in through frmLogin and connects the main window's sockets, as a start does</summary>
-    Private Sub LogIn()
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
-        ' the key the order legs' Load reads from the program's config, in the test host's config
-        Dim lobjConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenMappedExeConfiguration(New Configuration.ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}, Configuration.ConfigurationUserLevel.None)
-        lobjConfig.AppSettings.Settings.Remove("ISSOR")
-        lobjConfig.AppSettings.Settings.Add("ISSOR", "False")
-        lobjConfig.Save()
-        Configuration.ConfigurationManager.RefreshSection("appSettings")
-        gfrmMDIMain = New frmMDI
-        gfrmPopupWinColl = New Hashtable
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = gfrmMDIMain
-        lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN"
-        gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = mobjServer.Host.Settings.InteractiveAddress
-        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
-        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-        Assert.True(gobjUtilityLoginDetails.LoginDone)
-        gstrTransactionPwd = "trans123"
-        For lintWindow As Integer = 0 To gfrmMessages.Length - 1
-            gfrmMessages(lintWindow) = New frmMessages("Messages")
-        Next
-        Dim lobjHandle As IntPtr = gfrmMDIMain.Handle
-        gfrmMDIMain.ConnectToServer()
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjSession.Dispose()
     End Sub
-
-    Private Shared Function WaitFor(ByVal pobjCondition As Func(Of Boolean)) As Boolean
-        Dim ldtmUntil As Date = Date.Now.AddSeconds(15)
-        Do Until pobjCondition() OrElse Date.Now > ldtmUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return pobjCondition()
-    End Function
 
     ''' <summary>the cell of the book's row whose Ex. Order No is given, in the named column</summary>
     Private Shared Function Cell(ByVal pobjList As InheritedList.InheritedVirtualListfast, ByVal pstrExOrderNo As String, ByVal pstrColumn As String) As String
@@ -72,26 +31,11 @@ Public Class OrderBookModifyTests
     ''' <summary>the key as the leg's controls get it (their KeyDown handlers are joined in the leg's Load)</summary>
     Private Shared Sub PressKey(ByVal pobjControl As Control, ByVal penmKey As Keys)
         Threading.Thread.Sleep(250)
-        Try
-            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKey)})
-        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is NullReferenceException
-            ' Once sent, the leg gives focus back to gfrmMDIMain.ActiveMdiChild: none here, the main window is never shown.
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Mono finalizes a form that still has an owner by laying the owner out after its fonts are
-    ''' gone, which ends the runner: the forms a test opened are let go of their owners.
-    ''' </summary>
-    Private Shared Sub LetGo()
-        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            lfrmOpen.Owner = Nothing
-        Next
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKey)})
     End Sub
 
     <Fact>
     Public Sub ModifyInTheOrderBook_SendsTheNewPriceToTheServer()
-        LogIn()
         glngCMToken = 1001
         gstrCMExchange = Constants.General.EX_NSE
         gfrmMDIMain.OpenOrderList(Nothing)
@@ -106,25 +50,25 @@ Public Class OrderBookModifyTests
         gfrmFloatingOrder.Controls.Find("txtPrice", True)(0).Text = "2300"
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.Enter)
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.ControlKey)
-        Assert.True(WaitFor(Function() lobjBook.Orders.Count > lintBefore))
+        Assert.True(MainWindowSession.WaitFor(Function() lobjBook.Orders.Count > lintBefore))
         Dim lobjOrder As TradingServer.TradeOrder = lobjBook.Orders.Last()
-        Assert.True(WaitFor(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2300))
+        Assert.True(MainWindowSession.WaitFor(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2300))
 
         ' Modify on its row opens the order window on the order; a new price goes out as a modification
         Dim lintNumber As Integer = lfrmBook.ctlInheritedList.GetColumnIndex("Ex. Order No")
         For lintRow As Integer = 0 To lfrmBook.ctlInheritedList.GetItemCount() - 1
             If lfrmBook.ctlInheritedList.GetItemAt(lintRow, lintNumber) = lobjOrder.ExchangeOrderNumber Then lfrmBook.ctlInheritedList.SetFocusNSelection(lintRow, True)
         Next
+        MainWindowSession.WaitFor(Function() lfrmBook.cmdFind.Enabled)
         CType(lfrmBook.Controls.Find("btnEditorder", True)(0), Button).PerformClick()
         Application.DoEvents()
         Assert.Equal("2", gfrmFloatingOrder.Controls.Find("txtVolume", True)(0).Text)
         gfrmFloatingOrder.Controls.Find("txtPrice", True)(0).Text = "2310"
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.Enter)
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.ControlKey)
-        Assert.True(WaitFor(Function() lobjOrder.Price = 2310D))
+        Assert.True(MainWindowSession.WaitFor(Function() lobjOrder.Price = 2310D))
         Assert.Equal(lintBefore + 1, lobjBook.Orders.Count)
-        Assert.True(WaitFor(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2310))
-        LetGo()
+        Assert.True(MainWindowSession.WaitFor(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2310))
     End Sub
     ''' <summary>a cash order for INFY (NSE) posted as CashOrderEntry lays it out; price 0 trades at once</summary>
     Private Shared Function PostOrder(ByVal pstrPrice As String) As String
@@ -138,38 +82,33 @@ Public Class OrderBookModifyTests
     ' keeps both orders, each turned Traded.
     <Fact>
     Public Sub TwoFilledOrders_StayInTheOpenBookAsTraded()
-        LogIn()
         gfrmMDIMain.OpenOrderList(Nothing)
         Dim lobjList As InheritedList.InheritedVirtualListfast = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders).ctlInheritedList
-        Assert.True(WaitFor(Function() lobjList.GetItemCount() > 0))
+        Assert.True(MainWindowSession.WaitFor(Function() lobjList.GetItemCount() > 0))
         Dim lstrFirst As String = PostOrder("0")
-        Assert.True(WaitFor(Function() Cell(lobjList, lstrFirst, "Status") = "Traded"))
+        Assert.True(MainWindowSession.WaitFor(Function() Cell(lobjList, lstrFirst, "Status") = "Traded"))
         Dim lstrSecond As String = PostOrder("0")
-        Assert.True(WaitFor(Function() Cell(lobjList, lstrSecond, "Status") = "Traded"))
+        Assert.True(MainWindowSession.WaitFor(Function() Cell(lobjList, lstrSecond, "Status") = "Traded"))
         Assert.Equal("Traded", Cell(lobjList, lstrFirst, "Status"))
-        LetGo()
     End Sub
 
     ' The trade book opens with its trades pane shown, listing the user's trades above the totals row.
     <Fact>
     Public Sub TradeBook_OpensShowingTheTrades()
-        LogIn()
         PostOrder("0")
         PostOrder("0")
         gfrmMDIMain.OpenTradeBook(Nothing)
         Dim lfrmTrades As frmListTrades = CType(gfrmPopupWinColl("frmListTrades"), frmListTrades)
         Dim lintTrades As Integer = TradingServer.OrderBook.Of(mobjServer.Host).Trades.Count
-        Assert.True(WaitFor(Function() lfrmTrades.ctlTradeInheritedListview.GetItemCount() = lintTrades + 1 AndAlso
+        Assert.True(MainWindowSession.WaitFor(Function() lfrmTrades.ctlTradeInheritedListview.GetItemCount() = lintTrades + 1 AndAlso
                                 lfrmTrades.sbarStatusStrip.Items.Cast(Of ToolStripItem)().Any(Function(x) x.Text = "Tot. No. of Trades = " & lintTrades)),
                     String.Join(" / ", lfrmTrades.sbarStatusStrip.Items.Cast(Of ToolStripItem)().Select(Function(x) x.Text)))
         Assert.True(lfrmTrades.Controls.Find("pnlTrade", True)(0).Visible)
-        LetGo()
     End Sub
 
     ' The search panel starts hidden beside the buttons; F5 shows it and F5 hides it again.
     <Fact>
     Public Sub F5_ShowsAndHidesTheSearchPanel()
-        LogIn()
         gfrmMDIMain.OpenOrderList(Nothing)
         Dim lfrmBook As frmListOrders = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders)
         Dim lobjSearch As Control = lfrmBook.Controls.Find("pnlSearch", True)(0)
@@ -181,20 +120,19 @@ Public Class OrderBookModifyTests
         Assert.True(lobjSearch.Visible)
         lobjKeyDown.Invoke(lfrmBook, New Object() {New KeyEventArgs(Keys.F5)})
         Assert.False(lobjSearch.Visible)
-        LetGo()
     End Sub
 
     ' "Unsent Orders" is offered and lists through ManageUnSentOrders: the stand-in holds none back.
     <Fact>
     Public Sub UnsentOrders_AreListedFromTheServer()
-        LogIn()
         PostOrder("1500.00")
         gfrmMDIMain.OpenOrderList(Nothing)
         Dim lfrmBook As frmListOrders = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders)
-        Assert.True(WaitFor(Function() lfrmBook.ctlInheritedList.GetItemCount() > 1))
+        Assert.True(MainWindowSession.WaitFor(Function() lfrmBook.ctlInheritedList.GetItemCount() > 1))
+        ' Find is off while a listing runs.
+        MainWindowSession.WaitFor(Function() lfrmBook.cmdFind.Enabled)
         lfrmBook.cboStatus.SelectedItem = "Unsent Orders"
         CType(lfrmBook.Controls.Find("cmdFind", True)(0), Button).PerformClick()
-        Assert.True(WaitFor(Function() lfrmBook.ctlInheritedList.GetItemCount() = 1))
-        LetGo()
+        Assert.True(MainWindowSession.WaitFor(Function() lfrmBook.ctlInheritedList.GetItemCount() = 1))
     End Sub
 End Class

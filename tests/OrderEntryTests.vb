@@ -19,63 +19,28 @@ Public Class OrderEntryTests
 
     <Fact>
     Public Sub CtrlConfirmsTheValidatedOrderAndItReachesTheBook()
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
-        gfrmMDIMain = New frmMDI
-        gfrmPopupWinColl = New Hashtable
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = gfrmMDIMain
-        lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN"
-        gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
-        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-        Assert.True(gobjUtilityLoginDetails.LoginDone)
-        gstrTransactionPwd = "trans123"
-        For lintWindow As Integer = 0 To gfrmMessages.Length - 1
-            gfrmMessages(lintWindow) = New frmMessages("Messages")
-        Next
+        Using New MainWindowSession(mobjServer, "demo", "demo123", "trans123")
+            glngCMToken = 1002
+            gstrCMExchange = Constants.General.EX_NSE
+            gfrmMDIMain.CMBuyOrder(Nothing)
+            Application.DoEvents()
+            gfrmFloatingOrder.Controls.Find("txtVolume", True)(0).Text = "4"
+            gfrmFloatingOrder.Controls.Find("txtPrice", True)(0).Text = "1500"
+            Dim lobjQuantity As Control = gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0)
+            Dim lintBefore As Integer = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count
 
-        glngCMToken = 1002
-        gstrCMExchange = Constants.General.EX_NSE
-        gfrmMDIMain.CMBuyOrder(Nothing)
-        Application.DoEvents()
-        gfrmFloatingOrder.Controls.Find("txtVolume", True)(0).Text = "4"
-        gfrmFloatingOrder.Controls.Find("txtPrice", True)(0).Text = "1500"
-        Dim lobjQuantity As Control = gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0)
-        Dim lintBefore As Integer = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count
-
-        PressKey(lobjQuantity, Keys.Enter)
-        Assert.Contains("Press Ctrl To Confirm", gfrmFloatingOrder.Text)
-        Assert.Equal(lintBefore, TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count)
-        Try
+            PressKey(lobjQuantity, Keys.Enter)
+            Assert.Contains("Press Ctrl To Confirm", gfrmFloatingOrder.Text)
+            Assert.Equal(lintBefore, TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count)
             PressKey(lobjQuantity, Keys.ControlKey)
-        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is NullReferenceException
-            ' Once sent, the leg gives focus back to gfrmMDIMain.ActiveMdiChild: none here, the main window is never shown.
-        End Try
 
-        WaitUntil(Function() TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count > lintBefore)
-        Dim lobjOrder As TradingServer.TradeOrder = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Last()
-        Assert.Equal("INFY", lobjOrder.Instrument.Symbol)
-        Assert.Equal(4L, lobjOrder.Quantity)
-        Assert.Equal(1500D, lobjOrder.Price)
-        Assert.Equal(TradingServer.TradeOrder.BUY, lobjOrder.BuySell)
-        Assert.False(gfrmFloatingOrder.Visible)
-        ' Mono finalizes a form that still has an owner by laying the owner out after its fonts are gone,
-        ' which ends the runner: the forms this test opened are let go of their owners here.
-        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            lfrmOpen.Owner = Nothing
-        Next
+            WaitUntil(Function() TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count > lintBefore)
+            Dim lobjOrder As TradingServer.TradeOrder = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Last()
+            Assert.Equal("INFY", lobjOrder.Instrument.Symbol)
+            Assert.Equal(4L, lobjOrder.Quantity)
+            Assert.Equal(1500D, lobjOrder.Price)
+            Assert.Equal(TradingServer.TradeOrder.BUY, lobjOrder.BuySell)
+            Assert.False(gfrmFloatingOrder.Visible)
+        End Using
     End Sub
 End Class

@@ -53,6 +53,8 @@ Public Class PositionsAndMessagesTests
         End Using
         Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.[Of](mobjServer.Host)
         Assert.True(MainWindowSession.WaitFor(Function() lobjBook.Positions(False).Where(Function(p) p.Instrument.Token = 1004 AndAlso p.Account.LoginId = "demo").All(Function(p) p.NetQuantity = 0)))
+        ' Closed as the user closes it (it hides): that ends its price thread, a foreground thread.
+        lfrmNet.Close()
     End Sub
 
     ' The order and trade windows list the 75 and 76 records of a filled order.

@@ -36,12 +36,6 @@ Public Class ScreenFieldServletTests
     ' shows exactly those two, first and in that order, and the screen's other columns unticked.
     <Fact>
     Public Sub SelectColumns_SavedChoiceComesBack()
-        ' The dialog reads its screen names from ScreenId.txt beside the running exe.
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "ScreenId.txt"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        If Not IO.File.Exists(IO.Path.Combine(Application.StartupPath, "ScreenId.txt")) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", "ScreenId.txt"), IO.Path.Combine(Application.StartupPath, "ScreenId.txt"))
         LoginAs("demo", "demo123")
 
         Using lfrmColumns As InheritedList.frmScreenFields = OpenColumns()

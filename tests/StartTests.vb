@@ -33,28 +33,16 @@ Public Class StartTests
     ''' <summary>
     ''' frmMDI as its Load leaves it and frmLogin shown with it as owner, pointed at the stand-in.
     ''' IsSQLiteWorking and the user database look beside the running exe (Application.StartupPath),
-    ''' so the shipped databases are copied there first.
+    ''' where the harness puts the shipped databases.
     ''' </summary>
     Private Function ShowLogin(ByVal pstrLoginId As String, ByVal pstrPassword As String) As frmLogin
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
         gfrmMDIMain = New frmMDI
         gfrmPopupWinColl = New Hashtable
         gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
         Dim lfrmLogin As New frmLogin
         lfrmLogin.Owner = gfrmMDIMain
         lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN"
-        gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
+        MainWindowSession.PointAtServer(mobjServer)
         lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
         lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
         Return lfrmLogin

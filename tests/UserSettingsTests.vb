@@ -1,49 +1,28 @@
 ''' <summary>
 ''' User Settings (004 frmUserSettings) as the key mapped to USERSETTINGS opens it from the main
-''' window, after a login through frmLogin against the stand-in: its own Save, Apply Defaults and
+''' window, after a login through its login dialog against the stand-in: its own Save, Apply Defaults and
 ''' account prefix check.
 ''' </summary>
 Public Class UserSettingsTests
-    Implements IClassFixture(Of TradingServerFixture)
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
 
-    Private ReadOnly mobjServer As TradingServerFixture
     Private ReadOnly mstrKeysFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "UserSettingsKeys_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mobjSession As MainWindowSession
 
+    ''' <summary>demo logged in through the main window, with F12 mapped to User Settings as the key-mapping dialog saves it</summary>
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-    End Sub
-
-    ''' <summary>demo logged in as frmLogin does it, with F12 mapped to User Settings as the key-mapping dialog saves it</summary>
-    Private Sub LoginWithSettingsKey()
-        Dim lstrBin As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(lstrBin, "bin", "Masters.db"))
-            lstrBin = IO.Path.GetDirectoryName(lstrBin.TrimEnd(IO.Path.DirectorySeparatorChar))
-        Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            Dim lstrTarget As String = IO.Path.Combine(Application.StartupPath, lstrName)
-            If Not IO.File.Exists(lstrTarget) OrElse IO.File.GetLastWriteTime(lstrTarget) < IO.File.GetLastWriteTime(IO.Path.Combine(lstrBin, "bin", lstrName)) Then IO.File.Copy(IO.Path.Combine(lstrBin, "bin", lstrName), lstrTarget, True)
-        Next
         IO.Directory.CreateDirectory(mstrKeysFolder)
         KeyMaps.KeyMapController.FilePath = mstrKeysFolder
-        gfrmMDIMain = New frmMDI
-        gfrmPopupWinColl = New Hashtable
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = gfrmMDIMain
-        lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN"
-        gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        gstrBroadcastServerIP = "127.0.0.1:" & mobjServer.BroadcastPort
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
-        CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
-        Assert.True(gobjUtilityLoginDetails.LoginDone)
+        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
         Dim lobjMapping As KeyMaps.FormKeyMapping = gobjKeyMapController.FormKeyMappingCollection.First(Function(m) m.ActionCode = 19)
         lobjMapping.KeyData = Keys.F12
         lobjMapping.KeyCode = "F12"
         gobjKeyMapController.SaveFormKeyMapping(lobjMapping)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjSession.Dispose()
+        IO.Directory.Delete(mstrKeysFolder, True)
     End Sub
 
     ''' <summary>
@@ -72,7 +51,7 @@ Public Class UserSettingsTests
                                        End If
                                    End Sub
         lobjTimer.Start()
-        gfrmMDIMain.frmMDI_KeyDown(gfrmMDIMain, New KeyEventArgs(Keys.F12))
+        mobjSession.MainWindow.frmMDI_KeyDown(mobjSession.MainWindow, New KeyEventArgs(Keys.F12))
         lobjTimer.Dispose()
         For Each lstrFile As String In lstrAdded
             IO.File.Delete(lstrFile)
@@ -85,17 +64,8 @@ Public Class UserSettingsTests
         Return CType(pfrmSettings.Controls.Find(pstrName, True)(0), T)
     End Function
 
-    Private Sub ReleaseForms()
-        IO.Directory.Delete(mstrKeysFolder, True)
-        ' Mono finalizes a form that still has an owner by laying the owner out after its fonts are gone.
-        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            lfrmOpen.Owner = Nothing
-        Next
-    End Sub
-
     <Fact>
     Public Sub SaveStoresTheOrderDefaultAndTheWatchColoursForTheNextLogin()
-        LoginWithSettingsKey()
         Dim lobjFont As New Drawing.Font(Drawing.FontFamily.GenericMonospace, 10.0!, Drawing.FontStyle.Bold)
         Try
             Dim lobjShown As List(Of String) = PressSettingsKey(Sub(f)
@@ -122,13 +92,11 @@ Public Class UserSettingsTests
         Finally
             UserSettings.SetValueForKey(gobjSQLLiteUserScreenFieldsCon, gobjUtilityLoginDetails.UserId, UserSettings.UseDefaultOrderQuantity, "False")
             If gstruserMWColorFile IsNot Nothing Then IO.File.Delete(gstruserMWColorFile)
-            ReleaseForms()
         End Try
     End Sub
 
     <Fact>
     Public Sub ApplyDefaultsPutsBackTheDefaultWatchColours()
-        LoginWithSettingsKey()
         Dim lintUpFill As Integer
         Dim lsngFontSize As Single
         PressSettingsKey(Sub(f)
@@ -141,7 +109,6 @@ Public Class UserSettingsTests
                              lsngFontSize = Find(Of Label)(f, "lblFont").Font.Size
                              f.Close()
                          End Sub)
-        ReleaseForms()
         ' CellUpFillBGColor and GridFont of the form's DEFAULT_COLORS.
         Assert.Equal(-8355585, lintUpFill)
         Assert.Equal(12.0!, lsngFontSize)
@@ -149,7 +116,6 @@ Public Class UserSettingsTests
 
     <Fact>
     Public Sub SaveRefusesATickedAccountPrefixLeftBlank()
-        LoginWithSettingsKey()
         Dim lblnStillOpen As Boolean
         Dim lobjShown As List(Of String) = PressSettingsKey(Sub(f)
                                                                 Find(Of CheckBox)(f, "chkAccountPrefix").Checked = True
@@ -158,7 +124,6 @@ Public Class UserSettingsTests
                                                                 lblnStillOpen = f.Visible
                                                                 f.Close()
                                                             End Sub)
-        ReleaseForms()
         Assert.Contains("Please enter value for AccountPrefix", Assert.Single(lobjShown))
         Assert.True(lblnStillOpen)
     End Sub

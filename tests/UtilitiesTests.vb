@@ -8,10 +8,9 @@ Imports Utilities.UtilitiesHelper
 ''' </summary>
 Public Class UtilitiesTests
 
-    ''' <summary>A fresh folder holding copies of the shipped databases.</summary>
+    ''' <summary>A fresh folder holding copies of the shipped databases (beside the program, where the harness puts them).</summary>
     Private Shared Function CopyShippedDatabases() As String
-        Dim lstrTestBin As String = Path.GetDirectoryName(New Uri(GetType(UtilitiesTests).Assembly.CodeBase).LocalPath)
-        Dim lstrBin As String = Path.GetFullPath(Path.Combine(lstrTestBin, "..", "..", "bin"))
+        Dim lstrBin As String = Application.StartupPath
         Dim lstrFolder As String = Path.Combine(Path.GetTempPath(), "UtilitiesTests_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(lstrFolder)
         For Each lstrName As String In New String() {"Masters.db", "UserScreenFields.db"}
