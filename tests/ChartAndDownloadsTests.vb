@@ -11,15 +11,12 @@ Public Class ChartAndDownloadsTests
         mobjServer = pobjServer
     End Sub
 
-    ''' <summary>the build output folder (bin) beside the tests, with the shipped databases copied beside the runner</summary>
+    ''' <summary>the build output folder (bin) beside the tests</summary>
     Friend Shared Function BinFolder() As String
         Dim lstrRoot As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(lstrRoot, "bin", "Masters.db"))
             lstrRoot = Path.GetDirectoryName(lstrRoot.TrimEnd(Path.DirectorySeparatorChar))
         Loop
-        For Each lstrName As String In New String() {"Masters.db", "Screens.db", "UserScreenFields.db"}
-            File.Copy(Path.Combine(lstrRoot, "bin", lstrName), Path.Combine(Application.StartupPath, lstrName), True)
-        Next
         Return Path.Combine(lstrRoot, "bin")
     End Function
 
@@ -34,7 +31,6 @@ Public Class ChartAndDownloadsTests
     ' under the BSE scrip's own token.
     <Fact>
     Public Sub ChartAlone_ChartsBseEquityByItsOwnToken()
-        BinFolder()
         Chart.modStartUp.mobjBusinessLogic.ConnectionParameters.SERVER = mobjServer.HttpAddress
         Using lfrmMain As New Chart.frmChartsExe
             lfrmMain.Show()
@@ -153,9 +149,7 @@ Public Class MastersDownloadTests
         Dim lfrmLogin As New frmLogin
         lfrmLogin.Owner = gfrmMDIMain
         lfrmLogin.Show()
-        gobjUtilityConnParameters.SERVER = mobjServer.HttpAddress
-        gstrConnectionMode = "LOCALLAN" : gstrBroadcastMode = "TCP"
-        gstrInteractiveIP = "127.0.0.1:" & mobjServer.BroadcastPort : gstrBroadcastServerIP = gstrInteractiveIP
+        MainWindowSession.PointAtServer(mobjServer)
         gstrFtpServer = "127.0.0.1:" & mintPort : gstrFtpUserName = "user" : gstrFtpPassword = "password"
         lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
         lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
@@ -173,7 +167,6 @@ Public Class MastersDownloadTests
         End If
         DisConnectSQLLiteMasters()
         DisConnectSQLLiteScreens()
-        ChartAndDownloadsTests.BinFolder()
         Directory.Delete(mstrFolder, True)
     End Sub
 End Class
