@@ -22,7 +22,9 @@ fresh_run_folder() {
 }
 # One virtual display for the run (a new one should it end), on a random high number: an X server that
 # starts on the number of a running one (as xvfb-run -a or -displayfd may, from 99 or 0 up) can make
-# that one refuse a connection, and the screens of a class would then all fail.
+# that one refuse a connection, and the screens of a class would then all fail. -noreset: by default the
+# server resets each time its last client (a class's runner) goes; so reset between runners, on a loaded
+# machine it now and then refused a runner ("Could not open display", all the class's screens failing).
 XVFB=
 trap '[ -n "$XVFB" ] && kill $XVFB' EXIT
 start_display() {
@@ -30,7 +32,7 @@ start_display() {
     n=$((1000 + RANDOM % 8000))
     [ -e /tmp/.X$n-lock ] && continue
     rm -f tests/bin/display
-    Xvfb :$n -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3> tests/bin/display 2>/dev/null &
+    Xvfb :$n -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3> tests/bin/display 2>/dev/null &
     XVFB=$!
     for i in $(seq 600); do [ -s tests/bin/display ] && break; kill -0 $XVFB 2>/dev/null || break; sleep 0.1; done
     [ -s tests/bin/display ] && { export DISPLAY=":$n"; return; }
