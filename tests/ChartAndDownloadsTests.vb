@@ -13,11 +13,7 @@ Public Class ChartAndDownloadsTests
 
     ''' <summary>the build output folder (bin) beside the tests</summary>
     Friend Shared Function BinFolder() As String
-        Dim lstrRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(lstrRoot, "bin", "Masters.db"))
-            lstrRoot = Path.GetDirectoryName(lstrRoot.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Return Path.Combine(lstrRoot, "bin")
+        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
     End Function
 
     Friend Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))

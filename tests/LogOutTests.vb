@@ -3,17 +3,11 @@
 ''' the program starts it: the main window shown, its login form logging demo in against the stand-in.
 ''' </summary>
 Public Class LogOutTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
-
-    Private ReadOnly mobjSession As MainWindowSession
+    Inherits DemoSessionTestBase
 
     ''' <summary>the main window shown; its login form logs demo in and the session opens the market watch</summary>
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjSession.Dispose()
+        MyBase.New(pobjServer)
     End Sub
 
     ''' <summary>runs pobjAction on the first visible form of type T once one shows (also inside a modal loop)</summary>

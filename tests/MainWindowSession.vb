@@ -57,3 +57,20 @@ Public Class MainWindowSession
         MainWindow.Dispose()
     End Sub
 End Class
+
+''' <summary>A test class whose every test runs on a main window where demo has logged in.</summary>
+Public MustInherit Class DemoSessionTestBase
+    Implements IClassFixture(Of TradingServerFixture), IDisposable
+
+    Protected ReadOnly mobjServer As TradingServerFixture
+    Protected ReadOnly mobjSession As MainWindowSession
+
+    Protected Sub New(ByVal pobjServer As TradingServerFixture)
+        mobjServer = pobjServer
+        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjSession.Dispose()
+    End Sub
+End Class

@@ -3,18 +3,10 @@
 ''' auctions (list, live 80 records, modify) and the exchange clocks.
 ''' </summary>
 Public Class MarketInfoTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
-
-    Private ReadOnly mobjServer As TradingServerFixture
-    Private ReadOnly mobjSession As MainWindowSession
+    Inherits DemoSessionTestBase
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjSession.Dispose()
+        MyBase.New(pobjServer)
     End Sub
 
     ' The strip subscribes its indices (OPENCONCISEINDEX) and shows the values the server pushes.

@@ -4,18 +4,10 @@
 ''' the transaction password typed at login.
 ''' </summary>
 Public Class PositionsAndMessagesTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
-
-    Private ReadOnly mobjServer As TradingServerFixture
-    Private ReadOnly mobjSession As MainWindowSession
+    Inherits DemoSessionTestBase
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjSession.Dispose()
+        MyBase.New(pobjServer)
     End Sub
 
     ''' <summary>a market cash order for demo, laid out as CashOrderEntry sends it, through the session's own GetDataFromServer</summary>

@@ -3,18 +3,10 @@
 ''' copy (frmBhavCopy) against the stand-in server, opened through the main window's menu handlers.
 ''' </summary>
 Public Class WebScreensTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
-
-    Private ReadOnly mobjServer As TradingServerFixture
-    Private ReadOnly mobjSession As MainWindowSession
+    Inherits DemoSessionTestBase
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjSession.Dispose()
+        MyBase.New(pobjServer)
     End Sub
 
     ' Corporate information builds the BSE page of the picked symbol and action; the useful-links
