@@ -43,7 +43,8 @@ Public Class DataStore
         Parameters = ServerSettings.ReadKeyValueFile(Path.Combine(DataFolder, "parameters.txt"))
     End Sub
 
-    Private Function ReadData(ByVal pstrFile As String) As List(Of String)
+    ''' <summary>The lines of a data file of the folder, less blank and # comment lines (none where it is missing).</summary>
+    Public Function ReadData(ByVal pstrFile As String) As List(Of String)
         Dim lobjLines As New List(Of String)
         Dim lstrPath As String = Path.Combine(DataFolder, pstrFile)
         If Not File.Exists(lstrPath) Then

@@ -33,11 +33,7 @@ Public NotInheritable Class ArbitrageMarketWatchServlets
 
 #Region "Formulas"
     Private Shared Function Formulas(ByVal pobjStore As DataStore) As List(Of String())
-        Return mobjFormulas.GetValue(pobjStore, Function(s)
-                                                    Dim lstrPath As String = Path.Combine(s.DataFolder, FORMULA_FILE)
-                                                    If Not File.Exists(lstrPath) Then Return New List(Of String())
-                                                    Return File.ReadAllLines(lstrPath).Where(Function(l) l.Trim() <> "" AndAlso Not l.StartsWith("#")).Select(Function(l) l.Split("|"c)).ToList()
-                                                End Function)
+        Return mobjFormulas.GetValue(pobjStore, Function(s) s.ReadData(FORMULA_FILE).Select(Function(l) l.Split("|"c)).ToList())
     End Function
 
     ''' <summary>The formulas of the session user's back-office id.</summary>

@@ -121,22 +121,26 @@ Public NotInheritable Class MarginServlets
         If lobjSession Is Nothing Then Return NOT_LOGGED_IN
         Dim lobjBook As OrderBook = OrderBook.Of(r.Host)
         SyncLock r.Store.SyncRoot
-            Dim lobjUsers As List(Of TraderUser) = PostedUsers(r, lobjBook, lobjSession.User)
-            If lobjUsers.Count = 0 Then Return "1|No user selected|0"
-            Dim lobjOpen As List(Of NetPosition) = lobjBook.Positions(False).Where(Function(p) p.NetQuantity <> 0 AndAlso lobjUsers.Contains(p.Account)).ToList()
-            If lobjOpen.Count = 0 Then Return "1|The selected users have no open positions|0"
-            For Each lobjPosition As NetPosition In lobjOpen
-                Dim lobjOrder As New TradeOrder
-                lobjOrder.PlacedBy = lobjSession.User
-                lobjOrder.Account = lobjPosition.Account
-                lobjOrder.Instrument = lobjPosition.Instrument
-                lobjOrder.BuySell = If(lobjPosition.NetQuantity > 0, TradeOrder.SELL, TradeOrder.BUY)
-                lobjOrder.Quantity = Math.Abs(lobjPosition.NetQuantity)
-                lobjOrder.Delivery = lobjPosition.Delivery
-                lobjBook.Place(lobjOrder)
-            Next
-            Return "0|" & lobjOpen.Count & " position(s) squared off|" & lobjOpen.Count
+            Return SquareOff(lobjBook, lobjSession.User, PostedUsers(r, lobjBook, lobjSession.User))
         End SyncLock
+    End Function
+
+    ''' <summary>Closes the open positions of the users with market orders placed by pobjPlacedBy. Caller holds Store.SyncRoot.</summary>
+    Friend Shared Function SquareOff(ByVal pobjBook As OrderBook, ByVal pobjPlacedBy As TraderUser, ByVal pobjUsers As List(Of TraderUser)) As String
+        If pobjUsers.Count = 0 Then Return "1|No user selected|0"
+        Dim lobjOpen As List(Of NetPosition) = pobjBook.Positions(False).Where(Function(p) p.NetQuantity <> 0 AndAlso pobjUsers.Contains(p.Account)).ToList()
+        If lobjOpen.Count = 0 Then Return "1|The selected users have no open positions|0"
+        For Each lobjPosition As NetPosition In lobjOpen
+            Dim lobjOrder As New TradeOrder
+            lobjOrder.PlacedBy = pobjPlacedBy
+            lobjOrder.Account = lobjPosition.Account
+            lobjOrder.Instrument = lobjPosition.Instrument
+            lobjOrder.BuySell = If(lobjPosition.NetQuantity > 0, TradeOrder.SELL, TradeOrder.BUY)
+            lobjOrder.Quantity = Math.Abs(lobjPosition.NetQuantity)
+            lobjOrder.Delivery = lobjPosition.Delivery
+            pobjBook.Place(lobjOrder)
+        Next
+        Return "0|" & lobjOpen.Count & " position(s) squared off|" & lobjOpen.Count
     End Function
 
     ''' <summary>Span margin per lot (MARGINPERCENT of a lot at the last price) of the instruments of the posted exchange and market.</summary>

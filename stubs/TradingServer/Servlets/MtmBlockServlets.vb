@@ -25,12 +25,7 @@ Public NotInheritable Class MtmBlockServlets
 
     ''' <summary>The blocks of the store, read from its data folder the first time. Caller holds Store.SyncRoot.</summary>
     Private Shared Function Blocks(ByVal pobjStore As DataStore) As List(Of String())
-        Return mobjBlocks.GetValue(pobjStore, Function(s)
-                                                  Dim lstrPath As String = IO.Path.Combine(s.DataFolder, FILE_NAME)
-                                                  If Not IO.File.Exists(lstrPath) Then Return New List(Of String())
-                                                  Return IO.File.ReadAllLines(lstrPath).Where(Function(l) l.Trim().Length > 0 AndAlso Not l.StartsWith("#")).
-                                                      Select(Function(l) l.Split("|"c).Select(Function(f) f.Trim()).ToArray()).ToList()
-                                              End Function)
+        Return mobjBlocks.GetValue(pobjStore, Function(s) s.ReadData(FILE_NAME).Select(Function(l) l.Split("|"c).Select(Function(f) f.Trim()).ToArray()).ToList())
     End Function
 
     Private Shared Sub Save(ByVal pobjStore As DataStore)
@@ -73,21 +68,7 @@ Public NotInheritable Class MtmBlockServlets
         Dim lobjLogins As New HashSet(Of String)(r("USLOGINID").Split(","c).Select(Function(s) s.Trim()).Where(Function(s) s.Length > 0), StringComparer.OrdinalIgnoreCase)
         Dim lobjBook As OrderBook = OrderBook.Of(r.Host)
         SyncLock r.Store.SyncRoot
-            Dim lobjUsers As List(Of TraderUser) = r.Store.Users.Where(Function(u) lobjLogins.Contains(u.LoginId) AndAlso lobjBook.IsVisibleTo(u, lobjSession.User)).ToList()
-            If lobjUsers.Count = 0 Then Return "1|No user selected|0"
-            Dim lobjOpen As List(Of NetPosition) = lobjBook.Positions(False).Where(Function(p) p.NetQuantity <> 0 AndAlso lobjUsers.Contains(p.Account)).ToList()
-            If lobjOpen.Count = 0 Then Return "1|The selected users have no open positions|0"
-            For Each lobjPosition As NetPosition In lobjOpen
-                Dim lobjOrder As New TradeOrder
-                lobjOrder.PlacedBy = lobjSession.User
-                lobjOrder.Account = lobjPosition.Account
-                lobjOrder.Instrument = lobjPosition.Instrument
-                lobjOrder.BuySell = If(lobjPosition.NetQuantity > 0, TradeOrder.SELL, TradeOrder.BUY)
-                lobjOrder.Quantity = Math.Abs(lobjPosition.NetQuantity)
-                lobjOrder.Delivery = lobjPosition.Delivery
-                lobjBook.Place(lobjOrder)
-            Next
-            Return "0|" & lobjOpen.Count & " position(s) squared off|" & lobjOpen.Count
+            Return MarginServlets.SquareOff(lobjBook, lobjSession.User, r.Store.Users.Where(Function(u) lobjLogins.Contains(u.LoginId) AndAlso lobjBook.IsVisibleTo(u, lobjSession.User)).ToList())
         End SyncLock
     End Function
 End Class

@@ -20,10 +20,7 @@ Public NotInheritable Class UserStockServlets
 
     ''' <summary>LoginId|Token|ExchangeId|Quantity|AsOn lines of the data folder's userstocks.txt.</summary>
     Private Shared Function Holdings(ByVal pobjStore As DataStore, ByVal pobjUser As TraderUser) As List(Of String())
-        Dim lstrPath As String = IO.Path.Combine(pobjStore.DataFolder, "userstocks.txt")
-        If Not IO.File.Exists(lstrPath) Then Return New List(Of String())
-        Return IO.File.ReadAllLines(lstrPath).Where(Function(l) l.Trim().Length > 0 AndAlso Not l.StartsWith("#")).
-            Select(Function(l) l.Split("|"c).Select(Function(f) f.Trim()).ToArray()).
+        Return pobjStore.ReadData("userstocks.txt").Select(Function(l) l.Split("|"c).Select(Function(f) f.Trim()).ToArray()).
             Where(Function(h) String.Equals(h(0), pobjUser.LoginId, StringComparison.OrdinalIgnoreCase)).ToList()
     End Function
 
