@@ -27,7 +27,7 @@ Public Class AdminScreensTests
     Private Function NewMainWindow() As frmMDI
         Dim lfrmMain As New frmMDI
         lfrmMain.Show()
-        WaitFor(Function() Not Application.OpenForms.OfType(Of frmLogin)().Any())
+        WaitUntil(Function() Not Application.OpenForms.OfType(Of frmLogin)().Any())
         gblnMDIClosing = False
         Application.RemoveMessageFilter(lfrmMain)
         Dim lobjLogin As RecordSplitter.RecordHelper = mobjServer.PostLogin("/LoginServlet", "admin", "admin123")
@@ -60,14 +60,6 @@ Public Class AdminScreensTests
         Return lobjTimer
     End Function
 
-    Private Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
-        Dim ldtmEnd As Date = Now.AddSeconds(15)
-        While Not pobjCondition() AndAlso Now < ldtmEnd
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
     Private Shared Function Child(Of T As Control)(ByVal pobjParent As Control, ByVal pstrName As String) As T
         Return CType(pobjParent.Controls.Find(pstrName, True)(0), T)
     End Function
@@ -89,7 +81,7 @@ Public Class AdminScreensTests
         Dim lobjGrid As ListView = Child(Of ListView)(pobjList, "ctlInheritedList")
         lobjGrid.Items.Clear()
         Click(pobjList, pstrFind)
-        WaitFor(Function() lobjGrid.Items.Count > 0)
+        WaitUntil(Function() lobjGrid.Items.Count > 0)
         Return lobjGrid.Items.Cast(Of ListViewItem).Select(Function(x) String.Join("|", x.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToList()
     End Function
 

@@ -13,18 +13,6 @@ Public Class AdminTests
         mobjServer.PostLogin("/LoginServlet", "admin", "admin123")
     End Sub
 
-    ''' <summary>Closes the message boxes the screens show after a server call.</summary>
-    Private Shared Function CloseMessages() As Timer
-        Dim lobjTimer As New Timer With {.Interval = 200}
-        AddHandler lobjTimer.Tick, Sub()
-                                       For Each lobjOpen As Form In Application.OpenForms
-                                           If lobjOpen.Name = "frmMyMessage" Then lobjOpen.Close() : Exit For
-                                       Next
-                                   End Sub
-        lobjTimer.Start()
-        Return lobjTimer
-    End Function
-
     ''' <summary>Posts name/value pairs as the screens do: the last two slots carry the login key.</summary>
     Private Shared Function Post(ByVal pstrServlet As String, ByVal ParamArray parrPairs() As String) As RecordSplitter.RecordHelper
         Dim lintCount As Integer = parrPairs.Length \ 2

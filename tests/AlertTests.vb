@@ -12,18 +12,6 @@ Public Class AlertTests
         mobjServer = pobjServer
     End Sub
 
-    ''' <summary>Closes the message boxes the screen shows after a server call.</summary>
-    Private Shared Function CloseMessages() As Timer
-        Dim lobjTimer As New Timer With {.Interval = 200}
-        AddHandler lobjTimer.Tick, Sub()
-                                       For Each lobjOpen As Form In Application.OpenForms
-                                           If lobjOpen.Name = "frmMyMessage" Then lobjOpen.Close() : Exit For
-                                       Next
-                                   End Sub
-        lobjTimer.Start()
-        Return lobjTimer
-    End Function
-
     ' Nifty 50 Index >= a value above the stand-in's; once the index passes it, the log opens with
     ' the alert's line.
     <Fact>
@@ -35,7 +23,7 @@ Public Class AlertTests
             CType(lfrmList.Controls.Find("btnAdd", True)(0), Button).PerformClick()
             Dim lfrmAlert As frmUserAlerts = Application.OpenForms.OfType(Of frmUserAlerts)().Single()
             Dim lcboIndices As ComboBox = CType(lfrmAlert.Controls.Find("cboUAIndexName", True)(0), ComboBox)
-            Assert.True(MainWindowSession.WaitFor(Function() lcboIndices.Items.Count > 0))
+            Assert.True(WaitUntil(Function() lcboIndices.Items.Count > 0))
             Assert.Equal("demo", lfrmAlert.Controls.Find("txtUserID", True)(0).Text)
             CType(lfrmAlert.Controls.Find("rbnUAIndex", True)(0), RadioButton).Checked = True
             lcboIndices.SelectedItem = lcboIndices.Items.Cast(Of IndexItem)().First(Function(x) x.IndexName = "Nifty 50")
@@ -53,7 +41,7 @@ Public Class AlertTests
                 lobjNifty.Value = ldecValue + 40D
             End SyncLock
             Dim lobjLog As Control = gfrmMarketAlerts.Controls.Find("ctlRichTextBox", True)(0)
-            Assert.True(MainWindowSession.WaitFor(Function() lobjLog.Text.Contains("Nifty 50 Index >= " & ldecValue.ToString("0.00", Globalization.CultureInfo.InvariantCulture))), lobjLog.Text)
+            Assert.True(WaitUntil(Function() lobjLog.Text.Contains("Nifty 50 Index >= " & ldecValue.ToString("0.00", Globalization.CultureInfo.InvariantCulture))), lobjLog.Text)
             Assert.True(gfrmMarketAlerts.Visible)
         End Using
     End Sub

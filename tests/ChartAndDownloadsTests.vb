@@ -16,13 +16,6 @@ Public Class ChartAndDownloadsTests
         Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
     End Function
 
-    Friend Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
-        Dim ldtmEnd As Date = Now.AddSeconds(20)
-        Do Until pobjCondition() OrElse Now > ldtmEnd
-            Application.DoEvents() : Threading.Thread.Sleep(50)
-        Loop
-    End Sub
-
     ' Started alone (no BusinessLogic.data), the filter picks BSE equity RELIANCE and Go charts it
     ' under the BSE scrip's own token.
     <Fact>
@@ -35,7 +28,7 @@ Public Class ChartAndDownloadsTests
             lctlSearch.Controls.Find("cboMarket", True)(0).Text = "Equity"
             lctlSearch.Controls("pnlSymbol").Controls("txtSymbol").Text = "RELIANCE"
             CType(lctlSearch.Controls.Find("btnGo", True)(0), Button).PerformClick()
-            WaitFor(Function() Chart.modStartUp.gobjChartsColl.Count > 0)
+            WaitUntil(Function() Chart.modStartUp.gobjChartsColl.Count > 0)
             Assert.True(Chart.modStartUp.gobjChartsColl.ContainsKey("500001^1^1"))
             lfrmMain.Close()
         End Using
@@ -53,17 +46,17 @@ Public Class ChartAndDownloadsTests
             lobjSocket.initialize()
             lobjSocket.startReceiving()
             lobjSocket.SendData("CHART~OPENMBP|2|key|7^2^1")
-            WaitFor(Function() Is_ChartsOpen())
+            WaitUntil(Function() Is_ChartsOpen())
             SendDataToChart(ChartTests.Tick("11:00:05", "5000", "104.50"))
             SendDataToChart(ChartTests.Tick("11:00:20", "5300", "106.00"))
             SendDataToChart(ChartTests.Tick("11:00:40", "5600", "105.25"))
             Dim lobjChartX As AxSTOCKCHARTXLib.AxStockChartX = lobjChart.StockChartX1
-            WaitFor(Function() lobjChartX.GetValue("ACC.close", lobjChartX.RecordCount) = 105.25)
+            WaitUntil(Function() lobjChartX.GetValue("ACC.close", lobjChartX.RecordCount) = 105.25)
             Assert.Equal(106.0, lobjChartX.GetValue("ACC.high", lobjChartX.RecordCount))
             ' As the chart window closes: the terminal then drops its listener when no client is left.
             lobjSocket.stopBroadCastRcvThread()
             lobjSocket.DisconnectSocket()
-            WaitFor(Function() gobjServerSocket Is Nothing)
+            WaitUntil(Function() gobjServerSocket Is Nothing)
         End Using
     End Sub
 
@@ -82,7 +75,7 @@ Public Class ChartAndDownloadsTests
             Using lfrmMain As New frmMDI
                 lfrmMain.ctlMenu_DownloadUpdates_Clicked()
             End Using
-            WaitFor(Function() File.Exists(lstrLog) AndAlso File.ReadAllText(lstrLog).Contains("gstrFtpUserName = user"))
+            WaitUntil(Function() File.Exists(lstrLog) AndAlso File.ReadAllText(lstrLog).Contains("gstrFtpUserName = user"))
             Dim lstrRead As String = File.ReadAllText(lstrLog)
             Assert.Contains("args = 1", lstrRead)
             Assert.Contains("gstrFtpServer = " & lstrServer, lstrRead)
@@ -100,15 +93,14 @@ End Class
 
 ' "Script Master" ticked at login: the masters come from the FTP stand-in and replace the shipped ones.
 Public Class MastersDownloadTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
+    Inherits LoggedInSession
 
-    Private ReadOnly mobjServer As TradingServerFixture
     Private ReadOnly mstrFolder As String = Path.Combine(Path.GetTempPath(), "masters-" & Guid.NewGuid().ToString("N"))
     Private mobjFtp As Process
     Private mintPort As Integer
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
+        MyBase.New(pobjServer)
     End Sub
 
     <Fact>
@@ -129,26 +121,18 @@ Public Class MastersDownloadTests
         lobjListener.Start() : mintPort = CType(lobjListener.LocalEndpoint, Net.IPEndPoint).Port : lobjListener.Stop()
         mobjFtp = Process.Start(New ProcessStartInfo("bash", String.Format("-c ""exec bash '{0}' {1} user password '{2}' >/dev/null 2>&1""", _
             Path.Combine(lstrBin, "..", "stubs", "ftp", "serve-version.sh"), mintPort, mstrFolder)) With {.UseShellExecute = False})
-        ChartAndDownloadsTests.WaitFor(Function()
-                                           Try
-                                               Using lobjClient As New Net.Sockets.TcpClient("127.0.0.1", mintPort)
-                                                   Return True
-                                               End Using
-                                           Catch ex As Net.Sockets.SocketException
-                                               Return False
-                                           End Try
-                                       End Function)
+        WaitUntil(Function()
+                    Try
+                        Using lobjClient As New Net.Sockets.TcpClient("127.0.0.1", mintPort)
+                            Return True
+                        End Using
+                    Catch ex As Net.Sockets.SocketException
+                        Return False
+                    End Try
+                End Function)
 
-        gfrmMDIMain = New frmMDI
-        gfrmPopupWinColl = New Hashtable
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = gfrmMDIMain
-        lfrmLogin.Show()
-        MainWindowSession.PointAtServer(mobjServer)
+        Dim lfrmLogin As frmLogin = ShowLogin("demo", "demo123")
         gstrFtpServer = "127.0.0.1:" & mintPort : gstrFtpUserName = "user" : gstrFtpPassword = "password"
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = "demo"
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = "demo123"
         CType(lfrmLogin.Controls.Find("chkbscriptmaster", True)(0), CheckBox).Checked = True
         CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
 
@@ -156,7 +140,8 @@ Public Class MastersDownloadTests
         Assert.Contains("ZENSAR", gobjNSE_EQ_Symbols)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         If mobjFtp IsNot Nothing Then
             mobjFtp.Kill() : mobjFtp.WaitForExit()
             Directory.Delete(Path.Combine(Path.GetTempPath(), "ftp-version-" & mintPort), True)

@@ -73,20 +73,6 @@ Public Class TradingServerFixture
     End Sub
 End Class
 
-''' <summary>
-''' Waits for what a test asserts on a screen filled by a server reply, a socket or a background
-''' worker: pumps the window messages until the condition holds, for up to 20 s.
-''' </summary>
-Public Module Waits
-    Public Sub WaitUntil(ByVal pobjCondition As Func(Of Boolean))
-        Dim ldtmUntil As Date = Date.Now.AddSeconds(20)
-        Do Until pobjCondition() OrElse Date.Now > ldtmUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-End Module
-
 Public Class CommsTests
     Implements IClassFixture(Of TradingServerFixture)
 

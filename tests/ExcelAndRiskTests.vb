@@ -1,61 +1,4 @@
 ''' <summary>
-''' Logs in through the main window's login dialog against the stand-in server (MainWindowSession)
-''' and gives the shared session objects back afterwards.
-''' </summary>
-Public MustInherit Class LoggedInSession
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
-
-    Protected ReadOnly mobjServer As TradingServerFixture
-    Private mobjSession As MainWindowSession
-    Private ReadOnly mintValidMarkets(,) As Integer
-    Private ReadOnly mobjLoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.BusinessLogic.GetInstance.LoginDetails
-    Private ReadOnly mobjEMS As Utilities.UtilitiesHelper.UtilityEMS = Utilities.BusinessLogic.GetInstance.EMS
-    Private ReadOnly mobjScriptDetails As Utilities.UtilitiesHelper.UtilityScript = Utilities.BusinessLogic.GetInstance.ScriptDetails
-
-    Protected Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-        mintValidMarkets = CType(Utilities.UtilitiesHelper.UtilityEMS.GetInstance.ValidMarketIDs.Clone(), Integer(,))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If mobjSession IsNot Nothing Then mobjSession.Dispose()
-        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().Concat(If(gfrmMDIMain Is Nothing, New Form() {}, gfrmMDIMain.OwnedForms)).ToArray()
-            lfrmOpen.Owner = Nothing
-        Next
-        Dim lobjPairs As New List(Of String)
-        For lintExchange As Integer = 0 To mintValidMarkets.GetUpperBound(0)
-            For lintMarket As Integer = 0 To mintValidMarkets.GetUpperBound(1)
-                If mintValidMarkets(lintExchange, lintMarket) <> 0 Then lobjPairs.Add(lintExchange & "^" & lintMarket)
-            Next
-        Next
-        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(lobjPairs.ToArray)
-        Utilities.BusinessLogic.GetInstance.LoginDetails = mobjLoginDetails
-        Utilities.BusinessLogic.GetInstance.EMS = mobjEMS
-        Utilities.BusinessLogic.GetInstance.ScriptDetails = mobjScriptDetails
-    End Sub
-
-    Protected Sub Login(ByVal pstrLoginId As String, ByVal pstrPassword As String)
-        mobjSession = New MainWindowSession(mobjServer, pstrLoginId, pstrPassword, "trans123")
-    End Sub
-
-    ''' <summary>Answers the screens' message boxes with Yes (else OK) and keeps their texts.</summary>
-    Protected Shared Function AnswerYes(ByVal pobjShown As List(Of String)) As Timer
-        Dim lobjTimer As New Timer With {.Interval = 200}
-        AddHandler lobjTimer.Tick, Sub()
-                                       For Each lobjOpen As Form In Application.OpenForms
-                                           If lobjOpen.Name <> "frmMyMessage" Then Continue For
-                                           pobjShown.Add(lobjOpen.Controls.OfType(Of Label)().Select(Function(l) l.Text).FirstOrDefault())
-                                           Dim lobjButtons() As Control = lobjOpen.Controls.Find("btnYes", True)
-                                           CType(If(lobjButtons.Length > 0, lobjButtons(0), lobjOpen.Controls.Find("btnOK", True)(0)), Button).PerformClick()
-                                           Exit For
-                                       Next
-                                   End Sub
-        lobjTimer.Start()
-        Return lobjTimer
-    End Function
-End Class
-
-''' <summary>
 ''' The menu items joined to the quote, MTM user and DP screens, and the risk screens (span margin,
 ''' margin summary, DP stocks, MTM blocked users) against the stand-in server.
 ''' </summary>
@@ -91,7 +34,7 @@ Public Class RiskTests
         Using lfrmSummary As New frmAdminMarginSummary
             lfrmSummary.Show()
             lfrmSummary.btnFind.PerformClick()
-            MainWindowSession.WaitFor(Function() lfrmSummary.ctlInheritedList.GetItemCount() > 0)
+            WaitUntil(Function() lfrmSummary.ctlInheritedList.GetItemCount() > 0)
             Assert.Equal(1, lfrmSummary.ctlInheritedList.GetItemCount())
             Assert.Equal("demo", lfrmSummary.ctlInheritedList.GetItemAt(0, 1))
         End Using
@@ -166,9 +109,9 @@ Public Class ExcelTests
         Using lfrmWatch As New frmMultiLegMW With {.MarketWatchId = lobjWatch.Id, .Text = lobjWatch.Name}
             lfrmWatch.Show()
             Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
-            MainWindowSession.WaitFor(Function() lobjGrid.MaxRow > 0)
+            WaitUntil(Function() lobjGrid.MaxRow > 0)
             lfrmWatch.mntExportAsCSVViewOnly_Click(Nothing, EventArgs.Empty)
-            MainWindowSession.WaitFor(Function() lobjGrid.getExcelWorkSheet IsNot Nothing)
+            WaitUntil(Function() lobjGrid.getExcelWorkSheet IsNot Nothing)
             Dim lobjSheet As Object = lobjGrid.getExcelWorkSheet
             Assert.StartsWith("Market Watch - ", CStr(lobjSheet.Name))
             Dim lintLtp As Integer = Array.FindIndex(lobjGrid.MW_Columns_Array, Function(c) c.Name.EndsWith("LTP"))
@@ -187,7 +130,7 @@ Public Class ExcelTests
             End SyncLock
             Dim lstrBefore As String = CStr(lobjSheet.Cells(2, lintLtpColumn).Value)
             lfrmWatch.MessageArrived(lstrTick)
-            MainWindowSession.WaitFor(Function() CStr(lobjSheet.Cells(2, lintLtpColumn).Value) <> lstrBefore)
+            WaitUntil(Function() CStr(lobjSheet.Cells(2, lintLtpColumn).Value) <> lstrBefore)
             Assert.Equal(CDbl(Val(lstrTick.Split("|"c)(8))), CDbl(lobjSheet.Cells(2, lintLtpColumn).Value))
         End Using
     End Sub
@@ -208,16 +151,16 @@ Public Class ExcelTests
             lobjExcel.ReceiveTimeout = 20000
             Dim lobjWriter As New IO.StreamWriter(lobjExcel.GetStream()) With {.AutoFlush = True}
             lobjWriter.Write("ExcelId" & vbCrLf)
-            MainWindowSession.WaitFor(Function() Is_ExcelOpen())
+            WaitUntil(Function() Is_ExcelOpen())
             lobjWriter.Write("EXCEL~1~AddOrder|BUY|NSE|Equity|INFY|EQ||||3|1500|DEMO01|False" & vbCrLf)
             Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
-            MainWindowSession.WaitFor(Function() lobjBook.Orders.Count > lintBefore)
+            WaitUntil(Function() lobjBook.Orders.Count > lintBefore)
             Dim lobjEquity As TradingServer.TradeOrder = lobjBook.Orders.Last()
             Assert.Equal("INFY", lobjEquity.Instrument.Symbol)
             Assert.Equal(3L, lobjEquity.Quantity)
             lobjWriter.Write("EXCEL~2~AddOrder|SELL|NSE|Derivatives|NIFTY|FUTIDX|31 Dec 2026|XX|-1|2|21000|DEMO01|False" & vbCrLf)
             Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
-            MainWindowSession.WaitFor(Function() lobjBook.Orders.Count > lintBefore + 1)
+            WaitUntil(Function() lobjBook.Orders.Count > lintBefore + 1)
             Dim lobjFuture As TradingServer.TradeOrder = lobjBook.Orders.Last()
             Assert.Equal(35001L, CLng(lobjFuture.Instrument.Token))
             Assert.Equal(100L, lobjFuture.Quantity)

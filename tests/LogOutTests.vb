@@ -32,7 +32,7 @@ Public Class LogOutTests
                                                               lfrmLogin.Close()
                                                           End Sub)
             pfrmMain.LogOut(pintType, "", False)
-            MainWindowSession.WaitFor(Function() lfrmLoginAgain IsNot Nothing)
+            WaitUntil(Function() lfrmLoginAgain IsNot Nothing)
         End Using
         gblnMDIClosing = False
         Return lfrmLoginAgain
@@ -49,7 +49,7 @@ Public Class LogOutTests
             GUI.FormDetails.SaveWindowsLocationAndSize = True
             lfrmMain.OpenOrderList(Nothing)
             Dim lfrmBook As frmListOrders = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders)
-            MainWindowSession.WaitFor(Function() lfrmBook.cmdFind.Enabled)
+            WaitUntil(Function() lfrmBook.cmdFind.Enabled)
             Dim lintLeft As Integer = 100 + Environment.TickCount Mod 200
             lfrmBook.Location = New Drawing.Point(lintLeft, 60)
             lfrmBook.Close()

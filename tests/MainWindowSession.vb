@@ -25,7 +25,7 @@ Public Class MainWindowSession
         MainWindow = New frmMDI
         MainWindow.Show()
         Application.RemoveMessageFilter(MainWindow)
-        Assert.True(WaitFor(Function() gobjUtilityLoginDetails.LoginDone))
+        Assert.True(WaitUntil(Function() gobjUtilityLoginDetails.LoginDone))
     End Sub
 
     ''' <summary>the connection settings the login form reads (ConnSettings.txt, ports.txt), pointed at the stand-in</summary>
@@ -42,35 +42,128 @@ Public Class MainWindowSession
         Return MainWindow.MdiChildren.OfType(Of T).FirstOrDefault()
     End Function
 
-    ''' <summary>pumps the window's events until the condition holds (at most 20 s)</summary>
-    Public Shared Function WaitFor(ByVal pobjCondition As Func(Of Boolean)) As Boolean
-        Dim ldtmEnd As Date = Now.AddSeconds(20)
-        Do Until pobjCondition() OrElse Now > ldtmEnd
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-        Return pobjCondition()
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
         MainWindow.ctlMenu_DisConnect_Clicked()
         MainWindow.Dispose()
     End Sub
 End Class
 
-''' <summary>A test class whose every test runs on a main window where demo has logged in.</summary>
-Public MustInherit Class DemoSessionTestBase
+''' <summary>
+''' Logs in through the main window's login dialog against the stand-in server (MainWindowSession)
+''' and gives the shared session objects back afterwards.
+''' </summary>
+Public MustInherit Class LoggedInSession
     Implements IClassFixture(Of TradingServerFixture), IDisposable
 
     Protected ReadOnly mobjServer As TradingServerFixture
-    Protected ReadOnly mobjSession As MainWindowSession
+    Protected mobjSession As MainWindowSession
+    Private ReadOnly mintValidMarkets(,) As Integer
+    Private ReadOnly mobjLoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.BusinessLogic.GetInstance.LoginDetails
+    Private ReadOnly mobjEMS As Utilities.UtilitiesHelper.UtilityEMS = Utilities.BusinessLogic.GetInstance.EMS
+    Private ReadOnly mobjScriptDetails As Utilities.UtilitiesHelper.UtilityScript = Utilities.BusinessLogic.GetInstance.ScriptDetails
 
     Protected Sub New(ByVal pobjServer As TradingServerFixture)
         mobjServer = pobjServer
-        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
+        mintValidMarkets = CType(Utilities.UtilitiesHelper.UtilityEMS.GetInstance.ValidMarketIDs.Clone(), Integer(,))
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjSession.Dispose()
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        If mobjSession IsNot Nothing Then mobjSession.Dispose()
+        For Each lfrmOpen As Form In Application.OpenForms.Cast(Of Form)().Concat(If(gfrmMDIMain Is Nothing, New Form() {}, gfrmMDIMain.OwnedForms)).ToArray()
+            lfrmOpen.Owner = Nothing
+        Next
+        Dim lobjPairs As New List(Of String)
+        For lintExchange As Integer = 0 To mintValidMarkets.GetUpperBound(0)
+            For lintMarket As Integer = 0 To mintValidMarkets.GetUpperBound(1)
+                If mintValidMarkets(lintExchange, lintMarket) <> 0 Then lobjPairs.Add(lintExchange & "^" & lintMarket)
+            Next
+        Next
+        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(lobjPairs.ToArray)
+        Utilities.BusinessLogic.GetInstance.LoginDetails = mobjLoginDetails
+        Utilities.BusinessLogic.GetInstance.EMS = mobjEMS
+        Utilities.BusinessLogic.GetInstance.ScriptDetails = mobjScriptDetails
+    End Sub
+
+    ''' <summary>
+    ''' frmMDI as its Load leaves it and frmLogin shown with it as owner, pointed at the stand-in.
+    ''' IsSQLiteWorking and the user database look beside the running exe (Application.StartupPath),
+    ''' where the harness puts the shipped databases.
+    ''' </summary>
+    Protected Function ShowLogin(ByVal pstrLoginId As String, ByVal pstrPassword As String) As frmLogin
+        gfrmMDIMain = New frmMDI
+        gfrmPopupWinColl = New Hashtable
+        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        Dim lfrmLogin As New frmLogin
+        lfrmLogin.Owner = gfrmMDIMain
+        lfrmLogin.Show()
+        MainWindowSession.PointAtServer(mobjServer)
+        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
+        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
+        Return lfrmLogin
+    End Function
+
+    Protected Sub Login(ByVal pstrLoginId As String, ByVal pstrPassword As String)
+        mobjSession = New MainWindowSession(mobjServer, pstrLoginId, pstrPassword, "trans123")
     End Sub
 End Class
+
+''' <summary>A test class whose every test runs on a main window where demo has logged in.</summary>
+Public MustInherit Class DemoSessionTestBase
+    Inherits LoggedInSession
+
+    Protected Sub New(ByVal pobjServer As TradingServerFixture)
+        MyBase.New(pobjServer)
+        Login("demo", "demo123")
+    End Sub
+End Class
+
+''' <summary>What the screen tests do as a user would: wait for a screen, press a key, answer a message box.</summary>
+Public Module ScreenHelpers
+    ''' <summary>
+    ''' Waits for what a test asserts on a screen filled by a server reply, a socket or a background
+    ''' worker: pumps the window messages until the condition holds, for up to 20 s; True if it holds.
+    ''' </summary>
+    Public Function WaitUntil(ByVal pobjCondition As Func(Of Boolean)) As Boolean
+        Dim ldtmUntil As Date = Date.Now.AddSeconds(20)
+        Do Until pobjCondition()
+            If Date.Now > ldtmUntil Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>The key as the control's KeyDown handlers get it, once an order leg's 200 ms debounce of order keys is over.</summary>
+    Public Sub PressKey(ByVal pobjControl As Control, ByVal penmKey As Keys)
+        Threading.Thread.Sleep(250)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKey)})
+    End Sub
+
+    ''' <summary>Closes the message boxes the screens show after a server call.</summary>
+    Public Function CloseMessages() As Timer
+        Dim lobjTimer As New Timer With {.Interval = 200}
+        AddHandler lobjTimer.Tick, Sub()
+                                       For Each lobjOpen As Form In Application.OpenForms
+                                           If lobjOpen.Name = "frmMyMessage" Then lobjOpen.Close() : Exit For
+                                       Next
+                                   End Sub
+        lobjTimer.Start()
+        Return lobjTimer
+    End Function
+
+    ''' <summary>Answers the screens' message boxes with Yes (else OK) and keeps their texts.</summary>
+    Public Function AnswerYes(ByVal pobjShown As List(Of String)) As Timer
+        Dim lobjTimer As New Timer With {.Interval = 200}
+        AddHandler lobjTimer.Tick, Sub()
+                                       For Each lobjOpen As Form In Application.OpenForms
+                                           If lobjOpen.Name <> "frmMyMessage" Then Continue For
+                                           pobjShown.Add(lobjOpen.Controls.OfType(Of Label)().Select(Function(l) l.Text).FirstOrDefault())
+                                           Dim lobjButtons() As Control = lobjOpen.Controls.Find("btnYes", True)
+                                           CType(If(lobjButtons.Length > 0, lobjButtons(0), lobjOpen.Controls.Find("btnOK", True)(0)), Button).PerformClick()
+                                           Exit For
+                                       Next
+                                   End Sub
+        lobjTimer.Start()
+        Return lobjTimer
+    End Function
+End Module

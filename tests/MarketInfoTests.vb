@@ -14,7 +14,7 @@ Public Class MarketInfoTests
     Public Sub IndexStrip_FollowsTheServersIndexValues()
         Dim lctlStrip As IndexInfoControl = mobjSession.MainWindow.pnlIndices.Controls.OfType(Of IndexInfoControl).First()
         Dim lstrAtLogin As String = lctlStrip.IndiceNameValue
-        Assert.True(MainWindowSession.WaitFor(Function() lctlStrip.IndiceNameValue <> lstrAtLogin))
+        Assert.True(WaitUntil(Function() lctlStrip.IndiceNameValue <> lstrAtLogin))
     End Sub
 
     ' The auction list shows the stand-in's auctions and follows their 80 records; an auction
@@ -26,7 +26,7 @@ Public Class MarketInfoTests
         Dim lctlGrid As MultiLegMW.MultiLegMW = lfrmAuctions.ctlNSEAuctionMarketWatch
         Assert.Equal(mobjServer.Host.Store.Auctions.Count, lctlGrid.MaxRow)
         Dim lstrLast As String = lctlGrid.GetCellData(lctlGrid.MaxRow - 1, 22)
-        Assert.True(MainWindowSession.WaitFor(Function() lctlGrid.GetCellData(lctlGrid.MaxRow - 1, 22) <> lstrLast))
+        Assert.True(WaitUntil(Function() lctlGrid.GetCellData(lctlGrid.MaxRow - 1, 22) <> lstrLast))
 
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lctlGrid, New Object() {EventArgs.Empty})
         Dim lfrmModify As frmModifyAuction = mobjSession.Child(Of frmModifyAuction)()
@@ -49,7 +49,7 @@ Public Class MarketInfoTests
         mobjSession.MainWindow.ctlMenu_ExchangeTime_Clicked()
         Dim lobjClocks As IEnumerable(Of Label) = gfrmExchangeTime.CtlTime1.PnlTime.Controls.OfType(Of Panel).Select(Function(p) CType(p.Controls(0), Label))
         Assert.Equal(gobjUtilityEMS.GetValidExchanges(True), lobjClocks.Select(Function(l) l.Name).ToArray())
-        Assert.True(MainWindowSession.WaitFor(Function() lobjClocks.All(Function(l) l.Text Like l.Name & ":##:##:##*")))
+        Assert.True(WaitUntil(Function() lobjClocks.All(Function(l) l.Text Like l.Name & ":##:##:##*")))
         gfrmExchangeTime.Close()
     End Sub
 End Class

@@ -19,25 +19,12 @@ Public Class MarketWatchLayoutTests
                                    End Sub
         mobjTimer.Start()
         mobjSession = New MainWindowSession(pobjServer, "demo", "demo123")
-        WaitFor(Function() gfrmMarketWatch.OfType(Of frmMultiLegMW).Any())
+        Assert.True(WaitUntil(Function() gfrmMarketWatch.OfType(Of frmMultiLegMW).Any()))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjTimer.Dispose()
         mobjSession.Dispose()
-    End Sub
-
-    Private Shared Sub WaitFor(ByVal pobjCondition As Func(Of Boolean))
-        Dim ldtmUntil As Date = Date.Now.AddSeconds(15)
-        Do Until pobjCondition() OrElse Date.Now > ldtmUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
-        Assert.True(pobjCondition())
-    End Sub
-
-    Private Shared Sub PressKey(ByVal pobjControl As Control, ByVal penmKeys As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKeys)})
     End Sub
 
     Private Shared Function OpenWatch(ByVal pintId As Integer) As frmMultiLegMW
@@ -102,12 +89,12 @@ Public Class MarketWatchLayoutTests
 
         ' The stand-in moves leg 1 well away: the formula follows the legs' last prices.
         Dim lobjValues As Func(Of Double()) = Function() {"Formula.Spread", "NSE.LTP", "BSE.LTP"}.Select(Function(c) Val(lobjGrid.GetCellData(0, lobjGrid.GetColumnIndexFromName(c)))).ToArray()
-        WaitFor(Function() lobjValues()(1) > 0 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001)
+        Assert.True(WaitUntil(Function() lobjValues()(1) > 0 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001))
         Dim ldblBefore As Double = lobjValues()(0)
         SyncLock mobjServer.Host.Store.SyncRoot
             mobjServer.Host.Store.Instruments("1001^2^1").Move(60, 5)
         End SyncLock
-        WaitFor(Function() lobjValues()(0) > ldblBefore + 1 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001)
+        Assert.True(WaitUntil(Function() lobjValues()(0) > ldblBefore + 1 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001))
     End Sub
 
     <Fact>
@@ -119,7 +106,7 @@ Public Class MarketWatchLayoutTests
         Dim lfrmGainers As New frmListTopGainers With {.MdiParent = gfrmMDIMain}
         lfrmGainers.Show()
         Dim lobjList As InheritedList.InheritedVirtualListfast = lfrmGainers.ctlInheritedList
-        WaitFor(Function() lobjList.GetItemCount > 1)
+        Assert.True(WaitUntil(Function() lobjList.GetItemCount > 1))
         Dim lintToken As Integer = lobjList.GetColumnIndex("Token")
         Dim lstrListed() As String = Enumerable.Range(0, lobjList.GetItemCount).Select(Function(i) lobjList.GetItemAt(i, lintToken) & "^2^1").ToArray()
         lfrmGainers.btnCreateMW.PerformClick()
@@ -147,14 +134,14 @@ Public Class MarketWatchLayoutTests
         Dim lobjFound As InheritedList.InheritedVirtualListfast = CType(lfrmSearch.Controls.Find("lvwSearchedContracts", True)(0), InheritedList.InheritedVirtualListfast)
 
         lfrmSearch.FindScrip("ZZZNOTLISTED", , , , "EQ")
-        WaitFor(Function() lobjFound.Columns.Count > 0 AndAlso lobjFound.IsEmptyListMsgShown)
+        Assert.True(WaitUntil(Function() lobjFound.Columns.Count > 0 AndAlso lobjFound.IsEmptyListMsgShown))
         Assert.Equal("No records found", lobjFound.EmptyListMsg)
 
         lfrmSearch.FindScrip("RELIANCE", , , , "EQ")
-        WaitFor(Function() lobjFound.GetItemCount = 1)
+        Assert.True(WaitUntil(Function() lobjFound.GetItemCount = 1))
         lobjFound.Items(0).Selected = True
         CType(lfrmSearch.Controls.Find("btnAdd", True)(0), Button).PerformClick()
-        WaitFor(Function() lobjGrid.MaxRow = lintRows + 1)
+        Assert.True(WaitUntil(Function() lobjGrid.MaxRow = lintRows + 1))
         Assert.Equal("1001^2^1", Keys(lobjGrid).Last())
         lfrmSearch.Dispose()
     End Sub

@@ -4,19 +4,10 @@
 ''' the trade book's pane, the search panel's F5.
 ''' </summary>
 Public Class OrderBookModifyTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
+    Inherits DemoSessionTestBase
 
-    Private ReadOnly mobjServer As TradingServerFixture
-    Private ReadOnly mobjSession As MainWindowSession
-
-    ''' <summary>demo logged in through the main window, with the transaction password the order window sends</summary>
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-        mobjSession = New MainWindowSession(pobjServer, "demo", "demo123", "trans123")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjSession.Dispose()
+        MyBase.New(pobjServer)
     End Sub
 
     ''' <summary>the cell of the book's row whose Ex. Order No is given, in the named column</summary>
@@ -27,12 +18,6 @@ Public Class OrderBookModifyTests
         Next
         Return ""
     End Function
-
-    ''' <summary>the key as the leg's controls get it (their KeyDown handlers are joined in the leg's Load)</summary>
-    Private Shared Sub PressKey(ByVal pobjControl As Control, ByVal penmKey As Keys)
-        Threading.Thread.Sleep(250)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKey)})
-    End Sub
 
     <Fact>
     Public Sub ModifyInTheOrderBook_SendsTheNewPriceToTheServer()
@@ -50,25 +35,25 @@ Public Class OrderBookModifyTests
         gfrmFloatingOrder.Controls.Find("txtPrice", True)(0).Text = "2300"
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.Enter)
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.ControlKey)
-        Assert.True(MainWindowSession.WaitFor(Function() lobjBook.Orders.Count > lintBefore))
+        Assert.True(WaitUntil(Function() lobjBook.Orders.Count > lintBefore))
         Dim lobjOrder As TradingServer.TradeOrder = lobjBook.Orders.Last()
-        Assert.True(MainWindowSession.WaitFor(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2300))
+        Assert.True(WaitUntil(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2300))
 
         ' Modify on its row opens the order window on the order; a new price goes out as a modification
         Dim lintNumber As Integer = lfrmBook.ctlInheritedList.GetColumnIndex("Ex. Order No")
         For lintRow As Integer = 0 To lfrmBook.ctlInheritedList.GetItemCount() - 1
             If lfrmBook.ctlInheritedList.GetItemAt(lintRow, lintNumber) = lobjOrder.ExchangeOrderNumber Then lfrmBook.ctlInheritedList.SetFocusNSelection(lintRow, True)
         Next
-        MainWindowSession.WaitFor(Function() lfrmBook.cmdFind.Enabled)
+        WaitUntil(Function() lfrmBook.cmdFind.Enabled)
         CType(lfrmBook.Controls.Find("btnEditorder", True)(0), Button).PerformClick()
         Application.DoEvents()
         Assert.Equal("2", gfrmFloatingOrder.Controls.Find("txtVolume", True)(0).Text)
         gfrmFloatingOrder.Controls.Find("txtPrice", True)(0).Text = "2310"
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.Enter)
         PressKey(gfrmFloatingOrder.Controls.Find("txtDisclosedVolume", True)(0), Keys.ControlKey)
-        Assert.True(MainWindowSession.WaitFor(Function() lobjOrder.Price = 2310D))
+        Assert.True(WaitUntil(Function() lobjOrder.Price = 2310D))
         Assert.Equal(lintBefore + 1, lobjBook.Orders.Count)
-        Assert.True(MainWindowSession.WaitFor(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2310))
+        Assert.True(WaitUntil(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2310))
     End Sub
     ''' <summary>a cash order for INFY (NSE) posted as CashOrderEntry lays it out; price 0 trades at once</summary>
     Private Shared Function PostOrder(ByVal pstrPrice As String) As String
@@ -84,11 +69,11 @@ Public Class OrderBookModifyTests
     Public Sub TwoFilledOrders_StayInTheOpenBookAsTraded()
         gfrmMDIMain.OpenOrderList(Nothing)
         Dim lobjList As InheritedList.InheritedVirtualListfast = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders).ctlInheritedList
-        Assert.True(MainWindowSession.WaitFor(Function() lobjList.GetItemCount() > 0))
+        Assert.True(WaitUntil(Function() lobjList.GetItemCount() > 0))
         Dim lstrFirst As String = PostOrder("0")
-        Assert.True(MainWindowSession.WaitFor(Function() Cell(lobjList, lstrFirst, "Status") = "Traded"))
+        Assert.True(WaitUntil(Function() Cell(lobjList, lstrFirst, "Status") = "Traded"))
         Dim lstrSecond As String = PostOrder("0")
-        Assert.True(MainWindowSession.WaitFor(Function() Cell(lobjList, lstrSecond, "Status") = "Traded"))
+        Assert.True(WaitUntil(Function() Cell(lobjList, lstrSecond, "Status") = "Traded"))
         Assert.Equal("Traded", Cell(lobjList, lstrFirst, "Status"))
     End Sub
 
@@ -100,7 +85,7 @@ Public Class OrderBookModifyTests
         gfrmMDIMain.OpenTradeBook(Nothing)
         Dim lfrmTrades As frmListTrades = CType(gfrmPopupWinColl("frmListTrades"), frmListTrades)
         Dim lintTrades As Integer = TradingServer.OrderBook.Of(mobjServer.Host).Trades.Count
-        Assert.True(MainWindowSession.WaitFor(Function() lfrmTrades.ctlTradeInheritedListview.GetItemCount() = lintTrades + 1 AndAlso
+        Assert.True(WaitUntil(Function() lfrmTrades.ctlTradeInheritedListview.GetItemCount() = lintTrades + 1 AndAlso
                                 lfrmTrades.sbarStatusStrip.Items.Cast(Of ToolStripItem)().Any(Function(x) x.Text = "Tot. No. of Trades = " & lintTrades)),
                     String.Join(" / ", lfrmTrades.sbarStatusStrip.Items.Cast(Of ToolStripItem)().Select(Function(x) x.Text)))
         Assert.True(lfrmTrades.Controls.Find("pnlTrade", True)(0).Visible)
@@ -115,10 +100,9 @@ Public Class OrderBookModifyTests
         Application.DoEvents()
         Assert.False(lobjSearch.Visible)
         Assert.True(lfrmBook.Controls.Find("pnlSearchResult", True)(0).Left > 0)
-        Dim lobjKeyDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        lobjKeyDown.Invoke(lfrmBook, New Object() {New KeyEventArgs(Keys.F5)})
+        PressKey(lfrmBook, Keys.F5)
         Assert.True(lobjSearch.Visible)
-        lobjKeyDown.Invoke(lfrmBook, New Object() {New KeyEventArgs(Keys.F5)})
+        PressKey(lfrmBook, Keys.F5)
         Assert.False(lobjSearch.Visible)
     End Sub
 
@@ -128,11 +112,11 @@ Public Class OrderBookModifyTests
         PostOrder("1500.00")
         gfrmMDIMain.OpenOrderList(Nothing)
         Dim lfrmBook As frmListOrders = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders)
-        Assert.True(MainWindowSession.WaitFor(Function() lfrmBook.ctlInheritedList.GetItemCount() > 1))
+        Assert.True(WaitUntil(Function() lfrmBook.ctlInheritedList.GetItemCount() > 1))
         ' Find is off while a listing runs.
-        MainWindowSession.WaitFor(Function() lfrmBook.cmdFind.Enabled)
+        WaitUntil(Function() lfrmBook.cmdFind.Enabled)
         lfrmBook.cboStatus.SelectedItem = "Unsent Orders"
         CType(lfrmBook.Controls.Find("cmdFind", True)(0), Button).PerformClick()
-        Assert.True(MainWindowSession.WaitFor(Function() lfrmBook.ctlInheritedList.GetItemCount() = 1))
+        Assert.True(WaitUntil(Function() lfrmBook.ctlInheritedList.GetItemCount() = 1))
     End Sub
 End Class

@@ -11,12 +11,6 @@ Public Class OrderEntryTests
         mobjServer = pobjServer
     End Sub
 
-    ''' <summary>The key as the leg's controls get it (their KeyDown handlers are joined in the leg's Load), once the leg's 200 ms debounce of order keys is over.</summary>
-    Private Shared Sub PressKey(ByVal pobjControl As Control, ByVal penmKey As Keys)
-        Threading.Thread.Sleep(250)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pobjControl, New Object() {New KeyEventArgs(penmKey)})
-    End Sub
-
     <Fact>
     Public Sub CtrlConfirmsTheValidatedOrderAndItReachesTheBook()
         Using New MainWindowSession(mobjServer, "demo", "demo123", "trans123")

@@ -38,13 +38,13 @@ Public Class PositionsAndMessagesTests
         mobjSession.MainWindow.ctlMenu_MyNetPosition_Clicked()
         Dim lfrmNet As frmListNetPosition = CType(gfrmPopupWinColl("frmListNetPosition"), frmListNetPosition)
         Dim lvwList As InheritedList.InheritedVirtualListfast = lfrmNet.ctlInheritedList
-        Assert.True(MainWindowSession.WaitFor(Function() Enumerable.Range(0, lvwList.GetItemCount()).Any(Function(i) lvwList.GetItemAt(i, 0) = "1004")))
+        Assert.True(WaitUntil(Function() Enumerable.Range(0, lvwList.GetItemCount()).Any(Function(i) lvwList.GetItemAt(i, 0) = "1004")))
         lvwList.CheckObject(lvwList.GetModelObject(Enumerable.Range(0, lvwList.GetItemCount()).First(Function(i) lvwList.GetItemAt(i, 0) = "1004")))
         Using AnswerMessages(New List(Of String))
             CType(lfrmNet.Controls.Find("btnSquareOff", True)(0), Button).PerformClick()
         End Using
         Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.[Of](mobjServer.Host)
-        Assert.True(MainWindowSession.WaitFor(Function() lobjBook.Positions(False).Where(Function(p) p.Instrument.Token = 1004 AndAlso p.Account.LoginId = "demo").All(Function(p) p.NetQuantity = 0)))
+        Assert.True(WaitUntil(Function() lobjBook.Positions(False).Where(Function(p) p.Instrument.Token = 1004 AndAlso p.Account.LoginId = "demo").All(Function(p) p.NetQuantity = 0)))
         ' Closed as the user closes it (it hides): that ends its price thread, a foreground thread.
         lfrmNet.Close()
     End Sub
@@ -56,7 +56,7 @@ Public Class PositionsAndMessagesTests
         mobjSession.MainWindow.ctlMenu_AllOrdersandTradeMessages_Clicked()
         Dim lobjWindows() As frmMessages = Application.OpenForms.OfType(Of frmMessages).Where(Function(f) f.Visible).ToArray()
         Assert.Equal({"Order Messages", "Trade Messages"}, lobjWindows.Select(Function(f) f.Text).OrderBy(Function(t) t))
-        Assert.True(MainWindowSession.WaitFor(Function() lobjWindows.All(Function(f) f.Messages.Any(Function(m) m.Contains(lstrOrderNo)))))
+        Assert.True(WaitUntil(Function() lobjWindows.All(Function(f) f.Messages.Any(Function(m) m.Contains(lstrOrderNo)))))
     End Sub
 
     ' A derivative picked by its token alone opens the order window on its contract.

@@ -3,50 +3,11 @@
 ''' against the stand-in server through its own handler (cmdLogin_Click).
 ''' </summary>
 Public Class StartTests
-    Implements IClassFixture(Of TradingServerFixture), IDisposable
-
-    Private ReadOnly mobjServer As TradingServerFixture
-    Private ReadOnly mintValidMarkets(,) As Integer
-    Private ReadOnly mobjLoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails = Utilities.BusinessLogic.GetInstance.LoginDetails
-    Private ReadOnly mobjEMS As Utilities.UtilitiesHelper.UtilityEMS = Utilities.BusinessLogic.GetInstance.EMS
-    Private ReadOnly mobjScriptDetails As Utilities.UtilitiesHelper.UtilityScript = Utilities.BusinessLogic.GetInstance.ScriptDetails
+    Inherits LoggedInSession
 
     Public Sub New(ByVal pobjServer As TradingServerFixture)
-        mobjServer = pobjServer
-        mintValidMarkets = CType(Utilities.UtilitiesHelper.UtilityEMS.GetInstance.ValidMarketIDs.Clone(), Integer(,))
+        MyBase.New(pobjServer)
     End Sub
-
-    ''' <summary>a login sets the shared session objects to the user's: the other tests get theirs back</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Dim lobjPairs As New List(Of String)
-        For lintExchange As Integer = 0 To mintValidMarkets.GetUpperBound(0)
-            For lintMarket As Integer = 0 To mintValidMarkets.GetUpperBound(1)
-                If mintValidMarkets(lintExchange, lintMarket) <> 0 Then lobjPairs.Add(lintExchange & "^" & lintMarket)
-            Next
-        Next
-        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(lobjPairs.ToArray)
-        Utilities.BusinessLogic.GetInstance.LoginDetails = mobjLoginDetails
-        Utilities.BusinessLogic.GetInstance.EMS = mobjEMS
-        Utilities.BusinessLogic.GetInstance.ScriptDetails = mobjScriptDetails
-    End Sub
-
-    ''' <summary>
-    ''' frmMDI as its Load leaves it and frmLogin shown with it as owner, pointed at the stand-in.
-    ''' IsSQLiteWorking and the user database look beside the running exe (Application.StartupPath),
-    ''' where the harness puts the shipped databases.
-    ''' </summary>
-    Private Function ShowLogin(ByVal pstrLoginId As String, ByVal pstrPassword As String) As frmLogin
-        gfrmMDIMain = New frmMDI
-        gfrmPopupWinColl = New Hashtable
-        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
-        Dim lfrmLogin As New frmLogin
-        lfrmLogin.Owner = gfrmMDIMain
-        lfrmLogin.Show()
-        MainWindowSession.PointAtServer(mobjServer)
-        lfrmLogin.Controls.Find("txtUserId", True)(0).Text = pstrLoginId
-        lfrmLogin.Controls.Find("txtPassword", True)(0).Text = pstrPassword
-        Return lfrmLogin
-    End Function
 
     <Fact>
     Public Sub LoginFillsTheSessionAndClosesTheForm()
