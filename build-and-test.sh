@@ -57,8 +57,8 @@ for class in $CLASSES; do
   done
 done
 python3 - $CLASSES <<'PY'
-import glob, re, sys, xml.etree.ElementTree as ET
-classes = sys.argv[1:] or re.findall(r"^Public Class ([A-Za-z]*Tests)\b", "".join(open(f).read() for f in glob.glob("tests/*.vb")), re.M)
+import sys, xml.etree.ElementTree as ET
+classes = sys.argv[1:]
 passed = failed = skipped = 0
 for c in classes:
     try:

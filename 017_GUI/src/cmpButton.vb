@@ -11,9 +11,8 @@ Public Class cmpButton
     End Sub
 
     Public Sub New(ByVal container As IContainer)
-        MyBase.New()
+        Me.New()
         If container IsNot Nothing Then container.Add(Me)
-        ShowCaptionInLowButton()
     End Sub
 
     ''' <summary>

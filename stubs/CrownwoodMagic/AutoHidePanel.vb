@@ -51,11 +51,10 @@ Namespace Crownwood.Magic.Docking
                     e.Graphics.RotateTransform(90)
                     e.Graphics.DrawString(lobjContent.Title, Font, SystemBrushes.ControlText, 0, 0)
                     e.Graphics.Restore(lobjState)
-                    lintOffset += CInt(e.Graphics.MeasureString(lobjContent.Title, Font).Width) + 8
                 Else
                     e.Graphics.DrawString(lobjContent.Title, Font, SystemBrushes.ControlText, lintOffset, 3)
-                    lintOffset += CInt(e.Graphics.MeasureString(lobjContent.Title, Font).Width) + 8
                 End If
+                lintOffset += CInt(e.Graphics.MeasureString(lobjContent.Title, Font).Width) + 8
             Next
         End Sub
 
