@@ -154,6 +154,15 @@ Public Class AdminScreensTests
         End Using
     End Sub
 
+    ' User Margins opens User Details on that contract margin tab.
+    <Fact>
+    Public Sub Margins_OpensTheContractMarginTab()
+        Using lfrmMain As frmMDI = NewMainWindow()
+            lfrmMain.ctlMenu_Margins_Clicked()
+            Assert.Same(UserDetails(lfrmMain).tapContractMargin, UserDetails(lfrmMain).tabUserDetails.SelectedTab)
+        End Using
+    End Sub
+
     ''' <summary>The MTM editor the menu opened, filled for demo: cut-off and one warning level.</summary>
     Private Shared Function FillMarkToMarket(ByVal pfrmMain As frmMDI) As UserConfiguration.MarkToMarket
         Dim lctlEditor As UserConfiguration.MarkToMarket = pfrmMain.MdiChildren.OfType(Of frmMarkToMarket)().Last().MarkToMarket

@@ -91,7 +91,8 @@ Public Class ChartAndDownloadsTests
     End Sub
 End Class
 
-' "Script Master" ticked at login: the masters come from the FTP stand-in and replace the shipped ones.
+' "Script Master" ticked at login, or the Download Masters item: the masters come from the FTP stand-in
+' and replace the shipped ones (put back after each test).
 Public Class MastersDownloadTests
     Inherits LoggedInSession
 
@@ -103,8 +104,8 @@ Public Class MastersDownloadTests
         MyBase.New(pobjServer)
     End Sub
 
-    <Fact>
-    Public Sub LoginWithScriptMasterMakesTheServedScripSearchable()
+    ''' <summary>the FTP stand-in serving the shipped masters with one more scrip (ZENSAR)</summary>
+    Private Sub ServeMasters()
         Dim lstrBin As String = ChartAndDownloadsTests.BinFolder()
         Directory.CreateDirectory(mstrFolder)
         For Each lstrName As String In New String() {"Masters.db", "Screens.db"}
@@ -130,13 +131,26 @@ Public Class MastersDownloadTests
                         Return False
                     End Try
                 End Function)
+    End Sub
 
+    <Fact>
+    Public Sub LoginWithScriptMasterMakesTheServedScripSearchable()
+        ServeMasters()
         Dim lfrmLogin As frmLogin = ShowLogin("demo", "demo123")
         gstrFtpServer = "127.0.0.1:" & mintPort : gstrFtpUserName = "user" : gstrFtpPassword = "password"
         CType(lfrmLogin.Controls.Find("chkbscriptmaster", True)(0), CheckBox).Checked = True
         CType(lfrmLogin.Controls.Find("cmdLogin", True)(0), Button).PerformClick()
 
         Assert.True(gobjUtilityLoginDetails.LoginDone)
+        Assert.Contains("ZENSAR", gobjNSE_EQ_Symbols)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadMastersItemMakesTheServedScripSearchable()
+        ServeMasters()
+        Login("demo", "demo123")
+        gstrFtpServer = "127.0.0.1:" & mintPort : gstrFtpUserName = "user" : gstrFtpPassword = "password"
+        mobjSession.MainWindow.ctlMenu_DownloadMasters_Clicked()
         Assert.Contains("ZENSAR", gobjNSE_EQ_Symbols)
     End Sub
 
@@ -148,6 +162,9 @@ Public Class MastersDownloadTests
         End If
         DisConnectSQLLiteMasters()
         DisConnectSQLLiteScreens()
+        For Each lstrName As String In New String() {"Masters.db", "Screens.db"}
+            File.Copy(Path.Combine(ChartAndDownloadsTests.BinFolder(), lstrName), Path.Combine(Application.StartupPath, lstrName), True)
+        Next
         Directory.Delete(mstrFolder, True)
     End Sub
 End Class

@@ -71,4 +71,12 @@ Public Class MenuTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MultipleMarketWatchItem_OpensTheWindowTheEditorLooksFor()
+        Using lfrmMain As frmMDI = NewMainWindow()
+            lfrmMain.ctlMenu_MultipleMarketWatch_Clicked()
+            Assert.IsType(Of frmMultipleMW)(GetHandleFormAlreadyOpen(GetType(frmMultipleMW)))
+        End Using
+    End Sub
+
 End Class

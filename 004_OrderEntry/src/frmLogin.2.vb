@@ -247,7 +247,7 @@ Partial Public Class frmLogin
     ''' downloaded through gobjMstrsFTP and unzipped beside the exe over the shipped databases,
     ''' which stay closed meanwhile. A file that cannot be downloaded leaves its database as it was.
     ''' </summary>
-    Private Sub DownloadMasters()
+    Friend Sub DownloadMasters()
         gblnMastersDownloadInprocess = True
         Try
             DisConnectSQLLiteMasters()

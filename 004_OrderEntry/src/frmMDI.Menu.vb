@@ -101,6 +101,9 @@ Partial Class frmMDI
         AddHandler lctlMenu.MTMUser_Clicked, AddressOf ctlMenu_MTMUser_Clicked
         AddHandler lctlMenu.MyDP_Clicked, AddressOf ctlMenu_MyDP_Clicked
         AddHandler lctlMenu.DownloadUpdates_Clicked, AddressOf ctlMenu_DownloadUpdates_Clicked
+        AddHandler lctlMenu.MultipleMarketWatch_Clicked, AddressOf ctlMenu_MultipleMarketWatch_Clicked
+        AddHandler lctlMenu.DownloadMasters_Clicked, AddressOf ctlMenu_DownloadMasters_Clicked
+        AddHandler lctlMenu.Margins_Clicked, AddressOf ctlMenu_Margins_Clicked
 
         ' before login the menu shows only what needs no session
         lctlMenu.loadLogOutRibbon()
@@ -260,6 +263,11 @@ Partial Class frmMDI
         lfrmAlert.UserLogin = gobjUtilityLoginDetails.UserLoginId
         OpenChild(lfrmAlert)
     End Sub
+
+    ''' <summary>"User Margins": User Details on its contract margin tab (005's margins per user and contract)</summary>
+    Public Sub ctlMenu_Margins_Clicked()
+        OpenUserDetails("tapContractMargin")
+    End Sub
 #End Region
 
 #Region " Market "
@@ -328,6 +336,11 @@ Partial Class frmMDI
     Public Sub ctlMenu_OpenAlertMessages_Clicked()
         gfrmMarketAlerts.Show()
         gfrmMarketAlerts.Activate()
+    End Sub
+
+    ''' <summary>the window of several market watches (its combo opens one), which the market watch editor refreshes</summary>
+    Public Sub ctlMenu_MultipleMarketWatch_Clicked()
+        OpenChild(New frmMultipleMW)
     End Sub
 #End Region
 
@@ -442,6 +455,15 @@ Partial Class frmMDI
     ''' </summary>
     Public Sub ctlMenu_DownloadUpdates_Clicked()
         Process.Start(DOWNLOAD_APP_EXE_NAME, """" & gstrFtpServer & "|" & gstrFtpUserName & "|" & gstrFtpPassword & """")
+    End Sub
+
+    ''' <summary>the masters and screens download of the login's "Script Master"; the databases then reopened as the login reopens them</summary>
+    Public Sub ctlMenu_DownloadMasters_Clicked()
+        Using lfrmLogin As New frmLogin
+            lfrmLogin.DownloadMasters()
+        End Using
+        ConnectToSQLLiteMasters()
+        ConnectToSQLLiteScreens()
     End Sub
 #End Region
 
