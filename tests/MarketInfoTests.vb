@@ -52,4 +52,49 @@ Public Class MarketInfoTests
         Assert.True(WaitUntil(Function() lobjClocks.All(Function(l) l.Text Like l.Name & ":##:##:##*")))
         gfrmExchangeTime.Close()
     End Sub
+
+    ''' <summary>the row of the key clicked in the active market watch (demo's default), as a click selects it</summary>
+    Private Shared Function SelectScrip(ByVal pstrKey As String) As MultiLegMW.MultiLegMW
+        Assert.True(WaitUntil(Function() gfrmActiveMarketWatch IsNot Nothing AndAlso gfrmActiveMarketWatch.ctlMarketWatchControl.MaxRow > 0))
+        Dim lobjGrid As MultiLegMW.MultiLegMW = gfrmActiveMarketWatch.ctlMarketWatchControl
+        lobjGrid.OnItemClicked(Enumerable.Range(0, lobjGrid.MaxRow).First(Function(r) lobjGrid.GetKeys(r, 0) = pstrKey), 1)
+        Return lobjGrid
+    End Function
+
+    ' The menu's BSE Charts starts Chart.exe (from the current folder, here the tests' own) on the selected BSE scrip.
+    <Fact>
+    Public Sub BseChartsItem_StartsTheChartOfTheSelectedScrip()
+        SelectScrip("500001^1^1")
+        Dim lstrFolder As String = Environment.CurrentDirectory
+        Dim lstrChart As String = Nothing
+        Try
+            Environment.CurrentDirectory = Application.StartupPath
+            mobjSession.MainWindow.ctlMenu_BSECharts_Clicked()
+            Assert.True(WaitUntil(Function()
+                                      lstrChart = IO.Directory.GetDirectories("/proc").FirstOrDefault(Function(d) IO.File.Exists(d & "/cmdline") AndAlso IO.File.ReadAllText(d & "/cmdline").Contains("Chart.exe" & vbNullChar & "500001^1^1"))
+                                      Return lstrChart IsNot Nothing
+                                  End Function))
+            Assert.NotNull(gobjServerSocket)
+        Finally
+            Environment.CurrentDirectory = lstrFolder
+            If lstrChart IsNot Nothing Then Process.GetProcessById(CInt(IO.Path.GetFileName(lstrChart))).Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportItem_ExportsTheActiveWatchToExcel()
+        Dim lobjGrid As MultiLegMW.MultiLegMW = SelectScrip("1001^2^1")
+        mobjSession.MainWindow.ctlMenu_ExportToExcel_Clicked()
+        Assert.True(WaitUntil(Function() lobjGrid.getExcelWorkSheet IsNot Nothing))
+        Assert.Equal("RELIANCE", CStr(lobjGrid.getExcelWorkSheet.Cells(2, 3).Value))
+    End Sub
+
+    <Fact>
+    Public Sub SecurityContractItem_ShowsTheSelectedScripsDetails()
+        SelectScrip("1002^2^1")
+        mobjSession.MainWindow.ctlMenu_DetailsSecurityContract_Clicked()
+        Assert.IsType(Of Search.frmSecurity)(gfrmDetailsSecurityContract)
+        Assert.True(gfrmDetailsSecurityContract.Visible)
+        Assert.StartsWith("Security Details - INFY EQ", gfrmDetailsSecurityContract.Text)
+    End Sub
 End Class

@@ -63,6 +63,9 @@ Partial Class frmMDI
         AddHandler lctlMenu.DeleteScrip_Clicked, AddressOf ctlMenu_DeleteScrip_Clicked
         AddHandler lctlMenu.ListFormula_Clicked, AddressOf ctlMenu_ListFormula_Clicked
         AddHandler lctlMenu.Charts_Clicked, AddressOf ctlMenu_Charts_Clicked
+        AddHandler lctlMenu.BSECharts_Clicked, AddressOf ctlMenu_BSECharts_Clicked
+        AddHandler lctlMenu.ExportToExcel_Clicked, AddressOf ctlMenu_ExportToExcel_Clicked
+        AddHandler lctlMenu.DetailsSecurityContract_Clicked, AddressOf ctlMenu_DetailsSecurityContract_Clicked
         AddHandler lctlMenu.BroadcastMessages_Clicked, AddressOf ctlMenu_BroadcastMessages_Clicked
         AddHandler lctlMenu.OpenBroadcastMessages_Clicked, AddressOf ctlMenu_BroadcastMessages_Clicked
         AddHandler lctlMenu.AdminMessages_Clicked, AddressOf ctlMenu_AdminMessages_Clicked
@@ -312,6 +315,21 @@ Partial Class frmMDI
 
     Public Sub ctlMenu_Charts_Clicked()
         OpenChartWindow()
+    End Sub
+
+    ''' <summary>the active market watch's "Chart For ... (BSE)" for its selected scrip</summary>
+    Public Sub ctlMenu_BSECharts_Clicked()
+        If gfrmActiveMarketWatch IsNot Nothing AndAlso Not gfrmActiveMarketWatch.IsDisposed Then gfrmActiveMarketWatch.mntChartForBSE_Click(Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>the active market watch's Export To Excel</summary>
+    Public Sub ctlMenu_ExportToExcel_Clicked()
+        If gfrmActiveMarketWatch IsNot Nothing AndAlso Not gfrmActiveMarketWatch.IsDisposed Then gfrmActiveMarketWatch.mntExportAsCSVViewOnly_Click(Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>the security or contract details of the active market watch's selected scrip (its last price's double-click)</summary>
+    Public Sub ctlMenu_DetailsSecurityContract_Clicked()
+        If gfrmActiveMarketWatch IsNot Nothing AndAlso Not gfrmActiveMarketWatch.IsDisposed Then gfrmActiveMarketWatch.ShowSecurityContractDetails()
     End Sub
 
     Public Sub ctlMenu_BroadcastMessages_Clicked()

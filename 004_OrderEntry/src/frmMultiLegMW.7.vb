@@ -52,27 +52,7 @@ Partial Public Class frmMultiLegMW
         ' InStr does a case-insensitive substring match, so branch order matters: a name
         ' containing "LTP" is handled here even if it also contains a later column's text.
         If InStr(strColName, "LTP", CompareMethod.Text) Then
-            If gintCurrentSegment = MKT_EQUITY_VALUE Then
-                ShowSecurityDetails(gstrCMSymbol, gstrCMSeries, gstrCMExchange)
-            ElseIf gintCurrentSegment = MKT_DERIVATIVE_VALUE Then
-                ShowContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-            ElseIf gintCurrentSegment = MKT_COMMODITIES_VALUE Then
-                If gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_NMCE_VALUE Then
-                    ShowNMCEContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-                ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_MCX_VALUE Then
-                    ShowMCXContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-                ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_NCDEX_VALUE Then
-                    ShowNCDEXContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-                ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_GBOT_VALUE Then
-                    ShowGBOTContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-                End If
-            ElseIf gintCurrentSegment = MKT_CURRENCY_VALUE Then
-                If gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_NSE_VALUE Then
-                    ShowNseCurrencyContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-                ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = gobjUtilityEMS.GetExchangeId(EX_USE) Then
-                    ShowBSECurrencyContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
-                End If
-            End If
+            ShowSecurityContractDetails()
         ElseIf InStr(strColName, CStr(gstrSymbolColNm), CompareMethod.Text) Then
             lFrm.ShowMarketByPrice(New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape))
 
@@ -108,6 +88,31 @@ Partial Public Class frmMultiLegMW
             End If
         End If
 
+    End Sub
+
+    ''' <summary>the security or contract details of the selected scrip, chosen by its segment and exchange (the last price's double-click, the main menu's Security/Contract)</summary>
+    Public Sub ShowSecurityContractDetails()
+        If gintCurrentSegment = MKT_EQUITY_VALUE Then
+            ShowSecurityDetails(gstrCMSymbol, gstrCMSeries, gstrCMExchange)
+        ElseIf gintCurrentSegment = MKT_DERIVATIVE_VALUE Then
+            ShowContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+        ElseIf gintCurrentSegment = MKT_COMMODITIES_VALUE Then
+            If gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_NMCE_VALUE Then
+                ShowNMCEContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+            ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_MCX_VALUE Then
+                ShowMCXContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+            ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_NCDEX_VALUE Then
+                ShowNCDEXContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+            ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_GBOT_VALUE Then
+                ShowGBOTContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+            End If
+        ElseIf gintCurrentSegment = MKT_CURRENCY_VALUE Then
+            If gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = EX_NSE_VALUE Then
+                ShowNseCurrencyContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+            ElseIf gobjUtilityEMS.GetExchangeId(gstrFNOExchange) = gobjUtilityEMS.GetExchangeId(EX_USE) Then
+                ShowBSECurrencyContracts(gstrFNOSymbol, gstrFNOInstrumentName, gstrFNOExpiryDate, gstrFNOOptionType, glngFNOToken)
+            End If
+        End If
     End Sub
 
 #End Region
@@ -206,7 +211,7 @@ Partial Public Class frmMultiLegMW
         End If
     End Sub
 
-    Private Sub mntChartForBSE_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mntChartForBSE.Click
+    Friend Sub mntChartForBSE_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mntChartForBSE.Click
 
         If ctlMarketWatchControl.GetRowInfo(mintSelectedRow) Is Nothing Then Exit Sub
         Dim strKey As String = mobjMarketWatchHelper.getCurrentlySelectedLegsKey()
