@@ -43,6 +43,21 @@ Public Class MarketInfoTests
         Assert.Equal(1540.5D, lobjAuction.Price)
     End Sub
 
+    ' F2 on an auction row, sent to the grid as the keyboard sends it (its key-down message), opens
+    ' the auction in frmModifyAuction and no sell order; F3 there still opens the order book.
+    <Fact>
+    Public Sub Auctions_F2OpensTheAuctionAndF3TheOrderBook()
+        mobjSession.MainWindow.ctlMenu_NSEAuctions_Clicked()
+        Dim lctlGrid As MultiLegMW.MultiLegMW = mobjSession.Child(Of frmNSEAuctionMarketWatch)().ctlNSEAuctionMarketWatch
+        For Each lenmKey As Keys In {Keys.F2, Keys.F3}
+            Dim lobjKey As Message = Message.Create(lctlGrid.Handle, &H100, New IntPtr(lenmKey), IntPtr.Zero)
+            If lctlGrid.PreProcessControlMessage(lobjKey) <> PreProcessControlState.MessageProcessed Then GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lctlGrid, New Object() {lobjKey})
+        Next
+        Assert.NotNull(mobjSession.Child(Of frmModifyAuction)())
+        Assert.True(gfrmFloatingOrder Is Nothing OrElse Not gfrmFloatingOrder.Visible)
+        Assert.True(gfrmPopupWinColl.ContainsKey("frmListOrders"))
+    End Sub
+
     ' The exchange time window lists each exchange of the login with its running clock.
     <Fact>
     Public Sub ExchangeTime_ShowsAClockPerExchange()

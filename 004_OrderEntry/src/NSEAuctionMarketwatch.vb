@@ -354,7 +354,7 @@ Partial Public Class frmNSEAuctionMarketWatch
     Private Sub frmNSEAuctionMarketWatch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' F2 opens the selected auction exactly as a double-click does.
         If e.KeyCode = Keys.F2 Then
-
+            e.Handled = True
             mintAuctionId = CInt(ctlNSEAuctionMarketWatch.GetCurrentKey())
 
             Dim objfrmMDIChild As frmModifyAuction

@@ -68,6 +68,7 @@ Partial Class frmNSEAuctionMarketWatch
         Me.ClientSize = New System.Drawing.Size(786, 250)
         Me.Controls.Add(Me.ctlNSEAuctionMarketWatch)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MyText = "NSE Auctions"
         Me.Name = "frmNSEAuctionMarketWatch"
