@@ -147,10 +147,37 @@ Public Class AdminScreensTests
             UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
             AddForDemo(UserDetails(lfrmMain).ctlListContractMargin, "ctlContractMargin", "btnSave", "txtCMUSID", "2", "cboCMMarginType", "Percentage",
                        "cboCMEXID", Constants.General.EX_NSE, "txtCMValue", "12")
+            WaitUntil(Function() Child(Of ListView)(UserDetails(lfrmMain).ctlListContractMargin, "ctlInheritedList").Items.Count > 0)
             UserDetails(lfrmMain).Close()
             lfrmMain.ctlMenu_Users_Clicked()
             UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
             Assert.Contains(Rows(UserDetails(lfrmMain).ctlListContractMargin, "btnFind"), Function(r) r.Contains("|DEMO01|") AndAlso r.Contains("|12"))
+        End Using
+    End Sub
+
+    ' A contract margin added for the account picked in the contract margin list's search panel
+    ' (the editor's own login box is off in add mode) is listed for that account when User
+    ' Details is opened again. The search panel offers admin's users after a real login.
+    <Fact>
+    Public Sub Users_AddedContractMarginIsListedForThePickedAccount()
+        mobjTimer.Stop()
+        Using lobjSession As New MainWindowSession(mobjServer, "admin", "admin123", "trans123")
+            mobjTimer.Start()
+            Dim lfrmMain As frmMDI = lobjSession.MainWindow
+            lfrmMain.ctlMenu_Users_Clicked()
+            UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
+            Dim lcboAccount As ComboBox = Child(Of ComboBox)(UserDetails(lfrmMain).ctlListContractMargin, "cboBackOfficeId")
+            lcboAccount.SelectedItem = lcboAccount.Items.Cast(Of Object).First(Function(x) lcboAccount.GetItemText(x).StartsWith("DLR01"))
+            Click(UserDetails(lfrmMain).ctlListContractMargin, "btnAdd")
+            Dim lctlEditor As Control = Child(Of Control)(UserDetails(lfrmMain).ctlListContractMargin, "ctlContractMargin")
+            Fill(lctlEditor, "cboCMMarginType", "Percentage", "cboCMEXID", Constants.General.EX_NSE, "txtCMValue", "7")
+            Click(lctlEditor, "btnSave")
+            ' The saved list reloads for the account; its reply is awaited before the screen closes.
+            WaitUntil(Function() Child(Of ListView)(UserDetails(lfrmMain).ctlListContractMargin, "ctlInheritedList").Items.Count > 0)
+            UserDetails(lfrmMain).Close()
+            lfrmMain.ctlMenu_Users_Clicked()
+            UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
+            Assert.Contains(Rows(UserDetails(lfrmMain).ctlListContractMargin, "btnFind"), Function(r) r.Contains("|DLR01|") AndAlso r.Contains("|7"))
         End Using
     End Sub
 

@@ -459,6 +459,8 @@ Public Class ListContractMargin
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
+        mstrUSBackofficeId = ctlSearchControl.SelectedAccount
+        mstrUSLoginId = ctlSearchControl.SelectedLoginId
         If mobjCalledForm IsNot Nothing Then
             If mobjCalledForm.MdiParent IsNot Nothing Then
                 Dim lobjChildForm As Form
