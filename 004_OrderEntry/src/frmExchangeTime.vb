@@ -18,8 +18,9 @@ Public Class frmExchangeTime
         ' Pins the window to the top-right corner of the primary screen.
         Location = New Point(Screen.PrimaryScreen.Bounds.Width - Me.Width, 0)
         ' One row per exchange of the login, its clock running from the time the window opens.
+        ' Times of day with no date, as the control writes them after a day when it counts past the end.
         For Each lstrExchange As String In gobjUtilityEMS.GetValidExchanges(True)
-            CtlTime1.StartTimeDisplay(lstrExchange, Now, Today.Add(TRADING_START), Today.Add(TRADING_END))
+            CtlTime1.StartTimeDisplay(lstrExchange, Date.MinValue.Add(Now.TimeOfDay), Date.MinValue.Add(TRADING_START), Date.MinValue.Add(TRADING_END))
         Next
     End Sub
 
