@@ -138,6 +138,18 @@ Public Class AdminScreensTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The contract margins listed when User Details is opened again on its contract margin tab, once the
+    ''' list has reloaded after a save (its reply is awaited before the screen closes).
+    ''' </summary>
+    Private Shared Function ContractMarginsReopened(ByVal pfrmMain As frmMDI) As List(Of String)
+        WaitUntil(Function() Child(Of ListView)(UserDetails(pfrmMain).ctlListContractMargin, "ctlInheritedList").Items.Count > 0)
+        UserDetails(pfrmMain).Close()
+        pfrmMain.ctlMenu_Users_Clicked()
+        UserDetails(pfrmMain).tabUserDetails.SelectedTab = UserDetails(pfrmMain).tapContractMargin
+        Return Rows(UserDetails(pfrmMain).ctlListContractMargin, "btnFind")
+    End Function
+
     ' Users opens User Details: a contract margin saved for demo on its contract margin tab is
     ' listed when the screen is opened again.
     <Fact>
@@ -147,11 +159,7 @@ Public Class AdminScreensTests
             UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
             AddForDemo(UserDetails(lfrmMain).ctlListContractMargin, "ctlContractMargin", "btnSave", "txtCMUSID", "2", "cboCMMarginType", "Percentage",
                        "cboCMEXID", Constants.General.EX_NSE, "txtCMValue", "12")
-            WaitUntil(Function() Child(Of ListView)(UserDetails(lfrmMain).ctlListContractMargin, "ctlInheritedList").Items.Count > 0)
-            UserDetails(lfrmMain).Close()
-            lfrmMain.ctlMenu_Users_Clicked()
-            UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
-            Assert.Contains(Rows(UserDetails(lfrmMain).ctlListContractMargin, "btnFind"), Function(r) r.Contains("|DEMO01|") AndAlso r.Contains("|12"))
+            Assert.Contains(ContractMarginsReopened(lfrmMain), Function(r) r.Contains("|DEMO01|") AndAlso r.Contains("|12"))
         End Using
     End Sub
 
@@ -181,12 +189,7 @@ Public Class AdminScreensTests
             Dim lctlEditor As Control = Child(Of Control)(UserDetails(lfrmMain).ctlListContractMargin, "ctlContractMargin")
             Fill(lctlEditor, "cboCMMarginType", "Percentage", "cboCMEXID", Constants.General.EX_NSE, "txtCMValue", "7")
             Click(lctlEditor, "btnSave")
-            ' The saved list reloads for the account; its reply is awaited before the screen closes.
-            WaitUntil(Function() Child(Of ListView)(UserDetails(lfrmMain).ctlListContractMargin, "ctlInheritedList").Items.Count > 0)
-            UserDetails(lfrmMain).Close()
-            lfrmMain.ctlMenu_Users_Clicked()
-            UserDetails(lfrmMain).tabUserDetails.SelectedTab = UserDetails(lfrmMain).tapContractMargin
-            Assert.Contains(Rows(UserDetails(lfrmMain).ctlListContractMargin, "btnFind"), Function(r) r.Contains("|DLR01|") AndAlso r.Contains("|7"))
+            Assert.Contains(ContractMarginsReopened(lfrmMain), Function(r) r.Contains("|DLR01|") AndAlso r.Contains("|7"))
         End Using
     End Sub
 
