@@ -81,12 +81,7 @@ Public Class ChartAndDownloadsTests
             Assert.Contains("gstrFtpServer = " & lstrServer, lstrRead)
         Finally
             Environment.CurrentDirectory = lstrFolder
-            For Each lstrProcess As String In Directory.GetDirectories("/proc")
-                Try
-                    If File.ReadAllText(Path.Combine(lstrProcess, "cmdline")).Contains(lstrServer) Then Process.GetProcessById(CInt(Path.GetFileName(lstrProcess))).Kill()
-                Catch
-                End Try
-            Next
+            KillProcessesWith(lstrServer)
         End Try
     End Sub
 End Class

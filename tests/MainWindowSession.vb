@@ -166,4 +166,26 @@ Public Module ScreenHelpers
         lobjTimer.Start()
         Return lobjTimer
     End Function
+
+    ''' <summary>the ids of the running processes whose command line (read from /proc) holds the text</summary>
+    Public Function ProcessesWith(ByVal pstrCommandLine As String) As List(Of Integer)
+        Dim lobjIds As New List(Of Integer)
+        For Each lstrProcess As String In IO.Directory.GetDirectories("/proc")
+            Try
+                If IO.File.ReadAllText(IO.Path.Combine(lstrProcess, "cmdline")).Contains(pstrCommandLine) Then lobjIds.Add(CInt(IO.Path.GetFileName(lstrProcess)))
+            Catch
+            End Try
+        Next
+        Return lobjIds
+    End Function
+
+    ''' <summary>ends those processes (one that has ended meanwhile is passed over)</summary>
+    Public Sub KillProcessesWith(ByVal pstrCommandLine As String)
+        For Each lintId As Integer In ProcessesWith(pstrCommandLine)
+            Try
+                Process.GetProcessById(lintId).Kill()
+            Catch
+            End Try
+        Next
+    End Sub
 End Module

@@ -81,18 +81,15 @@ Public Class MarketInfoTests
     Public Sub BseChartsItem_StartsTheChartOfTheSelectedScrip()
         SelectScrip("500001^1^1")
         Dim lstrFolder As String = Environment.CurrentDirectory
-        Dim lstrChart As String = Nothing
+        Dim lstrChart As String = "Chart.exe" & vbNullChar & "500001^1^1"
         Try
             Environment.CurrentDirectory = Application.StartupPath
             mobjSession.MainWindow.ctlMenu_BSECharts_Clicked()
-            Assert.True(WaitUntil(Function()
-                                      lstrChart = IO.Directory.GetDirectories("/proc").FirstOrDefault(Function(d) IO.File.Exists(d & "/cmdline") AndAlso IO.File.ReadAllText(d & "/cmdline").Contains("Chart.exe" & vbNullChar & "500001^1^1"))
-                                      Return lstrChart IsNot Nothing
-                                  End Function))
+            Assert.True(WaitUntil(Function() ProcessesWith(lstrChart).Count > 0))
             Assert.NotNull(gobjServerSocket)
         Finally
             Environment.CurrentDirectory = lstrFolder
-            If lstrChart IsNot Nothing Then Process.GetProcessById(CInt(IO.Path.GetFileName(lstrChart))).Kill()
+            KillProcessesWith(lstrChart)
         End Try
     End Sub
 
