@@ -611,6 +611,7 @@ Partial Public Class ContractSelector
                 cmbInstrumentName.Items.AddRange(mobjUtilityScip.FetchInstrumentNames(CInt(mstrExchangeId), CInt(mstrMarketId), 0))
             End If
         Catch ex As Exception
+            Trace.WriteLine("Error in ContractSelector.InitializeComponentCustom() : " & ex.Message)
         End Try
         cmbOptionType.Items.Clear()
         txtSymbol.Text = ""
@@ -895,6 +896,7 @@ Partial Public Class ContractSelector
                         mintToken = 0
                     End If
                 Else
+                    mobjCurrentContract = Nothing
                     mintToken = 0
                 End If
             Catch ex As Exception
