@@ -353,8 +353,8 @@ Public Class BlackScholes
             mdblDelta = -1 * mobjFormula.StandardNormalCumulativeDistribution(-pDistribution1)
 
             'calculate Theta
-            'theta = -(s*y*e-yt*npd1)/2*sqrt(t) - qs*e-yt*nd1 + r*k*e-rt*nd-2
-            ldblPart2 = ((-(pDividendYield / 100)) * pUnderlyingAssetPrice * mobjFormula.StandardNormalCumulativeDistribution(pDistribution1) * (Math.Exp(-(pDividendYield / 100) * (pTimeToExpiry / 365))) + ((pRiskFreeInterest / 100) * pStrikePrice * Math.Exp(-(pRiskFreeInterest / 100) * (pTimeToExpiry / 365)) * mobjFormula.StandardNormalCumulativeDistribution(-pDistribution2)))
+            'theta = -(s*y*e-yt*npd1)/2*sqrt(t) - qs*e-yt*nd-1 + r*k*e-rt*nd-2
+            ldblPart2 = ((-(pDividendYield / 100)) * pUnderlyingAssetPrice * mobjFormula.StandardNormalCumulativeDistribution(-pDistribution1) * (Math.Exp(-(pDividendYield / 100) * (pTimeToExpiry / 365))) + ((pRiskFreeInterest / 100) * pStrikePrice * Math.Exp(-(pRiskFreeInterest / 100) * (pTimeToExpiry / 365)) * mobjFormula.StandardNormalCumulativeDistribution(-pDistribution2)))
             mdblTheta = ldblPart1 + ldblPart2
 
             'Calculate Rho:
