@@ -5,7 +5,7 @@ Public Class CertificateHelper
     ''' "00 0A FF ". An empty array gives an empty string.
     ''' </summary>
     Public Shared Function GetBytesString(ByVal pBytes As Byte()) As String
-        Dim outString As New System.Text.StringBuilder(pBytes.Length)
+        Dim outString As New System.Text.StringBuilder(If(pBytes Is Nothing, 0, pBytes.Length))
 
         If Not pBytes Is Nothing Then
             If pBytes.Length > 0 Then
@@ -38,7 +38,7 @@ Public Class CertificateHelper
     ''' Throws FormatException when the text cannot be parsed as a date.
     ''' </summary>
     Public Shared Function GetDate(ByVal pDate As String) As String
-        Return DateTime.Parse(pDate).ToString("dd MMM yyyy hh:mm:ss")
+        Return DateTime.Parse(pDate).ToString("dd MMM yyyy HH:mm:ss")
     End Function
 
     Public Shared Function GetShortDate(ByVal pDate As String) As String
