@@ -20,6 +20,9 @@ Public Class ChartsListner
     Public Sub startListner()
         ' Loopback binding accepts connections only from this machine. The listener is started on
         ' the worker thread, not here.
+        If Not mtcpListener Is Nothing Then
+            mtcpListener.Stop()
+        End If
         mtcpListener = New TcpListener(IPAddress.Loopback, mintPort)
         If Not mlistenerThread Is Nothing Then
             mlistenerThread.Abort()
@@ -37,6 +40,14 @@ Public Class ChartsListner
             mlistenerThread.Abort()
             mlistenerThread = Nothing
         End If
+        If Not mtcpStream Is Nothing Then
+            mtcpStream.Close()
+            mtcpStream = Nothing
+        End If
+        If Not mtcpClient Is Nothing Then
+            mtcpClient.Close()
+            mtcpClient = Nothing
+        End If
     End Sub
 
     ''' <summary>
@@ -45,6 +56,8 @@ Public Class ChartsListner
     Private Sub acceptClient()
         Try
             If mtcpListener.Pending Then
+                If Not mtcpStream Is Nothing Then mtcpStream.Close()
+                If Not mtcpClient Is Nothing Then mtcpClient.Close()
                 mtcpClient = mtcpListener.AcceptTcpClient
                 mtcpStream = mtcpClient.GetStream
             End If
@@ -63,7 +76,7 @@ Public Class ChartsListner
 
         While Not mblnStop
             Try
-                Do While mtcpClient Is Nothing
+                Do While mtcpClient Is Nothing AndAlso Not mblnStop
                     acceptClient()
                     System.Threading.Thread.Sleep(1000)
                 Loop
