@@ -247,7 +247,7 @@ Public Class ExchangeTime
             lngMins = 0
             lngHours = lngHours + 1
         End If
-        lstrTime = FormatNumber(CStr(lngHours), "00") & ":" & FormatNumber(CStr(lngMins), "00") & ":" & FormatNumber(CStr(lngSeconds), "00")
+        lstrTime = lngHours.ToString("00") & ":" & lngMins.ToString("00") & ":" & lngSeconds.ToString("00")
 
         TimeString = lstrTime
     End Function
