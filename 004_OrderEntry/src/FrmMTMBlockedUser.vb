@@ -22,6 +22,7 @@ Public Class FrmMTMBlockedUser
                 MyMessage.Show(objRecordHelper.getField(0, 1), gstrMyTitle, Text, CustomDialogIcons.cdiError)
             End If
         Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Text, CustomDialogIcons.cdiError)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -81,6 +82,7 @@ Public Class FrmMTMBlockedUser
 
             End If
         Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Text, CustomDialogIcons.cdiError)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -160,6 +162,7 @@ Public Class FrmMTMBlockedUser
 
             End If
         Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Text, CustomDialogIcons.cdiError)
         Finally
             ' Blocks the UI thread for two seconds, so the button stays disabled at least that
             ' long after the server replies, and the form does not repaint or respond meanwhile.
