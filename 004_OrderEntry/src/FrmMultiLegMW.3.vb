@@ -251,9 +251,9 @@ Partial Public Class frmMultiLegMW
             Else
                 If MAX_MARKET_WATCH_TOKENS_PER_MW <> 0 Then
                     ' For several legs the limit counts tokens, not rows: each row holds NoOfLegs
-                    ' tokens. With a limit of 50 and 3 legs, 16 rows (48 tokens) still allow an
-                    ' add, but 17 rows (51) block it. A limit of 0 means no limit.
-                    If ctlMarketWatchControl.MaxRow * mobjMarketWatchHelper.NoOfLegs >= MAX_MARKET_WATCH_TOKENS_PER_MW Then
+                    ' tokens. With a limit of 50 and 3 legs, 15 rows still allow an add (48 tokens
+                    ' after it), but 16 rows block it (51 after it). A limit of 0 means no limit.
+                    If (ctlMarketWatchControl.MaxRow + 1) * mobjMarketWatchHelper.NoOfLegs > MAX_MARKET_WATCH_TOKENS_PER_MW Then
                         MyMessage.Show("Maximum Limit of Scrips Cant Be Greater Than  " & MAX_MARKET_WATCH_TOKENS_PER_MW, gstrMyTitle, Text, CustomDialogIcons.Info)
                         Return
                     End If
@@ -317,7 +317,7 @@ Partial Public Class frmMultiLegMW
             End If
         Else
             If MAX_MARKET_WATCH_TOKENS_PER_MW <> 0 Then
-                If ctlMarketWatchControl.MaxRow * mobjMarketWatchHelper.NoOfLegs >= MAX_MARKET_WATCH_TOKENS_PER_MW Then
+                If (ctlMarketWatchControl.MaxRow + 1) * mobjMarketWatchHelper.NoOfLegs > MAX_MARKET_WATCH_TOKENS_PER_MW Then
                     MyMessage.Show("Maximum Limit of Scrips Cant Be Greater Than  " & MAX_MARKET_WATCH_TOKENS_PER_MW, gstrMyTitle, Text, CustomDialogIcons.Info)
                     Return
                 End If
@@ -395,6 +395,7 @@ Partial Public Class frmMultiLegMW
 
         Catch ex As Exception
             Trace.WriteLine("Error in LoadMultilegMW." & ex.Message)
+            MyMessage.Show("Error while loading MarketWatch " & ControlChars.NewLine & ex.Message, gstrMyTitle, Text, CustomDialogIcons.Err)
         End Try
     End Sub
 
@@ -491,7 +492,7 @@ Partial Public Class frmMultiLegMW
             End If
         Else
             If MAX_MARKET_WATCH_TOKENS_PER_MW <> 0 Then
-                If ctlMarketWatchControl.MaxRow * mobjMarketWatchHelper.NoOfLegs >= MAX_MARKET_WATCH_TOKENS_PER_MW Then
+                If (ctlMarketWatchControl.MaxRow + 1) * mobjMarketWatchHelper.NoOfLegs > MAX_MARKET_WATCH_TOKENS_PER_MW Then
                     MyMessage.Show("Maximum Limit of Scrips Cant Be Greater Than  " & MAX_MARKET_WATCH_TOKENS_PER_MW, gstrMyTitle, Text, CustomDialogIcons.Info)
                     Return True
                 End If
@@ -519,7 +520,7 @@ Partial Public Class frmMultiLegMW
             End If
         Else
             If MAX_MARKET_WATCH_TOKENS_PER_MW <> 0 Then
-                If ctlMarketWatchControl.MaxRow * mobjMarketWatchHelper.NoOfLegs >= MAX_MARKET_WATCH_TOKENS_PER_MW Then
+                If (ctlMarketWatchControl.MaxRow + 1) * mobjMarketWatchHelper.NoOfLegs > MAX_MARKET_WATCH_TOKENS_PER_MW Then
                     MyMessage.Show("Maximum Limit of Scrips Cant Be Greater Than  " & MAX_MARKET_WATCH_TOKENS_PER_MW, gstrMyTitle, Text, CustomDialogIcons.Info)
                     Exit Sub
                 End If
