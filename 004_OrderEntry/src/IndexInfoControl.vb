@@ -112,6 +112,7 @@ Public Class IndexInfoControl
                 If Not objIndices Is Nothing Then
                     Try
                         If Not gobjfrmIndices Is Nothing Then
+                            gobjfrmIndices.Dispose()
                             gobjfrmIndices = Nothing
                         End If
                         ' A new form replaces the previous reference each time, and ShowDialog
@@ -160,7 +161,9 @@ Public Class IndexInfoControl
             If lobjContextMenu.Items.Count > 0 Then
                 ' Each right click builds a new menu, which replaces whatever strip the label had
                 ' before.
+                Dim lobjOldMenu As ContextMenuStrip = pobjControl.ContextMenuStrip
                 pobjControl.ContextMenuStrip = Nothing
+                If Not lobjOldMenu Is Nothing AndAlso lobjOldMenu.Items.Count > 0 AndAlso TypeOf lobjOldMenu.Items(0) Is IndiceContextMenuItem Then lobjOldMenu.Dispose()
                 pobjControl.ContextMenuStrip = lobjContextMenu
                 pobjControl.ContextMenuStrip.Show(pobjControl, pobjPosition)
             End If
@@ -265,6 +268,13 @@ Public Class IndexInfoControl
         Catch ex As Exception
             Trace.WriteLine("Error in fetching Indices Font from config file.")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A strip taken off its panel (Remove Index, the panel cleared, or disposed) stops getting font changes.
+    ''' </summary>
+    Private Sub IndexInfoControl_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ParentChanged
+        If Me.Parent Is Nothing Then RemoveHandler FontChanged, AddressOf MyFontChanged
     End Sub
 
     Private Sub MyFontChanged()
