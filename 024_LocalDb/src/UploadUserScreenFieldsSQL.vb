@@ -208,7 +208,7 @@ Public Class UploadUserScreenFieldsSQL
                         lobjCommand.Transaction = mobjUserScreenFieldsConn.BeginTransaction()
                     Catch lobjSqlExc
                         System.Diagnostics.Trace.WriteLine(lobjCommand.CommandText)
-
+                        lobjCommand.Transaction = mobjUserScreenFieldsConn.BeginTransaction()
                     End Try
                     lstrMessage = lintSpAPIRecordsProcessed & " Records Processed ( PROBLEM IN " & lintErrCount & " Records ) "
                     RaiseEvent ProcessUserScreenFieldsMessage(lstrMessage)
@@ -320,7 +320,7 @@ Public Class UploadUserScreenFieldsSQL
 
     ''' <summary>
     ''' Returns "0||" plus the row count, then each row as "~" and its fields joined by "|". Two
-    ''' rows give "0||2~a|b|...~a|b|...". Returns "" on any failure.
+    ''' rows give "0||2~a|b|...~a|b|...". Any failure is passed on to the caller.
     ''' </summary>
     Private Function GetUserScreenFieldsByCallingServlet(ByVal plngUsId As Long) As String
 
@@ -361,7 +361,7 @@ Public Class UploadUserScreenFieldsSQL
                 lobjGenRdr.Close()
                 lobjGenRdr = Nothing
             End If
-            Return ""
+            Throw
         End Try
 
     End Function
