@@ -69,10 +69,10 @@ Public Class MWBroadcastMsgColl
                 Dim pstrTempCollection As Hashtable = Nothing
                 intCnt = 0
                 If GetBroadcastMessages(pstrKey, pstrTempCollection) AndAlso pstrTempCollection IsNot Nothing AndAlso pstrTempCollection.Count > 0 Then
-                    ' ReDim takes the upper bound, so the array has one slot more than the quotes
-                    ' found, and the last slot stays Nothing. The order follows the Hashtable and
+                    ' ReDim takes the upper bound, so it is given the count less one and the array
+                    ' holds exactly the quotes found. The order follows the Hashtable and
                     ' is not fixed.
-                    ReDim pstrReturnValues(pstrTempCollection.Count)
+                    ReDim pstrReturnValues(pstrTempCollection.Count - 1)
                     For Each objMWBroadcastMsg As MWBroadcastMsg In pstrTempCollection.Values
                         pstrReturnValues(intCnt) = objMWBroadcastMsg.BroadcastMessageString
                         intCnt += 1
