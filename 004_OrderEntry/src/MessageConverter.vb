@@ -138,8 +138,8 @@ Public Class MessageConverter
         Trace.WriteLine("NewMsgStructureSent : " & mstrMessage)
 
         If mstrCurrentMsgStructure.Trim.Length = 0 AndAlso mstrMessage.Trim().Length > 0 Then
-            ' To avoid Thread race condition scenario , lock the static variable while writing to it
-            SyncLock mstrCurrentMsgStructure
+            ' To avoid Thread race condition scenario , hold the queue lock while writing to the static variable
+            SyncLock mobjMessageStructureQueue
                 mstrCurrentMsgStructure = mstrMessage
             End SyncLock
         End If
@@ -165,10 +165,10 @@ Public Class MessageConverter
             SyncLock mobjMessageStructureQueue
 
                 'Get top item from queue 
-                Dim strTopMsgStructFromQueue As String = CStr(mobjMessageStructureQueue.Peek())
+                Dim strTopMsgStructFromQueue As String = If(mobjMessageStructureQueue.Count > 0, CStr(mobjMessageStructureQueue.Peek()), Nothing)
 
-                ' To avoid race condition lock the static variable while modifying the current msg structure
-                SyncLock mstrCurrentMsgStructure
+                ' To avoid race condition hold the queue lock while modifying the current msg structure
+                SyncLock mobjMessageStructureQueue
 
                     If (Not pstrNew61MsgStruct.Trim.Equals(strTopMsgStructFromQueue)) Then
                         mstrCurrentMsgStructure = pstrNew61MsgStruct
