@@ -28,7 +28,7 @@ Partial Public Class frmNSEAuctionMarketWatch
         SETTLEMENTNUMBER = 7
         NOTICENUMBER = 8
         CUTOFFRATE = 9
-        HAWALARATE = 1
+        HAWALARATE = 10
         CLOSINGRATE = 11
         CLOSEOUTRATE = 12
         FLOORPRICE = 13
@@ -91,6 +91,11 @@ Partial Public Class frmNSEAuctionMarketWatch
             OpenAuction()
         Catch ex As Exception
             Trace.WriteLine("frmListAuction GetDataByCallingServlet Exception" + ex.Message)
+            ExceptionHandler(Me.Text, "frmNSEAuctionMarketWatch_Load", ex)
+            If Not mblnLoaded Then
+                mblnLoaded = True
+                OpenAuction()
+            End If
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -255,7 +260,7 @@ Partial Public Class frmNSEAuctionMarketWatch
                 End If
             Next
         Catch ex As Exception
-
+            ExceptionHandler(Me.Text, "UpdateCustomControl", ex)
         Finally
             Me.Cursor = Cursors.Default
             objRecordHelper = Nothing
