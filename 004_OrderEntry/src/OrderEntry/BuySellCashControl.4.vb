@@ -30,19 +30,21 @@ Namespace OrderEntry
                     ' dropped, so a repeated or auto-repeated press does not send the same order
                     ' twice.
                     If mobjLastOrderTimeStamp.ElapsedMilliseconds > 200 Then
-                        mobjLastOrderTimeStamp.Reset()
                         ' The stopwatch is restarted before the order is sent, so the 200 ms
                         ' window counts from the accepted key press and not from when SaveOrder
                         ' finishes.
-                        mobjLastOrderTimeStamp.Restart()
                         ' In arbitrage mode the order state is not checked here. The key code is
                         ' handed to the SaveArbitrageOrder handler.
                         If mobjOrderEntry.Mode = Constants.OrderModes.ArbitrageMode Then
+                            mobjLastOrderTimeStamp.Reset()
+                            mobjLastOrderTimeStamp.Restart()
                             RaiseEvent SaveArbitrageOrder(e.KeyCode)
                         ElseIf (e.KeyCode = Keys.Enter AndAlso mobjOrderEntry.OrderEntryState = Constants.OrderEntryState.OrderFill) _
                             OrElse _
                             (e.KeyCode = Keys.ControlKey AndAlso mobjOrderEntry.OrderEntryState = Constants.OrderEntryState.OrderModify _
                                 AndAlso CONTROL_ON_ORDER_ENTRY) Then
+                            mobjLastOrderTimeStamp.Reset()
+                            mobjLastOrderTimeStamp.Restart()
                             SaveOrder()
                         End If
                     Else
@@ -192,7 +194,7 @@ ExitProcedure:
                     If Not dblPrice = dblTickSize Then
                         txtPrice.Text = dblPrice - dblTickSize
                     End If
-                    If dblPrice < 0 Then
+                    If dblPrice - dblTickSize < 0 Then
                         txtPrice.Text = "0"
                     End If
                 ElseIf dblTickSize > 0 AndAlso e.KeyCode = Keys.Up Then 'MATIF 07-Dec
@@ -244,7 +246,7 @@ ExitProcedure:
                     If Not dblPrice = dblTickSize Then
                         txtTriggerPrice.Text = dblPrice - dblTickSize
                     End If
-                    If dblPrice < 0 Then
+                    If dblPrice - dblTickSize < 0 Then
                         txtTriggerPrice.Text = "0"
                     End If
                 ElseIf dblTickSize > 0 AndAlso e.KeyCode = Keys.Up Then 'MATIF 07-Dec
@@ -542,7 +544,8 @@ ExitProcedure:
             If gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange) = Constants.General.EX_BSE_VALUE Then
                 If cboBookType.Text.Trim.Length = 0 OrElse cboBookType.Text = Constants.General.ORDER_TYPE_RL Then
                     If txtTriggerPrice.Text.Trim.Length > 0 AndAlso IsNumeric(txtTriggerPrice.Text) AndAlso IsNumeric(e.KeyChar) Then
-                        If CLng(txtTriggerPrice.Text) < 0 OrElse CLng(txtTriggerPrice.Text & e.KeyChar) > 100 Then
+                        Dim lstrNewText As String = txtTriggerPrice.Text.Remove(txtTriggerPrice.SelectionStart, txtTriggerPrice.SelectionLength).Insert(txtTriggerPrice.SelectionStart, CStr(e.KeyChar))
+                        If CLng(txtTriggerPrice.Text) < 0 OrElse CLng(lstrNewText) > 100 Then
                             e.Handled = True
                         End If
                     End If
