@@ -244,7 +244,7 @@ Public Class BuySellControl
                 Next
             End If
         Catch ex As Exception
-
+            CommonDialog.MyMessage.Show(ex.Message, gstrMyTitle, "BuySellControl", CommonDialog.CustomDialogIcons.Exclamation)
         End Try
     End Sub
     ''' <summary>
@@ -329,6 +329,7 @@ Public Class BuySellControl
                         Else    'Non Arbitrage call
                             objCashBs.AddOrder(CType(lobjOrdDtls, CashOrderInfo), "", False)
                         End If
+                        objCashBs.Tag = "Y"
                         objCashBs.Dock = DockStyle.Top
                         Me.Controls.Add(objCashBs)
                         objCashBs = Nothing
@@ -346,6 +347,7 @@ Public Class BuySellControl
                         Else    'Non Arbitrage call
                             objFutBs.AddOrder(CType(lobjOrdDtls, DerivativesOrderInfo), "", False)
                         End If
+                        objFutBs.Tag = "Y"
                         objFutBs.Dock = DockStyle.Top
                         Me.Controls.Add(objFutBs)
                         objFutBs = Nothing
@@ -445,7 +447,7 @@ Public Class BuySellControl
             End If
 
         Catch ex As Exception
-
+            CommonDialog.MyMessage.Show(ex.Message, gstrMyTitle, "BuySellControl", CommonDialog.CustomDialogIcons.Exclamation)
         End Try
     End Sub
 #End Region
@@ -471,8 +473,8 @@ Public Class BuySellControl
         RaiseEvent OnOrderAdded(pstrOrdValues)
     End Sub
     Public Sub ClearControls()
-        For Each objctr As Control In Me.Controls
-            objctr.Dispose()
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+            Me.Controls.Item(i).Dispose()
         Next
     End Sub
 
@@ -740,7 +742,9 @@ Public Class BuySellControl
                 pControlCount += 1
             End If
         Next
-        For Each objCtrl As Control In Me.Controls
+        Dim arrCtrls(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(arrCtrls, 0)
+        For Each objCtrl As Control In arrCtrls
             ' When exactly two legs exist, removing one leaves a single order. Both legs therefore
             ' go back to Save mode and lose the arbitrage save handler before the removal.
             If pControlCount = 2 Then
