@@ -280,7 +280,7 @@ Partial Public Class BuySellFuturesControl
                         ' The default protection percentage is filled in only when the price is
                         ' empty, "/", or zero.
                         If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" _
-                            OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0) Then
+                            OrElse (txtPrice.Text.Trim.Length > 0 AndAlso IsNumeric(txtPrice.Text) AndAlso CDbl(txtPrice.Text) = 0) Then
                             txtTriggerPrice.Text = glngDefaultProtectionPercentage
                         End If
                     End If
@@ -455,8 +455,9 @@ Partial Public Class BuySellFuturesControl
             mobjOrderEntry.ClientType = cboClientType.Text.Trim
             mobjOrderEntry.GoodTillCancel = cboGoodTillCancel.Text.Trim
 
-            If mobjOrderEntry.Exchange = EX_BSE_VALUE AndAlso cboBookType.Text = ORDER_TYPE_PF_KILL Then
+            If mobjOrderEntry.Exchange = EX_BSE AndAlso cboBookType.Text = ORDER_TYPE_PF_KILL Then
                 mobjOrderEntry.ImmediateOrCancel = True
+                mobjOrderEntry.OrderType = 0
             Else
                 mobjOrderEntry.OrderType = GetOrderTypeId(cboBookType.Text.Trim)
             End If
