@@ -58,6 +58,7 @@ Partial Public Class BuySellFuturesControl
             cboClientType.Items.Add(INSTITUTION)
             cboClientType.Items.Add(OTHERS)
         ElseIf gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_BSE_VALUE Then
+            cboClientType.Items.Clear()
             cboClientType.Items.Add("")
             cboClientType.Items.Add(DFI)
             cboClientType.Items.Add(FII)
@@ -144,12 +145,14 @@ Partial Public Class BuySellFuturesControl
             ctlBackOfficeId.SetTxtBackOfficeId = IVRS_UserLoginId
         End If
 
+        Dim blnClientDefaultSet As Boolean = False
         If (gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_NMCE_VALUE _
             OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_MCX_VALUE _
             OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_GBOT_VALUE _
             OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_BSE_VALUE) _
         AndAlso mobjOrderEntry.Mode = enumOrderMode.AddOrder Then
             cboClientType.Text = CLIENT
+            blnClientDefaultSet = True
         End If
 
         ' On a modify, the stored back-office id is shown. A pro-client order always shows BROKER.
@@ -170,9 +173,12 @@ Partial Public Class BuySellFuturesControl
                 ctlBackOfficeId.SetTxtBackOfficeId = IVRS_UserLoginId
             End If
         Else
-            ' For any order that is not a modify, the client type starts from the previous order.
+            ' For any order that is not a modify, the client type starts from the previous order,
+            ' unless the exchange CLIENT default was applied above.
             ' Institutional mode replaces it, except for bulk orders.
-            cboClientType.Text = CLIENT_TYPE_OF_PREVIOUS_ORDER
+            If Not blnClientDefaultSet Then
+                cboClientType.Text = CLIENT_TYPE_OF_PREVIOUS_ORDER
+            End If
 
             If Not mobjOrderEntry.UsedForBulkOrders Then
                 If gblnInstitutionalOrders Then
