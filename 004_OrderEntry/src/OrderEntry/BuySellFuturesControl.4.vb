@@ -12,7 +12,7 @@ Partial Public Class BuySellFuturesControl
         ' Any exception in this handler is caught and ignored, so a failed lookup or cast leaves
         ' the panel partly updated with no message.
         Try
-            Dim objstackTrace As New StackTrace
+            Dim objstackTrace As New StackTrace(1)
             If objstackTrace.ToString.IndexOf("BuySellFuturesControl.ExpDateChanged") = -1 Then
                 If mobjOrderEntry.UsedForBulkOrders = False Then
                     Dim objContract As Contract
@@ -480,7 +480,6 @@ Partial Public Class BuySellFuturesControl
                     Else
                         Putfocus(gfrmMDIMain.ActiveMdiChild.Handle.ToInt64())
                     End If
-                    Putfocus(gfrmMDIMain.ActiveMdiChild.Handle.ToInt64())
                 End If
             ElseIf e.Control AndAlso e.KeyCode = Keys.Tab Then
                 'Ctrl+Tab moves the focus to the parent of the order entry window.
