@@ -355,7 +355,7 @@ Partial Public Class BuySellFuturesControl
                 ' With no price, "/", or a zero price, the trigger box is relabelled and enabled
                 ' as a protection percentage. A non-zero price turns it back into a disabled
                 ' trigger price.
-                If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0) Then
+                If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0) Then
                     lblTriggerPrice.Text = "Prot %"
                     txtTriggerPrice.Enabled = True
                 Else
@@ -369,7 +369,7 @@ Partial Public Class BuySellFuturesControl
             ' The protection percentage for PF_CONV is offered only outside BSE and USE, and only
             ' for a currency market.
             If gobjUtilityEMS.GetExchangeId(cboExchange.Text) <> Constants.General.EX_BSE_VALUE AndAlso gobjUtilityEMS.GetExchangeId(cboExchange.Text) <> gobjUtilityEMS.GetExchangeId(Constants.General.EX_USE) AndAlso mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market) = Constants.General.MKT_CURRENCY_VALUE Then
-                If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0) Then
+                If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0) Then
                     lblTriggerPrice.Text = "Prot %"
                     txtTriggerPrice.Enabled = True
                 Else
