@@ -109,6 +109,7 @@ Partial Public Class BuySellFuturesControl
                 End If
                 If mobjBusinessLogic.EMS.GetMarketId(Me.mobjOrderEntry.Market) = Constants.General.MKT_CURRENCY_VALUE Then
                     ldblTickSize = Double.Parse(mobjOrderEntry.ContractInfo.TickSize.ToString) / 10000000
+                    lblnIsCurrency = True
                 Else
                     ldblTickSize = Double.Parse(mobjOrderEntry.ContractInfo.TickSize.ToString) / 100
                 End If
@@ -448,7 +449,7 @@ Partial Public Class BuySellFuturesControl
                     ' An empty or zero price means the trigger box holds a protection percent, so
                     ' it is relabelled and enabled.
                     If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" _
-                    OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0) Then
+                    OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0) Then
                         'Set Label to Protection %
                         lblTriggerPrice.Text = "Prot %"
                         txtTriggerPrice.Enabled = True
