@@ -51,6 +51,7 @@ Public Class CashOrderEntry
 #End Region
 
     Public Sub New()
+        mobjMessageArrivedDelegate = AddressOf OrderResponseArrived
     End Sub
 
     ''' <summary>
@@ -258,7 +259,7 @@ Public Class CashOrderEntry
 
                 ' A disclosed quantity of -1 keeps lngVol at the order quantity, so the lot check
                 ' below then repeats the quantity check.
-                If CLng(DisclosedVolume) <> -1 AndAlso DisclosedVolume.Trim.Length > 0 Then
+                If IsNumeric(DisclosedVolume) AndAlso CLng(DisclosedVolume) <> -1 Then
                     lngVol = CLng(DisclosedVolume)
                 End If
 
@@ -272,7 +273,7 @@ Public Class CashOrderEntry
         End If
 
         'DQ Validation for OE
-        If Not DisclosedVolume.Trim() = "" AndAlso Not DisclosedVolume.Trim() = "0" Then
+        If Not DisclosedVolume.Trim() = "" AndAlso Not DisclosedVolume.Trim() = "0" AndAlso IsNumeric(DisclosedVolume) Then
             strError1 = ValiadateDQ(CLng(Volume), CLng(DisclosedVolume))
             If Not strError1 = "" Then
                 pstrError = strError1
@@ -500,7 +501,7 @@ Public Class CashOrderEntry
                 End If
             End If
 
-            Return BlnValid
+            Return BlnValid OrElse statuBlnOrderoverTCP
         End If
         Return Nothing
 
@@ -515,7 +516,7 @@ Public Class CashOrderEntry
 
         If objRecordHelper.getField(0, 0) <> Constants.General.SUCCESS_FLAG Then
 
-            If objRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") > 0 Then
+            If objRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") >= 0 Then
                 RaiseEvent OrderSent(objRecordHelper.getField(0, 1), "1")
             Else
                 RaiseEvent OrderSent(objRecordHelper.getField(0, 1), "2")
@@ -663,7 +664,7 @@ Public Class CashOrderEntry
                 strParameter.Append("&")
                 strParameter.Append("OEOrderNumber =" & OrderNumber)
                 strParameter.Append("&")
-                strParameter.Append("OESource =" & Symbol)
+                strParameter.Append("OESource =" & Source)
                 strParameter.Append("&")
                 strParameter.Append("OERowState =" & RowState)
                 strParameter.Append("&")
@@ -863,7 +864,9 @@ Public Class CashOrderEntry
         End If
         pstrValues(CMBuySellParameters.BookType) = GetBookTypeId(BookType)
         pstrValues(CMBuySellParameters.Segment) = SegmentValue
-        pstrValues(CMBuySellParameters.Group) = SecurityInfo.BSEGroupName
+        If SecurityInfo IsNot Nothing Then
+            pstrValues(CMBuySellParameters.Group) = SecurityInfo.BSEGroupName
+        End If
 
         Return pstrValues
     End Function
