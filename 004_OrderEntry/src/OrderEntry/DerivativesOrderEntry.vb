@@ -131,14 +131,14 @@ Public Class DerivativesOrderEntry
                     End If
                 Next
             End If
-            ' The response delegate is created after the copy loop inside the same Try. An
-            ' exception while copying therefore leaves it Nothing, and HTTP replies for this
-            ' instance are not delivered. The parameterless constructor never creates it either.
+            ' The response delegate is created after the copy loop inside the same Try. If
+            ' copying throws, the Catch creates it, so HTTP replies for this instance are still
+            ' delivered. The parameterless constructor never creates it either.
             mobjMessageArrivedDelegate = Nothing
             mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
 
         Catch ex As Exception
-
+            mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
         End Try
     End Sub
 
@@ -310,7 +310,7 @@ Public Class DerivativesOrderEntry
                     Return False
                 End If
             ElseIf Me.GoodTillCancel.Trim.ToUpper = Constants.General.GOOD_TILL_DATE.ToUpper Then
-                If Not CDbl(Me.GoodTillDate) > 0 Then
+                If Not IsNumeric(Me.GoodTillDate) OrElse Not CDbl(Me.GoodTillDate) > 0 Then
                     strError = " Validate Good Till Date"
                     pstrError = strError
                     pintPropertyId = CInt(OrderEntry.DerivativesOrderInfo.AddDerivativesOrderPropertyId.GoodTillDate)
@@ -423,10 +423,10 @@ Public Class DerivativesOrderEntry
 
 
         'Protection Percentage validations
-        If mobjBusinessLogic.EMS.GetExchangeId(Me.Market) = Constants.General.MKT_COMMODITIES_VALUE _
+        If mobjBusinessLogic.EMS.GetMarketId(Me.Market) = Constants.General.MKT_COMMODITIES_VALUE _
             AndAlso (mobjBusinessLogic.EMS.GetExchangeId(Me.Exchange) = Constants.General.EX_MCX_VALUE OrElse mobjBusinessLogic.EMS.GetExchangeId(Me.Exchange) = Constants.General.EX_GBOT_VALUE) Then
             dblProtectionPercentage = 25
-        ElseIf mobjBusinessLogic.EMS.GetExchangeId(Me.Market) = Constants.General.MKT_CURRENCY_VALUE _
+        ElseIf mobjBusinessLogic.EMS.GetMarketId(Me.Market) = Constants.General.MKT_CURRENCY_VALUE _
             AndAlso mobjBusinessLogic.EMS.GetExchangeId(Me.Exchange) = Constants.General.EX_MCX_VALUE Then
             dblProtectionPercentage = 20
         Else
@@ -665,6 +665,8 @@ Public Class DerivativesOrderEntry
         Dim dblProtPercentVal As Double = 0
         If dblMarketPrice > 0 Then
             dblProtPercentVal = (dblMarketPrice / 100) * plngProtper
+        Else
+            Return True
         End If
         If Me.BuySellIndicator = Constants.General.BUY Then
             If CDbl(Me.Price) >= (dblMarketPrice + dblProtPercentVal) Then
@@ -782,7 +784,7 @@ Public Class DerivativesOrderEntry
             End If
         End If
 
-        Return blnValidateOrder
+        Return blnValidateOrder OrElse blnOrderSent
     End Function
 
     Private Sub OrderResponseArrived(ByVal pstrResponse As String)
@@ -790,7 +792,7 @@ Public Class DerivativesOrderEntry
         ' Success replies raise nothing here. Only a non-success reply is passed on through
         ' OrderSent, together with the reply text in field (0, 1).
         If (objRecordHelper.getField(0, 0) <> Constants.General.SUCCESS_FLAG) Then
-            If objRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") > 0 Then
+            If objRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") >= 0 Then
                 RaiseEvent OrderSent(objRecordHelper.getField(0, 1), CStr(1))
             Else
                 RaiseEvent OrderSent(objRecordHelper.getField(0, 1), CStr(2))
@@ -982,7 +984,7 @@ Public Class DerivativesOrderEntry
                 strString.Append(Constants.OrderBean.f_OrderNumber & " = " & Me.OrderNumber)
 
                 strString.Append("&")
-                strString.Append(Constants.OrderBean.f_Source & " = " & Me.Symbol)
+                strString.Append(Constants.OrderBean.f_Source & " = " & Me.Source)
                 strString.Append("&")
 
                 strString.Append(Constants.OrderBean.f_RowState & " = " & Me.RowState)
