@@ -145,6 +145,7 @@ Public Class ExcelOrderEntry
         Catch ex As Exception
             Trace.WriteLine("Error in AddOrder While placing Order from Excel. " & ex.Message)
             Trace.WriteLine("Error in AddOrder While placing Order from Excel. " & ex.StackTrace)
+            Call OrderSentToServer(ex.Message, 0)
         End Try
 
     End Sub
@@ -584,7 +585,7 @@ Public Class ExcelOrderEntry
         pobjCashOrderEntry.ImmediateOrCancel = mlbnIsIOC
         pobjCashOrderEntry.OrderType = Constants.General.ORDER_TYPE_RL
         pobjCashOrderEntry.BookType = Constants.General.ORDER_TYPE_RL
-        pobjCashOrderEntry.OrderRetentionStatus = mstrGoodTillDate
+        If pobjCashOrderEntry.Mode = 2 Then pobjCashOrderEntry.OrderRetentionStatus = mstrGoodTillDate
         pobjCashOrderEntry.ProClientIndicator = mblnIsProClient
         'If IsModify or function field changed mode will be 2
         If pobjCashOrderEntry.Mode = 2 Then
