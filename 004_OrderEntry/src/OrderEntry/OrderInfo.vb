@@ -504,6 +504,7 @@ Public Class OrderInfo
 
             objfrm.TransactionPwdValidation = True
             objfrm.ShowDialog()
+            objfrm.Dispose()
             If Not objfrm Is Nothing Then objfrm = Nothing
         End If
         If (Not gstrTransactionPwd Is Nothing) AndAlso (gstrTransactionPwd <> "") Then
