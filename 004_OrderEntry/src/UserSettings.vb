@@ -292,7 +292,7 @@ Public Class UserSettings
 
     ''' <summary>
     ''' Returns True only when a row with this key exists and its stored key reads back non-empty.
-    ''' No row, DBNull, an empty key or any error all give False.
+    ''' No row, DBNull or an empty key give False; an error is passed on to the caller.
     ''' </summary>
     Private Shared Function IsKeyPresent(ByRef pobjConnection As Finisar.SQLite.SQLiteConnection, ByVal pstrKey As String) As Boolean
 
@@ -328,8 +328,8 @@ Public Class UserSettings
             Return False
 
         Catch ex As Exception
-            ' An error counts as "not present", which sends SetValueForKey down the insert path.
-            Return False
+            ' An error is passed on, so SetValueForKey traces it and returns False.
+            Throw
 
         Finally
             ' This runs on every exit, including the early Returns above.
