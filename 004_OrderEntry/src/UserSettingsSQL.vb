@@ -231,14 +231,17 @@ Public Class UserSettingsSQL
     End Function
 
     ''' <summary>
-    ''' Opens the shared database rather than a per-user one. Failures are only traced, so the
-    ''' caller gets no sign that the connection did not open.
+    ''' Opens the shared database rather than a per-user one. Failures are traced and then passed
+    ''' on to the caller.
     ''' </summary>
     Public Shared Sub OpenGlobalTable(ByRef pobjConnection As System.Data.SqlClient.SqlConnection)
         Try
-            Call Utilities.LocalDbUtilitySQL.OpenDatabase(pobjConnection, "UserScreenFields_Express", False)
+            If Not Utilities.LocalDbUtilitySQL.OpenDatabase(pobjConnection, "UserScreenFields_Express", False) Then
+                Throw New ApplicationException("Could not open the database UserScreenFields_Express.")
+            End If
         Catch ex As Exception
             Trace.WriteLine("Error in OpenGlobalTable . " + ex.Message)
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -292,7 +295,7 @@ Public Class UserSettingsSQL
 
     ''' <summary>
     ''' Returns True only when a row with this key exists and its stored key reads back non-empty.
-    ''' No row, DBNull, an empty key or any error all give False.
+    ''' No row, DBNull or an empty key give False; an error is passed on to the caller.
     ''' </summary>
     Private Shared Function IsKeyPresent(ByRef pobjConnection As System.Data.SqlClient.SqlConnection, ByVal pstrKey As String) As Boolean
 
@@ -328,8 +331,8 @@ Public Class UserSettingsSQL
             Return False
 
         Catch ex As Exception
-            ' An error counts as "not present", which sends SetValueForKey down the insert path.
-            Return False
+            ' An error is passed on, so SetValueForKey reports failure instead of inserting.
+            Throw
 
         Finally
             ' This runs on every exit, including the early Returns above.
