@@ -266,10 +266,11 @@ Partial Public Class frmAdminMarginSummary
             mstrSummaryParameterValues(SummaryParameters.Segment) = ""
         End If
 
-        ' Each branch writes only one of the two slots. The other slot keeps whatever an earlier
-        ' search put there, because the value arrays live for the life of the form.
+        ' The User branch writes both slots. The other branch writes only Category, so DepositLevel
+        ' keeps whatever an earlier search put there, because the value arrays live for the life of the form.
         If cboCategory.SelectedItem.id = 0 Then
             mstrSummaryParameterValues(SummaryParameters.DepositLevel) = 0
+            mstrSummaryParameterValues(SummaryParameters.Category) = ""
         Else
             mstrSummaryParameterValues(SummaryParameters.Category) = Convert.ToInt16(cboCategory.SelectedItem.id)
         End If
@@ -400,7 +401,7 @@ Partial Public Class frmAdminMarginSummary
             paramvalues(0) = SelectedNodes()
 
             Try
-                Me.Cursor = Cursors.Default
+                Me.Cursor = Cursors.WaitCursor
                 EnabledDisable(False)
                 lstrResult = GetDataFromServer(Orders.SERVLET_NAME_ADMINDELETE_ORDER, params, paramvalues, False, Nothing, False, "")
                 tmrRefresh.Enabled = True
