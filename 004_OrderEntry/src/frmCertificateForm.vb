@@ -60,7 +60,7 @@ Public Class frmCertificateForm
             lblToDate.Text = CertificateHelper.GetShortDate(mobjCertificate.GetExpirationDateString())
 
             lstDetails.Items.Add(New ListViewItem(New String() {"Certificate Format", mobjCertificate.GetFormat()}))
-            lstDetails.Items.Add(New ListViewItem(New String() {"Signature algorithm", mobjCertificate.GetKeyAlgorithm()}))
+            lstDetails.Items.Add(New ListViewItem(New String() {"Signature algorithm", New X509Certificate2(mobjCertificate).SignatureAlgorithm.Value}))
             lstDetails.Items.Add(New ListViewItem(New String() {"Issued To", CStr(certificateSubjectTokens(MyTokenizer.PlaceHolders.OrganizationName))}))
             lstDetails.Items.Add(New ListViewItem(New String() {"Issuer", CStr(certificateIssuerTokens(MyTokenizer.PlaceHolders.OrganizationName))}))
             lstDetails.Items.Add(New ListViewItem(New String() {"Valid from", mobjCertificate.GetEffectiveDateString()}))
