@@ -22,6 +22,7 @@ Public Class frmCharts
     Private Sub frmCharts_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mctlWebBrowser = New AxSHDocVw.AxWebBrowser()
         mctlWebBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Controls.Add(mctlWebBrowser)
     End Sub
 
     ''' <summary>
