@@ -158,6 +158,7 @@ Public Class frmFloatingOrder
         mCurrFormLocation = Me.Location
         Me.SuspendLayout()
         Me.Hide()
+        Me.ResumeLayout()
         e.Cancel = True
     End Sub
 
@@ -170,6 +171,7 @@ Public Class frmFloatingOrder
     ''' </summary>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         Me.WindowState = System.Windows.Forms.FormWindowState.Normal
+        MyBase.OnResize(e)
     End Sub
 
     ''' <summary>
