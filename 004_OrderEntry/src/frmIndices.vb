@@ -174,7 +174,7 @@ Public Class frmIndices
 
         Try
             lobjRecordHelper = New RecordHelper(pstrMsg)
-            lintTotalColumn = lobjRecordHelper.numberOfFields(ROW_COLUMN_NAME)
+            lintTotalColumn = lobjRecordHelper.numberOfFields(ROW_COLUMN_NAME) - 1
             lintTotalRows = CInt(lobjRecordHelper.getField(1, 1))
 
             ' ReDim(n) gives n + 1 slots, and the loops run 0 To n. A count of 3 therefore builds
@@ -260,7 +260,7 @@ Public Class frmIndices
                 ' The name match ignores case, and only the first matching row is updated.
                 If (ctlIndices.GetCellData(lintIndex, 0).ToUpper() = objRecordHelper.getField(0, IndicesSequence.Name).ToUpper()) Then
                     ' update the data.
-                    For lintFields = IndicesSequence.Value To ctlIndices.MaxCol - 1
+                    For lintFields = IndicesSequence.Value To ctlIndices.MaxCol - 1 + IndicesSequence.Name
                         ' Field index minus Name gives the grid column. Value (5) goes to column
                         ' 1, because column 0 holds the name.
                         ctlIndices.SetCellData(lintIndex, lintFields - IndicesSequence.Name, objRecordHelper.getField(0, lintFields), "", True)
