@@ -141,8 +141,8 @@ Public Class frmListLoginInfo
         ' For the ids 12 and 15, "12,15," becomes "12,15".
         Dim strClientID As String = myStr.TrimEnd(","c)
         If String.IsNullOrEmpty(strClientID) = False Then
-            ' When this reports true, the window is not given the new client ids.
-            If gfrmMDIMain.IsFormAlreadyOpen(GetType(frmAdminMessages), True, False, False) Then Return
+            ' An already open window is reused and still given the new client ids.
+            gfrmMDIMain.IsFormAlreadyOpen(GetType(frmAdminMessages), True, False, False)
 
             ' A single global message window is reused across calls.
             If gfrmAdminMessages Is Nothing Then
@@ -191,7 +191,13 @@ Public Class frmListLoginInfo
     Private Sub SeachFromlist(ByVal pintindex As Integer)
         Dim litem As ListViewItem
         ' This is a prefix match across all columns, starting at the given row.
+        If pintindex < 0 OrElse pintindex >= ctlLoggedUsers.Items.Count Then
+            pintindex = 0
+        End If
         litem = ctlLoggedUsers.FindItemWithText(mstrSearch, True, pintindex, True)
+        If litem Is Nothing AndAlso pintindex > 0 Then
+            litem = ctlLoggedUsers.FindItemWithText(mstrSearch, True, 0, True)
+        End If
 
         ' With no match, the stored index stays unchanged.
         If litem Is Nothing Then
@@ -230,7 +236,8 @@ Public Class frmListLoginInfo
             Call SeachFromlist(mintindex)
 
         Catch ex As Exception
-
+            mintindex = 0
+            CommonDialog.MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.ciError)
         End Try
     End Sub
 End Class
