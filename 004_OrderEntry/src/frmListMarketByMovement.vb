@@ -148,7 +148,7 @@ Partial Public Class frmListMarketByMovement
     End Sub
 
     Public Sub ResetControls()
-        Me.cboExchange.SelectedValue = ctlContractSelector
+        Me.ResetControls(Me.Controls)
     End Sub
 
     Private Sub ClearSegmentBasedControls()
