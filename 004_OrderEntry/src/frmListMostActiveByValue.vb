@@ -52,8 +52,8 @@ Public Class frmListMostActiveByValue
         strkeyArray(4) = "Group"
         strvalueArray(4) = cboGroupSeries.Text
 
-        strkeyArray(4) = "TOP"
-        strvalueArray(4) = CboTop.Text
+        strkeyArray(5) = "TOP"
+        strvalueArray(5) = CboTop.Text
         Try
             Dim strSrvResponse As String
             strSrvResponse = GetDataFromServer(MostActiveByValueBean.SERVLET_NAME_LIST_MOSTACTIVE_BY_VALUE, strkeyArray, strvalueArray, False, Nothing, False, "")
