@@ -49,8 +49,8 @@ Partial Public Class frmListMostActiveByVolume
         larrKeys(Parameters.GROUP) = "Group"
         larrValues(Parameters.GROUP) = cboGroupSeries.Text
 
-        larrKeys(Parameters.GROUP) = "TOP"
-        larrValues(Parameters.GROUP) = Me.CboTop.Text
+        larrKeys(Parameters.TOP) = "TOP"
+        larrValues(Parameters.TOP) = Me.CboTop.Text
         Try
             lstrResponse = GetDataFromServer(Constants.MostActiveByVolumeBean.SERVLET_NAME_LIST_MOSTACTIVE_BY_VOLUME, larrKeys, larrValues, False, Nothing, False, "")
             lobjRecordSplitter = New RecordSplitter.RecordHelper(lstrResponse)
