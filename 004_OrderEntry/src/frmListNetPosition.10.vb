@@ -257,6 +257,7 @@ Partial Public Class frmListNetPosition
 
          Else
             With Me.ctlInheritedList
+               lobjListItem = .GetModelObject(lintCnt)
                lstrBQTY = .GetValueOfObjectAt(lobjListItem, lintBQTYColIndx).Trim
                lintTotalBQTY = Integer.Parse(CStr(IIf(lstrBQTY.Length > 0, lstrBQTY, 0)))
                lstrBVAL = .GetValueOfObjectAt(lobjListItem, lintBVALColIndx).Trim
