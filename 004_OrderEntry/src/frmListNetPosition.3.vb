@@ -261,13 +261,19 @@ Partial Public Class frmListNetPosition
             arrstrRequestFieldvalues(lngCount + intCount) = CStr(intNumberOfRows)
             arrstrRequestFieldNames(lngCount + intCount + 1) = "SQUAREOFFALL"
             arrstrRequestFieldvalues(lngCount + intCount + 1) = "Y"
+            Dim s As String
             If (gblnSendOrderOverInteractiveIP = True) Then
                 'send order over Interactive socket
 
-                Call GetDataFromInteractiveServer("SquareOff", arrstrRequestFieldNames, arrstrRequestFieldvalues, False, Nothing, False, "")
+                s = GetDataFromInteractiveServer("SquareOff", arrstrRequestFieldNames, arrstrRequestFieldvalues, False, Nothing, False, "")
             Else
                 'Send order over 
-                Call GetDataFromServer("SquareOff", arrstrRequestFieldNames, arrstrRequestFieldvalues, False, Nothing, False, "")
+                s = GetDataFromServer("SquareOff", arrstrRequestFieldNames, arrstrRequestFieldvalues, False, Nothing, False, "")
+            End If
+            Dim strArray As String() = s.Split("|"c)
+            If strArray(0) = "1" Then
+                Me.Cursor = Cursors.Default
+                MyMessage.Show(strArray(1).ToString(), gstrMyTitle, Me.Text, CustomDialogIcons.Warning)
             End If
 
         Catch ex As Exception
@@ -426,6 +432,7 @@ Partial Public Class frmListNetPosition
                         intColCount = intColCount + 1
                         arrstrRequestFieldNames(lngCount + intColCount) = "OETransactionCode" & 0
                         arrstrRequestFieldvalues(lngCount + intColCount) = "2000"
+                        intColCount = intColCount + 1
 
                         s1 = strScriptName & "|" & strScripttoken & "|" & strScriptLTP
                         strScriptDetails = s1 & "~" & strScriptDetails
@@ -467,6 +474,7 @@ Partial Public Class frmListNetPosition
         Finally
             Me.Cursor = Cursors.Default
             EnableDisableButtons(True)
+            mintPartialSquareOffQty = 0
         End Try
     End Sub
 
