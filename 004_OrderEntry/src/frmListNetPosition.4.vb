@@ -250,6 +250,7 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
 
             If System.IO.File.Exists(strfilepath) = True Then
                 strReader = New System.IO.StreamReader(strfilepath)
+                Try
 
                 ' Only the first line of the file is read. A missing, blank or whitespace-only
                 ' first line leaves the current order and widths as they are.
@@ -266,6 +267,7 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
                         If astrColDtls.Length > 0 Then
                             lstrColumns = New ArrayList
                             ctlInheritedList.BeginUpdate()
+                            Try
                             For Each strColDtls In astrColDtls
                                 astrColVals = strColDtls.Split(",")
                                 If astrColVals.Length >= 4 Then
@@ -302,7 +304,9 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
                                     Next
                                 End If
                             Next
-                            ctlInheritedList.EndUpdate()
+                            Finally
+                                ctlInheritedList.EndUpdate()
+                            End Try
 
                             ' Holds the matched header names in file order. Headers missing from
                             ' the file are left out.
@@ -310,7 +314,9 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
                         End If
                     End If
                 End If
-                strReader.Close()
+                Finally
+                    strReader.Close()
+                End Try
                 strReader = Nothing
             Else
                 System.IO.File.Copy(Application.StartupPath & "\netpositioncollist.txt", strfilepath)
@@ -779,8 +785,9 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
 
             If pstrUsID.Length > 0 Then
                 If sbWhere.Length > 0 Then
-                    sbWhere.Append(" AND " & SearchConstants.PARAMUSERID & " = " & GetNumericLiteral(pstrUsID))
+                    sbWhere.Append(" AND ")
                 End If
+                sbWhere.Append(SearchConstants.PARAMUSERID & " = " & GetNumericLiteral(pstrUsID))
                 sbWhere.Append(" AND " & SearchConstants.PARAMEXCHANGE & " = " & GetNumericLiteral(pstrExch))
                 sbWhere.Append(" AND " & SearchConstants.PARAMTOKEN & " = " & GetNumericLiteral(pstrToken))
             End If
@@ -824,7 +831,7 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
             Dim objResponseReturnedForFuturesPrice As New HTTPHelper.ResponseReturnedForOrder(AddressOf RefreshForm)
 
             ' The buttons are disabled before the request is made. On success this method leaves
-            ' the wait cursor set. Only the failure path restores it here.
+            ' the wait cursor set. Only the failure path restores it and the buttons here.
             EnableDisableButtons(False)
             GetDataFromServer("ListNetPosition", mstrNameParameters, mstrValueParameters, False, objResponseReturnedForFuturesPrice, True, pstrKey)
             Return True
@@ -832,6 +839,7 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
         Catch Exp As Exception
 
             Me.Cursor = Cursors.Default
+            EnableDisableButtons(True)
             CommonDialog.MyMessage.Show(Exp.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Exclamation)
             Return False
         End Try
