@@ -498,16 +498,16 @@ Partial Public Class frmListNetPosition
         Else
             scNetPosition.selectedSegment = gobjUtilityEMS.GetSegmentString(pstrSegmentId)
         End If
+        scNetPosition.SelectedDisplayStrikePrice = ""
         If pstrStrikePrice <> "-0.01" And pstrStrikePrice <> "-1" Then
             scNetPosition.SelectedDisplayStrikePrice = pstrStrikePrice
         End If
         scNetPosition.SelectedSymbol = pstrSymbol
         scNetPosition.SelectedDisplayExpiryDate = ""
-        scNetPosition.SelectedDisplayStrikePrice = ""
         scNetPosition.SelectedOptionType = ""
-        ' Ids arrive as text and are converted to numbers for these comparisons. AndAlso stops at
-        ' the first false test, so an empty token is reached only when exchange and market pass.
-        If pstrExchangeId > 0 AndAlso pstrMarketId > 1 AndAlso pstrToken > 0 Then
+        ' Ids arrive as text and are converted to numbers for these comparisons. A blank token
+        ' skips the contract lookup instead of failing the conversion.
+        If pstrExchangeId > 0 AndAlso pstrMarketId > 1 AndAlso pstrToken IsNot Nothing AndAlso pstrToken.Trim.Length > 0 AndAlso pstrToken > 0 Then
             Dim lobjTempScrip As Contract
             lobjTempScrip = CType(gobjUtilityScript.GetScript(pstrExchangeId, CLng(pstrToken), pstrMarketId), Contract)
             If Not lobjTempScrip Is Nothing Then
