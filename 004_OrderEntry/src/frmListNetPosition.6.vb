@@ -333,7 +333,7 @@ Partial Public Class frmListNetPosition
                     mlngBroadLot = 1000
                 End If
                 If mintExchId = Constants.General.EX_MCX_VALUE Then
-                    strBroadLotFactor = "0.0001"
+                    strBroadLotFactor = "0.00001"
                     mdblBuyVal = CDbl(FormatNumber(mdblBuyVal * 0.00001, 4, TriState.True))
                     mdblSellVal = CDbl(FormatNumber(mdblSellVal * 0.00001, 4, TriState.True))
                 Else
@@ -397,6 +397,7 @@ Partial Public Class frmListNetPosition
             lobjNetPosRecHelper.setField(0, 11, CStr(mdblAvgSPrice))
         Catch ex As Exception
             Trace.WriteLine("Error in Recalculate Values" & ex.Message)
+            Throw
         End Try
         Return lobjNetPosRecHelper
     End Function
