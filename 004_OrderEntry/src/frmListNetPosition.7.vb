@@ -599,11 +599,15 @@ Partial Public Class frmListNetPosition
                             Dim intCount As Integer
                             For intCount = 0 To strRecordArray.Length - 1
                                 If Not String.IsNullOrEmpty(strRecordArray(intCount)) Then
-                                    RefreshMTM(CType(mobjUniqueCMP_MTM(strRecordArray(intCount)), String))
-                                    ' The key is removed after its refresh, so each stored record
-                                    ' is processed once. A key added again later is picked up on a
-                                    ' later pass.
-                                    mobjUniqueCMP_MTM.Remove(strRecordArray(intCount))
+                                    Dim strRecordData As String
+                                    SyncLock mobjUniqueCMP_MTM
+                                        strRecordData = CType(mobjUniqueCMP_MTM(strRecordArray(intCount)), String)
+                                        mobjUniqueCMP_MTM.Remove(strRecordArray(intCount))
+                                    End SyncLock
+                                    ' The key is read and removed together before its refresh, so
+                                    ' each stored record is processed once. A key added again later
+                                    ' is picked up on a later pass.
+                                    RefreshMTM(strRecordData)
                                 End If
                             Next
                         End If
