@@ -120,7 +120,7 @@ Partial Public Class frmListNetPosition
                                 ctlInheritedList.SetModifiedValueToRecord(FormatNumber(dblTotalCumMTMPL, 4, TriState.True, TriState.UseDefault, TriState.UseDefault), ctlInheritedList.GetItemCount() - 1, lintMTMPLIndex, True)
                             Else
                                 ctlInheritedList.SetModifiedValueToRecord(FormatNumber(dblTotalCumMTM, 2, TriState.True, TriState.UseDefault, TriState.UseDefault), ctlInheritedList.GetItemCount() - 1, lintMTMIndex, True)
-                                ctlInheritedList.SetModifiedValueToRecord(FormatNumber(dblTotalCumMTMPL, 4, TriState.True, TriState.UseDefault, TriState.UseDefault), ctlInheritedList.GetItemCount() - 1, lintMTMPLIndex, True)
+                                ctlInheritedList.SetModifiedValueToRecord(FormatNumber(dblTotalCumMTMPL, 2, TriState.True, TriState.UseDefault, TriState.UseDefault), ctlInheritedList.GetItemCount() - 1, lintMTMPLIndex, True)
                             End If
                             ctlInheritedList.RefreshRow(ctlInheritedList.GetItemCount() - 1) ''This refresh will automatically fetch the formatting and other specific TFE things
                             ' The status bar shows the unformatted total.
@@ -387,6 +387,7 @@ Partial Public Class frmListNetPosition
                                     ' above is matched by an EndUpdate.
                                     .stopFlicker = False
                                     .EndUpdate()
+                                    .ResumeLayout()
                                 End Try
                             End If
                         End With
