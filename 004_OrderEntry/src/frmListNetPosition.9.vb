@@ -90,7 +90,7 @@ Partial Public Class frmListNetPosition
 
                                 lblnFound = False
                                 lintItemPos = ctlInheritedList.FindTextMatchInRange(lstrSearchKey.ToString, 0, lintuniqueIndex)
-                                If lintItemPos > 0 Then
+                                If lintItemPos >= 0 Then
                                     lblnFound = True
                                 End If
                                 If lblnFound Then
@@ -166,6 +166,7 @@ Partial Public Class frmListNetPosition
                             ' are always undone.
                             ctlInheritedList.stopFlicker = False
                             ctlInheritedList.EndUpdate()
+                            ctlInheritedList.ResumeLayout()
                             lstrSearchKey = Nothing
                             lstrToken = Nothing
                         End Try
@@ -283,13 +284,13 @@ Partial Public Class frmListNetPosition
                 If pstrExchId = Constants.General.EX_NSE_VALUE AndAlso pstrMktid = Constants.General.MKT_DERIVATIVE_VALUE Then
                     If pintCFQTY <> 0 Then
                         ' For NSE derivatives the difference is not multiplied by mlngBroadLot.
-                        ldblMTMPLTmp = ((pdblLTP - mdblCfApr) * System.Math.Abs(pintCFQTY)) - lstrPL
+                        ldblMTMPLTmp = ((pdblLTP - mdblCfApr) * pintCFQTY) - lstrPL
                     Else
                         ldblMTMPLTmp = 0
                     End If
                 Else
                     If pintCFQTY <> 0 Then
-                        ldblMTMPLTmp = ((pdblLTP - mdblCfApr) * System.Math.Abs(pintCFQTY) * mlngBroadLot) - lstrPL
+                        ldblMTMPLTmp = ((pdblLTP - mdblCfApr) * pintCFQTY * mlngBroadLot) - lstrPL
                     Else
                         ldblMTMPLTmp = 0
                     End If
