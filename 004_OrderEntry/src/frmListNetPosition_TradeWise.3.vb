@@ -435,8 +435,9 @@ Partial Public Class frmListNetPosition_TradeWise
             ' Giving a user id also ties the condition to the given exchange and token.
             If pstrUsID.Length > 0 Then
                 If lstrWhereClause.Length > 0 Then
-                    lstrWhereClause.Append(" AND " & PARAMUSERID & " = " & ToSqlLiteral(pstrUsID))
+                    lstrWhereClause.Append(" AND ")
                 End If
+                lstrWhereClause.Append(PARAMUSERID & " = " & ToSqlLiteral(pstrUsID))
 
                 lstrWhereClause.Append(" AND " & PARAMEXCHANGE & " = " & ToSqlLiteral(pstrExch))
                 lstrWhereClause.Append(" AND " & PARAMTOKEN & " = " & ToSqlLiteral(pstrToken))
@@ -479,6 +480,7 @@ Partial Public Class frmListNetPosition_TradeWise
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            EnableDisableButtons(True)
             MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Error1)
             Return False
         End Try
