@@ -322,7 +322,7 @@ Partial Public Class frmListNetPosition_TradeWise
         System.Windows.Forms.Application.DoEvents()
 
         ' False keeps the values just set, instead of reading them again from the panel.
-        ListNetPositions(False, True)
+        ListNetPositions(False, False)
 
     End Sub
 
