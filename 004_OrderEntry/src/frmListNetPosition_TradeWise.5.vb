@@ -118,7 +118,7 @@ Partial Public Class frmListNetPosition_TradeWise
                         mdblBuyVal = mdblBuyVal - mSDvalue.SDBuyAmount
                         mlngSellQty = mlngSellQty - mSDvalue.SDSellQuantity
                         mdblSellVal = mdblSellVal - mSDvalue.SDSellAmount
-                        mdblCFVal = (mdblSellVal - mdblBuyVal)
+                        mdblCFVal = (mdblSellVal - mdblBuyVal) + mSdNetAmnt
                         ' Buy and sell drop the start-of-day amounts, but mSdNetQty adds the
                         ' start-of-day net back, so the net quantity still matches the raw fields.
                         ' Example: buy 100 with 40 from start of day, sell 30 with 10 from start
@@ -137,9 +137,9 @@ Partial Public Class frmListNetPosition_TradeWise
                         mdblBuyVal = mdblBuyVal - mSDvalue.SDBuyAmount
                         mlngSellQty = mlngSellQty - mSDvalue.SDSellQuantity
                         mdblSellVal = mdblSellVal - mSDvalue.SDSellAmount
-                        mdblCFVal = (mdblSellVal - mdblBuyVal)
-                        ' As in cases 3, 4 and 6, the net quantity keeps the start-of-day net
-                        ' while the values drop it.
+                        mdblCFVal = (mdblSellVal - mdblBuyVal) + mSdNetAmnt
+                        ' As in cases 3, 4 and 6, the net quantity and value keep the start-of-day
+                        ' net while the buy and sell values drop it.
                         mlngCfQty = (mlngBuyQty - mlngSellQty) + mSdNetQty
                         mstrDelIntra = "N"
                         mstrDelIntraDescp = "Intra"
