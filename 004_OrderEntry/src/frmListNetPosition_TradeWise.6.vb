@@ -215,13 +215,13 @@ Partial Public Class frmListNetPosition_TradeWise
 
             ' A key matching the Market By Price window's contract is neither tracked nor sent.
             If pstrKey <> lstrMKTMBPToken AndAlso pstrKey <> lstrMKTMBPBToken Then
-                If Not mobjTokenColl.Contains(pstrKey) Then
+                If Not mobjTokenColl.Contains(pstrKey) AndAlso (lobjOnlineTokens Is Nothing OrElse Not lobjOnlineTokens.Contains(pstrKey)) Then
                     mobjTokenColl.Add(pstrKey)
                 End If
                 If Not mobjRefreshTokenColl.Contains(pstrKey.Trim) Then
                     mobjRefreshTokenColl.Add(pstrKey.Trim)
                 End If
-                If Not lobjTokensSentFromAuto.Contains(pstrKey) Then
+                If Not lobjTokensSentFromAuto.Contains(pstrKey) AndAlso (lobjOnlineTokens Is Nothing OrElse Not lobjOnlineTokens.Contains(pstrKey)) Then
                     sendMsgForBroadCast(pstrKey)
                 End If
             End If
@@ -481,9 +481,9 @@ Partial Public Class frmListNetPosition_TradeWise
 
     Private Sub UpdateUniqueCMP_MTM()
         Try
-            ' RefreshMTM writes list view cells from this worker thread. This switches off the
-            ' cross-thread check, which would otherwise throw; the setting is shared, so it
-            ' applies to every control in the process.
+            ' RefreshMTM is run on the UI thread through Invoke. This switches off the
+            ' cross-thread check; the setting is shared, so it applies to every control in
+            ' the process.
             CheckForIllegalCrossThreadCalls = False
             While True
                 ' Setting mblnStopThread ends the loop and empties both tables, discarding prices
@@ -512,10 +512,15 @@ Partial Public Class frmListNetPosition_TradeWise
                             Dim lintCount As Integer
                             For lintCount = 0 To larrKeys.Length - 1
                                 If Not String.IsNullOrEmpty(larrKeys(lintCount)) Then
-                                    RefreshMTM(CStr(mobjUniqueCMP_MTM.Item(larrKeys(lintCount))))
+                                    Dim lstrData As String = CStr(mobjUniqueCMP_MTM.Item(larrKeys(lintCount)))
+                                    Me.Invoke(New Action(Of String)(AddressOf RefreshMTM), lstrData)
                                     ' Each processed key is removed, so a row is refreshed again
                                     ' only after a new message is stored for that key.
-                                    mobjUniqueCMP_MTM.Remove(larrKeys(lintCount))
+                                    SyncLock mobjUniqueCMP_MTM
+                                        If Object.Equals(mobjUniqueCMP_MTM.Item(larrKeys(lintCount)), lstrData) Then
+                                            mobjUniqueCMP_MTM.Remove(larrKeys(lintCount))
+                                        End If
+                                    End SyncLock
                                 End If
                             Next
                         End If
