@@ -332,6 +332,7 @@ Partial Public Class frmListNetPosition_TradeWise
                                         End With
 
                                         ctlInheritedList.EndUpdate()
+                                        ctlInheritedList.ResumeLayout()
                                     End Try
 
                                 End If
