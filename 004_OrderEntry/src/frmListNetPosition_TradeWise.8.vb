@@ -98,6 +98,7 @@ Partial Public Class frmListNetPosition_TradeWise
 
                                             lstrSearchKey = New StringBuilder
                                             lstrToken = New StringBuilder
+                                            lblnFound = False
                                             lstrDelIntra = lobjBroadRefRecordHelper.getField(llngCntr, lintDelIntrColIndx)
                                             lstrExch = lobjBroadRefRecordHelper.getField(llngCntr, lintExchColIndx)
                                             lstrMarket = lobjBroadRefRecordHelper.getField(llngCntr, lintMktColIndx)
@@ -254,6 +255,7 @@ Partial Public Class frmListNetPosition_TradeWise
                                         ' a record failed part way.
                                         ctlInheritedList.stopFlicker = False
                                         ctlInheritedList.EndUpdate()
+                                        ctlInheritedList.ResumeLayout()
                                         lstrSearchKey = Nothing
                                         lstrToken = Nothing
                                     End Try
@@ -407,9 +409,9 @@ Partial Public Class frmListNetPosition_TradeWise
                     If pstrExchId <> Constants.General.EX_NSE_VALUE OrElse pstrMktid <> Constants.General.MKT_DERIVATIVE_VALUE Then
 
 
-                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * Math.Abs(pintCFQTY) * mlngBroadLot) - CDbl(objTemPls))
+                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * pintCFQTY * mlngBroadLot) - CDbl(objTemPls))
                     Else
-                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * Math.Abs(pintCFQTY)) - CDbl(objTemPls))
+                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * pintCFQTY) - CDbl(objTemPls))
                     End If
 
 
