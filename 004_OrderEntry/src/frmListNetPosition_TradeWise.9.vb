@@ -144,9 +144,8 @@ Partial Public Class frmListNetPosition_TradeWise
             lintSQTY = Integer.Parse(IIf(lobjList.SubItems(lintSQTYColIndx).Text.Length > 0, lobjList.SubItems(lintSQTYColIndx).Text.Trim, 0))
             ldblSVAL = CDbl(IIf(lobjList.SubItems(lintSVALColIndx).Text.Length > 0, lobjList.SubItems(lintSVALColIndx).Text.Trim, 0))
             lintCFQTY = Integer.Parse(IIf(lobjList.SubItems(lintCFQTYColIndx).Text.Length > 0, lobjList.SubItems(lintCFQTYColIndx).Text.Trim, 0))
-            ' The carried-forward value is held as an Integer. CInt rounds half to even, so 1234.5
-            ' becomes 1234 and 1235.5 becomes 1236.
-            ldblCFVAL = CInt(CDbl(IIf(lobjList.SubItems(lintCFVALColIndx).Text.Length > 0, lobjList.SubItems(lintCFVALColIndx).Text.Trim, 0)))
+            ' The carried-forward value is held as a Double, so any fractional part is kept.
+            ldblCFVAL = CDbl(IIf(lobjList.SubItems(lintCFVALColIndx).Text.Length > 0, lobjList.SubItems(lintCFVALColIndx).Text.Trim, 0))
             lDblPL = CDbl(IIf(lobjList.SubItems(lintPLIndex).Text.Length > 0, lobjList.SubItems(lintPLIndex).Text.Trim, 0))
             ldblMTM = CDbl(IIf(lobjList.SubItems(lintMTMIndex).Text.Length > 0, lobjList.SubItems(lintMTMIndex).Text.Trim, 0))
             ldblMTMPL = CDbl(IIf(lobjList.SubItems(lintMTMPLIndex).Text.Length > 0, lobjList.SubItems(lintMTMPLIndex).Text.Trim, 0))
