@@ -83,7 +83,7 @@ Public Class frmListOrderTradeMessages
                 objParameters.Add(New SqlParameter("@MarketId", ctlSearchControl.SelectedMarketId))
             End If
 
-            If CDbl(ctlSearchControl.SelectedSegmentId) <> 0 Then
+            If Not String.IsNullOrEmpty(CStr(ctlSearchControl.SelectedSegmentId)) AndAlso CDbl(ctlSearchControl.SelectedSegmentId) <> 0 Then
                 strSelect.Append(" AND  ")
                 strSelect.Append(Constants.OrderTradeMessages.f_OTMSegmentId)
                 strSelect.Append(" = ")
@@ -168,12 +168,13 @@ Public Class frmListOrderTradeMessages
                 End If
 
                 ' The list is cleared only after the whole reader loop finishes. An exception
-                ' while reading leaves the previous rows on screen.
+                ' while reading clears it in the Catch below and shows the error.
                 ctlInheritedList.Clear()
                 ctlInheritedList.SetMessage(strHeading.ToString)
 
             Catch ex As Exception
-
+                ctlInheritedList.Clear()
+                CommonDialog.MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.ciError)
             Finally
 
                 If Not objSqlDataReader Is Nothing Then
