@@ -390,8 +390,8 @@ Partial Public Class frmListOrders
                                 mobjTradeScreen = New ScreenSQL(gobjUtilityLoginDetails.UserId, ScreenConstants.SCREEN_LIST_TRADES, gobjSQLScreensConn, gobjUserScreenFieldsConn)
                                 AddHandler mobjTradeScreen.GetDatabaseConnection, AddressOf GetTradesDbConnection
                                 ' On resizing column or reordering, data should be fetched from local database
-                                RemoveHandler ctlInheritedList.ColumnResizePositionComplete, AddressOf onColoPositonsChanged
-                                AddHandler ctlInheritedList.ColumnResizePositionComplete, AddressOf onColoPositonsChanged
+                                RemoveHandler ctlTradeInheritedListview.ColumnResizePositionComplete, AddressOf onColoPositonsChanged
+                                AddHandler ctlTradeInheritedListview.ColumnResizePositionComplete, AddressOf onColoPositonsChanged
                                 PopulateTradeNameLocationMapColl()
                                 mobjTradeScreen.NameLocationMap = mobjTradeNameLocationMap
                             End If
@@ -515,14 +515,15 @@ Partial Public Class frmListOrders
                 Me.Cursor = Cursors.Default
             End If
         Catch ex As Exception
-
+            Trace.WriteLine("Error in GetDataFromLDB" & ex.Message)
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
     Private Sub GetTradeDataFromLDB(ByVal pstrListMessage As String, ByRef pobjClassInstance As FetchDataFromLDB, ByRef pobjThreadReference As System.Threading.Thread)
         If Not pstrListMessage Is Nothing AndAlso pstrListMessage.Trim.Length > 0 Then
             mblnTradeFetching = False
-            RemoveHandler pobjClassInstance.ReturnLDBData, AddressOf GetDataFromLDB
+            RemoveHandler pobjClassInstance.ReturnLDBData, AddressOf GetTradeDataFromLDB
             RefreshTradeBook(pstrListMessage)
             Me.Cursor = Cursors.Default
         End If
