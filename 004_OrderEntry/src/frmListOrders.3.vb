@@ -174,13 +174,14 @@ Partial Public Class frmListOrders
                                     ctlTradeInheritedListview.insertItem(lRsHelper, 5, Nothing)
 
                                 Catch ex2 As Exception
-                                    ' The insert is tried once more. If it fails again, only a
-                                    ' trace line is written and the totals step below still runs.
+                                    ' The insert is tried once more. If it fails again, a trace
+                                    ' line is written and the totals step below is skipped.
                                     Trace.WriteLine("Error in order addTrdEntry Inseting New Record." & ex2.Message)
                                     Try
                                         ctlTradeInheritedListview.insertItem(lRsHelper, 5, Nothing)
                                     Catch ex3 As Exception
                                         Trace.WriteLine("Screwed up Tata Byee Byee")
+                                        Exit Sub
                                     End Try
                                 End Try
 
