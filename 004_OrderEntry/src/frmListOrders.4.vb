@@ -280,13 +280,13 @@ Partial Public Class frmListOrders
                                                 End If
 
                                                 If lstrTotOrdValue.Trim.Length > 0 AndAlso IsNumeric(lstrTotOrdValue) AndAlso lstrTradeValue.Trim.Length > 0 AndAlso IsNumeric(lstrTradeValue) Then
-                                                    ' CInt rounds both values, so a total of 1000.75
-                                                    ' less a trade of 250.40 becomes 1001 - 250 = 751.
-                                                    lstrTotOrdValue = CInt(lstrTotOrdValue) - CInt(lstrTradeValue)
+                                                    ' Both values keep their fractional parts in the
+                                                    ' subtraction.
+                                                    lstrTotOrdValue = CDbl(lstrTotOrdValue) - CDbl(lstrTradeValue)
                                                     If CDbl(lstrTotOrdValue) > 0 Then
                                                         ctlInheritedList.SetModifiedValueToRecord(lstrTotOrdValue, ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
                                                     ElseIf CDbl(lstrTotOrdValue) < 0 Then
-                                                        ctlInheritedList.SetModifiedValueToRecord(lstrTradeValue, ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
+                                                        ctlInheritedList.SetModifiedValueToRecord("0.00", ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
                                                     Else
                                                         ctlInheritedList.SetModifiedValueToRecord("0.00", ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
                                                     End If
@@ -330,7 +330,7 @@ Partial Public Class frmListOrders
                                                 End If
 
                                                 If lstrTotOrdValue.Trim.Length > 0 AndAlso IsNumeric(lstrTotOrdValue) AndAlso lstrTradeValue.Trim.Length > 0 AndAlso IsNumeric(lstrTradeValue) Then
-                                                    lstrTotOrdValue = CInt(lstrTotOrdValue) - CInt(lstrTradeValue)
+                                                    lstrTotOrdValue = CDbl(lstrTotOrdValue) - CDbl(lstrTradeValue)
                                                     If CDbl(lstrTotOrdValue) > 0 Then
                                                         ctlInheritedList.SetModifiedValueToRecord(lstrTotOrdValue, ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
                                                     Else
@@ -362,14 +362,16 @@ Partial Public Class frmListOrders
                                         ctlInheritedList.RefreshRow(sh_ItemIndex)
 
                                     ElseIf pobjTradeRecordHelper.getField(0, 1) = StockConstants.ORDER_PRICE_CONFIRMATION Then
+                                        Dim ldblOldRowValue As Double = 0
+                                        If mintValueColumnIndex > -1 AndAlso IsNumeric(ctlInheritedList.GetItemAt(sh_ItemIndex, Me.mintValueColumnIndex)) Then ldblOldRowValue = CDbl(ctlInheritedList.GetItemAt(sh_ItemIndex, Me.mintValueColumnIndex))
                                         If mintPriceIndex > -1 Then ctlInheritedList.SetModifiedValueToRecord(pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("Price".ToUpper))), sh_ItemIndex, Me.mintPriceIndex, False)
                                         If mintValueColumnIndex > -1 Then ctlInheritedList.SetModifiedValueToRecord(pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("Value".ToUpper))), sh_ItemIndex, Me.mintValueColumnIndex, False)
                                         ctlInheritedList.RefreshRow(sh_ItemIndex)
                                         ' The status text is built from the totals row before the
                                         ' next line writes it. Computing it after that write would
                                         ' add the value twice.
-                                        sbpValue.Text = "Tot.Ord.Val = " & (CDbl(ctlInheritedList.GetItemAt(ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex)) + CDbl(pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("Value".ToUpper))))).ToString
-                                        ctlInheritedList.SetModifiedValueToRecord(CDbl(CDbl(ctlInheritedList.GetItemAt(ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex)) + CDbl(pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("Value".ToUpper))))).ToString, ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
+                                        sbpValue.Text = "Tot.Ord.Val = " & (CDbl(ctlInheritedList.GetItemAt(ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex)) + CDbl(pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("Value".ToUpper)))) - ldblOldRowValue).ToString
+                                        ctlInheritedList.SetModifiedValueToRecord(CDbl(CDbl(ctlInheritedList.GetItemAt(ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex)) + CDbl(pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("Value".ToUpper)))) - ldblOldRowValue).ToString, ctlInheritedList.GetItemCount - 1, Me.mintValueColumnIndex, True)
                                         ctlInheritedList.RefreshRow(ctlInheritedList.GetItemCount - 1)
                                     End If
                                 End If
