@@ -483,7 +483,7 @@ Partial Public Class frmListOrders
     ''' </summary>
     Private Sub GetOrdersDbConnection(ByRef pobjDatabaseConn As SqlClient.SqlConnection, ByVal pintScreenId As Integer)
         If gobjOrdTransactionConn Is Nothing OrElse gobjOrdTransactionConn.State <> ConnectionState.Open Then
-            If Not gobjOrdTransactionConn Is Nothing Then gobjOrdTransactionConn = Nothing
+            If Not gobjOrdTransactionConn Is Nothing Then gobjOrdTransactionConn.Dispose() : gobjOrdTransactionConn = Nothing
             OpenUserSpecificDatabase(gobjOrdTransactionConn, gobjUtilityLoginDetails.UserId, General.DATABASE_TRANSACTION, Application.StartupPath, "")
         End If
         pobjDatabaseConn = gobjOrdTransactionConn
@@ -495,7 +495,7 @@ Partial Public Class frmListOrders
     ''' </summary>
     Private Sub GetTradesDbConnection(ByRef pobjDatabaseConn As SqlClient.SqlConnection, ByVal pintScreenId As Integer)
         If gobjTrdTransactionConn Is Nothing OrElse gobjTrdTransactionConn.State <> ConnectionState.Open Then
-            If Not gobjTrdTransactionConn Is Nothing Then gobjTrdTransactionConn = Nothing
+            If Not gobjTrdTransactionConn Is Nothing Then gobjTrdTransactionConn.Dispose() : gobjTrdTransactionConn = Nothing
             OpenUserSpecificDatabase(gobjTrdTransactionConn, gobjUtilityLoginDetails.UserId, General.DATABASE_TRANSACTION, Application.StartupPath, "")
         End If
         pobjDatabaseConn = gobjTrdTransactionConn
@@ -511,6 +511,7 @@ Partial Public Class frmListOrders
     ''' request was issued; the lists change when the callback runs.
     ''' </summary>
     Private Function GetDataByCallingServlet(ByVal pstrServletName As String, ByVal pstrParameterNames() As String, ByVal pstrParameterValues() As String, ByVal pblnCalled_For_Trade As Boolean, Optional ByVal pstrCancelledFrom As String = "", Optional ByVal pstrOrderNumber As String = "") As Boolean
+        Dim blnRequestIssued As Boolean = False
         Try
             Dim blnIsSearch As Boolean
             Dim blnIsCancelAll As Boolean = False
@@ -547,6 +548,7 @@ Partial Public Class frmListOrders
                         GetDataFromServer(pstrServletName, pstrParameterNames, pstrParameterValues, False, DirectCast(objDelegate, System.Delegate), blnIsSearch, pstrOrderNumber)
                     End If
 
+                    blnRequestIssued = True
                     Return True
                 Else
                     Return False
@@ -561,8 +563,8 @@ Partial Public Class frmListOrders
                 Return False
             End Try
         Finally
-            ' This runs on every exit, including the False and exception paths.
-            Me.Cursor = Cursors.WaitCursor
+            ' This runs on every exit; the wait cursor is kept only when a request is pending.
+            If blnRequestIssued Then Me.Cursor = Cursors.WaitCursor Else Me.Cursor = Cursors.Default
         End Try
     End Function
 
