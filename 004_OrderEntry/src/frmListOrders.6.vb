@@ -40,17 +40,21 @@ Partial Public Class frmListOrders
             intRowIndx = ctlInheritedList.GetItemCount - 1
 
             'get the currrently added orders quantity , value etc
-            intQty = Integer.Parse(ctlInheritedList.GetItemAt(pintRowNum, mintQtyColumnIndex))
-            intPendingQty = Integer.Parse(ctlInheritedList.GetItemAt(pintRowNum, mintPendingQtyColumnIndex))
-            dblValue = CDbl(ctlInheritedList.GetItemAt(pintRowNum, mintValueColumnIndex))
+            If intRowIndx >= 0 Then
+                intQty = Integer.Parse(ctlInheritedList.GetItemAt(pintRowNum, mintQtyColumnIndex))
+                intPendingQty = Integer.Parse(ctlInheritedList.GetItemAt(pintRowNum, mintPendingQtyColumnIndex))
+                dblValue = CDbl(ctlInheritedList.GetItemAt(pintRowNum, mintValueColumnIndex))
+            End If
 
 
             'get current total of all orders quantity , value etc 
             ctlInheritedList.SuspendLayout()
             ctlInheritedList.BeginUpdate()
-            dblTotQty = Integer.Parse(ctlInheritedList.GetItemAt(intRowIndx, mintQtyColumnIndex))
-            dblTotPendingQty = Integer.Parse(ctlInheritedList.GetItemAt(intRowIndx, mintPendingQtyColumnIndex))
-            dblTotValue = CDbl(ctlInheritedList.GetItemAt(intRowIndx, mintValueColumnIndex))
+            If intRowIndx >= 0 Then
+                dblTotQty = Integer.Parse(ctlInheritedList.GetItemAt(intRowIndx, mintQtyColumnIndex))
+                dblTotPendingQty = Integer.Parse(ctlInheritedList.GetItemAt(intRowIndx, mintPendingQtyColumnIndex))
+                dblTotValue = CDbl(ctlInheritedList.GetItemAt(intRowIndx, mintValueColumnIndex))
+            End If
 
 
             'Add or remove from total 
@@ -219,11 +223,13 @@ Partial Public Class frmListOrders
             strReturn = GetDataFromServer("ManageUnSentOrders", mstrUnsentOrdersNameParameters, mstrUnsentOrdersValueParameters, False, Nothing, False, "")
         End If
 
-        drOrdersData = New RecordHelper(strReturn)
+        If Not blnOrderCancelOverTcp Then
+            drOrdersData = New RecordHelper(strReturn)
+        End If
 
-        ' Any reply whose first field is not "0" shows field 1 as the message and re-enables the
-        ' buttons.
-        If drOrdersData.getField(0, 0) = "0" Then
+        ' A cancel handed to the socket is treated as sent. Any other reply whose first field is
+        ' not "0" shows field 1 as the message and re-enables the buttons.
+        If blnOrderCancelOverTcp OrElse drOrdersData.getField(0, 0) = "0" Then
 
             If gblnShowOrderSent Then
                 Dim objTmp As Object
@@ -502,8 +508,7 @@ Partial Public Class frmListOrders
                     Else
                         mstrUnsentOrdersValueParameters(0) = SelectedNodes(True)
                         mstrUnsentOrdersValueParameters(1) = "cancelunsent"
-                        strReturn = GetDataFromServer("ManageUnSentOrders", mstrUnsentOrdersNameParameters, mstrUnsentOrdersValueParameters, False, Nothing, False, "")
-                        GetDataByCallingServlet("ManageUnSentOrders", mstrUnsentOrdersNameParameters, mstrUnsentOrdersValueParameters, "CANCELUNSEND", "", "")
+                        GetDataByCallingServlet("ManageUnSentOrders", mstrUnsentOrdersNameParameters, mstrUnsentOrdersValueParameters, False, "CANCELUNSEND", "")
                     End If
                     If gblnShowOrderSent Then
                         gfrmMDIMain.OrderSentShowBroadCastMsg("Orders Sent To Exchange For Cancellation. Time " & DateTime.Now.ToString, "")
@@ -511,7 +516,8 @@ Partial Public Class frmListOrders
                 End If
             End If
         Catch exp As Exception
-
+            Trace.WriteLine(" Exception" & exp.Message)
+            CommonDialog.MyMessage.Show(exp.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Information)
         Finally
             EnabledDisable(True)
             Me.Cursor = Cursors.Default
