@@ -157,11 +157,25 @@ Partial Public Class frmListOrders
                     Exit Sub
                 End If
 
-                ctlInheritedList.DecrementRecordCount()
-                ctlInheritedList.RemoveObjectAt(ctlInheritedList.SelectedIndices.Item(0))
+                Dim lstReleased As New System.Collections.Generic.List(Of Integer)
+                If ctlInheritedList.CheckBoxes Then
+                    For Each intIndex As Integer In ctlInheritedList.CheckedIndices
+                        lstReleased.Add(intIndex)
+                    Next
+                Else
+                    For Each intIndex As Integer In ctlInheritedList.SelectedIndices
+                        lstReleased.Add(intIndex)
+                    Next
+                End If
+                lstReleased.Sort()
+                For intPos As Integer = lstReleased.Count - 1 To 0 Step -1
+                    ctlInheritedList.DecrementRecordCount()
+                    ctlInheritedList.RemoveObjectAt(lstReleased(intPos))
+                Next
 
             Catch ex As Exception
                 Trace.WriteLine("Exception " & ex.Message)
+                CommonDialog.MyMessage.Show("Unable to Release selected Orders. " & ex.Message, modMDI.gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Exclamation)
             Finally
                 EnabledDisable(True)
                 Me.Cursor = Cursors.Default
