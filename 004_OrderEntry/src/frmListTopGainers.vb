@@ -51,8 +51,8 @@ Public Class frmListTopGainers
         lstrParamName(4) = "Group"
         lstrParamValue(4) = cboGroupSeries.Text
 
-        lstrParamName(4) = "TOP"
-        lstrParamValue(4) = Me.CboTop.Text
+        lstrParamName(5) = "TOP"
+        lstrParamValue(5) = Me.CboTop.Text
         Try
             Dim lstrPrvData As String = GetDataFromServer(TopGainerBean.SERVLET_NAME_LIST_TOP_GAINERS, lstrParamName, lstrParamValue, False, Nothing, False, "")
             Dim lobjRecordHelper As New RecordHelper(lstrPrvData)
@@ -74,10 +74,10 @@ Public Class frmListTopGainers
 #Region "Form functions"
     Private Sub frmListTopGainers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ctlInheritedList.ScreenId = ScreenConstants.SCREEN_LIST_TOPGAINERS
-        FillListView()
         Me.lblGroupSeries.Visible = False
         Me.cboGroupSeries.Visible = False
         Me.CboTop.SelectedIndex = Me.CboTop.FindString("20")
+        FillListView()
         ShowDockableMsgPnl(Me, pnlSearch, "Top Gainers", 3, ctlInheritedList, dockmanger)
     End Sub
 
