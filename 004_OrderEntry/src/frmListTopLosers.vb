@@ -61,8 +61,8 @@ Public Class frmListTopLosers
         aryFields(Parameters.GROUP) = "Group"
         aryValues(Parameters.GROUP) = cboGroupSeries.Text
 
-        aryFields(Parameters.GROUP) = "TOP"
-        aryValues(Parameters.GROUP) = CboTop.Text
+        aryFields(Parameters.TOP) = "TOP"
+        aryValues(Parameters.TOP) = CboTop.Text
 
         Try
             objGetTopLosers = GetDataFromServer(TopLoserBean.SERVLET_NAME_LIST_TOP_LOSERS, aryFields, aryValues, False, Nothing, False, "")
