@@ -76,7 +76,7 @@ Public Class frmLockTerminal
             End If
 
         Catch ex As Exception
-
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Error)
         End Try
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
