@@ -207,7 +207,9 @@ Partial Public Class frmLogin
 
         If System.IO.File.Exists(Application.StartupPath & "\LOGIN.gif") Then
             ' The image is scaled once to the panel's size at load time.
-            pnlImage.BackgroundImage = New System.Drawing.Bitmap(New System.Drawing.Bitmap(Application.StartupPath & "\LOGIN.gif"), pnlImage.DisplayRectangle.Width, pnlImage.DisplayRectangle.Height)
+            Using lbmpSource As New System.Drawing.Bitmap(Application.StartupPath & "\LOGIN.gif")
+                pnlImage.BackgroundImage = New System.Drawing.Bitmap(lbmpSource, pnlImage.DisplayRectangle.Width, pnlImage.DisplayRectangle.Height)
+            End Using
         End If
 
         lblDescription.BackColor = Me.BackColor
