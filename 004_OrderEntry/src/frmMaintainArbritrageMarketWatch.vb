@@ -327,6 +327,7 @@ Public Class frmMaintainArbritrageMarketWatch
             ' the panels are rebuilt from it.
             mobjMarketWatchController.MarketWatch.NoOfLegs = CInt(txtNoOfLegs.Text)
             mobjMarketWatchController.GenerateMWFieldList()
+            mHTobjMWFFormulaParam.Clear()
             CreateListViewsLocal(Integer.Parse(txtNoOfLegs.Text))
             ' A new collection drops any formula ticks made before the leg count changed.
             mobjFormulaCollection = New MarketWatchFieldsCollection
@@ -526,6 +527,7 @@ Public Class frmMaintainArbritrageMarketWatch
                 txtNoOfLegs.Enabled = False
                 '1)Create The listviews on the screen and populate it with the values
                 sintRecordPointer = CreateListViews(sintRecordPointer)
+                If sintRecordPointer = 0 Then Throw New Exception("The leg lists could not be created")
                 '2)Fill the formula values fill the listview for the columns 
                 sintRecordPointer = FillFormulaColumns(sintRecordPointer)
             Else
@@ -719,6 +721,7 @@ Public Class frmMaintainArbritrageMarketWatch
         objFormulaCollection = FormulaLocal.GetFormulas(objSQLiteConnection, gobjUtilityLoginDetails.UserBackOfficeId)
 
         'add a new handler to check the items which are checked 
+        RemoveHandler lvwFormulaColumns.ItemCheck, AddressOf FormulaItemChecked
         AddHandler lvwFormulaColumns.ItemCheck, AddressOf FormulaItemChecked
 
         lvwFormulaColumns.Clear()
@@ -1782,7 +1785,7 @@ Public Class frmMaintainArbritrageMarketWatch
             Return sintLastRecordPointer
         Catch ex As Exception
             ' On any error the message is shown and 0 is returned, so a caller that chains the
-            ' pointer reads from record 0.
+            ' pointer must treat 0 as a failure.
             MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.CDI_ERROR)
             Return 0
         End Try
@@ -1818,13 +1821,19 @@ Public Class frmMaintainArbritrageMarketWatch
         'get the index of the number of the digit word
         strListViewInfo = CType(sender, Button).Name.Trim.ToUpper
         'get the index of the first number from 0 to 9 which tells you which list view you would need to get
-        chrIndex = strListViewInfo.Substring(strListViewInfo.IndexOfAny(chrTempSeperator), 1)
+        Dim intDigitIndex As Integer = strListViewInfo.IndexOfAny(chrTempSeperator)
+        If intDigitIndex >= 0 Then
+            chrIndex = strListViewInfo.Substring(intDigitIndex, 1)
+        Else
+            chrIndex = ""
+        End If
 
         If Not IsNumeric(chrIndex) Then
             objListView = lvwFormulaColumns
+        Else
+            'get the right listview based on the array index per listview
+            objListView = GetListViewControl(chrIndex)
         End If
-        'get the right listview based on the array index per listview
-        objListView = GetListViewControl(chrIndex)
         'get the listview which is changed
         'Get The Value of The List View
         If Not objListView Is Nothing Then
@@ -1961,6 +1970,9 @@ Public Class frmMaintainArbritrageMarketWatch
         Dim intFieldNo As Integer
         ' The panel is cleared, so the leg panels are always rebuilt from scratch for the current
         ' count.
+        For intControlNo As Integer = plnListView.Controls.Count - 1 To 0 Step -1
+            plnListView.Controls(intControlNo).Dispose()
+        Next
         plnListView.Controls.Clear()
 
         ' For an existing watch the formula table is rebuilt from the selected fields that have a
@@ -2033,8 +2045,8 @@ Public Class frmMaintainArbritrageMarketWatch
                 Dim objMarketWatchLocal As MarketWatch
                 For Each objMarketWatchLocal In gobjMarketWatchColl
                     ' Names are compared without regard to case. The typed name is compared
-                    ' untrimmed and stored trimmed.
-                    If objMarketWatchLocal.Name.ToUpper = txtMWName.Text.ToUpper Then
+                    ' and stored trimmed.
+                    If objMarketWatchLocal.Name.ToUpper = txtMWName.Text.Trim.ToUpper Then
                         MyMessage.Show("Name already exists : Please change the Marketwatch Name", gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.CDI_WARNING)
                         Return False
                     End If
@@ -2055,7 +2067,7 @@ Public Class frmMaintainArbritrageMarketWatch
             End If
 
             If mlngMarketWatchId <= 0 Then
-                If gintNumberOfMarketWatch <= gintMaxNoOfMWsCreatable Then
+                If gintNumberOfMarketWatch < gintMaxNoOfMWsCreatable Then
                     mobjMarketWatchController.MarketWatch.Id = 0
                     mobjMarketWatchController.MarketWatch.Name = txtMWName.Text.Trim
                     mobjMarketWatchController.MarketWatch.NoOfLegs = CInt(txtNoOfLegs.Text)
@@ -2067,6 +2079,9 @@ Public Class frmMaintainArbritrageMarketWatch
                     If mobjMarketWatchController.AddMarketWatch() Then
                         gobjMarketWatchColl.Add(mobjMarketWatchController.MarketWatch)
                         gintNumberOfMarketWatch = gintNumberOfMarketWatch + 1
+                    Else
+                        MyMessage.Show("Market Watch could not be saved.", gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.CDI_ERROR)
+                        Return False
                     End If
 
                 Else
