@@ -37,10 +37,10 @@ Partial Public Class frmMultiLegMW
                                 objApp.Worksheets(objWorkSheet.Name.ToString.Trim).Cells.Clear()
                             End If
                         Next
-                        objWorkSheet = objApp.Sheets(1)
+                        objWorkSheet = objApp.ActiveSheet
                         ' The add-in is set up and the server data loaded only when the sheet that
                         ' is active on open is this market watch's sheet. The sheet handed on
-                        ' below is always the first sheet, whichever one that is.
+                        ' below is that active sheet.
                         If objApp.ActiveSheet.Name.ToString.Contains("Market Watch - " & mstrMarketWatchName) Then
                             objExcelApp.AddIns.Add(FileName:=System.Windows.Forms.Application.StartupPath + "\FasTradeAddIn.xla")
                             ' Excel's AddIns collection is 1-based.
@@ -137,7 +137,7 @@ Partial Public Class frmMultiLegMW
             If Not oWB Is Nothing Then
                 ' A workbook with two sheets or fewer gets a new sheet at the end. Otherwise an
                 ' existing sheet named "Sheet3" is renamed. If that sheet is missing, the lookup
-                ' throws and the empty catch skips the server load.
+                ' throws, the server load is skipped and a message is shown.
                 If oWB.Sheets.Count <= 2 Then
                     newWSheet = oWB.Sheets.Add(After:=oWB.Sheets(oWB.Sheets.Count))
                     newWSheet.Name = "OrderBook"
@@ -157,6 +157,7 @@ Partial Public Class frmMultiLegMW
             lstrOrderResponse = GetDataFromServer(Constants.OrderConstants.URL_LIST_ORDER, mstrOrderNameParameters, mstrOrderValuesParameters, False, Nothing, False, "")
             ConvertServeletResponseToSocketResponse(lstrOrderResponse)
         Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Information)
         End Try
     End Sub
     ''' <summary>
@@ -241,6 +242,7 @@ Partial Public Class frmMultiLegMW
             lstrResponse = GetDataFromServer("ListNetPosition", mstrNameParameters, mstrValueParameters, False, Nothing, False, "")
             ConvertNetPositionServeletResponseToSocketResponse(lstrResponse)
         Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Information)
         End Try
     End Sub
 
