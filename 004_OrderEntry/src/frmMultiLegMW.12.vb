@@ -240,6 +240,7 @@ Partial Public Class frmMultiLegMW
                 objScripCollection.Clear()
                 objScripCollection = Nothing
             Catch ex As Exception
+                Trace.WriteLine("Error in mntAddScripsFromFile_Click" & ex.Message)
             End Try
 
         End If
