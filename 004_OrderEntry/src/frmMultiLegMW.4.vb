@@ -142,8 +142,8 @@ Partial Public Class frmMultiLegMW
                             Exit Sub
                         End If
                         mobjMarketWatchController.DeleteMarketWatchRow(mobjMarketWatchController.MarketWatch.Id, ctlMarketWatchControl.CurRow)
-                        ctlMarketWatchControl.DeleteRow(ctlMarketWatchControl.CurRow)
-                        mobjMarketWatchHelper.DeleteRow(ctlMarketWatchControl.CurRow, lobjMWRow, False)
+                        ctlMarketWatchControl.DeleteRow(lintRow)
+                        mobjMarketWatchHelper.DeleteRow(lintRow, lobjMWRow, False)
 
                         e.Handled = True
 
@@ -802,8 +802,10 @@ Partial Public Class frmMultiLegMW
         Dim lintCounter As Integer
         Dim lstrResult As String = ""
         For lintCounter = 0 To ctlMarketWatchControl.MaxRow - 1
-            ' Keys within a row are joined with "~"; consecutive rows are appended with no
-            ' separator.
+            ' Keys within a row are joined with "~"; consecutive rows are also separated by "~".
+            If lintCounter > 0 Then
+                lstrResult = lstrResult & "~"
+            End If
             lstrResult = lstrResult & Join(ctlMarketWatchControl.MW_Rows_Array(lintCounter).KeysTEM, "~")
         Next
         Return lstrResult
