@@ -179,10 +179,14 @@ Partial Public Class frmMultiLegMW
 
 #Region "Save Screen Properties"
     Private Sub mntSaveScreenSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mntSaveScreenSettings.Click
-        SaveScreenSettings(False, True)
         ' The reordered flag is cleared only when the save returns. A server rejection throws from
-        ' the call above and leaves the flag set.
-        mblnHasColumnReOrdered = False
+        ' the call below, its message is shown and the flag stays set.
+        Try
+            SaveScreenSettings(False, True)
+            mblnHasColumnReOrdered = False
+        Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.icnCancel)
+        End Try
     End Sub
 
     ''' <summary>
