@@ -98,6 +98,8 @@ Partial Public Class frmMultiLegMW
             If Not frmMarketWatch.mLoaded Then
                 frmMarketWatch.Close()
             End If
+            RemoveHandler frmMarketWatch.MarketWatchUpdated, AddressOf LoadMultiLegMW
+            frmMarketWatch.Dispose()
         Catch ex As Exception
             MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Error)
         End Try
@@ -105,8 +107,12 @@ Partial Public Class frmMultiLegMW
 
     Private Sub mntSaveSymbolSettings_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mntSaveSymbolSettings.Click
         ' mblnHasRowsAddedMoved is cleared here only when the save returns without throwing.
-        SaveSymbolSettings()
-        mblnHasRowsAddedMoved = False
+        Try
+            SaveSymbolSettings()
+            mblnHasRowsAddedMoved = False
+        Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Error)
+        End Try
     End Sub
 
     Private Sub SaveSymbolSettings(Optional ByVal pblnShowMessage As Boolean = True)
@@ -292,7 +298,7 @@ Partial Public Class frmMultiLegMW
 
             ' 31 Dec 1969 is 0 in just a lower boundary.
             c = gobjBusinessLogic.ScriptDetails.GetContracts(CInt(gobjUtilityEMS.GetExchangeId(General.EX_USE)), CInt(MKT_CURRENCY_VALUE), "31 Dec 1969", 10000000L)
-            ' A Nothing or empty result adds nothing; any exception is ignored.
+            ' A Nothing or empty result adds nothing; any exception is reported.
             If Not c Is Nothing AndAlso c.Count > 0 Then
                 AddSearchedScrips(Nothing, c)
                 RefreshColorSettings()
@@ -300,7 +306,7 @@ Partial Public Class frmMultiLegMW
                 c = Nothing
             End If
         Catch ex As Exception
-
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Error)
         End Try
     End Sub
 
@@ -484,7 +490,7 @@ Partial Public Class frmMultiLegMW
                 frmMasters.OpenTrd("frmListTrades", gstrCMSymbol, gstrCMSeries, gstrFNOSymbol, gstrFNOInstrumentName)
             End If
         Catch ex As Exception
-
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Error)
         End Try
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
@@ -517,7 +523,7 @@ Partial Public Class frmMultiLegMW
                 frmMasters.OpenNet("frmListNetPosition", gstrCMSymbol, gstrCMSeries, gstrFNOSymbol, gstrFNOInstrumentName)
             End If
         Catch ex As Exception
-
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Error)
         End Try
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
