@@ -310,7 +310,7 @@ Partial Public Class frmMultiLegMW
             Next
             Array.Sort(arrScreenFields)
             ' After the ascending sort the last element is the highest screen-field position; with
-            ' no screen fields the index is -1 and the catch returns the message built so far.
+            ' no screen fields the index is -1 and the exception reaches the caller.
             Dim objPosition As Integer = arrScreenFields(arrScreenFields.Length - 1)
             strResponseValue.Append(objPosition)
             strResponseValue.Append("~")
@@ -346,9 +346,9 @@ Partial Public Class frmMultiLegMW
             Next
 
         Catch ex As Exception
-
+            Throw
         End Try
-        ' Exceptions above are swallowed, so a partial message may be returned.
+        ' Exceptions above propagate to the caller, so no partial message is returned.
         Return strResponseValue.ToString
     End Function
 
@@ -388,8 +388,9 @@ Partial Public Class frmMultiLegMW
             Next
 
         Catch ex As Exception
-            ' On failure the partially built text is still returned.
+            ' On failure the exception reaches the caller, so no partial text is returned.
             Trace.WriteLine("Error in GetAddedTokenForLocal")
+            Throw
         End Try
         Return strResponseValue.ToString
     End Function
@@ -462,7 +463,7 @@ Partial Public Class frmMultiLegMW
             Next
 
         Catch ex As Exception
-
+            Throw
         End Try
         Return strResponseValue.ToString
     End Function
