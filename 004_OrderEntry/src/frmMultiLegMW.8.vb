@@ -64,7 +64,7 @@ Partial Public Class frmMultiLegMW
                 lobjMWField = CType(mobjMarketWatchController.ScreenFieldsArray(lintCount), LocalDb.Screen.ScreenField)
 
                 If pblnAddBlankRow Then
-                    larrInstrumenttype(lobjMWField.Position) = ""
+                    If lobjMWField.Position >= 0 AndAlso lobjMWField.Position <= 58 Then larrInstrumenttype(lobjMWField.Position) = ""
                 Else
                     Select Case lobjMWField.Position
 
@@ -149,7 +149,7 @@ Partial Public Class frmMultiLegMW
             lstrMessage = String.Join("|", larrInstrumenttype)
 
         Catch ex As Exception
-            Trace.WriteLine("Error in Get61MessageFromLocal ")
+            Trace.WriteLine("Error in Get61MessageFromLocal : " & ex.ToString())
         End Try
 
         Return lstrMessage
