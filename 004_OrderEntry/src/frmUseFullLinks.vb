@@ -1,5 +1,6 @@
 Public Class frmUseFullLinks
     Private mstrURL As String
+    Private mblnNavigated As Boolean
     ''' <summary>
     ''' Private so callers must pass a URL and title.
     ''' </summary>
@@ -18,9 +19,12 @@ Public Class frmUseFullLinks
     End Sub
     Private Sub frmUseFullLinks_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         Cursor = Cursors.WaitCursor
-        ' Runs on every activation, so switching back reloads the page and discards in-page
+        ' Navigates only on the first activation, so switching back keeps in-page
         ' browsing.
-        ctlWebBrowser.Navigate(mstrURL)
+        If Not mblnNavigated Then
+            mblnNavigated = True
+            ctlWebBrowser.Navigate(mstrURL)
+        End If
         Cursor = Cursors.Default
     End Sub
 
