@@ -220,7 +220,7 @@ Partial Public Class frmUser
         Me.Label12.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.Label12.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
         Me.Label12.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Label12.Location = New System.Drawing.Point(ROW_COUNT, 7)
+        Me.Label12.Location = New System.Drawing.Point(15, 7)
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(81, 16)
         Me.Label12.SkipBackColorOverride = False
