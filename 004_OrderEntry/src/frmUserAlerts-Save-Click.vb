@@ -192,9 +192,11 @@ Partial Public Class frmUserAlerts
                         If lchildCtrl.GetType.ToString() = Constants.General.TYPE_COMBO_BOX Then
                             lstrValue = CType(lchildCtrl, ComboBox).Text
                             mobjRecordHelper.setFieldByName(Constants.General.ROW_DATA_START, Constants.UserAlertBean.f_Value & lintIndex, lstrValue)
+                            lintIndex += 1
                         ElseIf lchildCtrl.GetType.ToString() = Constants.General.TYPE_TEXT_BOX Then
                             lstrValue = CType(lchildCtrl, TextBox).Text
                             mobjRecordHelper.setFieldByName(Constants.General.ROW_DATA_START, Constants.UserAlertBean.f_Value & lintIndex, lstrValue)
+                            lintIndex += 1
                         ElseIf lchildCtrl.GetType.ToString() = Constants.General.TYPE_PANEL Then
                         End If
                     End If
