@@ -329,6 +329,7 @@ Partial Public Class frmUserAlerts
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Error)
         Finally
             ' Runs on every path, including the early Exit Sub and errors, so the search window is
             ' always hidden and this form shown again.
@@ -390,6 +391,7 @@ Partial Public Class frmUserAlerts
                 lstrValues, False, Nothing, False, "")
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Error)
             Exit Sub
         End Try
 
