@@ -69,8 +69,8 @@ Partial Public Class frmUserSettings
             End If
 
             If txtTickerNoOfPanels.Visible = True Then
-                ' CInt throws on blank or non-numeric text, which ends up in the silent catch
-                ' below. The accepted range is 1 to 10 inclusive, and it is checked only while the
+                ' CInt throws on blank or non-numeric text, which ends up in the catch below,
+                ' where its message is shown. The accepted range is 1 to 10 inclusive, and it is checked only while the
                 ' field is visible.
                 If (CInt(txtTickerNoOfPanels.Text) < 1 Or CInt(txtTickerNoOfPanels.Text) > 10) Then
                     MyMessage.Show("No.of TradeTicker Panels Should be Greater than 0 and Less than " & CStr(10), gstrMyTitle, CStr(0))
@@ -215,7 +215,7 @@ Partial Public Class frmUserSettings
             End If
 
             ' Only the upper bound of 4 is checked here. CInt throws on non-numeric text, and that
-            ' exception lands in the silent catch.
+            ' exception lands in the catch below.
             If CInt(txtHighlightedDecimal.Text.Trim()) > CInt(4) Then
                 MyMessage.Show("Highlighted Decimal should not be greater than 4 ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
                 txtHighlightedDecimal.Focus()
@@ -369,10 +369,8 @@ Partial Public Class frmUserSettings
 
             If gblnLDBAll = True OrElse gblnLDBSelf = True Then
                 SaveOnGlobalLevelSQL()
-                MyMessage.Show("Successfully saved the record", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
             Else
                 SaveOnGlobalLevel()
-                MyMessage.Show("Successfully saved the record", gstrMyTitle, gstrMyTitle, CustomDialogIcons.Information)
             End If
 
             ' The floating-indices panel is hidden after saving. It is guarded against a missing
@@ -383,13 +381,16 @@ Partial Public Class frmUserSettings
 
             If gblnLDBSelf = True OrElse gblnLDBAll = True Then
                 SaveUserSettingsSQL()
+                MyMessage.Show("Successfully saved the record", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
             Else
                 SaveUserSettings()
+                MyMessage.Show("Successfully saved the record", gstrMyTitle, gstrMyTitle, CustomDialogIcons.Information)
             End If
 
             ' The form closes only after every check and both saves have run without an exception.
             Me.Close()
         Catch ex As Exception
+            MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
             Exit Sub
         End Try
     End Sub
