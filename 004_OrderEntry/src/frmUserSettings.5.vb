@@ -36,15 +36,17 @@ Partial Public Class frmUserSettings
 
     Private Sub txtHighlightedDecimal_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtHighlightedDecimal.KeyDown
         Select Case e.KeyData
-            Case Keys.D0, Keys.D1, Keys.D2, Keys.D4
+            Case Keys.D0, Keys.D1, Keys.D2, Keys.D4, Keys.NumPad0, Keys.NumPad1, Keys.NumPad2, Keys.NumPad4
+            Case Keys.Back, Keys.Delete, Keys.Left, Keys.Right, Keys.Home, Keys.End, Keys.Tab
             Case Else
-                e.Handled = False
+                e.SuppressKeyPress = True
         End Select
     End Sub
 
     Private Sub btnScripWise_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnScripWise.Click
         Dim frmOrdSettingsForScrips As New frmOrdSettingsForScrips
         frmOrdSettingsForScrips.ShowDialog()
+        frmOrdSettingsForScrips.Dispose()
     End Sub
     Private Sub txtDefaultProtectionPrice_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtDefaultProtectionPrice.KeyUp
 
