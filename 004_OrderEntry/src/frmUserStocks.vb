@@ -138,6 +138,7 @@ Partial Public Class frmUserStocks
         Catch ex As Exception
             Me.Cursor = Windows.Forms.Cursors.Default
             MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.CustomDialogIconError)
+            Exit Sub
         End Try
 
 
@@ -147,6 +148,10 @@ Partial Public Class frmUserStocks
         'Extracting Holder state from Message
         'Call this here so that date format errors can come in only after
         ' the search has been successful
+        If strStatus Is Nothing OrElse strStatus.Length = 0 Then
+            Me.Cursor = Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
         Dim tokens() As String = strStatus.Split(New Char() {"~"c})
         If tokens.Length > 0 Then
 
@@ -268,7 +273,7 @@ Partial Public Class frmUserStocks
         Dim lobjCashOrderInfo As New OrderEntry.CashOrderInfo
         Dim lAL As New ArrayList()
 
-        lobjCashOrderInfo.LoginId = pstrBackOfficeId
+        lobjCashOrderInfo.LoginId = mstrValueParameters(UserStock.LoginId)
         lobjCashOrderInfo.BackOfficeId = pstrBackOfficeId
 
 
@@ -399,6 +404,8 @@ Partial Public Class frmUserStocks
                         lintCountQty = lintCountQty + 1
 
                     Next intIncr
+                Else
+                    Exit Sub
                 End If
 
                 ' After the For loop, intIncr equals Items.Count, so this slot is the one right
@@ -417,6 +424,8 @@ Partial Public Class frmUserStocks
                 Exit Sub
             Catch ex As Exception
                 Trace.WriteLine("frmUserStocks btnSquareoffAll_Click Exception = " & ex.Message)
+                Me.Cursor = Windows.Forms.Cursors.Default
+                MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CustomDialogIcons.CustomDialogIconError)
             End Try
         Finally
             Me.Cursor = Windows.Forms.Cursors.Default
