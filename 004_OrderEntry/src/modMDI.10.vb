@@ -67,8 +67,10 @@ Partial Module modMDI
                 ' built above only on the manager's first call.
                 pobjdockmanger.Contents(0).Docked = True
 
-                ' The handlers are attached again on every call, so a manager passed more than
-                ' once runs each handler once per call.
+                ' Handlers from an earlier call are removed first, so a manager passed more than
+                ' once runs each handler once per event.
+                RemoveHandler pobjdockmanger.ContextMenu, AddressOf OnDockPnlContextMenu
+                RemoveHandler pobjdockmanger.ContentHiding, AddressOf OnDockPnlContentHiding
                 AddHandler pobjdockmanger.ContextMenu, _
                         New DockingManager.ContextMenuHandler(AddressOf OnDockPnlContextMenu)
                 AddHandler pobjdockmanger.ContentHiding, _
@@ -126,6 +128,8 @@ Partial Module modMDI
                 pobjdockmanger.AddContentToWindowContent(objDockableWindow, wc)
                 pobjdockmanger.Contents(0).Docked = True
 
+                RemoveHandler pobjdockmanger.ContextMenu, AddressOf OnDockPnlContextMenu
+                RemoveHandler pobjdockmanger.ContentHiding, AddressOf OnDockPnlContentHiding
                 AddHandler pobjdockmanger.ContextMenu, _
                         New DockingManager.ContextMenuHandler(AddressOf OnDockPnlContextMenu)
                 AddHandler pobjdockmanger.ContentHiding, _
@@ -309,7 +313,7 @@ Partial Module modMDI
 
                 ' Only the text between the first and second colon of each entry is taken, so
                 ' "hostA:5000,hostB:5001" gives "5000,5001". An entry with no colon, an empty
-                ' input or a Nothing input throws, and "" is returned instead of the default.
+                ' input or a Nothing input throws, and the default is returned.
                 strPorts = arrcontent(iCount).Split(":")(1)
                 strPortList = strPortList & strPorts
 
@@ -322,7 +326,7 @@ Partial Module modMDI
             End If
 
         Catch ex As Exception
-            Return ""
+            Return pstrDefaultValue
         End Try
 
     End Function
@@ -447,6 +451,7 @@ Partial Module modMDI
                     objSearchCtlObject = Nothing
                 End If
                 objSearchCtlObject = New frmSearchContracts
+                pobjSearchFormObject = objSearchCtlObject
                 If pobjMdiParent IsNot Nothing Then objSearchCtlObject.MdiParent = pobjMdiParent
                 objSearchCtlObject.Caller = pobjCallerForm
                 objSearchCtlObject.ReceiveFunctionName = pstrReceiveScripsFucnName
