@@ -490,9 +490,9 @@ Partial Friend Module modMDI
             If lobjHTTPResponseDelegate IsNot Nothing Then
                 AddHandler lobjHTTPHelperObject.OnHTTPResponseCompleted, lobjHTTPResponseDelegate
                 lobjHTTPHelperObject.sendThread()
+            Else
+                lobjHTTPHelperObject.send()
             End If
-
-            lobjHTTPHelperObject.send()
         Catch e As Exception
             Trace.WriteLine("Error while sending Message Over Http." & e.Message)
         End Try
@@ -640,12 +640,12 @@ Partial Friend Module modMDI
 
     ''' <summary>
     ''' Builds one OPEN message per visible multi-leg market watch. Returns an empty array when none
-    ''' are open, and Nothing if anything throws, including a child form that is not a cmpForm.
+    ''' are open, or if anything throws.
     ''' </summary>
     Public Function GetOpenMWMessage() As String()
         Dim lfrmMultiLegMW As frmMultiLegMW
         Dim lsbMessage As StringBuilder
-        Dim lfrmChild As GUI.cmpForm
+        Dim lfrmChild As System.Windows.Forms.Form
         Dim larrMessage As ArrayList
 
         Try
@@ -667,7 +667,7 @@ Partial Friend Module modMDI
 
         End Try
 
-        Return Nothing
+        Return New String() {}
     End Function
 
 #End Region
