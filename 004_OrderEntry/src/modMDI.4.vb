@@ -248,7 +248,7 @@ Partial Module modMDI
 			parrFillArray(lintCount) = parrWithArray(lintCount - lintLowerBound)
 		Next
 
-		Return False
+		Return True
 
 	End Function
 
@@ -596,10 +596,13 @@ Partial Module modMDI
 
 		Try
 			If Not Trace.Listeners(TRACE_NAME) Is Nothing Then
+				Dim lobjStandardOutput As StreamWriter = New StreamWriter(System.Console.OpenStandardOutput())
+				lobjStandardOutput.AutoFlush = True
+				System.Console.SetOut(lobjStandardOutput)
 				Trace.Listeners(TRACE_NAME).Close()
-				' Trace.Listeners and Debug.Listeners are the same shared collection, so this
-				' Clear also removes the debug listener and the default listener.
-				Trace.Listeners.Clear()
+				' Trace.Listeners and Debug.Listeners are the same shared collection, so only the
+				' trace listener is removed and the debug listener stays in place.
+				Trace.Listeners.Remove(TRACE_NAME)
 			End If
 		Catch ex As Exception
 
@@ -757,7 +760,7 @@ Partial Module modMDI
 
 			If UBound(System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName)) > 0 Then
 				MyMessage.Show("Another Instance Of the Application is Currently Running.", gstrMyTitle, "Alert", CustomDialogIcons.Warning)
-				Application.Exit()
+				End
 			End If
 		Catch ex As Exception
 			Trace.WriteLine(ex.Message)
