@@ -356,10 +356,11 @@ Partial Module modMDI
             If IO.File.Exists(LAST_LOGGED_USER_FILE) Then
                 ' Reads the login id stored by the last session, which is used for auto log-in.
                 Dim objSR As New IO.StreamReader(LAST_LOGGED_USER_FILE)
-                ' An empty file makes ReadLine return Nothing, so Trim throws and the catch turns
-                ' that into "" as well. Callers therefore get "" for a missing, empty or
+                ' An empty file makes ReadLine return Nothing, which leaves strRetVal as "" as
+                ' well. Callers therefore get "" for a missing, empty or
                 ' unreadable file, and never Nothing. Only the first line is read.
-                strRetVal = objSR.ReadLine().Trim()
+                Dim strTemp As String = objSR.ReadLine()
+                If strTemp IsNot Nothing Then strRetVal = strTemp.Trim()
                 If Not objSR Is Nothing Then objSR.Close()
             End If
         Catch exp As Exception
