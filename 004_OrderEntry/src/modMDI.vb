@@ -306,7 +306,7 @@ Partial Module modMDI
     ''' Returns nonzero when mouse or keyboard input is waiting in the calling thread's message
     ''' queue.
     ''' </summary>
-    Public Declare Function GetInputState Lib "user32" () As Long
+    Public Declare Function GetInputState Lib "user32" () As Integer
     ''' <summary>
     ''' Win32 SetFocus under another name. It returns the handle of the window that had focus
     ''' before, and it only acts on windows attached to the calling thread's message queue.
