@@ -982,7 +982,7 @@ Partial Public Class ContractMargin
                 End If
 
                 'Strike price will be 0 for Futures Symbol
-                If txtCMSymbol.Text.Trim = "" Then
+                If ctlContractSelector.Symbol.Trim = "" Then
                     txtCMStrikePrice.Text = ""
                 End If
                 txtCMOptionType.Text = ctlContractSelector.OptionType
@@ -1007,6 +1007,11 @@ Partial Public Class ContractMargin
             cboCMSegmentId.Text = mobjUtilityEMS.GetSegmentString(lstrSegmentId)
         End If
 
+        If Not ChkMarginContraints() Then
+            MyMessage.Show("Please fill Margin Value", "FasTradePlus", mobjGetControlParent.Text, CustomDialogIcons.IconExclamation)
+            Exit Sub
+        End If
+
         'checks for null values in numeric fields and corrects them
         If txtCMValue.Text.Trim.Length = 0 Then
             txtCMValue.Text = 0
@@ -1019,11 +1024,6 @@ Partial Public Class ContractMargin
         End If
         If txtCMFIELD1.Text.Trim.Length = 0 Then
             txtCMFIELD1.Text = 0
-        End If
-
-        If Not ChkMarginContraints() Then
-            MyMessage.Show("Please fill Margin Value", "FasTradePlus", mobjGetControlParent.Text, CustomDialogIcons.IconExclamation)
-            Exit Sub
         End If
 
         If Not ValidateAmountField() Then
@@ -1203,6 +1203,7 @@ Partial Public Class ContractMargin
   Private Sub btnFindUserId_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnFindUserId.Click
     If mobjFrmUserSearch.IsDisposed Then
       mobjFrmUserSearch = New frmUserSearch
+      AddHandler mobjFrmUserSearch.SelectionFinished, AddressOf ReceiveSelectedUser
     End If
     mobjFrmUserSearch.MultiSelect = False
     mobjFrmUserSearch.Clear()
@@ -1221,6 +1222,10 @@ Partial Public Class ContractMargin
   ''' </summary>
   Private Sub btnProfileSearch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnProfileSearch.Click
 
+    If mobjFrmProfileSearch.IsDisposed Then
+      mobjFrmProfileSearch = New frmProfileSearch
+      AddHandler mobjFrmProfileSearch.SelectionFinished, AddressOf ReceiveSelectedProfile
+    End If
     mobjFrmProfileSearch.MultiSelect = False
     mobjFrmProfileSearch.Clear()
 
@@ -1291,10 +1296,14 @@ Partial Public Class ContractMargin
       End If
 
     Catch ex As Exception
-      mobjGetControlParent.Parent.Cursor = System.Windows.Forms.Cursors.Default
+      If mobjGetControlParent.Parent IsNot Nothing Then
+        mobjGetControlParent.Parent.Cursor = System.Windows.Forms.Cursors.Default
+      End If
       MyMessage.Show(ex.Message, "FasTradePlus", mobjGetControlParent.Text, CustomDialogIcons.IconError)
     Finally
-      mobjGetControlParent.Parent.Cursor = System.Windows.Forms.Cursors.Default
+      If mobjGetControlParent.Parent IsNot Nothing Then
+        mobjGetControlParent.Parent.Cursor = System.Windows.Forms.Cursors.Default
+      End If
 
     End Try
 
