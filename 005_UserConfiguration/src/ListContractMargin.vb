@@ -306,7 +306,7 @@ Public Class ListContractMargin
             System.Diagnostics.Trace.WriteLine("frmListActivityLog GetDataByCallingServlet Exception " & ex.Message)
             Return False
         Finally
-            Me.Cursor = Cursors.WaitCursor
+            Me.Cursor = Cursors.Default
         End Try
     End Function
 
@@ -323,13 +323,13 @@ Public Class ListContractMargin
                     lobjRecordHelper = New RecordSplitter.RecordHelper(pstrResult)
                     ' Field (0,0) is a status code and field (0,1) its message. A code above zero
                     ' empties the list and shows the message; zero or less hands the records to
-                    ' the list. A status that is not a number makes CInt throw, and that is only
-                    ' traced.
+                    ' the list. A status that is not a number makes CInt throw, and that is
+                    ' traced and shown.
                     If CInt(lobjRecordHelper.getField(0, 0)) > 0 Then
                         Me.Cursor = Cursors.Default
                         CommonDialog.MyMessage.Show(lobjRecordHelper.getField(0, 1), "", GUI.Constants.MY_TITLE, CustomDialogIcons.ExclamationIcon)
                         ' ClearList is bound by name. Renaming it or changing its signature makes
-                        ' CreateDelegate throw, and the Catch below only traces that.
+                        ' CreateDelegate throw, and the Catch below traces and shows that.
                         Dim lobjForm As SetDelegatedMessage = TryCast([Delegate].CreateDelegate(GetType(SetDelegatedMessage), Me, "ClearList"), SetDelegatedMessage)
                         If lobjForm IsNot Nothing Then
                             Dim lobjResult As IAsyncResult = Me.BeginInvoke(lobjForm, New Object() {lobjRecordHelper})
@@ -358,6 +358,7 @@ Public Class ListContractMargin
                     End If
                 Catch ex As Exception
                     System.Diagnostics.Trace.WriteLine("frmListOrders RefreshForm Exception" & ex.Message)
+                    CommonDialog.MyMessage.Show(ex.Message, "", GUI.Constants.MY_TITLE, CustomDialogIcons.ExclamationIcon)
                 Finally
 
                 End Try
