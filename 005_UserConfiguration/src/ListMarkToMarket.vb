@@ -381,6 +381,9 @@ Public Class ListMarkToMarket
         arrFieldValues(6) = ctlSearch.SelectedId
 
         Dim strValueFromServer As String
+        If mobjGetDataFromServer Is Nothing Then
+            mobjGetDataFromServer = DataForStocks.GetDataForStocks.GetInstance
+        End If
         strValueFromServer = mobjGetDataFromServer.GetDataFromServer(Constants.MTMPercentage.SERVLET_VIEW_MTMPERCENTAGE, arrFieldNames, arrFieldValues, False, Nothing)
         mobjViewRecordhelper = New RecordSplitter.RecordHelper(strValueFromServer)
 
