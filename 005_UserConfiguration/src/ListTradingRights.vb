@@ -335,6 +335,7 @@ Public Class ListTradingRights
             End If
             Me.Cursor = Cursors.Default
         Catch myerror As Exception
+            Me.Cursor = Cursors.Default
             MyMessage.Show(myerror.Message, , MY_TITLE, CustomDialogIcons.cdi_Error)
         End Try
 
