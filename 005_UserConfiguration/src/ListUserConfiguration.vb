@@ -153,8 +153,8 @@ Partial Public Class ListUserConfiguration
                     If Not mobjUserConfiguration Is Nothing Then
                         mobjUserConfiguration.CallingForm = mobjGetControlParent
                         ' The id is parsed from the first column of the first selected row.
-                        ' Non-numeric text throws, and so does a value outside the Int16 range.
-                        mobjUserConfiguration.Id = Convert.ToInt16(ctlInheritedList.SelectedItems(0).Text)
+                        ' Non-numeric text throws.
+                        mobjUserConfiguration.Id = CInt(ctlInheritedList.SelectedItems(0).Text)
                         mobjUserConfiguration.ListUserConfiguration = Me
                         mobjUserConfiguration.SetUserConfigurationDetails()
                     End If
@@ -172,10 +172,10 @@ Partial Public Class ListUserConfiguration
             If Not mobjCalledForm.MdiParent Is Nothing Then
                 Dim objForm As Form
                 For Each objForm In mobjGetControlParent.MdiParent.MdiChildren
-                    ' Reading Handle on a disposed form throws. A freshly created frmUserSearch
-                    ' takes its place in the comparison instead.
+                    ' Reading Handle on a disposed form throws. A disposed form is skipped in
+                    ' the comparison instead.
                     If objForm.IsDisposed Then
-                        objForm = New Search.frmUserSearch
+                        Continue For
                     End If
                     If mobjCalledForm.Handle.GetHashCode() = objForm.Handle.GetHashCode() Then
                         objForm.Activate()
@@ -225,14 +225,15 @@ Partial Public Class ListUserConfiguration
                     ' The list is reloaded only after the server confirms the delete. On failure
                     ' the rows are left as they are.
                     If Convert.ToInt16(objRecordHelper.getField(0, 0)) = SUCCESS_FLAG Then
+                        objRecordHelper = Nothing
                         FillListView()
                     Else
                         MyMessage.Show(objRecordHelper.getField(0, 1), "", MY_TITLE, CustomDialogIcons.DLGICON_ERROR)
                     End If
                 End If
             Catch ex As Exception
-                ' If the reply was already parsed, the server's own message is shown instead of
-                ' the exception text.
+                ' If the reply was parsed but not confirmed, the server's own message is shown
+                ' instead of the exception text.
                 If objRecordHelper Is Nothing Then
                     MyMessage.Show(ex.Message, "", MY_TITLE, CustomDialogIcons.DLGICON_ERROR)
                 Else
