@@ -514,6 +514,7 @@ Public Class MarkToMarket
         With cboLevel
             .Items.Clear()
             .Items.Add("User")
+            .Items.Add("Profile")
             .Sorted = False
         End With
     End Sub
@@ -754,7 +755,11 @@ Public Class MarkToMarket
         ' non-numeric input. For example, "2.5" becomes 25000.
         pdecCutOffPercentage = System.Convert.ToDecimal(Trim(txtCutOffPercentage.Text)) * 10000
         arrFields(MTM.MTMLevel) = Constants.MTMPercentage.f_MTMPLevel
-        arrValues(MTM.MTMLevel) = "1"
+        If cboMTMLevel.SelectedIndex >= 0 Then
+            arrValues(MTM.MTMLevel) = CStr(mintMTMLevel)
+        Else
+            arrValues(MTM.MTMLevel) = "1"
+        End If
         Select Case cboLevel.SelectedIndex
             Case 0
                 pstrBackOfficeId = Trim(txtBackOfficeID.Text)
