@@ -296,13 +296,13 @@ Partial Public Class RightsLimits
             strKeys(0) = Constants.RightsLimits.RLID
             strValues(0) = CStr(mlngId)
 
-            ' If the server call throws, the message is shown and loading carries on with an empty
-            ' return string.
+            ' If the server call throws, the message is shown and the record is not loaded.
             Try
                 strReturn = mobjGetDataFromServer.GetDataFromServer(Constants.RightsLimits.SERVLET_NAME_PREEDIT_RIGHTSLIMITS, strKeys, strValues, False, Nothing)
 
             Catch ex As Exception
-                CommonDialog.MyMessage.Show(ex.Message, "", Me.Text, CommonDialog.CustomDialogIcons.MSG_Info)
+                CommonDialog.MyMessage.Show(ex.Message, "", Me.Text, CommonDialog.CustomDialogIcons.MSG_Error)
+                Exit Sub
             End Try
 
             mobjRecordHelper = New RecordSplitter.RecordHelper(strReturn)
