@@ -152,7 +152,7 @@ Partial Public Class RightsLimits
                     btnClearContract.Enabled = False
 
                 Else
-                    If (mobjUtilityEMS.GetSegmentId(Me.cboRLSegment.Text) >= Constants.General.SGT_FUTURES_VALUE) Or (mobjUtilityEMS.GetSegmentId(Me.cboRLSegment.Text) <= Constants.General.SGT_COMM_OPTIONS_VALUE) Then
+                    If (mobjUtilityEMS.GetSegmentId(Me.cboRLSegment.Text) >= Constants.General.SGT_FUTURES_VALUE) And (mobjUtilityEMS.GetSegmentId(Me.cboRLSegment.Text) <= Constants.General.SGT_COMM_OPTIONS_VALUE) Then
                         ' For derivative segments the series is dropped. The contract selector is
                         ' loaded with expiry dates for the exchange and instrument names for the
                         ' exchange, market and segment.
