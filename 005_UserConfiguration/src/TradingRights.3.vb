@@ -492,8 +492,10 @@ Partial Public Class TradingRights
                                     SetUserProfile(cboUserLevel, 1)
                                 End If
                             End If
+                            mblnLoading = False
                         Else
                             ResetControls(Controls)
+                            mlngId = 0
                             ' Dropping the helper makes the next save start from a fresh template.
                             mobjRecordHelper = Nothing
                             If Not mobjListTradingRights Is Nothing Then
