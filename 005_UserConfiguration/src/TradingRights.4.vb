@@ -199,6 +199,7 @@ Partial Public Class TradingRights
                     Me.cboUserLevel.Enabled = True
                 End If
             Catch ex As Exception
+                CommonDialog.MyMessage.Show(ex.Message, "", Me.Text, CommonDialog.CustomDialogIcons.Error)
 
             End Try
         End If
