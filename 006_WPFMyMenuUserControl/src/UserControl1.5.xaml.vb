@@ -327,6 +327,7 @@ Partial Public Class UserControl1
             lsw.Flush()
         Catch ex As Exception
             Trace.WriteLine("Error in WriteLinkToFile" & ex.Message)
+            Throw
         Finally
             If lsw Is Nothing = False Then
                 lsw.Close()
