@@ -202,6 +202,7 @@ Public Class User
                 ' With the text driver, Data Source is the folder and each file in it acts as a
                 ' table. HDR=YES treats the first line as column names.
                 mdbConnectionX = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
+                mdbConnectionX.Open()
                 pcmd = mdbConnectionX.CreateCommand()
                 pcmd.CommandText = "Delete from Users.txt"
                 pcmd.ExecuteNonQuery()
@@ -517,9 +518,7 @@ Public Class User
 
                 lstrSQL.Append("SELECT MAX(").Append(f_Id).Append(") FROM ").Append("Users.txt")
 
-                mdbConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
-                lcmd = mdbConnection.CreateCommand()
-                lintReturnValue = lcmd.ExecuteScalar()
+                lintReturnValue = JetTextDriver.TextQuery.Execute(mstrFilePath, lstrSQL.ToString()).Rows(0)(0)
 
                 ' MAX over no rows yields DBNull, so an empty file gives 0.
                 If lintReturnValue Is System.DBNull.Value Then
