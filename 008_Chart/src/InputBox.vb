@@ -2,8 +2,8 @@ Public Class InputBox
     Public IsNumeric As Boolean
 
     ''' <summary>
-    ''' Shared across all instances; only the two buttons set it, so ShowMissingDates reads
-    ''' whichever was clicked last.
+    ''' Shared across all instances; ShowMissingDates clears it before showing the dialog and
+    ''' the two buttons set it, so it reads the button clicked in that dialog.
     ''' </summary>
     Private Shared retVal As Boolean = False
 
@@ -44,63 +44,68 @@ Public Class InputBox
     End Sub
 
     Public Shared Function ShowInputBox(ByVal numericOnly As Boolean, ByVal Title As String, ByVal Description As String) As String
-        Dim F As New InputBox
-        F.IsNumeric = numericOnly
-        If numericOnly = False Then
-            ' Digits mode keeps the designer limit of 8 characters.
-            F.textBox1.MaxLength = 100
-        End If
-        F.Text = Title
-        F.lblDescription.Text = Description
-        F.ShowDialog()
-        ' A form shown with ShowDialog is not disposed on Close, so the text is still readable
-        ' here.
-        Return F.textBox1.Text
+        Using F As New InputBox
+            F.IsNumeric = numericOnly
+            If numericOnly = False Then
+                ' Digits mode keeps the designer limit of 8 characters.
+                F.textBox1.MaxLength = 100
+            End If
+            F.Text = Title
+            F.lblDescription.Text = Description
+            F.ShowDialog()
+            ' A form shown with ShowDialog is not disposed on Close, so the text is still readable
+            ' here.
+            Return F.textBox1.Text
+        End Using
     End Function
 
     Public Shared Function ShowInputBox(ByVal numericOnly As Boolean, ByVal Description As String) As String
-        Dim F As New InputBox
-        F.IsNumeric = numericOnly
-        If numericOnly = False Then
-            F.textBox1.MaxLength = 100
-        End If
-        F.lblDescription.Text = Description
-        F.ShowDialog()
-        Return F.textBox1.Text
+        Using F As New InputBox
+            F.IsNumeric = numericOnly
+            If numericOnly = False Then
+                F.textBox1.MaxLength = 100
+            End If
+            F.lblDescription.Text = Description
+            F.ShowDialog()
+            Return F.textBox1.Text
+        End Using
     End Function
 
     Public Shared Function ShowInputBox(ByVal numericOnly As Boolean, ByVal Title As String, ByVal Description As String, ByVal [Default] As String) As String
-        Dim F As New InputBox
-        F.IsNumeric = numericOnly
-        If numericOnly = False Then
-            F.textBox1.MaxLength = 100
-        End If
-        F.Text = Title
-        F.textBox1.Text = [Default]
-        F.lblDescription.Text = Description
-        F.ShowDialog()
-        Return F.textBox1.Text
+        Using F As New InputBox
+            F.IsNumeric = numericOnly
+            If numericOnly = False Then
+                F.textBox1.MaxLength = 100
+            End If
+            F.Text = Title
+            F.textBox1.Text = [Default]
+            F.lblDescription.Text = Description
+            F.ShowDialog()
+            Return F.textBox1.Text
+        End Using
     End Function
     Public Shared Function ShowMissingDates(ByVal pstrDates As String) As Boolean
-        Dim DTForm As New InputBox
-        DTForm.cmdDownload.Visible = True
-        DTForm.listDates.Visible = True
-        DTForm.cmdOK.Text = "&Cancel"
-        DTForm.textBox1.Visible = False
-        DTForm.Text = "Data Missing For Dates"
-        DTForm.lblDescription.Visible = False
-        Dim Dates() As String
-        pstrDates = pstrDates.Replace("~", "").Trim()
-        Dates = pstrDates.Split(CType("|", Char))
-        Dim I As Int16
-        ' Starts at 1 so the part before the first "|" is skipped. Example: "~|a|b~" becomes
-        ' "|a|b", splits to "", "a", "b", and lists a and b.
-        For I = 1 To Dates.Length - 1
-            DTForm.listDates.Items.Add("  -  " & Dates(I))
-        Next
+        Using DTForm As New InputBox
+            DTForm.cmdDownload.Visible = True
+            DTForm.listDates.Visible = True
+            DTForm.cmdOK.Text = "&Cancel"
+            DTForm.textBox1.Visible = False
+            DTForm.Text = "Data Missing For Dates"
+            DTForm.lblDescription.Visible = False
+            Dim Dates() As String
+            pstrDates = pstrDates.Replace("~", "").Trim()
+            Dates = pstrDates.Split(CType("|", Char))
+            Dim I As Int16
+            ' Starts at 1 so the part before the first "|" is skipped. Example: "~|a|b~" becomes
+            ' "|a|b", splits to "", "a", "b", and lists a and b.
+            For I = 1 To Dates.Length - 1
+                DTForm.listDates.Items.Add("  -  " & Dates(I))
+            Next
 
-        DTForm.ShowDialog()
-        Return retVal
+            retVal = False
+            DTForm.ShowDialog()
+            Return retVal
+        End Using
     End Function
     Private Sub cmdDownload_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDownload.Click
         retVal = True
