@@ -62,8 +62,8 @@ Public Class LDB
         Dim mobjLDBCmd As OleDbCommand = Nothing
         Dim mstrSearchFromDt As String
         Dim mstrSearchToDt As String
-        mstrSearchFromDt = pFrmDt.ToString("dd/MM/yyyy")
-        mstrSearchToDt = pTodt.ToString("dd/MM/yyyy")
+        mstrSearchFromDt = pFrmDt.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        mstrSearchToDt = pTodt.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         Try
             For Each mstrToken As String In pstrTokenList
@@ -71,13 +71,13 @@ Public Class LDB
                     Try
                         Dim strQuery As String
                         Dim DbDataList As ArrayList
+                        Dim mstrOrigToken As String = mstrToken
                         mstrToken = LDB.ConvertedFileName(mstrToken)
                         strQuery = " SELECT distinct HistDate From " & mstrToken & ".TXT WHERE HistDate BETWEEN #" & mstrSearchFromDt & "# AND #" & mstrSearchToDt & "#"
                         ' The table name needs the converted name, but the output has to carry the
-                        ' caller's token, so the conversion is reversed before the string is
-                        ' built. Every underscore becomes ^, so a token that already contains an
-                        ' underscore comes back changed.
-                        mstrToken = LDB.ConvertedFileNameBackToOrignal(mstrToken)
+                        ' caller's token, so the original token is restored before the string
+                        ' is built.
+                        mstrToken = mstrOrigToken
                         mobjRs = JetTextDriver.TextQuery.Execute(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER, strQuery).CreateDataReader
                         If Not mobjRs Is Nothing Then
                             DbDataList = New ArrayList
@@ -122,8 +122,8 @@ Public Class LDB
         Dim mobjConn As OleDbConnection = Nothing
         Dim mobjRs As Data.Common.DbDataReader = Nothing
         Dim mobjLDBCmd As OleDbCommand = Nothing
-        Dim mstrFrmDt As String = pfrmDt.ToString("dd/MM/yyyy")
-        Dim mstrToDt As String = ptoDt.ToString("dd/MM/yyyy")
+        Dim mstrFrmDt As String = pfrmDt.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        Dim mstrToDt As String = ptoDt.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         If LDB.DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) Then
             Try
@@ -193,7 +193,7 @@ Public Class LDB
         If DoseFileExists(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) AndAlso Not LDB.IsFileEmpty(Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & IO.Path.DirectorySeparatorChar & pstrToken) Then
             Dim mobjMaxID As Object : Dim strMAxId As String
             Try
-                mstrQry = "SELECT Max(" & 0 & ") FROM " & pstrToken & ".TXT"
+                mstrQry = "SELECT Max(ID) FROM " & pstrToken & ".TXT"
                 mobjConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & HISTORICAL_DATEWISE_FOLDER & "\;Extended Properties=" & Chr(34) & "text;HDR=YES;FMT=Delimited" & Chr(34))
                 mobjConn.Open()
                 mobjLDBCmd = mobjConn.CreateCommand
@@ -261,10 +261,10 @@ Public Class LDB
             ' pdate is pasted into the SQL unchanged, so it must already be a complete Jet
             ' literal, including its quotes or # signs. The count avoids running DELETE when no
             ' row is older.
-            mobjLDBCmd.CommandText = "SELECT count(*) FROM " & pstrToken & " WHERE " & modStartUp.IntraTblColName.IntraDate & " < " & pdate
+            mobjLDBCmd.CommandText = "SELECT count(*) FROM " & pstrToken & ".TXT WHERE " & modStartUp.IntraTblColName.IntraDate & " < " & pdate
             strMAxId = mobjLDBCmd.ExecuteScalar
             If strMAxId > 0 Then
-                mobjLDBCmd.CommandText = "DELETE FROM " & pstrToken & " WHERE " & modStartUp.IntraTblColName.IntraDate & " < " & pdate
+                mobjLDBCmd.CommandText = "DELETE FROM " & pstrToken & ".TXT WHERE " & modStartUp.IntraTblColName.IntraDate & " < " & pdate
                 strMAxId = mobjLDBCmd.ExecuteNonQuery
                 If strMAxId > 0 Then
                     mblnIsdeleted = True
@@ -322,11 +322,12 @@ Public Class LDB
                                         mIsManuallyConverted = True
                                         Trace.WriteLine("Convert the DateTime Manually !!")
                                     Catch ex As Exception
-                                        ' If both conversions fail, the row is still added.
-                                        ' jDateVal then keeps the value set for the previous row.
+                                        ' If both conversions fail, the error is passed on and
+                                        ' the row is dropped.
                                         Trace.WriteLine("Date Time " & mobjRs.Item(modStartUp.IntraTblColName.IntraDate))
                                         Trace.WriteLine("When ever the system time is other then dd/MM/yyyy HH:mm:ss or dd-MM-yyyy HH:mm:ss the conversion fails.")
                                         Trace.WriteLine("In such a case please change the system datetime Format.")
+                                        Throw
                                     End Try
                                 End Try
 
