@@ -36,6 +36,7 @@ Partial Class ScriptSearch
             Me.ctlContractSelector = New ContractSelector.ContractSelector
         Catch ex As Exception
             Trace.WriteLine(ex.Message)
+            Throw
         End Try
         Me.pnlGo = New GUI.cmpPanel(Me.components)
         Me.btnGo = New System.Windows.Forms.Button
