@@ -34,7 +34,9 @@ Public Class SocketHelper
 
         Try
             tcpClient = New System.Net.Sockets.TcpClient()
-            tcpClient.Connect("127.0.0.1", CInt(mstrPort))
+            Dim strIp As String = If(String.IsNullOrEmpty(mstrServerIp), "127.0.0.1", mstrServerIp)
+            Dim strPort As String = If(String.IsNullOrEmpty(mstrServerPort), mstrPort, mstrServerPort)
+            tcpClient.Connect(strIp, CInt(strPort))
             tcpStream = tcpClient.GetStream()
             mblnConnected = True
         Catch exp As Exception
@@ -62,6 +64,7 @@ Public Class SocketHelper
             End If
 
         Catch exp As Exception
+            Trace.WriteLine("Failed to send " & exp.Message)
         End Try
     End Sub
     Public Sub startReceiving()
