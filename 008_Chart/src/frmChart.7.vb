@@ -287,7 +287,7 @@ Partial Public Class frmChart
         Dim mHwnd As Integer
         Dim mWindowHdc As Integer
         Dim mBitMap As Bitmap = Nothing
-        Dim mGraphics As Graphics
+        Dim mGraphics As Graphics = Nothing
 
         Try
             mHwnd = Control.Handle.ToInt32
@@ -301,13 +301,15 @@ Partial Public Class frmChart
             mWindowHdc = GetWindowDC(mHwnd)
             mHdc = mGraphics.GetHdc
             BitBlt(mHdc.ToInt32, 0, 0, Control.Width, Control.Height - 21, mWindowHdc, 0, 0, SRCCOPY)
-            ' The Graphics cannot be drawn on while its HDC is held, so the HDC is released before
-            ' the bitmap is used.
-            mGraphics.ReleaseHdc(mHdc)
-            ReleaseDC(mHwnd, mWindowHdc)
         Catch ex As Exception
             Trace.WriteLine("Error in CreateBitMap" & ex.Message)
             Trace.WriteLine("Error in CreateBitMap" & ex.StackTrace)
+        Finally
+            ' The Graphics cannot be drawn on while its HDC is held, so the HDC is released before
+            ' the bitmap is used.
+            If mHdc <> IntPtr.Zero Then mGraphics.ReleaseHdc(mHdc)
+            If mWindowHdc <> 0 Then ReleaseDC(mHwnd, mWindowHdc)
+            If mGraphics IsNot Nothing Then mGraphics.Dispose()
         End Try
         Return mBitMap
     End Function
@@ -366,6 +368,7 @@ Partial Public Class frmChart
                 ' saving, so a second call without a new capture throws and shows the error box
                 ' below.
                 mPrintBitMap.Save(lstrFileName)
+                mPrintBitMap.Dispose()
                 mPrintBitMap = Nothing
 
                 objApp = CreateObject("Outlook.Application", "")
@@ -412,6 +415,7 @@ Partial Public Class frmChart
         ' The bitmap is drawn at the page's top-left corner at its own size, and it must be
         ' captured before printing starts.
         e.Graphics.DrawImage(mPrintBitMap, 0, 0)
+        objFont.Dispose()
 
     End Sub
 
