@@ -130,7 +130,7 @@ Partial Public Class frmChartsExe
         Try
             If File.Exists(lstrColorfilePath) Then
                 Dim lobjFileStream As FileStream = File.Open(lstrColorfilePath, FileMode.Open, FileAccess.Read)
-                Dim lobjSr As StreamReader = New StreamReader(lobjFileStream)
+                Using lobjSr As StreamReader = New StreamReader(lobjFileStream)
                 Dim lstrVal As String = lobjSr.ReadLine()
                 lstrVal = lobjSr.ReadLine()
                 If lstrVal.Trim() <> "" Then
@@ -139,7 +139,7 @@ Partial Public Class frmChartsExe
 
                     If larrDepthdata.Length >= 1 Then
                         lstrArray = larrDepthdata(0).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentWallColor(2)
                             CurrentWallColor(0) = CInt(lstrArray(0))
                             CurrentWallColor(1) = CInt(lstrArray(1))
@@ -148,7 +148,7 @@ Partial Public Class frmChartsExe
                     End If
                     If larrDepthdata.Length >= 2 Then
                         lstrArray = larrDepthdata(1).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentBackDropColor(2)
                             CurrentBackDropColor(0) = CInt(lstrArray(0))
                             CurrentBackDropColor(1) = CInt(lstrArray(1))
@@ -157,7 +157,7 @@ Partial Public Class frmChartsExe
                     End If
                     If larrDepthdata.Length >= 3 Then
                         lstrArray = larrDepthdata(2).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentPriceColor(2)
                             CurrentPriceColor(0) = CInt(lstrArray(0))
                             CurrentPriceColor(1) = CInt(lstrArray(1))
@@ -166,7 +166,7 @@ Partial Public Class frmChartsExe
                     End If
                     If larrDepthdata.Length >= 4 Then
                         lstrArray = larrDepthdata(3).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentVolumeColor(2)
                             CurrentVolumeColor(0) = CInt(lstrArray(0))
                             CurrentVolumeColor(1) = CInt(lstrArray(1))
@@ -175,7 +175,7 @@ Partial Public Class frmChartsExe
                     End If
                     If larrDepthdata.Length >= 5 Then
                         lstrArray = larrDepthdata(4).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentGridsColor(2)
                             CurrentGridsColor(0) = CInt(lstrArray(0))
                             CurrentGridsColor(1) = CInt(lstrArray(1))
@@ -185,7 +185,7 @@ Partial Public Class frmChartsExe
 
                     If larrDepthdata.Length >= 6 Then
                         lstrArray = larrDepthdata(5).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentFootNoteColor(2)
                             CurrentFootNoteColor(0) = CInt(lstrArray(0))
                             CurrentFootNoteColor(1) = CInt(lstrArray(1))
@@ -195,7 +195,7 @@ Partial Public Class frmChartsExe
 
                     If larrDepthdata.Length >= 7 Then
                         lstrArray = larrDepthdata(6).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim currentAxisColor(2)
                             currentAxisColor(0) = CInt(lstrArray(0))
                             currentAxisColor(1) = CInt(lstrArray(1))
@@ -205,7 +205,7 @@ Partial Public Class frmChartsExe
 
                     If larrDepthdata.Length >= 8 Then
                         lstrArray = larrDepthdata(7).Split(","c)
-                        If lstrArray.Length >= 2 Then
+                        If lstrArray.Length >= 3 Then
                             ReDim CurrentLegendsColor(2)
                             CurrentLegendsColor(0) = CInt(lstrArray(0))
                             CurrentLegendsColor(1) = CInt(lstrArray(1))
@@ -215,6 +215,7 @@ Partial Public Class frmChartsExe
                 End If
 
                 lobjSr.Close()
+                End Using
             End If
         Catch ex As Exception
         End Try
@@ -269,8 +270,8 @@ Partial Public Class frmChartsExe
     End Sub
     ''' <summary>
     ''' Needs either a script or a nonzero market id taken from Key; otherwise "Scrip Not Found" is
-    ''' shown. Controls disabled here are enabled again only in the Finally blocks of fetchHistData
-    ''' and fetchIntraData.
+    ''' shown. Controls disabled here are enabled again in the Finally blocks of fetchHistData
+    ''' and fetchIntraData, or by fetchChartData when fetching fails.
     ''' </summary>
     Public Sub DisplayChart(ByVal psrtScriptDetails As IScript, Optional ByVal pstrExchange As String = "")
         Try 'Calling function from autoSearch
@@ -365,6 +366,7 @@ Partial Public Class frmChartsExe
                     End If
                 Else
                     onNoDataFound("Error while fetching data")
+                    Me.BeginInvoke(New DelEnabledCntls(AddressOf EnableDisableControls), New Object() {True})
                 End If
             Else 'IntraDay
                 ' The file and its schema must exist before GetIntraDayMaxID reads it.
@@ -381,6 +383,7 @@ Partial Public Class frmChartsExe
             End If
         Catch ex As Exception
             Trace.WriteLine("Error while fetching data for chart from the server." & ex.Message)
+            Me.BeginInvoke(New DelEnabledCntls(AddressOf EnableDisableControls), New Object() {True})
         End Try
     End Sub
   
@@ -426,7 +429,8 @@ Partial Public Class frmChartsExe
                 onNoDataFound("Error while fetching data")
             End If
         Catch ex As Exception
-
+            Trace.WriteLine("Error in fetchHistData " & ex.Message)
+            onNoDataFound("Error while fetching data")
         Finally
             Me.BeginInvoke(ShowStatus, New Object() {"", False})
             Me.BeginInvoke(New DelEnabledCntls(AddressOf EnableDisableControls), New Object() {True})
@@ -945,6 +949,9 @@ Partial Public Class frmChartsExe
             End If
             lintIndex = lintIndex + 1
         Next
+        If lobjTempData.Count > 0 Then
+            CalculateValues(lobjTempData)
+        End If
 
     End Sub
     ''' <summary>
@@ -981,7 +988,7 @@ Partial Public Class frmChartsExe
 
         Dim lDbl_High As Double = 0
         ' These starting values are replaced by any real price. A group always has at least one
-        ' bar, because the crossing bar is added before CalculateValues runs.
+        ' bar, because a bar is added before CalculateValues runs.
         Dim lDbl_Low As Double = 100000000000.0
 
         For lint As Int16 = 0 To intCount - 1
