@@ -15,6 +15,7 @@ Public Class frmDownLoadData
     Private mobjSQLLiteCon As SQLiteConnection
     Private mobjTokenList As ArrayList
     Private mobjPrgBarThread As Threading.Thread
+    Private ReadOnly mobjThreadLock As New Object
     Private mobjGetdaForStocks As DataForStocks.GetDataForStocks
     Private mobjRecordHelper As RecordSplitter.RecordHelper
     ''' <summary>
@@ -141,11 +142,15 @@ Public Class frmDownLoadData
 #Region "Form Load"
 
     ''' <summary>
-    ''' Runs on the worker thread started by btnRefresh_Click. Status and button changes are sent to
-    ''' the UI thread with Invoke.
+    ''' The worker thread started by btnRefresh_Click hands this method to the UI thread with
+    ''' Invoke, so the search reads and fills the controls there.
     ''' </summary>
     Private Sub RefreshForm()
         Dim lintExchangeID, intMarketId As Integer
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf RefreshForm))
+            Exit Sub
+        End If
         If Me.cboExchange.SelectedIndex < 0 Then
             MessageBox.Show("Please Select An Exchange", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             Exit Sub
@@ -169,12 +174,12 @@ Public Class frmDownLoadData
                 Call SearchContract(lintExchangeID, intMarketId, Me.cboInstType.Text, Me.cboOptionType.Text, Me.ctlExpiryDate.ExpiryDate, Me.txtSymbol.Text)
             End If
         Catch ex As Exception
-
+            MessageBox.Show("Error Occurred While Searching: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Me.Invoke(ShowStatus, "", False)
             Me.Invoke(New delShowStatus(AddressOf ShowHideDownLoadBtn), "", True)
-            ' mobjPrgBarThread is the thread running this method, so this call ends it and clears
-            ' the field.
+            ' mobjPrgBarThread is the worker that handed this method to the UI thread, so this
+            ' call ends it and clears the field.
             stopPrgThread()
         End Try
     End Sub
@@ -244,6 +249,7 @@ Public Class frmDownLoadData
     Optional ByVal pstrCompanyName As String = "") As String
         Dim lsbQuery As New System.Text.StringBuilder
         Dim lsbWhere As New System.Text.StringBuilder
+        Dim lintSymbolEnd As Integer
         Try
             If mobjSQLLiteCon Is Nothing Then ConnectToSQLLite()
             If Utilities.LocalDbUtility.DoesTableExist("Securities", mobjSQLLiteCon) = False Then
@@ -280,6 +286,7 @@ Public Class frmDownLoadData
                     End If
                     lsbWhere.Append(Constants.BSESecurityBean.f_GroupName & " LIKE '" & EscapeSqlValue(pstrBSEGroupName) & "%'")
                 End If
+                lintSymbolEnd = lsbWhere.Length
                 lsbWhere.Append(" ) ")
             End If
 
@@ -313,10 +320,12 @@ Public Class frmDownLoadData
                 lsbWhere.Append(Constants.NSESecurityBean.f_Token & " <> -1 ")
             End If
 
-            ' This clause is joined with OR, and AND binds tighter in SQL. A row whose
-            ' BscScripCode starts with the symbol therefore matches even when it fails the series
-            ' and exchange conditions above.
+            ' This clause is joined with OR inside the parentheses of the symbol condition, so a
+            ' row whose BscScripCode starts with the symbol must still meet the series and
+            ' exchange conditions above.
             If pstrSymbol.Trim.Length > 0 Then
+                Dim lstrAfterSymbol As String = lsbWhere.ToString(lintSymbolEnd, lsbWhere.Length - lintSymbolEnd)
+                lsbWhere.Length = lintSymbolEnd
                 If lsbWhere.ToString.Trim.Length > 0 Then
                     lsbWhere.Append(" OR ")
                 End If
@@ -329,6 +338,7 @@ Public Class frmDownLoadData
                     lsbWhere.Append(Constants.BSESecurityBean.f_GroupName & " LIKE '" & EscapeSqlValue(pstrBSEGroupName) & "%'")
                 End If
                 lsbWhere.Append(" ) ")
+                lsbWhere.Append(lstrAfterSymbol)
             End If
 
             lsbQuery.Append(lsbWhere)
@@ -405,6 +415,8 @@ Public Class frmDownLoadData
                 Me.lvwSearchedContracts.Items.Add(lobjListViewItem)
             End If
         End While
+        lObjSliteDatareader.Close()
+        lObjSliteCommand.Dispose()
     End Sub
 
     ''' <summary>
@@ -486,19 +498,20 @@ Public Class frmDownLoadData
         Dim lobjListViewItem As ListViewItem
         Dim lintIndex As Integer
         Dim lObjSliteCommand As SQLiteCommand
+        Dim lObjSqliteDR As SQLiteDataReader = Nothing
 
         Try
             If mobjSQLLiteCon Is Nothing Then ConnectToSQLLite()
             lObjSliteCommand = New SQLiteCommand
             lObjSliteCommand.Connection = mobjSQLLiteCon
             lObjSliteCommand.CommandText = pstrQuery.Trim
-            Dim lObjSqliteDR As SQLiteDataReader = lObjSliteCommand.ExecuteReader()
+            lObjSqliteDR = lObjSliteCommand.ExecuteReader()
             Dim lobjMyContractFieldname As Utilities.MyContractFieldName = _
             mobjBusinessLogic.ScriptDetails.MyContractFieldNameColl.Item(pintExchangeID, pintMarketId)
             While lObjSqliteDR.Read
                 lobjListViewItem = New ListViewItem
-                ' Only rows whose token is below 9999996 are listed.
-                If CInt(lObjSqliteDR(lobjMyContractFieldname.Token)) < 9999996 Then
+                ' Only rows whose token is null or below 9999996 are listed.
+                If IsDBNull(lObjSqliteDR(lobjMyContractFieldname.Token)) OrElse CInt(lObjSqliteDR(lobjMyContractFieldname.Token)) < 9999996 Then
                     lobjListViewItem.Text = lObjSqliteDR(lobjMyContractFieldname.Id)
                     '-----------------------------Contract Id-----------------------------
                     If IsDBNull(lObjSqliteDR(lobjMyContractFieldname.Token)) = False Then
@@ -562,7 +575,9 @@ Public Class frmDownLoadData
 
             End While
         Catch ex As Exception
-
+            MessageBox.Show("Error Occurred While Loading Contracts: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not lObjSqliteDR Is Nothing Then lObjSqliteDR.Close()
         End Try
     End Sub
 
@@ -620,12 +635,14 @@ Public Class frmDownLoadData
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
         ' Search and download share mobjPrgBarThread, so starting a search aborts a download that
         ' is still running, and the reverse.
-        If Not mobjPrgBarThread Is Nothing Then
-            mobjPrgBarThread.Abort()
-            mobjPrgBarThread = Nothing
-        End If
-        mobjPrgBarThread = New Threading.Thread(AddressOf RefreshForm)
-        mobjPrgBarThread.Start()
+        SyncLock mobjThreadLock
+            If Not mobjPrgBarThread Is Nothing Then
+                mobjPrgBarThread.Abort()
+                mobjPrgBarThread = Nothing
+            End If
+            mobjPrgBarThread = New Threading.Thread(AddressOf RefreshForm)
+            mobjPrgBarThread.Start()
+        End SyncLock
 
     End Sub
 
@@ -677,12 +694,16 @@ Public Class frmDownLoadData
 
             ' With zero checked rows the list is empty, so no download thread starts.
             If mobjTokenList.Count > 0 Then
-                If Not mobjPrgBarThread Is Nothing Then
-                    mobjPrgBarThread.Abort()
-                    mobjPrgBarThread = Nothing
-                End If
-                mobjPrgBarThread = New Threading.Thread(AddressOf getDataFromLDB)
-                mobjPrgBarThread.Start()
+                SyncLock mobjThreadLock
+                    If Not mobjPrgBarThread Is Nothing Then
+                        mobjPrgBarThread.Abort()
+                        mobjPrgBarThread = Nothing
+                    End If
+                    mobjPrgBarThread = New Threading.Thread(AddressOf getDataFromLDB)
+                    mobjPrgBarThread.Start()
+                End SyncLock
+            Else
+                Call EnableDisableCntrls(True)
             End If
         Catch ex As Exception
             Call EnableDisableCntrls(True)
@@ -760,16 +781,21 @@ Public Class frmDownLoadData
             Call onNoDataFound("Error Occurred While Downloding Data")
         Finally
             Me.Invoke(ShowStatus, "", False)
-            ' This aborts whatever thread mobjPrgBarThread holds and clears the field.
+            ' The reply comes on the HTTP helper's thread, so this leaves mobjPrgBarThread, which may
+            ' already hold a newer search, alone.
             Call stopPrgThread()
         End Try
     End Sub
 
     Private Sub stopPrgThread()
-        If Not mobjPrgBarThread Is Nothing Then
-            mobjPrgBarThread.Abort()
+        Dim lobjThread As Threading.Thread
+        SyncLock mobjThreadLock
+            lobjThread = mobjPrgBarThread
+            ' A worker thread ends only itself, never a thread started after it.
+            If lobjThread Is Nothing OrElse (Me.InvokeRequired AndAlso Not lobjThread Is Threading.Thread.CurrentThread) Then Exit Sub
             mobjPrgBarThread = Nothing
-        End If
+        End SyncLock
+        lobjThread.Abort()
     End Sub
 
     ''' <summary>
@@ -790,7 +816,7 @@ Public Class frmDownLoadData
     ''' </summary>
     Private Sub onNoDataFound(Optional ByVal pstrMsg As String = "No Data Found")
         MessageBox.Show(pstrMsg, "Chart", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        EnableDisableCntrls(True)
+        Me.Invoke(New Action(Of Boolean)(AddressOf EnableDisableCntrls), True)
     End Sub
 
     ''' <summary>
