@@ -2298,6 +2298,11 @@ Partial Public Class frmChart
         Me.Controls.SetChildIndex(Me.tbMain, 0)
         Me.Controls.SetChildIndex(Me.pnlChart, 0)
         Me.Controls.SetChildIndex(Me.pnlChartOptions, 0)
+        ConvertDashItems(Me.tbMain.Items)
+        ConvertDashItems(Me.MnuBasicChartCntxt.Items)
+        ConvertDashItems(Me.MnuTechChartCntxt.Items)
+        ConvertDashItems(Me.MnuTechChartDrawing.Items)
+        ConvertDashItems(Me.MnuTechChartView.Items)
         Me.tbMain.ResumeLayout(False)
         Me.tbMain.PerformLayout()
         Me.pnlChart.ResumeLayout(False)
@@ -2313,6 +2318,19 @@ Partial Public Class frmChart
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
+    End Sub
+
+    Private Sub ConvertDashItems(ByVal items As System.Windows.Forms.ToolStripItemCollection)
+        For i As Integer = items.Count - 1 To 0 Step -1
+            Dim item As System.Windows.Forms.ToolStripDropDownItem = TryCast(items(i), System.Windows.Forms.ToolStripDropDownItem)
+            If item Is Nothing Then Continue For
+            If item.Text = "-" Then
+                items.RemoveAt(i)
+                items.Insert(i, New System.Windows.Forms.ToolStripSeparator)
+            Else
+                ConvertDashItems(item.DropDownItems)
+            End If
+        Next
     End Sub
 
 End Class
