@@ -491,6 +491,7 @@ Public Class InheritedVirtualList
 
             Me.SuspendLayout()
             Me.BeginUpdate()
+            Try
             Me.Items.Clear()
 
             FillListViewColumns()
@@ -504,8 +505,10 @@ Public Class InheritedVirtualList
 
             AutoAdjustColumns()
 
+            Finally
             Me.EndUpdate()
             Me.ResumeLayout(True)
+            End Try
 
         Catch ex As Exception
         End Try
@@ -887,6 +890,7 @@ Public Class InheritedVirtualList
         lobjScreenField.FetchNSaveToLDB = mblnFetchNSaveToLDB
         ' The parent is hidden while the dialog is modal and shown again after it closes.
         Me.Parent.Visible = False
+        Try
 
         ' Only screen id 86 also receives the live column collection.
         If mstrScreenId = 86 Then
@@ -894,7 +898,10 @@ Public Class InheritedVirtualList
         End If
 
         lobjScreenField.ShowDialog(Me)
+        Finally
         Me.Parent.Visible = True
+        lobjScreenField.Dispose()
+        End Try
 
         RaiseEvent ColumnResizePositionComplete()
     End Sub
@@ -1001,7 +1008,7 @@ Public Class InheritedVirtualList
             cmPersistInfo.AllowMerge = True
             ToolStripManager.Merge(Me.FindForm.ContextMenuStrip, cmPersistInfo)
             mblnismerge = True
-            Me.cmPersistInfo.Items.Add(myStrip)
+            Me.cmPersistInfo.Items.Add(New ToolStripSeparator())
 
         End If
         Me.ContextMenuStrip = cmPersistInfo
@@ -1190,7 +1197,7 @@ Public Class InheritedVirtualList
                     If pobjBackColor.Equals(Nothing) = False Then
                         Me.Items(rowNum).SubItems(lintFieldCounter).BackColor = pobjBackColor
                     End If
-                    If pobjForeColor.Equals(Nothing) = False Then
+                    If pobjForeColor.IsEmpty = False Then
                         Me.Items(rowNum).SubItems(lintFieldCounter).ForeColor = pobjForeColor
                     End If
                     If Not (pobjFont Is Nothing) Then
@@ -1392,7 +1399,7 @@ Public Class InheritedVirtualList
                 ' priorities queue up and fill empty slots from 1 upward, so priorities 1, 2, 2
                 ' end in slots 1, 2 and 3.
                 For Each lobjItem In lobjColorInfoCollection
-                    If lobjItem.Priority <= larrColorObject.Length AndAlso larrColorObject(lobjItem.Priority) Is Nothing Then
+                    If lobjItem.Priority >= 0 AndAlso lobjItem.Priority < larrColorObject.Length AndAlso larrColorObject(lobjItem.Priority) Is Nothing Then
                         larrColorObject(lobjItem.Priority) = lobjItem
                     Else
                         If lobjQueue Is Nothing Then lobjQueue = New Queue
@@ -1424,7 +1431,7 @@ Public Class InheritedVirtualList
                                                 If lobjItem.BackColor.Equals(Nothing) = False Then
                                                     Me.Items(lintRowCounter).BackColor = lobjItem.BackColor
                                                 End If
-                                                If lobjItem.Equals(Nothing) = False Then
+                                                If lobjItem.ForeColor.IsEmpty = False Then
                                                     Me.Items(lintRowCounter).ForeColor = lobjItem.ForeColor
                                                 End If
                                                 If (Not lobjItem.Font Is Nothing) Then
@@ -1449,7 +1456,7 @@ Public Class InheritedVirtualList
                                         If lobjItem.BackColor.Equals(Nothing) = False Then
                                             Me.Items(pintRowNum).BackColor = lobjItem.BackColor
                                         End If
-                                        If lobjItem.Equals(Nothing) = False Then
+                                        If lobjItem.ForeColor.IsEmpty = False Then
                                             Me.Items(pintRowNum).ForeColor = lobjItem.ForeColor
                                         End If
                                         If (Not lobjItem.Font Is Nothing) Then
@@ -1540,9 +1547,9 @@ Public Class InheritedVirtualList
 
     Private Sub mntToggleCheckBox_Popup(sender As Object, e As System.EventArgs) Handles mntToggleCheckBox.DropDownOpening
         If Me.CheckBoxes Then
-            Me.Text = "Hide CheckBoxes"
+            Me.mntToggleCheckBox.Text = "Hide CheckBoxes"
         Else
-            Me.Text = "Show CheckBoxes"
+            Me.mntToggleCheckBox.Text = "Show CheckBoxes"
         End If
     End Sub
 
@@ -1551,7 +1558,7 @@ Public Class InheritedVirtualList
     ''' can never be ticked. Invalidate forces a repaint so QueryItemImage returns the new image.
     ''' </summary>
     Private Sub ctlInheritedList_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If e.Button = Windows.Forms.MouseButtons.Left AndAlso Me.SelectedIndices(0) <> Me.ItemCount - 1 Then
+        If e.Button = Windows.Forms.MouseButtons.Left AndAlso Me.SelectedIndices.Count > 0 AndAlso Me.SelectedIndices(0) <> Me.ItemCount - 1 Then
             If checkarray.Contains(Me.SelectedIndices(0)) Then
                 checkarray.Remove(Me.SelectedIndices(0))
             Else
