@@ -84,13 +84,13 @@ Partial Public Class InheritedVirtualList
             Dim objListViewItem1 As ListViewItem = CType(x, ListViewItem)
             Dim objListViewItem2 As ListViewItem = CType(y, ListViewItem)
 
-            ' The totals row compares equal to every row, so the comparer gives it no order of its
-            ' own. RowIndexOfTotals is matched against ListViewItem.Index, the item's position in
+            ' The totals row sorts after every other row, in either direction.
+            ' RowIndexOfTotals is matched against ListViewItem.Index, the item's position in
             ' the list.
             If mblnTotalIncluded = True Then
                 If objListViewItem2.Index = mintRowIndexOfTotals Or _
                     objListViewItem1.Index = mintRowIndexOfTotals Then
-                    Return 0
+                    Return (objListViewItem1.Index = mintRowIndexOfTotals).CompareTo(objListViewItem2.Index = mintRowIndexOfTotals)
                 End If
             End If
 
@@ -98,11 +98,10 @@ Partial Public Class InheritedVirtualList
                 If mNumeric = True Then
                     ' SORT NUMERICAL
 
-                    If objListViewItem2.SubItems(mColumn).Text = "" = True _
-                                                    Or objListViewItem2.SubItems(mColumn).Text Is Nothing = True _
-                                                    Or objListViewItem1.SubItems(mColumn).Text = "" = True _
-                                                    Or objListViewItem1.SubItems(mColumn).Text Is Nothing = True _
-                                                    Then Return 0
+                    Dim dbl1, dbl2 As Double
+                    Dim blnOk1 As Boolean = Double.TryParse(objListViewItem1.SubItems(mColumn).Text, dbl1)
+                    Dim blnOk2 As Boolean = Double.TryParse(objListViewItem2.SubItems(mColumn).Text, dbl2)
+                    If Not blnOk1 Or Not blnOk2 Then Return blnOk2.CompareTo(blnOk1)
                     ' Numeric columns sort descending without AltSort: x "5" and y "10" give 1, so
                     ' 10 sorts above 5. AltSort flips this to ascending.
                     If m_bAltSort = True Then
