@@ -415,6 +415,7 @@ Partial Public Class InheritedVirtualListfast
             ' GetHeaderString. A message with fewer parts throws here, and the error is only
             ' traced.
             Array.Copy(lstrTempString, mstrColumnHeader, 5)
+            mblnMessageSet = False
             Me.SetColumnMessage(pData)
             Me.ClearObjects()
             ' Records 0 to 4 are header records and data starts at record 5. Rows are loaded only
@@ -436,6 +437,11 @@ Partial Public Class InheritedVirtualListfast
                 Me.SetObjects(myArray)
                 Me.ClearCache()
 
+            End If
+            If mblnMessageSet Then
+                If mblnAutoAdjustSize Then Me.SizeToFitGrid()
+
+                AutoAdjustColumns()
             End If
         Catch ex As Exception
             System.Diagnostics.Trace.WriteLine("Error in SetMessage of FastListView " & ex.Message)
@@ -1095,21 +1101,20 @@ Partial Public Class InheritedVirtualListfast
                 End If
                 Me.SuspendLayout()
                 Me.BeginUpdate()
-                Me.Items.Clear()
-                FillListViewColumns(pData)
-                mblnMessageSet = True
-                If mblnAutoAdjustSize Then Me.SizeToFitGrid()
-
-                AutoAdjustColumns()
-
-                Me.EndUpdate()
+                Try
+                    Me.Items.Clear()
+                    FillListViewColumns(pData)
+                    mblnMessageSet = True
+                Finally
+                    Me.EndUpdate()
 
 
-                Me.ResumeLayout(True)
+                    Me.ResumeLayout(True)
+                End Try
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -1341,6 +1346,7 @@ Partial Public Class InheritedVirtualListfast
         End If
         lfrmScreenFields.ShowDialog(Me)
         Me.Parent.Visible = True
+        lfrmScreenFields.Dispose()
 
         ' The column layout may have changed, so the row classes are rebuilt on the next load.
         Me.mblnColumnResizedHandled = False
@@ -1380,7 +1386,7 @@ Partial Public Class InheritedVirtualListfast
     Private Sub mntGetColumnsWidth_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mntGetColumnsWidth.Click
         Dim lobjStrBuilder As New StringBuilder
         For Each lobjColumn As ColumnHeader In Me.Columns
-            lobjStrBuilder.Append(lobjColumn.Text & " = " & CStr(lobjColumn.Width))
+            lobjStrBuilder.AppendLine(lobjColumn.Text & " = " & CStr(lobjColumn.Width))
         Next
         MessageBox.Show(lobjStrBuilder.ToString, GUI.Constants.MY_TITLE, _
                      MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -1636,7 +1642,7 @@ Partial Public Class InheritedVirtualListfast
                 If Me.CheckBoxes AndAlso Me.CheckedItems.Count = 1 Then
                     For i As Integer = 0 To Me.Columns.Count - 1
                         If pstrColumnHeader = Me.Columns(i).Text.Trim.ToUpper() Then
-                            Return Me.GetItemAt(CInt(Me.CheckedItems(0)), i)
+                            Return DirectCast(Me.CheckedItems(0), ListViewItem).SubItems(i).Text
                         End If
                     Next
                 End If
@@ -1657,8 +1663,8 @@ Partial Public Class InheritedVirtualListfast
 
     End Function
     ''' <summary>
-    ''' Returns -999 when neither name matches and 0 if an exception occurs, for example on a null
-    ''' name.
+    ''' Returns -999 when neither name matches and also if an exception occurs, for example on a
+    ''' null name.
     ''' </summary>
     Public Function GetColumnIndexForMultinames(ByVal pstrColumnHeader As String, ByVal pstrAlternateNM As String) As Integer
         Try
@@ -1674,7 +1680,7 @@ Partial Public Class InheritedVirtualListfast
         Catch ex As Exception
 
         End Try
-        Return 0
+        Return -999
     End Function
 
     ''' <summary>
@@ -1735,6 +1741,7 @@ Partial Public Class InheritedVirtualListfast
 
 
     Protected Overrides Sub OnParentChanged(ByVal e As System.EventArgs)
+        MyBase.OnParentChanged(e)
         ' This merges the older ContextMenu type, not the ContextMenuStrip handled in the popup
         ' handler.
         If Me.FindForm() IsNot Nothing AndAlso Me.ContextMenu IsNot Nothing AndAlso Me.FindForm.ContextMenu IsNot Nothing AndAlso Me.FindForm.ContextMenu.MenuItems.Count > 0 Then
@@ -1751,10 +1758,10 @@ Partial Public Class InheritedVirtualListfast
 
     Private Sub mntToggleCheckBox_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles mntToggleCheckBox.DropDownOpening
         If CheckBoxes Then
-            Me.Text = "Hide CheckBoxes"
+            mntToggleCheckBox.Text = "Hide CheckBoxes"
         Else
 
-            Me.Text = "Show CheckBoxes"
+            mntToggleCheckBox.Text = "Show CheckBoxes"
         End If
     End Sub
 
