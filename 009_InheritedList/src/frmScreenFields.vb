@@ -783,10 +783,8 @@ Public Class frmScreenFields
         Else
 
             mstrRetData = SaveData(Nothing)
-            ' The text from SaveData is parsed again as a record. An empty field 1 falls through
+            ' SaveData already returns the message text. An empty message falls through
             ' to the default message below.
-            Dim mobjRecordHelper As RecordHelper = New RecordHelper(mstrRetData)
-            mstrRetData = mobjRecordHelper.getField(0, 1)
         End If
 
 
@@ -849,7 +847,7 @@ Public Class frmScreenFields
     Private Function IsRemovable(ByVal pstrFieldId As String) As Boolean
         Dim lintTotalRecords As Integer
         lintTotalRecords = mintNumberOfRecords
-        For lintRows As Integer = 2 To lintTotalRecords
+        For lintRows As Integer = 1 To lintTotalRecords
 
             If mobjRecordHelper.getField(lintRows, UserScreenFields.USFSFID) = pstrFieldId Then
                 If (mobjRecordHelper.getField(lintRows, UserScreenFieldsPosition.IsRemovable) = "Y") Then
@@ -874,7 +872,7 @@ Public Class frmScreenFields
     ''' <remarks></remarks>
     Private Function GetWidth(ByVal pstrFieldId As String) As Integer
         Dim lintTotalRecords As Integer
-        lintTotalRecords = mintNumberOfRecords - 1
+        lintTotalRecords = mintNumberOfRecords
 
         For lintRows As Integer = 1 To lintTotalRecords
 
