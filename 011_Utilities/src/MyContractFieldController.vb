@@ -51,7 +51,7 @@ Public Class MyContractFieldController
                         ' of the collection.
                         lclsMyContractFieldName = GetValues(pobjConnection, pobjUtilityEMS.ValidExhangeIDs(lintExchange), lintMarket)
                         If lclsMyContractFieldName IsNot Nothing Then
-                            mobjMyContractInfoNameColl.Add(lintExchange, lintMarket, lclsMyContractFieldName)
+                            mobjMyContractInfoNameColl.Add(pobjUtilityEMS.ValidExhangeIDs(lintExchange), lintMarket, lclsMyContractFieldName)
                         End If
                     End If
                 Next
