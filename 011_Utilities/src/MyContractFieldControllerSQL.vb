@@ -233,10 +233,10 @@ Imports System.Reflection
                 ' overloads read them by those names, so renaming a column here means changing
                 ' those reads too.
                 lobjSQLCommand.CommandText = "CREATE TABLE MyContractFieldNameMap (" & _
-                                                "ExchangeId long, " & _
-                                                "MarketId long, " & _
-                                                "CommonName string, " & _
-                                                "ActualName string" & _
+                                                "ExchangeId int, " & _
+                                                "MarketId int, " & _
+                                                "CommonName nvarchar(max), " & _
+                                                "ActualName nvarchar(max)" & _
                                              ")"
                 lobjSQLCommand.ExecuteNonQuery()
                 InputData(pobjConnection)
