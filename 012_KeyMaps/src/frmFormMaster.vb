@@ -117,6 +117,11 @@ Public Class frmFormMaster
     Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
 
         Dim lobjFKM As FormKeyMapping = DirectCast(Me.lstFormKeyMapping.SelectedItem, FormKeyMapping)
+        If lobjFKM Is Nothing Then Exit Sub
+        If lobjFKM.IsModifiable = False Then
+            MyMessage.Show("This Key Cannot Be Modified", "", Me.MyText, CustomDialogIcons.UserCheck)
+            Exit Sub
+        End If
         lobjFKM.KeyCode = ""
         lobjFKM.KeyData = Nothing
         mobjKeyMapController.SaveFormKeyMapping(lobjFKM)
@@ -129,6 +134,7 @@ Public Class frmFormMaster
             Dim lstrNewKey As String = Me.txtNewShortcutKey.Text.Trim
             Dim lintNewKeyData As Integer = CInt(Me.txtNewShortcutKey.Tag)
             Dim lobjFKM As FormKeyMapping = DirectCast(Me.lstFormKeyMapping.SelectedItem, FormKeyMapping)
+            If lobjFKM Is Nothing Then Exit Sub
 
             For Each lobjFKMLoop In mobjKeyMapController.FormKeyMappingCollection
                 ' Clash check within one form, comparing key names case-insensitively; the action
@@ -249,6 +255,8 @@ Public Class frmFormMaster
                         ' accepted.
                         If e.KeyCode <> Keys.F4 Then
                             Me.txtNewShortcutKey.Text = Me.mstrKeyCode
+                        Else
+                            Me.txtNewShortcutKey.Text = ""
                         End If
 
                     End If
