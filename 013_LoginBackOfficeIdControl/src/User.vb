@@ -220,6 +220,7 @@ Public Class User
                 ' Jet text driver: Data Source is the folder, and the file name is used as the
                 ' table. HDR=YES reads the first line as column names.
                 objOleDbCon = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mstrFilePath & "\;Extended Properties=""text;HDR=YES;FMT=Delimited""")
+                objOleDbCon.Open()
                 objCommand = objOleDbCon.CreateCommand
                 objCommand.CommandText = "Delete from Users.txt"
 
@@ -367,9 +368,9 @@ Public Class User
             ' "%" below makes this a prefix match, so "AB" matches "ABC".
             pstrCharactersPressed = pstrCharactersPressed.ToUpper.Replace("'", "''")
             builder.Append("Select Top 100 USID, USLOGINID,USBackOfficeId,USFirstName,USLastName,ParticipantCode  from Users.txt ")
-            builder.Append(" where ( UsBackOfficeId like  " & " '" & pstrCharactersPressed & "%'")
+            builder.Append(" where ( ( UsBackOfficeId like  " & " '" & pstrCharactersPressed & "%'")
             builder.Append(" OR UsFirstName like  " & " '" & pstrCharactersPressed & "%' ")
-            builder.Append(" OR UsLastName like  " & " '" & pstrCharactersPressed & "%' ")
+            builder.Append(" OR UsLastName like  " & " '" & pstrCharactersPressed & "%' ) ")
             If (pblnCheckInstitutionalFlag = True) Then
                 If (pblnSearch_InstitutionalClients = True) Then
                     builder.Append(" and  IS_InstitutionClient = 'Y' ")
