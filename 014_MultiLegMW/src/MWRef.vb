@@ -251,17 +251,16 @@ Public Class MWRef
                             ' every message.
                             If Not lint70Pos = 37 Then
                                 mobjMWData(lint70Pos).State = GridConstants.CellState.CELL_STATE_NORMAL
-                                If lstrNewBroadCast(lint70Pos).Trim.Length <> 0 Then
+                                If lstrNewBroadCast(lint70Pos).Trim.Length <> 0 AndAlso (IsNumeric(lstrNewBroadCast(lint70Pos)) OrElse (mobjMWData(lint70Pos).Type <> GridConstants.DataType.DOUBLE_TYPE AndAlso mobjMWData(lint70Pos).Type <> GridConstants.DataType.INTEGER_TYPE)) Then
                                     mobjMWData(lint70Pos).Value = lstrNewBroadCast(lint70Pos)
                                 End If
                             End If
                         End If
                         If ShowSymbolColor Then
-                            ' The sign of position 10 colours the symbol. Non-blank, non-numeric
-                            ' text here makes CDbl throw, and the Catch below then abandons the
-                            ' remaining positions while keeping the updates already made.
+                            ' The sign of position 10 colours the symbol; blank or non-numeric
+                            ' text leaves the colour as it was.
                             If lint70Pos = 10 Then
-                                If (lstrNewBroadCast(lint70Pos).Trim.Length <> 0) Then
+                                If (lstrNewBroadCast(lint70Pos).Trim.Length <> 0) AndAlso IsNumeric(lstrNewBroadCast(lint70Pos)) Then
                                     If CDbl(lstrNewBroadCast(lint70Pos)) > 0 Then
                                         mobjMWData(37).State = GridConstants.CellState.CELL_STATE_GREEN
                                     ElseIf CDbl(lstrNewBroadCast(lint70Pos)) < 0 Then
@@ -273,12 +272,12 @@ Public Class MWRef
                             ElseIf lint70Pos = 8 Then
                                 ' Position 8 is measured against the stored position 21 value; the
                                 ' symbol colour is left alone when either side is blank.
-                                If lstrNewBroadCast(lint70Pos).Trim.Length <> 0 AndAlso mobjMWData.Length >= 21 AndAlso Not mobjMWData(21) Is Nothing AndAlso mobjMWData(21).Value.Trim.Length > 0 Then
-                                    If lstrNewBroadCast(lint70Pos) > mobjMWData(21).Value Then
+                                If lstrNewBroadCast(lint70Pos).Trim.Length <> 0 AndAlso mobjMWData.Length >= 21 AndAlso Not mobjMWData(21) Is Nothing AndAlso mobjMWData(21).Value.Trim.Length > 0 AndAlso IsNumeric(lstrNewBroadCast(lint70Pos)) AndAlso IsNumeric(mobjMWData(21).Value) Then
+                                    If CDbl(lstrNewBroadCast(lint70Pos)) > CDbl(mobjMWData(21).Value) Then
                                         mobjMWData(37).State = GridConstants.CellState.CELL_STATE_GREEN
-                                    ElseIf lstrNewBroadCast(lint70Pos) < mobjMWData(21).Value Then
+                                    ElseIf CDbl(lstrNewBroadCast(lint70Pos)) < CDbl(mobjMWData(21).Value) Then
                                         mobjMWData(37).State = GridConstants.CellState.CELL_STATE_RED
-                                    ElseIf lstrNewBroadCast(lint70Pos) = mobjMWData(21).Value Then
+                                    ElseIf CDbl(lstrNewBroadCast(lint70Pos)) = CDbl(mobjMWData(21).Value) Then
                                         mobjMWData(37).State = GridConstants.CellState.CELL_STATE_NORMAL
                                     End If
                                 End If
@@ -359,6 +358,9 @@ Public Class MWRef
             ' The timer fires once after AlertSelectionDuration seconds, 60 by default, since
             ' Timeout.Infinite disables repeats. Holding it in a field keeps it from being
             ' collected before it fires.
+            If Me.mobjTimer IsNot Nothing Then
+                Me.mobjTimer.Dispose()
+            End If
             Me.mobjTimer = New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf StopAlertSelection), Nothing, MWRef.AlertSelectionDuration * 1000, System.Threading.Timeout.Infinite)
             For Each lobjMWData As MWData In Me.MWDataArray
                 If lobjMWData IsNot Nothing Then
