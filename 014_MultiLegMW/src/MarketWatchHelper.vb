@@ -487,6 +487,12 @@ Public Class MarketWatchHelper
     Public Sub EditColumns()
         ' The reply is reloaded first. Sort settings, the evaluator and the cells then follow the
         ' new columns.
+        mobjMarketWatchControl.MW_Rows_Array = Nothing
+        mobjMarketWatchControl.MWData_2D_Array = Nothing
+        For Each lobjMWRef As MWRef In mDatahash.Values
+            lobjMWRef.Rows.Clear()
+            lobjMWRef.LegIDs.Clear()
+        Next
         FillMarketWatchData()
         SortOnColumn()
         InitializeEvaluator()
@@ -597,6 +603,9 @@ Public Class MarketWatchHelper
             mstrSortType = CType(mobjRecordHelper.getField(pintReocrdPointer, FIELDS.SortType), GridConstants.SortType)
             mstrSortFrequency = mobjRecordHelper.getField(pintReocrdPointer, FIELDS.SortFrequency)
 
+            mNameList.Clear()
+            mExchangeList.Clear()
+            mMarketList.Clear()
             Dim lStrLeg() As String = mstrFIELD4.Split(CChar(","))
             Dim lStrVals() As String
             For lintI As Short = 0 To lStrLeg.Length - 1
@@ -1107,7 +1116,7 @@ Public Class MarketWatchHelper
                                 If lobjMWRow.PositionOnScreen = pintRowIndex Then
 
                                     '' Remove with Proper Handleing
-                                    llngRows.Remove(lobjMWRow)
+                                    llngRows.RemoveAt(llngIterator)
                                     lNum.RemoveAt(llngIterator)
                                 End If
                             Next
@@ -1164,10 +1173,14 @@ Public Class MarketWatchHelper
                     lcolRef = FillDatahash_BC_And_Attribute(llngCount, lstrHtKey)
 
                     '' CHANGES: To Support Add Multiple Records.
+                    Dim llngOldRows As Short = 0
+                    If Not mobjMarketWatchControl.MW_Rows_Array Is Nothing Then
+                        llngOldRows = CShort(mobjMarketWatchControl.MW_Rows_Array.Length)
+                    End If
                     FillRows(llngCount)
 
                     ''Here MarketWatchHelper method Fill Data Into Hash (mDataHash And Hash That Is Kepts Values Of Particuler Leg)
-                    FillDatahash_Rows_And_Legids()
+                    FillDatahash_Rows_And_Legids(llngOldRows)
 
 
                     FillLegWiseCols()
@@ -1537,13 +1550,16 @@ Public Class MarketWatchHelper
         Dim lcolRows As ArrayList = pobjMWRef.Rows
         lcolIds = pobjMWRef.LegIDs
         Dim lintI As Short
+        Dim larrRows() As Object = lcolRows.ToArray()
+        Dim larrIds() As Object = lcolIds.ToArray()
 
-        For lintI = 0 To lcolRows.Count - 1
+        For lintI = 0 To larrRows.Length - 1
             '' get the row that id is pointing to
-            lobjMWRow = DirectCast(lcolRows(lintI), MWRow)
+            lobjMWRow = DirectCast(larrRows(lintI), MWRow)
+            If Not lcolRows.Contains(lobjMWRow) Then Continue For
 
             '' Get the Leg Id At Same index in LegID Array
-            lintLegId = CType(lcolIds(lintI), Short)
+            lintLegId = CType(larrIds(lintI), Short)
             ' LegIDs(i) gives the leg that the row at Rows(i) uses for this instrument.
             lintRowPos = CType(lobjMWRow.PositionOnScreen, Integer)
             '' Get All the Columns Related to Leg
@@ -1556,6 +1572,7 @@ Public Class MarketWatchHelper
             ' DoEvents lets queued UI events, including ones that change the grid, run between the
             ' leg cells and the formula cells of a row.
             System.Windows.Forms.Application.DoEvents()
+            If Not lcolRows.Contains(lobjMWRow) Then Continue For
 
             For lintK = 0 To mFormulaCols.Count - 1
                 Dim lobjFormulaCol As MWColumn = DirectCast(mFormulaCols(lintK), MWColumn)
@@ -1773,8 +1790,8 @@ Public Class MarketWatchHelper
         Dim lstrKeyEMT As String
         Dim ldblRetVal As Double = 0
 
-        ' The key is "exchange^market^token": getPrice(1, 2, 345) looks up "1^2^345".
-        lstrKeyEMT = PintExchange & "^" & PintMarket & "^" & PintToken
+        ' The key is "token^exchange^market": getPrice(1, 2, 345) looks up "345^1^2".
+        lstrKeyEMT = PintToken & "^" & PintExchange & "^" & PintMarket
         ldblRetVal = getPrice(lstrKeyEMT, pblnIsBuy)
         Return ldblRetVal
     End Function
@@ -1805,7 +1822,7 @@ Public Class MarketWatchHelper
         Dim lstrKeyEMT As String
         Dim lintRetVal As Integer
 
-        lstrKeyEMT = PintExchange & "^" & PintMarket & "^" & PintToken
+        lstrKeyEMT = PintToken & "^" & PintExchange & "^" & PintMarket
         ''so that it reamins 0 when boardcast is Nothing
         lintRetVal = 0
         lintRetVal = getQuantity(lstrKeyEMT, pblnIsBuy)
@@ -1915,7 +1932,11 @@ Public Class MarketWatchHelper
             'assumed to be on the first position
             lintTokens(lintCounter) = CInt(lstrTempKeysArr(0))
         Next
-        Return lstrTempKeysArr
+        Dim lstrTokens(lintTokens.Length - 1) As String
+        For lintCounter = 0 To lintTokens.Length - 1
+            lstrTokens(lintCounter) = lintTokens(lintCounter).ToString
+        Next
+        Return lstrTokens
 
     End Function
 
