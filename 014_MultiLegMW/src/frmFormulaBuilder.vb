@@ -324,6 +324,7 @@ Public Class frmFormulaBuilder
 				Exit Sub
 			Catch lobjException As Exception
 				Me.Cursor = Cursors.Default
+				MyMessage.Show("Error : " & lobjException.Message & " occured trying to save Formula", "", MyText, CustomDialogIcons.Icon)
 				Me.Close()
 			Finally
 				Me.Cursor = Cursors.Default
@@ -363,6 +364,9 @@ Public Class frmFormulaBuilder
 				lstrRecord = lobjOutput.getRecord(1)
 				txtFormula.Text = lstrRecord(3)
 				txtFormulaName.Text = lstrRecord(2)
+				mstrFormula = lstrRecord(3)
+				mstrFormulaName = lstrRecord(2)
+				mintNoOfLegs = CInt(lstrRecord(4))
 				cboLegs.Items.Clear()
 				Dim intCount As Integer
 				' The leg list is rebuilt as 0 through the stored highest leg, which replaces the
@@ -371,8 +375,9 @@ Public Class frmFormulaBuilder
 					cboLegs.Items.Add(intCount)
 				Next
 				mintRowState = Convert.ToInt16(lstrRecord(13))
-				mIntFormulaID = Convert.ToInt16(lstrRecord(0))
+				mIntFormulaID = Convert.ToInt32(lstrRecord(0))
 				BackOffice1.SetTxtBackOfficeId = lstrRecord(14)
+				mstrBackOfficeId = lstrRecord(14)
 			End If
 			lblnLoadFound = True
 		Catch lobjException As Exception
@@ -450,7 +455,6 @@ Public Class frmFormulaBuilder
 
 #Region "ButtonClickEvents"
 	Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-		RaiseEvent Cancel()
 		Me.Close()
 	End Sub
 #End Region
@@ -489,7 +493,9 @@ Public Class frmFormulaBuilder
 	Private Sub frmFormulaBuilder_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 		RaiseEvent Cancel()
 
-		RemoveHandler mobjFrmUserSearch.SelectionFinished, AddressOf ReceiveSelectedUser
+		If mobjFrmUserSearch IsNot Nothing Then
+			RemoveHandler mobjFrmUserSearch.SelectionFinished, AddressOf ReceiveSelectedUser
+		End If
 	End Sub
 
 End Class
