@@ -263,10 +263,9 @@ Partial Module modMDI
     ''' <remarks>This function will form the open messages of all visible Indices forms
     ''' </remarks>
     Public Function GetOpenIndicesMessage() As String()
-        Dim objCFormColl As GUI.cmpForm
+        Dim objCFormColl As Form
         Dim lstindicesmsg As New ArrayList
         Dim formobj As Form
-        ' Every MDI child is converted to GUI.cmpForm, so a child of any other type throws.
         ' gfrmMDIMain must be set before this call.
         For Each formobj In gfrmMDIMain.MdiChildren
             objCFormColl = formobj
@@ -284,7 +283,7 @@ Partial Module modMDI
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetOpenIndexFormMessage() As String()
-        Dim objCFormColl As GUI.cmpForm
+        Dim objCFormColl As Form
         Dim OpenIndexMsgColl As New ArrayList
         Dim formobj As System.Windows.Forms.Form
         ' Gives the same list as GetOpenIndicesMessage: one open message per visible frmIndices
@@ -300,10 +299,9 @@ Partial Module modMDI
     End Function
 #Region "Auction Market Watch"
     Public Function GetOpenAuctionMessage() As String()
-        Dim objCFormColl As GUI.cmpForm
+        Dim objCFormColl As Form
         Dim AuctionMsgColl As New ArrayList
         Dim formobj As System.Windows.Forms.Form
-        ' As above, every MDI child must convert to GUI.cmpForm.
         For Each formobj In gfrmMDIMain.MdiChildren
             objCFormColl = formobj
             If (objCFormColl.GetType Is GetType(frmNSEAuctionMarketWatch) AndAlso objCFormColl.Visible) Then
