@@ -1172,7 +1172,7 @@ Public Class InheritedVirtualList
         Dim lsblist As New System.Text.StringBuilder()
 
         For Each lobjColumnHeader As ColumnHeader In Me.Columns
-            lsblist.Append(lobjColumnHeader.Text & " = " & lobjColumnHeader.Width)
+            lsblist.AppendLine(lobjColumnHeader.Text & " = " & lobjColumnHeader.Width)
         Next
         MessageBox.Show(lsblist.ToString(), MY_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
@@ -1284,8 +1284,8 @@ Public Class InheritedVirtualList
 
     Public Function GetColumnIndexForMultinames(ByVal pstrColumnHeader As String, ByVal pstrAlternateNM As String) As Integer
         Try
-            ' -999 means not found. An exception, such as one from a Nothing argument, returns 0,
-            ' which is also a valid index.
+            ' -999 means not found, also when an exception occurs, such as one from a Nothing
+            ' argument.
             Dim lintIndex As Integer = -999
 
             For Each lobjColumn As ColumnHeader In Me.Columns
@@ -1296,7 +1296,7 @@ Public Class InheritedVirtualList
             Next
             Return lintIndex
         Catch ex As Exception
-            Return 0
+            Return -999
         End Try
     End Function
 
@@ -1532,6 +1532,7 @@ Public Class InheritedVirtualList
 #End Region
 
     Protected Overrides Sub OnParentChanged(e As System.EventArgs)
+        MyBase.OnParentChanged(e)
         ' Merges only old-style ContextMenu objects, and only when both the control and its form
         ' have one with items.
         If Me.FindForm() Is Nothing = False AndAlso Me.ContextMenu IsNot Nothing AndAlso Me.FindForm().ContextMenu IsNot Nothing AndAlso Me.FindForm().ContextMenu.MenuItems.Count > 0 Then
