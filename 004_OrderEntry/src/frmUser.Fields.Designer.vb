@@ -1,8 +1,7 @@
 ''' <summary>
 ''' The rest of frmUser (User Details) that no designer piece holds: the fields of the controls its
 ''' InitializeComponent parts create, the component container, New and Dispose. ROW_COUNT is the
-''' tab index left free between 16 and 18 in the user tab and the flags group (and the x of the
-''' address type label, beside its neighbours at 15 and 22).
+''' tab index left free between 16 and 18 in the user tab and the flags group.
 ''' </summary>
 Partial Public Class frmUser
     Inherits GUI.cmpForm
