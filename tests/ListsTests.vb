@@ -77,6 +77,30 @@ Public Class ListsTests
         End Try
     End Sub
 
+    ' A rule that gives only a back colour leaves the fore colour that another rule gave the row:
+    ' the blank colour of a rule changes nothing (ListColors.txt), it is not put in as Color.Empty.
+    <Fact>
+    Public Sub List_KeepsTheForeColourOfARuleWhereAnotherGivesOnlyABackColour()
+        Dim lstrFolder As String = Path.Combine(Path.GetTempPath(), "liststest" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(lstrFolder, "0"))
+        File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), "frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "||" & vbLf &
+                                                                           "frmListTest|2|Qty|0|>|6||" & Drawing.Color.Blue.ToArgb & "|" & vbLf)
+        InheritedList.InheritedList.ListColorController = New MyColorConfiguration.ColorController(0, lstrFolder, False)
+        Dim lblnUseColors As Boolean = InheritedList.InheritedList.USE_COLORS
+        InheritedList.InheritedList.USE_COLORS = True
+        Dim lvwList As New InheritedList.InheritedList
+        Try
+            Using Host(lvwList)
+                lvwList.SetMessage(REPLY)
+                Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
+                Assert.Equal(Drawing.Color.Blue.ToArgb, lvwList.Items(1).SubItems(0).ForeColor.ToArgb)
+            End Using
+        Finally
+            InheritedList.InheritedList.ListColorController = Nothing
+            InheritedList.InheritedList.USE_COLORS = lblnUseColors
+        End Try
+    End Sub
+
     Private Shared Function NewScripSearch() As Search.frmSearchContracts
         ' The search reports through a BackgroundWorker: its events must come back to this thread, which pumps them.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())

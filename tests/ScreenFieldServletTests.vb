@@ -56,6 +56,26 @@ Public Class ScreenFieldServletTests
         End Using
     End Sub
 
+    ' Saving the columns as they stand keeps every column's width, the last one's too: saved at 0
+    ' it would be hidden. The second save is the one that takes the widths of the saved records.
+    <Fact>
+    Public Sub SelectColumns_SavingKeepsTheLastColumnsWidth()
+        LoginAs("admin", "admin123")
+        Dim lstrWidth As String = Nothing
+        For lintSave As Integer = 1 To 2
+            Using lfrmColumns As InheritedList.frmScreenFields = OpenColumns()
+                Dim lvwFields As ListView = CType(lfrmColumns.Controls.Find("lvwScreenFields", True)(0), ListView)
+                lstrWidth = lvwFields.Items(lvwFields.Items.Count - 1).SubItems(3).Text
+                Assert.Equal("Column Settings Successfully Saved", CStr(Invoke(lfrmColumns, "SaveData", New Object() {Nothing})))
+            End Using
+        Next
+        Using lfrmColumns As InheritedList.frmScreenFields = OpenColumns()
+            Dim lvwFields As ListView = CType(lfrmColumns.Controls.Find("lvwScreenFields", True)(0), ListView)
+            Assert.Equal("130", lstrWidth)
+            Assert.Equal(lstrWidth, lvwFields.Items(lvwFields.Items.Count - 1).SubItems(3).Text)
+        End Using
+    End Sub
+
     ' A dealer's user search finds only the users under the dealer (itself included) whose login or
     ' back-office id holds the text typed: "d" leaves out the dealer's clients (no "d" in their ids)
     ' and admin, demo, olduser and blocked (not under the dealer). Posted with frmUserSearch's
