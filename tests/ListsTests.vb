@@ -101,6 +101,18 @@ Public Class ListsTests
         End Try
     End Sub
 
+    ' A click on a number column's header sorts it (high to low first) with the blank cells after
+    ' the numbers and the totals row last.
+    <Fact>
+    Public Sub List_SortsANumberColumnWithBlankCellsAndTheTotalsRowLast()
+        Dim lvwList As New InheritedList.InheritedList
+        Using Host(lvwList)
+            lvwList.SetMessage("0||4|3|3~Order No|Qty|Hidden~SLAO|SRNO|HRNO~90|60|50~1|2|3~A1|9|x~A2||y~A3|5|z~Total|14|")
+            GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lvwList, {New ColumnClickEventArgs(1)})
+            Assert.Equal({"A1", "A3", "A2", "Total"}, lvwList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        End Using
+    End Sub
+
     Private Shared Function NewScripSearch() As Search.frmSearchContracts
         ' The search reports through a BackgroundWorker: its events must come back to this thread, which pumps them.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
