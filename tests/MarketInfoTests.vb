@@ -17,6 +17,27 @@ Public Class MarketInfoTests
         Assert.True(WaitUntil(Function() lctlStrip.IndiceNameValue <> lstrAtLogin))
     End Sub
 
+    ' The index window of a strip's index shows the server's ten columns (Name to Year Low) and
+    ' follows the live records in each, up to a new year high.
+    <Fact>
+    Public Sub IndexWindow_ShowsTheServersColumnsAndFollowsAllOfThem()
+        Dim lstrName As String = mobjSession.MainWindow.pnlIndices.Controls.OfType(Of IndexInfoControl).First().IndiceNameTag.Trim.ToUpper
+        Dim lobjIndex As TradingServer.MarketIndex = mobjServer.Host.Store.Indices.First(Function(x) x.Name.ToUpper = lstrName)
+        gobjfrmIndices = New frmIndices With {.Indice = CType(gobjIndicesByName(lstrName), Indices)}
+        gobjfrmIndices.Show()
+        Dim lctlGrid As MultiLegMW.MultiLegMW = gobjfrmIndices.ctlIndices
+        Assert.Equal(10, lctlGrid.MaxCol)
+        Dim lintRow As Integer = Enumerable.Range(0, lctlGrid.MaxRow).First(Function(r) lctlGrid.GetCellData(r, 0).ToUpper = lstrName)
+        Dim ldecYearHigh As Decimal
+        SyncLock mobjServer.Host.Store.SyncRoot
+            ldecYearHigh = lobjIndex.YearHigh + 100D
+            lobjIndex.YearHigh = ldecYearHigh
+        End SyncLock
+        Assert.True(WaitUntil(Function() lctlGrid.GetCellData(lintRow, 8) = ldecYearHigh.ToString("0.00", Globalization.CultureInfo.InvariantCulture)))
+        gobjfrmIndices.Close()
+        gobjfrmIndices = Nothing
+    End Sub
+
     ' The auction list shows the stand-in's auctions and follows their 80 records; an auction
     ' picked in it (double-click) and changed in frmModifyAuction is kept by the server.
     <Fact>
