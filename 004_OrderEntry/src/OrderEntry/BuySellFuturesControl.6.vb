@@ -406,11 +406,11 @@ Partial Public Class BuySellFuturesControl
                 'Validation part prevents trigger price more than 100
                 If txtTriggerPrice.Text.Trim.Length > 0 AndAlso IsNumeric(txtTriggerPrice.Text) AndAlso IsNumeric(e.KeyChar) Then
                     ' On BSE or USE with an empty or RL book type, a digit is refused when
-                    ' appending it would push the protection value past 100. "10" then "5" is
-                    ' refused; "10" then "0" is accepted. The digit is appended at the end
-                    ' whatever the caret position, and the exchange comes from the order rather
-                    ' than from cboExchange.
-                    If CLng(txtTriggerPrice.Text) < 0 OrElse CLng(txtTriggerPrice.Text & e.KeyChar) > 100 Then
+                    ' typing it at the caret, over any selection, would push the protection value
+                    ' past 100. "10" then "5" is refused; "10" then "0" is accepted. The exchange
+                    ' comes from the order rather than from cboExchange.
+                    Dim lstrNewText As String = txtTriggerPrice.Text.Remove(txtTriggerPrice.SelectionStart, txtTriggerPrice.SelectionLength).Insert(txtTriggerPrice.SelectionStart, CStr(e.KeyChar))
+                    If CLng(txtTriggerPrice.Text) < 0 OrElse CLng(lstrNewText) > 100 Then
                         e.Handled = True
                     End If
                 End If
