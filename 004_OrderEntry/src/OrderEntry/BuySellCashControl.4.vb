@@ -78,8 +78,8 @@ Namespace OrderEntry
             End If
             If e.KeyCode = Keys.Delete OrElse e.KeyCode = Keys.Escape Then
                 If e.KeyCode = Keys.Escape Then
-                    ' Escape hides the hosting panel. Focus is offered to the active popup if it
-                    ' is visible, and then always to the active MDI child.
+                    ' Escape hides the hosting panel. Focus goes to the active popup if it is
+                    ' visible, else to the active MDI child.
                     Parent.Visible = False
                     Dim lfrmTemp As Form
                     If Not gfrmPopupWinColl Is Nothing Then
@@ -90,7 +90,9 @@ Namespace OrderEntry
                             End If
                         End If
                     End If
-                    Putfocus(gfrmMDIMain.ActiveMdiChild.Handle.ToInt64)
+                    If lfrmTemp Is Nothing OrElse lfrmTemp.Visible = False Then
+                        Putfocus(gfrmMDIMain.ActiveMdiChild.Handle.ToInt64)
+                    End If
                 End If
             ElseIf e.Control = True AndAlso e.KeyCode = Keys.Tab Then
                 gfrmMDIMain.setFocusToOrdFormParent()
