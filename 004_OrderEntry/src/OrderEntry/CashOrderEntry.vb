@@ -56,8 +56,8 @@ Public Class CashOrderEntry
 
     ''' <summary>
     ''' Copies every public property of the source onto this instance, matched by name through
-    ''' reflection. Any exception ends the copy silently. The response delegate is assigned only
-    ''' after the copy, so a failed copy leaves it Nothing.
+    ''' reflection. Any exception ends the copy silently. The response delegate is assigned after
+    ''' the copy, or in the Catch when the copy fails.
     ''' </summary>
     Public Sub New(ByVal pobjCashOrderInfo As CashOrderInfo)
         Try
@@ -82,6 +82,7 @@ Public Class CashOrderEntry
             ' Passed to GetDataFromServer so HTTP replies reach OrderResponseArrived.
             mobjMessageArrivedDelegate = AddressOf OrderResponseArrived
         Catch objException As Exception
+            mobjMessageArrivedDelegate = AddressOf OrderResponseArrived
         End Try
     End Sub
 
