@@ -107,7 +107,7 @@ Public Class DerivativesOrderEntry
 #End Region
 #Region "Constructors"
     Sub New()
-
+        mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
     End Sub
     ''' <summary>
     ''' Copies every public property of the passed order info onto this instance by matching name. A
@@ -133,7 +133,7 @@ Public Class DerivativesOrderEntry
             End If
             ' The response delegate is created after the copy loop inside the same Try. If
             ' copying throws, the Catch creates it, so HTTP replies for this instance are still
-            ' delivered. The parameterless constructor never creates it either.
+            ' delivered.
             mobjMessageArrivedDelegate = Nothing
             mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
 
