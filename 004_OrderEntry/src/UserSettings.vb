@@ -231,14 +231,17 @@ Public Class UserSettings
     End Function
 
     ''' <summary>
-    ''' Opens the shared database rather than a per-user one. Failures are only traced, so the
-    ''' caller gets no sign that the connection did not open.
+    ''' Opens the shared database rather than a per-user one. Failures are traced and then passed
+    ''' on to the caller.
     ''' </summary>
     Public Shared Sub OpenGlobalTable(ByRef pobjConnection As Finisar.SQLite.SQLiteConnection)
         Try
-            Call LocalDbUtility.OpenDatabase(pobjConnection, Constants.General.DATABASE_USER_SCREEN_FIELDS, False)
+            If Not LocalDbUtility.OpenDatabase(pobjConnection, Constants.General.DATABASE_USER_SCREEN_FIELDS, False) Then
+                Throw New ApplicationException("Could not open the database " & Constants.General.DATABASE_USER_SCREEN_FIELDS & ".")
+            End If
         Catch ex As Exception
             Trace.WriteLine("Error in OpenGlobalTable . " + ex.Message)
+            Throw
         End Try
     End Sub
     ''' <summary>
