@@ -37,4 +37,37 @@ Public Class OrderEntryTests
             Assert.False(gfrmFloatingOrder.Visible)
         End Using
     End Sub
+
+    ' A future that is in no open watch has no last price; with the default protection % on, a buy
+    ' at a limit price validates without a protection warning and reaches the book.
+    <Fact>
+    Public Sub FutureBuyWithProtectionPercentAndNoLastPriceReachesTheBook()
+        Using New MainWindowSession(mobjServer, "demo", "demo123", "trans123")
+            gblnUseDefaultProtectionPercentage = True
+            glngDefaultProtectionPercentage = 5
+            glngFNOToken = 35002
+            gstrFNOExchange = Constants.General.EX_NSE
+            gfrmMDIMain.FNOBuyOrder(Nothing)
+            Application.DoEvents()
+            Dim lctlLeg As Control = gfrmFloatingOrder.ctlBuySellControl.Controls.OfType(Of OrderEntry.BuySellFuturesControl)().Single()
+            lctlLeg.Controls.Find("txtVolume", True)(0).Text = "50"
+            lctlLeg.Controls.Find("txtPrice", True)(0).Text = "21100"
+            Dim lobjQuantity As Control = lctlLeg.Controls.Find("txtDisclosedVolume", True)(0)
+            Dim lintBefore As Integer = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count
+            Dim lobjShown As New List(Of String)
+
+            Using AnswerYes(lobjShown)
+                PressKey(lobjQuantity, Keys.Enter)
+            End Using
+            Assert.Empty(lobjShown)
+            Assert.Contains("Press Ctrl To Confirm", gfrmFloatingOrder.Text)
+            PressKey(lobjQuantity, Keys.ControlKey)
+
+            Assert.True(WaitUntil(Function() TradingServer.OrderBook.Of(mobjServer.Host).Orders.Count > lintBefore))
+            Dim lobjOrder As TradingServer.TradeOrder = TradingServer.OrderBook.Of(mobjServer.Host).Orders.Last()
+            Assert.Equal(35002L, CLng(lobjOrder.Instrument.Token))
+            Assert.Equal(21100D, lobjOrder.Price)
+            Assert.Equal(TradingServer.TradeOrder.BUY, lobjOrder.BuySell)
+        End Using
+    End Sub
 End Class
