@@ -166,4 +166,28 @@ Public Class ExcelTests
             Assert.Equal(100L, lobjFuture.Quantity)
         End Using
     End Sub
+
+    ' A derivative order line whose quantity cell is blank places no order, and the sheet is told so.
+    <Fact>
+    Public Sub OrderLineFromExcelWithNoQuantity_IsAnsweredWithTheFailure()
+        Login("demo", "demo123")
+        Dim lobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        lobjListener.Start()
+        gstrServerSocketPort = CType(lobjListener.LocalEndpoint, Net.IPEndPoint).Port
+        lobjListener.Stop()
+        InitializeServerSocket()
+        Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.Of(mobjServer.Host)
+        Dim lintBefore As Integer = lobjBook.Orders.Count
+        Using lobjExcel As New Net.Sockets.TcpClient("127.0.0.1", gstrServerSocketPort), lobjReader As New IO.StreamReader(lobjExcel.GetStream())
+            lobjExcel.ReceiveTimeout = 20000
+            Dim lobjWriter As New IO.StreamWriter(lobjExcel.GetStream()) With {.AutoFlush = True}
+            lobjWriter.Write("ExcelId" & vbCrLf)
+            WaitUntil(Function() Is_ExcelOpen())
+            lobjWriter.Write("EXCEL~1~AddOrder|BUY|NSE|Derivatives|NIFTY|FUTIDX|31 Dec 2026|XX|-1||21000|DEMO01|False" & vbCrLf)
+            Dim lstrAnswer As String = lobjReader.ReadLine().Trim()
+            Assert.NotEqual("", lstrAnswer)
+            Assert.NotEqual("Order Submitted", lstrAnswer)
+            Assert.Equal(lintBefore, lobjBook.Orders.Count)
+        End Using
+    End Sub
 End Class
