@@ -367,6 +367,14 @@ Public Class DerivativesOrderEntry
             pintPropertyId = CInt(OrderEntry.DerivativesOrderInfo.AddDerivativesOrderPropertyId.Volume)
             Return False
         End If
+        ' The disclosed quantity too, so that non-numeric text gives a message here instead of
+        ' throwing in the Long.Parse calls below. Blank passes; any whole number passes as before.
+        strError = Utilities.UtilityValidateChar.ValidateVolume(Me.DisclosedVolume, 9999999999, -9999999999, 0, True)
+        If strError.Trim.ToUpper <> "Success".ToUpper Then
+            pstrError = "Disclosed Volume : " & strError
+            pintPropertyId = CInt(OrderEntry.DerivativesOrderInfo.AddDerivativesOrderPropertyId.DisclosedVolume)
+            Return False
+        End If
 
         ' pblnAllowQtyAboveMaxQty bypasses both the maximum and the minimum quantity limits. Each
         ' limit applies only when its global setting is numeric. Example: with a max of 5000, a
