@@ -35,9 +35,7 @@ Imports System.Reflection
                     If pobjUtilityEMS.ValidMarketIDs(pobjUtilityEMS.ValidExhangeIDs(lintCount), lintMarket) Then
                         Dim lobjTmp As MyContractFieldName = GetValues(pobjConnection, pobjUtilityEMS.ValidExhangeIDs(lintCount), lintMarket)
                         If lobjTmp IsNot Nothing Then
-                            ' The collection key uses lintCount as its first argument, while
-                            ' GetValues receives the id taken from ValidExhangeIDs.
-                            mobjMyContractInfoNameColl.Add(lintCount, lintMarket, lobjTmp)
+                            mobjMyContractInfoNameColl.Add(pobjUtilityEMS.ValidExhangeIDs(lintCount), lintMarket, lobjTmp)
                         End If
                     End If
                 Next
