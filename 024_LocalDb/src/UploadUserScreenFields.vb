@@ -218,6 +218,7 @@ Public Class UploadUserScreenFields
                         mobjUserScreenFieldsConn.BeginTransaction()
                     Catch ex As Exception
                         Trace.WriteLine(mobjSqliteCmd.CommandText)
+                        mobjUserScreenFieldsConn.BeginTransaction()
                     End Try
                     lstrMessage = mintRecordCount & " Records Processed ( PROBLEM IN " & lintRecordCount & " Records ) "
                     RaiseEvent ProcessUserScreenFieldsMessage(lstrMessage)
@@ -304,8 +305,8 @@ Public Class UploadUserScreenFields
 
     ''' <summary>
     ''' Result format is "0||" plus the row count, then each row prefixed by "~" with its fields
-    ''' joined by "|". For example, two rows of three fields give "0||2~a|b|c~d|e|f". Returns "" on
-    ''' any error.
+    ''' joined by "|". For example, two rows of three fields give "0||2~a|b|c~d|e|f". Any error is
+    ''' passed on to the caller.
     ''' </summary>
     Private Function GetUserScreenFieldsByCallingServlet(ByVal plngUsId As Long) As String
         Dim mdbAdapter As OdbcDataReader = Nothing
@@ -344,7 +345,7 @@ Public Class UploadUserScreenFields
                 mdbAdapter.Close()
                 mdbAdapter = Nothing
             End If
-            Return ""
+            Throw
         End Try
     End Function
 
