@@ -75,4 +75,24 @@ Public Class ChartTests
         Assert.Equal("999^2^1|11/12/2026|14/12/2026~", lstrMissing)
     End Sub
 
+    ' The missing-dates dialog answers for its own buttons: once Download was clicked in one, the next
+    ' one closed by its window asks for no download.
+    <Fact>
+    Public Sub ShowMissingDates_ClosedByItsWindow_AsksForNoDownload()
+        Dim lblnDownload As Boolean = True
+        Using lobjTimer As New Timer With {.Interval = 200}
+            AddHandler lobjTimer.Tick, Sub()
+                                           For Each lobjOpen As Form In Application.OpenForms
+                                               If lobjOpen.Text <> "Data Missing For Dates" Then Continue For
+                                               If lblnDownload Then CType(lobjOpen.Controls.Find("cmdDownload", True)(0), Button).PerformClick() Else lobjOpen.Close()
+                                               Exit For
+                                           Next
+                                       End Sub
+            lobjTimer.Start()
+            Assert.True(Chart.InputBox.ShowMissingDates("999^2^1|11/12/2026~"))
+            lblnDownload = False
+            Assert.False(Chart.InputBox.ShowMissingDates("999^2^1|14/12/2026~"))
+        End Using
+    End Sub
+
 End Class
