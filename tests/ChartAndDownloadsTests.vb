@@ -34,6 +34,33 @@ Public Class ChartAndDownloadsTests
         End Using
     End Sub
 
+    ' The intraday chart ends on the newest ticks: those after the last one-minute boundary crossed
+    ' (10:01:40 here, the usual state while the market is open) make the last bar. The stored ticks'
+    ' ids are above the server's, so it sends none and the chart is drawn from them alone.
+    <Fact>
+    Public Sub IntradayChartEndsOnTheNewestTicks()
+        Chart.modStartUp.mobjBusinessLogic.ConnectionParameters.SERVER = mobjServer.HttpAddress
+        Dim lstrDay As String = Date.Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+        Chart.LDB.WriteDataToFile("500001^1^1", "ID,INTRATOKEN,INTRADATE,INTRAVOLUME,INTRALTP" & vbCrLf &
+            "90000001,500001^1^1," & lstrDay & " 10:00:00,1000,100" & vbCrLf &
+            "90000002,500001^1^1," & lstrDay & " 10:00:30,1100,101" & vbCrLf &
+            "90000003,500001^1^1," & lstrDay & " 10:01:10,1200,102" & vbCrLf &
+            "90000004,500001^1^1," & lstrDay & " 10:01:40,1300,103", False, False)
+        Using lfrmMain As New Chart.frmChartsExe
+            lfrmMain.Show()
+            Dim lctlSearch As Control = lfrmMain.Controls.Find("pnlFilter", True)(0).Controls(0)
+            lctlSearch.Controls.Find("cboExchange", True)(0).Text = "BSE"
+            lctlSearch.Controls.Find("cboMarket", True)(0).Text = "Equity"
+            lctlSearch.Controls("pnlSymbol").Controls("txtSymbol").Text = "RELIANCE"
+            CType(lctlSearch.Controls.Find("btnGo", True)(0), Button).PerformClick()
+            WaitUntil(Function() Chart.modStartUp.gobjChartsColl.ContainsKey("500001^1^1"))
+            Dim lobjChartX As AxSTOCKCHARTXLib.AxStockChartX = CType(Chart.modStartUp.gobjChartsColl("500001^1^1"), Chart.frmChart).StockChartX1
+            Assert.Equal(3, lobjChartX.RecordCount)
+            Assert.Equal(103.0, lobjChartX.GetValue("RELIANCE.close", lobjChartX.RecordCount))
+            lfrmMain.Close()
+        End Using
+    End Sub
+
     ' Three ticks relayed within one second (one read of the chart's socket) all reach the live bar.
     <Fact>
     Public Sub EveryRecordRelayedInASecondMovesTheChart()
