@@ -536,6 +536,7 @@ Partial Public Class frmSearchContracts
         Dim lstrSqlSearchCriteria As New StringBuilder
         Dim lstrSqlStringFinal As New StringBuilder
         Dim lblnDoesTableExists As Boolean
+        Dim lintSymbolEnd As Integer
         If Not mblnIsLDB Then
             If mobjSQLLiteCon Is Nothing Then
                 ConnectToSQLLite()
@@ -577,6 +578,7 @@ Partial Public Class frmSearchContracts
 
                         lstrSqlSearchCriteria.Append(BSESecurityBean.f_GroupName & " LIKE '" & EscapeSqlValue(pstrBSEGroupName) & "%'")
                     End If
+                    lintSymbolEnd = lstrSqlSearchCriteria.Length
                     lstrSqlSearchCriteria.Append(" ) ")
 
                 Else
@@ -614,6 +616,7 @@ Partial Public Class frmSearchContracts
                             lstrSqlSearchCriteria.Append(BSESecurityBean.f_GroupName & " LIKE '" & EscapeSqlValue(pstrBSEGroupName) & "%'")
                         End If
 
+                        lintSymbolEnd = lstrSqlSearchCriteria.Length
                         lstrSqlSearchCriteria.Append(" ) ")
 
                     End If
@@ -652,10 +655,12 @@ Partial Public Class frmSearchContracts
 
                 End If
 
-                ' SQL AND binds tighter than OR, so this group is an alternative to every filter
-                ' before it. A row whose BscScripCode starts with the symbol matches whatever its
-                ' series, group or exchange token.
+                ' This group is joined with OR inside the parentheses of the symbol (or name)
+                ' condition, so a row whose BscScripCode starts with the symbol must still meet the
+                ' series, group and exchange conditions.
                 If pstrSymbol.Trim.Length > 0 Then
+                    Dim lstrAfterSymbol As String = lstrSqlSearchCriteria.ToString(lintSymbolEnd, lstrSqlSearchCriteria.Length - lintSymbolEnd)
+                    lstrSqlSearchCriteria.Length = lintSymbolEnd
                     If lstrSqlSearchCriteria.ToString.Trim.Length > 0 Then
                         lstrSqlSearchCriteria.Append(" OR ")
                     End If
@@ -671,6 +676,7 @@ Partial Public Class frmSearchContracts
                     End If
 
                     lstrSqlSearchCriteria.Append(" ) ")
+                    lstrSqlSearchCriteria.Append(lstrAfterSymbol)
                 End If
                 lstrSqlStringFinal.Append(lstrSqlSearchCriteria)
 
