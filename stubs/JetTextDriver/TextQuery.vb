@@ -2,7 +2,8 @@
 ' It runs the SELECT statements 008_Chart's LDB sends against a folder of comma-separated files
 ' whose first line names the columns:
 '   SELECT [DISTINCT] [TOP n] col | FORMAT(col,'fmt') As name | Max(col) | Count(*), ... FROM file.TXT
-'   [WHERE col BETWEEN #dd/MM/yyyy# AND #dd/MM/yyyy# | WHERE <condition>] [ORDER BY cols]
+'   [WHERE col BETWEEN #MM/dd/yyyy# AND #MM/dd/yyyy# | WHERE <condition>] [ORDER BY cols]
+' (as Jet, a date literal is read month first, and day first only where that gives no date).
 ' Any other condition is handed to DataTable.Select (Jet's =, <, LIKE 'x%', AND/OR and brackets read
 ' the same there), after each ? is replaced by the next value as a quoted literal; UCASE(col) is
 ' read as col, since DataTable comparisons ignore case. A column whose values (at least one) all
@@ -10,6 +11,7 @@
 Public Class TextQuery
 
     Private Shared ReadOnly DateFormats() As String = {"yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd", "dd/MM/yyyy HH:mm:ss", "dd/MM/yyyy", "dd-MM-yyyy HH:mm:ss", "dd-MM-yyyy"}
+    Private Shared ReadOnly LiteralFormats() As String = {"MM/dd/yyyy", "dd/MM/yyyy"}
 
     Public Shared Function Execute(ByVal pstrFolder As String, ByVal pstrSql As String, ByVal ParamArray pobjValues() As Object) As DataTable
         Dim m As Match = Regex.Match(pstrSql.Trim, "^SELECT\s+(?<distinct>DISTINCT\s+)?(TOP\s+(?<top>\d+)\s+)?(?<cols>.+?)\s+FROM\s+(?<table>\S+)(\s+WHERE\s+(?<where>.+?))?(\s+ORDER\s+BY\s+(?<order>.+?))?$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
@@ -21,7 +23,7 @@ Public Class TextQuery
         If m.Groups("where").Success Then
             Dim w As Match = Regex.Match(m.Groups("where").Value.Trim, "^(?<col>\w+)\s+BETWEEN\s+#(?<from>[^#]+)#\s+AND\s+#(?<to>[^#]+)#$", RegexOptions.IgnoreCase)
             If w.Success Then
-                Dim fromDate As Date = ParseDate(w.Groups("from").Value), toDate As Date = ParseDate(w.Groups("to").Value)
+                Dim fromDate As Date = ParseDate(w.Groups("from").Value, LiteralFormats), toDate As Date = ParseDate(w.Groups("to").Value, LiteralFormats)
                 Dim col As String = w.Groups("col").Value
                 rows = rows.FindAll(Function(r) Not IsDBNull(r(col)) AndAlso CDate(r(col)) >= fromDate AndAlso CDate(r(col)) <= toDate)
             Else
@@ -73,8 +75,8 @@ Public Class TextQuery
         Return result
     End Function
 
-    Private Shared Function ParseDate(ByVal pstrValue As String) As Date
-        Return Date.ParseExact(pstrValue.Trim, DateFormats, CultureInfo.InvariantCulture, DateTimeStyles.None)
+    Private Shared Function ParseDate(ByVal pstrValue As String, Optional ByVal pstrFormats() As String = Nothing) As Date
+        Return Date.ParseExact(pstrValue.Trim, If(pstrFormats, DateFormats), CultureInfo.InvariantCulture, DateTimeStyles.None)
     End Function
 
     ' Commas inside brackets or quotes belong to the column (FORMAT(x,'y')).
