@@ -82,11 +82,11 @@ Public Class frmListTopLosers
 
     Private Sub frmListTopLosers_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ctlInheritedList.ScreenId = SCREEN_LIST_TOPLOSERS
-        FillListView()
 
         lblGroupSeries.Visible = False
         cboGroupSeries.Visible = False
         CboTop.SelectedIndex = CboTop.FindString("20")
+        FillListView()
 
         ShowDockableMsgPnl(Me, pnlSearch, "Top Losers", 3, ctlInheritedList, dockmanger)
     End Sub
