@@ -76,12 +76,12 @@ Public Class frmListMostActiveByValue
 
     Private Sub frmTradeProcessing_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ctlInheritedList.ScreenId = ScreenConstants.SCREEN_LIST_MOSTACTIVEBYVALUE
-        FillListView()
 
         lblGroupSeries.Visible = False
         cboGroupSeries.Visible = False
         ' The Top combo is hidden, but its text is still sent as the TOP value.
         CboTop.SelectedIndex = CboTop.FindString("20")
+        FillListView()
         Dim objInheritedList As Control = ctlInheritedList
         ShowDockableMsgPnl(Me, Me.pnlSearch, "Most Active By Value", 3, objInheritedList, Me.dockmanger)
         ctlInheritedList = objInheritedList
