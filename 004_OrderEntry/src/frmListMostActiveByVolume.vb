@@ -68,11 +68,11 @@ Partial Public Class frmListMostActiveByVolume
     End Sub
     Private Sub frmListMostActiveByVolume_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ctlInheritedList.ScreenId = Constants.ScreenConstants.SCREEN_LIST_MOSTACTIVEBYVOLUME
-        FillListView()
 
         Me.lblGroupSeries.Visible = False
         Me.cboGroupSeries.Visible = False
         Me.CboTop.SelectedIndex = Me.CboTop.FindString("20")
+        FillListView()
 
         modMDI.ShowDockableMsgPnl(DirectCast(Me, System.Windows.Forms.ContainerControl), pnlSearch, "Most Active By Volume", 3, ctlInheritedList, dockmanger)
 
