@@ -119,4 +119,21 @@ Public Class OrderBookModifyTests
         CType(lfrmBook.Controls.Find("cmdFind", True)(0), Button).PerformClick()
         Assert.True(WaitUntil(Function() lfrmBook.ctlInheritedList.GetItemCount() = 1))
     End Sub
+
+    ' Cancel All on the "Unsent Orders" status goes once to ManageUnSentOrders and shows its reply.
+    <Fact>
+    Public Sub CancelAllUnsentOrders_ShowsTheServersReply()
+        gfrmMDIMain.OpenOrderList(Nothing)
+        Dim lfrmBook As frmListOrders = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders)
+        WaitUntil(Function() lfrmBook.cmdFind.Enabled)
+        lfrmBook.cboStatus.SelectedItem = "Unsent Orders"
+        CType(lfrmBook.Controls.Find("cmdFind", True)(0), Button).PerformClick()
+        Assert.True(WaitUntil(Function() lfrmBook.ctlInheritedList.GetItemCount() = 1))
+        WaitUntil(Function() lfrmBook.cmdFind.Enabled)
+        Dim lobjShown As New List(Of String)
+        Using AnswerYes(lobjShown)
+            CType(lfrmBook.Controls.Find("btnDeleteAll", True)(0), Button).PerformClick()
+            Assert.True(WaitUntil(Function() lobjShown.Contains("There are no unsent orders")), String.Join(" / ", lobjShown))
+        End Using
+    End Sub
 End Class
