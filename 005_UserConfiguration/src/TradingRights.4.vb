@@ -106,10 +106,14 @@ Partial Public Class TradingRights
             End If
             mobjSearchedScriptSearchForm = CType(lFrmScriptSearchFormName, Search.frmSearchContracts)
         Catch ex As Exception
-            Me.mobjGetControlParent.Parent.Cursor = Cursors.Default
+            If Me.mobjGetControlParent.Parent IsNot Nothing Then
+                Me.mobjGetControlParent.Parent.Cursor = Cursors.Default
+            End If
             CommonDialog.MyMessage.Show(ex.Message, "", mobjGetControlParent.Text, CommonDialog.CustomDialogIcons.Error)
         Finally
-            Me.mobjGetControlParent.Parent.Cursor = Cursors.Default
+            If Me.mobjGetControlParent.Parent IsNot Nothing Then
+                Me.mobjGetControlParent.Parent.Cursor = Cursors.Default
+            End If
         End Try
     End Sub
 
