@@ -241,10 +241,14 @@ Partial Public Class RightsLimits
 
             End If
         Catch ex As Exception
-            mobjGetControlParent.Parent.Cursor = Cursors.Default
+            If mobjGetControlParent.Parent IsNot Nothing Then
+                mobjGetControlParent.Parent.Cursor = Cursors.Default
+            End If
             CommonDialog.MyMessage.Show(ex.Message, "", mobjGetControlParent.Text, CommonDialog.CustomDialogIcons.CDIMSEONLY)
         Finally
-            mobjGetControlParent.Parent.Cursor = Cursors.Default
+            If mobjGetControlParent.Parent IsNot Nothing Then
+                mobjGetControlParent.Parent.Cursor = Cursors.Default
+            End If
         End Try
     End Sub
 
