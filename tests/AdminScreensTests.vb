@@ -218,6 +218,20 @@ Public Class AdminScreensTests
         End Using
     End Sub
 
+    ' A limit saved at the Group MTM level is listed with that level (2), not as individual (1).
+    <Fact>
+    Public Sub MarkToMarket_GroupLevelIsSavedAsGroup()
+        Using lfrmMain As frmMDI = NewMainWindow()
+            lfrmMain.ctlMenu_MarkToMarket_Clicked()
+            Dim lctlEditor As UserConfiguration.MarkToMarket = FillMarkToMarket(lfrmMain)
+            Fill(lctlEditor, "txtBackOfficeID", "CL001", "txtLoginID", "client1")
+            Child(Of ComboBox)(lctlEditor, "cboMTMLevel").SelectedIndex = 1
+            Click(lctlEditor, "btnSave")
+            Dim lobjGrid As ListView = Child(Of ListView)(UserDetails(lfrmMain).ctlListMarkToMarket, "ctlInheritedList")
+            Assert.Contains(lobjGrid.Items.Cast(Of ListViewItem), Function(r) r.SubItems(2).Text = "CL001" AndAlso r.SubItems(1).Text = "2")
+        End Using
+    End Sub
+
     ' The MTM editor refuses a save with no level chosen, with its message, and keeps what was typed.
     <Fact>
     Public Sub MarkToMarket_RefusesASaveWithoutLevel()

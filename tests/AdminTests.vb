@@ -178,6 +178,27 @@ Public Class AdminTests
         End Using
     End Sub
 
+    ' The contract margin editor refuses a margin whose type asks for a value while that value is
+    ' left empty, with its message (no margin of 0 is saved).
+    <Fact>
+    Public Sub ContractMargin_RefusesAMarginWithoutValue()
+        Dim lobjShown As New List(Of String)
+        Using lobjForm As New Form, lobjTimer As Timer = AnswerYes(lobjShown), lobjEditor As New UserConfiguration.ContractMargin
+            lobjEditor.GetParentForm = lobjForm
+            lobjForm.Controls.Add(lobjEditor)
+            lobjForm.Show()
+            lobjEditor.Id = Constants.General.ADD_MODE
+            lobjEditor.CheckMode()
+            lobjEditor.Controls.Find("txtUSLOGINID", True)(0).Text = "demo"
+            lobjEditor.Controls.Find("txtUSBackOfficeId", True)(0).Text = "DEMO01"
+            lobjEditor.Controls.Find("txtCMUSID", True)(0).Text = "2"
+            lobjEditor.Controls.Find("cboCMMarginType", True)(0).Text = "Percentage"
+            lobjEditor.Controls.Find("cboCMEXID", True)(0).Text = Constants.General.EX_BSE
+            CType(lobjEditor.Controls.Find("btnSave", True)(0), Button).PerformClick()
+        End Using
+        Assert.Equal("Please fill Margin Value", lobjShown.Last())
+    End Sub
+
     ' The MTM list shows the warning percentages the server keeps in ten-thousandths as percents.
     <Fact>
     Public Sub ListMarkToMarket_ShowsWarningPercentsAsPercents()
