@@ -123,6 +123,20 @@ Public Class AccountsKeysTests
         Assert.Null(lobjController.GetActionCode(KeyMaps.KeyMapController.MAIN_WINDOW, Keys.F3))
     End Sub
 
+    ' Remove in the key-mapping dialog (enabled once the current key box has had focus) with no
+    ' action picked does nothing, and the dialog stays open.
+    <Fact>
+    Public Sub KeyDialog_RemoveWithNoActionPicked_DoesNothing()
+        KeyMaps.KeyMapController.FilePath = NewFolder()
+        Using lfrmDialog As New KeyMaps.frmFormMaster(7004)
+            lfrmDialog.Show()
+            Dim lbtnRemove As Button = CType(lfrmDialog.Controls.Find("btnRemove", True)(0), Button)
+            lbtnRemove.Enabled = True
+            lbtnRemove.PerformClick()
+            Assert.True(lfrmDialog.Visible)
+        End Using
+    End Sub
+
     ' The list screens read the selected row's values by mapped name; the key maps point each name
     ' at the screen's own column (the net position screens name theirs as their record map does).
     <Fact>
