@@ -160,7 +160,7 @@ Partial Public Class frmListNetPosition_TradeWise
     Private lintSQTY As Integer = 0
     Private ldblSVAL As Double = 0
     Private lintCFQTY As Integer
-    Private ldblCFVAL As Integer
+    Private ldblCFVAL As Double
     Private lDblPL As Double = 0
     Private ldblMTM As Double = 0
     Private ldblMTMPL As Double = 0
