@@ -148,7 +148,7 @@ Partial Public Class frmListNetPosition
     Private lintSQTY As Integer = 0
     Private ldblSVAL As Double = 0
     Private lintCFQTY As Integer
-    Private ldblCFVAL As Integer
+    Private ldblCFVAL As Double
     Private lDblPL As Double = 0
     Private ldblMTM As Double = 0
     Private ldblMTMPL As Double = 0
