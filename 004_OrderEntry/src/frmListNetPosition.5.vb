@@ -540,9 +540,10 @@ Partial Public Class frmListNetPosition
         SetListNetPositionValues(pstrBackOfficeId, pstrExchangeId, pstrMarketId, pstrSegmentId, pstrToken, pstrSymbol, pstrSeries, pstrInstrumentType, scNetPosition.SelectedDisplayExpiryDate, scNetPosition.SelectedStrikePrice, scNetPosition.SelectedOptionType, pstrBuySellIndicator, pstrIntraDay, pstrGroup, pstrBookType, pstrAggregate, pstrStatus, False, False, False, "")
         Me.Visible = True
         ' The form is shown and painted before the load starts. Loading with False keeps the
-        ' values just stored instead of reading the control.
+        ' values just stored instead of reading the control, and keeps the account shown
+        ' instead of putting the prefix over it.
         Application.DoEvents()
-        ListNetPositions(False)
+        ListNetPositions(False, False)
     End Sub
 
     Public Sub OpenNetPosition(ByVal pobjEvents As System.Windows.Forms.KeyEventArgs)
