@@ -247,6 +247,7 @@ Partial Public Class frmListNetPosition_TradeWise
         End If
 
 
+        Me.scNetPosition.SelectedDisplayStrikePrice = ""
         If pstrStrikePrice <> "-0.01" AndAlso pstrStrikePrice <> "-1" Then
             Me.scNetPosition.SelectedDisplayStrikePrice = pstrStrikePrice
         End If
@@ -255,13 +256,11 @@ Partial Public Class frmListNetPosition_TradeWise
         ' These are cleared first, so values from an earlier open do not carry over when the
         ' contract lookup fails or is skipped.
         Me.scNetPosition.SelectedDisplayExpiryDate = ""
-        Me.scNetPosition.SelectedDisplayStrikePrice = ""
         Me.scNetPosition.SelectedOptionType = ""
 
-        ' AndAlso stops the check early, so an empty token is converted only when exchange > 0 and
-        ' market > 1. The keyboard overload passes "0" for the exchange, so it never reaches CDbl
-        ' on its empty token.
-        If CDbl(pstrExchangeId) > 0 AndAlso CDbl(pstrMarketId) > 1 AndAlso CDbl(pstrToken) > 0 Then
+        ' AndAlso stops the check early, and a blank token skips the contract lookup instead of
+        ' failing the conversion.
+        If CDbl(pstrExchangeId) > 0 AndAlso CDbl(pstrMarketId) > 1 AndAlso pstrToken IsNot Nothing AndAlso pstrToken.Trim.Length > 0 AndAlso CDbl(pstrToken) > 0 Then
             Dim lobjContract As Utilities.Contract = CType(gobjUtilityScript.GetScript(CInt(pstrExchangeId), CLng(pstrToken), CInt(pstrMarketId)), Utilities.Contract)
             If Not lobjContract Is Nothing Then
                 Me.scNetPosition.SelectedDisplayExpiryDate = lobjContract.DisplayExpiryDate
