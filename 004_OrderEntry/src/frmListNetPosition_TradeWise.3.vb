@@ -64,6 +64,7 @@ Partial Public Class frmListNetPosition_TradeWise
             lstrFileName = Application.StartupPath & "\" & gobjUtilityLoginDetails.UserId & "\netpositioncollist.txt"
             If System.IO.File.Exists(lstrFileName) Then
                 objReader = New StreamReader(lstrFileName)
+                Try
                 lstrRowData = objReader.ReadLine
 
                 If lstrRowData IsNot Nothing AndAlso lstrRowData.Trim <> "" Then
@@ -77,6 +78,7 @@ Partial Public Class frmListNetPosition_TradeWise
 
                         'No update of display while the form is being built
                         Me.ctlInheritedList.BeginUpdate()
+                        Try
 
                         For Each lstrColInfo In larrColInfo
                             larrColWidth = lstrColInfo.Split(","c)
@@ -115,14 +117,18 @@ Partial Public Class frmListNetPosition_TradeWise
                             End If
                         Next
 
-                        'Resize display every thing has been add
-                        Me.ctlInheritedList.EndUpdate()
+                        Finally
+                            'Resize display every thing has been add
+                            Me.ctlInheritedList.EndUpdate()
+                        End Try
 
                         'Fetch all the column names in the order stored in the file
                         mobjNetPosColHeaders = CType(larrUsedColumns.ToArray(GetType(String)), String())
                     End If
                 End If
-                objReader.Close()
+                Finally
+                    objReader.Close()
+                End Try
                 objReader = Nothing
 
             Else
