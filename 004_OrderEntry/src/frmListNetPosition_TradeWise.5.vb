@@ -183,10 +183,10 @@ DoneRecalculate:
                     mlngBroadLot = 1000
                 End If
 
-                ' MCX values shift one more decimal (0.00001) than other exchanges, while the
-                ' carry-forward scale lstrNetVal is 0.0001 for both.
+                ' MCX values shift one more decimal (0.00001) than other exchanges, and so does
+                ' the carry-forward scale lstrNetVal.
                 If mintExchId = Constants.General.EX_MCX_VALUE Then
-                    lstrNetVal = "0.0001"
+                    lstrNetVal = "0.00001"
                     mdblBuyVal = FormatNumber(mdblBuyVal * 0.00001, 4, TriState.True)
                     mdblSellVal = FormatNumber(mdblSellVal * 0.00001, 4, TriState.True)
 
@@ -258,8 +258,8 @@ DoneRecalculate:
             objRecHelper.setField(0, 11, CStr(mdblAvgSPrice))
 
         Catch ex As Exception
-            ' On failure the helper is returned with only the fields set before the error.
             Trace.WriteLine("Error in Recalculate Values" & ex.Message)
+            Throw
         End Try
         Return objRecHelper
     End Function
