@@ -260,15 +260,15 @@ Partial Public Class frmListNetPosition
                         mdblSellVal = CDbl(lobjNetPosRecHelper.getField(0, 24))
 
                         ' Start-of-day quantities and amounts are removed so that buy and sell
-                        ' show only today's trades. The CF quantity then adds the start-of-day net
-                        ' quantity back, while the CF value uses only today's amounts.
+                        ' show only today's trades. The CF quantity and value then add the
+                        ' start-of-day net back.
                         mlngBuyQty = mlngBuyQty - mSDvalue.SDBuyQuantity
                         mdblBuyVal = mdblBuyVal - mSDvalue.SDBuyAmount
 
                         mlngSellQty = mlngSellQty - mSDvalue.SDSellQuantity
                         mdblSellVal = mdblSellVal - mSDvalue.SDSellAmount
 
-                        mdblCFVal = (mdblSellVal) - (mdblBuyVal)
+                        mdblCFVal = (mdblSellVal) - (mdblBuyVal) + mSdNetAmnt
                         mlngCfQty = mlngBuyQty - mlngSellQty + mSdNetQty
                         mstrDelIntra = "Y"
                         mstrDelIntraDescp = "Del"
@@ -285,7 +285,7 @@ Partial Public Class frmListNetPosition
                         mlngSellQty = mlngSellQty - mSDvalue.SDSellQuantity
                         mdblSellVal = mdblSellVal - mSDvalue.SDSellAmount
 
-                        mdblCFVal = (mdblSellVal) - (mdblBuyVal)
+                        mdblCFVal = (mdblSellVal) - (mdblBuyVal) + mSdNetAmnt
                         mlngCfQty = mlngBuyQty - mlngSellQty + mSdNetQty
                         mstrDelIntra = "N"
                         mstrDelIntraDescp = "Intra"
