@@ -323,16 +323,16 @@ Partial Public Class frmListNetPosition
             If pstrKey <> strHeaderKey AndAlso _
             pstrKey <> strFooterKey Then
 
-                If Not mobjTokenColl.Contains(pstrKey) Then
+                If Not mobjTokenColl.Contains(pstrKey) AndAlso (objCollection Is Nothing OrElse Not objCollection.Contains(pstrKey)) Then
                     mobjTokenColl.Add(pstrKey)
                 End If
                 If Not mobjRefreshTokenColl.Contains(pstrKey.Trim()) Then
                     Call mobjRefreshTokenColl.Add(pstrKey.Trim())
                 End If
-                If Not objQuoteCollection.Contains(pstrKey) Then
+                If Not objQuoteCollection.Contains(pstrKey) AndAlso (objCollection Is Nothing OrElse Not objCollection.Contains(pstrKey)) Then
                     ' The single key goes out as passed, without the trailing "~" the batch form
-                    ' adds. Unlike SendOpenMessage, the key enters mobjTokenColl even when the
-                    ' online MTM/PL window holds it.
+                    ' adds. As in SendOpenMessage, a key the online MTM/PL window holds is
+                    ' neither tracked nor sent.
                     Call sendMsgForBroadCast(pstrKey)
                 End If
             End If
@@ -573,8 +573,9 @@ Partial Public Class frmListNetPosition
 
     Private Sub UpdateUniqueCMP_MTM()
         Try
-            ' CheckForIllegalCrossThreadCalls is a shared switch, so setting it here turns off the
-            ' cross-thread check for every control in the process, not only this form.
+            ' RefreshMTM is run on the UI thread through Invoke. CheckForIllegalCrossThreadCalls
+            ' is a shared switch, so setting it here turns off the cross-thread check for every
+            ' control in the process, not only this form.
             System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
             Dim strRecordArray() As String
             While True
@@ -607,7 +608,7 @@ Partial Public Class frmListNetPosition
                                     ' The key is read and removed together before its refresh, so
                                     ' each stored record is processed once. A key added again later
                                     ' is picked up on a later pass.
-                                    RefreshMTM(strRecordData)
+                                    Me.Invoke(New Action(Of String)(AddressOf RefreshMTM), strRecordData)
                                 End If
                             Next
                         End If
