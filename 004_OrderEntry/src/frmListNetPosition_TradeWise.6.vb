@@ -660,13 +660,13 @@ Partial Public Class frmListNetPosition_TradeWise
                         ' bar are left unchanged.
                         If blnUpdate Then
                             ' Currency market totals show four decimals in both columns; other
-                            ' markets show MTM with two and MTM+PL with four.
+                            ' markets show two.
                             If lintMkt = Constants.General.MKT_CURRENCY_VALUE Then
                                 ctlInheritedList.Items(ctlInheritedList.Items.Count - 1).SubItems(lintMTMIndex).Text = FormatNumber(llngFooterTotalMTM, 4, TriState.True, TriState.UseDefault, TriState.UseDefault)
                                 ctlInheritedList.Items(ctlInheritedList.Items.Count - 1).SubItems(lintMTMPLIndex).Text = FormatNumber(llngFooterTotalMTMPL, 4, TriState.True, TriState.UseDefault, TriState.UseDefault)
                             Else
                                 ctlInheritedList.Items(ctlInheritedList.Items.Count - 1).SubItems(lintMTMIndex).Text = FormatNumber(llngFooterTotalMTM, 2, TriState.True, TriState.UseDefault, TriState.UseDefault)
-                                ctlInheritedList.Items(ctlInheritedList.Items.Count - 1).SubItems(lintMTMPLIndex).Text = FormatNumber(llngFooterTotalMTMPL, 4, TriState.True, TriState.UseDefault, TriState.UseDefault)
+                                ctlInheritedList.Items(ctlInheritedList.Items.Count - 1).SubItems(lintMTMPLIndex).Text = FormatNumber(llngFooterTotalMTMPL, 2, TriState.True, TriState.UseDefault, TriState.UseDefault)
                             End If
 
                             ' The status bar shows the unformatted Double, so its digits can
