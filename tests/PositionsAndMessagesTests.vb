@@ -49,6 +49,29 @@ Public Class PositionsAndMessagesTests
         lfrmNet.Close()
     End Sub
 
+    ' Square Off All on positions that are all square is refused by the server, and the user is
+    ' shown its reason.
+    <Fact>
+    Public Sub NetPosition_SquareOffAllShowsTheServersRefusal()
+        Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.[Of](mobjServer.Host)
+        Assert.Equal("0", MarketOrder("1005", Constants.General.BUY_VALUE, "2").getField(0, 0))
+        Assert.Equal("0", MarketOrder("1005", Constants.General.SELL_VALUE, "2").getField(0, 0))
+        For Each lobjPosition As TradingServer.NetPosition In lobjBook.Positions(False).Where(Function(p) p.Account.LoginId = "demo" AndAlso p.NetQuantity <> 0).ToList()
+            MarketOrder(CStr(lobjPosition.Instrument.Token), If(lobjPosition.NetQuantity > 0, Constants.General.SELL_VALUE, Constants.General.BUY_VALUE), CStr(Math.Abs(lobjPosition.NetQuantity)))
+        Next
+        Assert.True(WaitUntil(Function() lobjBook.Positions(False).Where(Function(p) p.Account.LoginId = "demo").All(Function(p) p.NetQuantity = 0)))
+        mobjSession.MainWindow.ctlMenu_MyNetPosition_Clicked()
+        Dim lfrmNet As frmListNetPosition = CType(gfrmPopupWinColl("frmListNetPosition"), frmListNetPosition)
+        Dim lvwList As InheritedList.InheritedVirtualListfast = lfrmNet.ctlInheritedList
+        Assert.True(WaitUntil(Function() Enumerable.Range(0, lvwList.GetItemCount()).Any(Function(i) lvwList.GetItemAt(i, 0) = "1005")))
+        Dim lobjTexts As New List(Of String)
+        Using AnswerMessages(lobjTexts)
+            CType(lfrmNet.Controls.Find("btnSquareoffAll", True)(0), Button).PerformClick()
+        End Using
+        Assert.Contains(lobjTexts, Function(t) t.StartsWith("Nothing squared off"))
+        lfrmNet.Close()
+    End Sub
+
     ' The order and trade windows list the 75 and 76 records of a filled order.
     <Fact>
     Public Sub OrderAndTradeMessages_ListTheFilledOrdersRecords()
