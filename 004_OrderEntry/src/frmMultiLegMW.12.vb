@@ -70,8 +70,8 @@ Partial Public Class frmMultiLegMW
 
     ''' <summary>
     ''' Adds an empty "MktByPrice" sheet and requests market-by-price data for every scrip in the
-    ''' watch. Only a workbook with four sheets or fewer gets the sheet. Any failure is dropped
-    ''' silently, so the workbook keeps whatever was done before the failure.
+    ''' watch. Only a workbook with four sheets or fewer gets the sheet. Any failure is shown, and
+    ''' the workbook keeps whatever was done before the failure.
     ''' </summary>
     Public Sub SetMarketByPriceInExcelSheet(ByRef oWB As Object)
         Dim newSheet As Object = Nothing
@@ -93,6 +93,7 @@ Partial Public Class frmMultiLegMW
             End If
 
         Catch ex As Exception
+            CommonDialog.MyMessage.Show(ex.Message, gstrMyTitle, Me.Text, CommonDialog.CustomDialogIcons.Information)
         End Try
 
     End Sub
