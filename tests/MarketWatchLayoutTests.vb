@@ -97,6 +97,29 @@ Public Class MarketWatchLayoutTests
         Assert.True(WaitUntil(Function() lobjValues()(0) > ldblBefore + 1 AndAlso Math.Abs(lobjValues()(0) - (lobjValues()(1) - lobjValues()(2))) < 0.001))
     End Sub
 
+    ' A row of a two-leg watch holds two tokens: with one row and a limit of three, a second row
+    ' (four tokens) is refused.
+    <Fact>
+    Public Sub TwoLegWatchRefusesARowPastItsTokenLimit()
+        SyncLock mobjServer.Host.Store.SyncRoot
+            mobjServer.Host.Store.MarketWatches.Add(New TradingServer.MarketWatchDef With {.Id = 90, .UserId = 2, .Name = "Pairs", .NoOfLegs = 2, .Field4 = "NSE^2^1,BSE^1^1", .Keys = New List(Of String) From {"1001^2^1,500001^1^1"}})
+        End SyncLock
+        gobjMarketWatchColl.Add(New LDB.LocalMarketWatch.MarketWatch With {.Id = 90, .Name = "Pairs"})
+        Dim lintLimit As Integer = MAX_MARKET_WATCH_TOKENS_PER_MW
+        MAX_MARKET_WATCH_TOKENS_PER_MW = 3
+        Try
+            Dim lfrmWatch As frmMultiLegMW = OpenWatch(90)
+            Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+            Assert.Equal(New String() {"1001^2^1,500001^1^1"}, Keys(lobjGrid))
+            ' F4 is refused before the scrip form opens.
+            PressKey(lfrmWatch, Windows.Forms.Keys.F4)
+            Assert.False(gfrmScripAdd IsNot Nothing AndAlso gfrmScripAdd.Visible)
+            Assert.Equal(New String() {"1001^2^1,500001^1^1"}, Keys(lobjGrid))
+        Finally
+            MAX_MARKET_WATCH_TOKENS_PER_MW = lintLimit
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CreateMarketWatchOpensAWatchOfTheListedGainers()
         SyncLock mobjServer.Host.Store.SyncRoot
