@@ -635,15 +635,19 @@ Public Class frmDownLoadData
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
         ' Search and download share mobjPrgBarThread, so starting a search aborts a download that
         ' is still running, and the reverse.
+        StartPrgThread(AddressOf RefreshForm)
+
+    End Sub
+
+    Private Sub StartPrgThread(ByVal pobjStart As Threading.ThreadStart)
         SyncLock mobjThreadLock
             If Not mobjPrgBarThread Is Nothing Then
                 mobjPrgBarThread.Abort()
                 mobjPrgBarThread = Nothing
             End If
-            mobjPrgBarThread = New Threading.Thread(AddressOf RefreshForm)
+            mobjPrgBarThread = New Threading.Thread(pobjStart)
             mobjPrgBarThread.Start()
         End SyncLock
-
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
@@ -694,14 +698,7 @@ Public Class frmDownLoadData
 
             ' With zero checked rows the list is empty, so no download thread starts.
             If mobjTokenList.Count > 0 Then
-                SyncLock mobjThreadLock
-                    If Not mobjPrgBarThread Is Nothing Then
-                        mobjPrgBarThread.Abort()
-                        mobjPrgBarThread = Nothing
-                    End If
-                    mobjPrgBarThread = New Threading.Thread(AddressOf getDataFromLDB)
-                    mobjPrgBarThread.Start()
-                End SyncLock
+                StartPrgThread(AddressOf getDataFromLDB)
             Else
                 Call EnableDisableCntrls(True)
             End If
