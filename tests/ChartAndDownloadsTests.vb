@@ -16,6 +16,15 @@ Public Class ChartAndDownloadsTests
         Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
     End Function
 
+    ''' <summary>in Chart.exe's filter, BSE equity RELIANCE picked and Go clicked</summary>
+    Private Shared Sub GoForBseReliance(ByVal pfrmMain As Chart.frmChartsExe)
+        Dim lctlSearch As Control = pfrmMain.Controls.Find("pnlFilter", True)(0).Controls(0)
+        lctlSearch.Controls.Find("cboExchange", True)(0).Text = "BSE"
+        lctlSearch.Controls.Find("cboMarket", True)(0).Text = "Equity"
+        lctlSearch.Controls("pnlSymbol").Controls("txtSymbol").Text = "RELIANCE"
+        CType(lctlSearch.Controls.Find("btnGo", True)(0), Button).PerformClick()
+    End Sub
+
     ' Started alone (no BusinessLogic.data), the filter picks BSE equity RELIANCE and Go charts it
     ' under the BSE scrip's own token.
     <Fact>
@@ -23,11 +32,7 @@ Public Class ChartAndDownloadsTests
         Chart.modStartUp.mobjBusinessLogic.ConnectionParameters.SERVER = mobjServer.HttpAddress
         Using lfrmMain As New Chart.frmChartsExe
             lfrmMain.Show()
-            Dim lctlSearch As Control = lfrmMain.Controls.Find("pnlFilter", True)(0).Controls(0)
-            lctlSearch.Controls.Find("cboExchange", True)(0).Text = "BSE"
-            lctlSearch.Controls.Find("cboMarket", True)(0).Text = "Equity"
-            lctlSearch.Controls("pnlSymbol").Controls("txtSymbol").Text = "RELIANCE"
-            CType(lctlSearch.Controls.Find("btnGo", True)(0), Button).PerformClick()
+            GoForBseReliance(lfrmMain)
             WaitUntil(Function() Chart.modStartUp.gobjChartsColl.Count > 0)
             Assert.True(Chart.modStartUp.gobjChartsColl.ContainsKey("500001^1^1"))
             lfrmMain.Close()
@@ -48,11 +53,7 @@ Public Class ChartAndDownloadsTests
             "90000004,500001^1^1," & lstrDay & " 10:01:40,1300,103", False, False)
         Using lfrmMain As New Chart.frmChartsExe
             lfrmMain.Show()
-            Dim lctlSearch As Control = lfrmMain.Controls.Find("pnlFilter", True)(0).Controls(0)
-            lctlSearch.Controls.Find("cboExchange", True)(0).Text = "BSE"
-            lctlSearch.Controls.Find("cboMarket", True)(0).Text = "Equity"
-            lctlSearch.Controls("pnlSymbol").Controls("txtSymbol").Text = "RELIANCE"
-            CType(lctlSearch.Controls.Find("btnGo", True)(0), Button).PerformClick()
+            GoForBseReliance(lfrmMain)
             WaitUntil(Function() Chart.modStartUp.gobjChartsColl.ContainsKey("500001^1^1"))
             Dim lobjChartX As AxSTOCKCHARTXLib.AxStockChartX = CType(Chart.modStartUp.gobjChartsColl("500001^1^1"), Chart.frmChart).StockChartX1
             Assert.Equal(3, lobjChartX.RecordCount)

@@ -136,9 +136,9 @@ Public Class ExcelTests
     End Sub
 
     ' An Excel add-in connects to the local server socket (here on a free port in place of the fixed
-    ' 2222, which another program may hold) and sends one equity and one derivative order line.
-    <Fact>
-    Public Sub OrderLinesFromExcel_ArePlacedAndTheirResultsComeBack()
+    ' 2222, which another program may hold) with demo logged in; pobjUse is given its writer and
+    ' reader, the stand-in's order book and the number of orders in it before.
+    Private Sub WithExcelAddIn(ByVal pobjUse As Action(Of IO.StreamWriter, IO.StreamReader, TradingServer.OrderBook, Integer))
         Login("demo", "demo123")
         Dim lobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         lobjListener.Start()
@@ -152,6 +152,14 @@ Public Class ExcelTests
             Dim lobjWriter As New IO.StreamWriter(lobjExcel.GetStream()) With {.AutoFlush = True}
             lobjWriter.Write("ExcelId" & vbCrLf)
             WaitUntil(Function() Is_ExcelOpen())
+            pobjUse(lobjWriter, lobjReader, lobjBook, lintBefore)
+        End Using
+    End Sub
+
+    ' The add-in sends one equity and one derivative order line; both are placed and answered.
+    <Fact>
+    Public Sub OrderLinesFromExcel_ArePlacedAndTheirResultsComeBack()
+        WithExcelAddIn(Sub(lobjWriter, lobjReader, lobjBook, lintBefore)
             lobjWriter.Write("EXCEL~1~AddOrder|BUY|NSE|Equity|INFY|EQ||||3|1500|DEMO01|False" & vbCrLf)
             Assert.Equal("Order Submitted", lobjReader.ReadLine().Trim())
             WaitUntil(Function() lobjBook.Orders.Count > lintBefore)
@@ -164,30 +172,18 @@ Public Class ExcelTests
             Dim lobjFuture As TradingServer.TradeOrder = lobjBook.Orders.Last()
             Assert.Equal(35001L, CLng(lobjFuture.Instrument.Token))
             Assert.Equal(100L, lobjFuture.Quantity)
-        End Using
+        End Sub)
     End Sub
 
     ' A derivative order line whose quantity cell is blank places no order, and the sheet is told so.
     <Fact>
     Public Sub OrderLineFromExcelWithNoQuantity_IsAnsweredWithTheFailure()
-        Login("demo", "demo123")
-        Dim lobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        lobjListener.Start()
-        gstrServerSocketPort = CType(lobjListener.LocalEndpoint, Net.IPEndPoint).Port
-        lobjListener.Stop()
-        InitializeServerSocket()
-        Dim lobjBook As TradingServer.OrderBook = TradingServer.OrderBook.Of(mobjServer.Host)
-        Dim lintBefore As Integer = lobjBook.Orders.Count
-        Using lobjExcel As New Net.Sockets.TcpClient("127.0.0.1", gstrServerSocketPort), lobjReader As New IO.StreamReader(lobjExcel.GetStream())
-            lobjExcel.ReceiveTimeout = 20000
-            Dim lobjWriter As New IO.StreamWriter(lobjExcel.GetStream()) With {.AutoFlush = True}
-            lobjWriter.Write("ExcelId" & vbCrLf)
-            WaitUntil(Function() Is_ExcelOpen())
+        WithExcelAddIn(Sub(lobjWriter, lobjReader, lobjBook, lintBefore)
             lobjWriter.Write("EXCEL~1~AddOrder|BUY|NSE|Derivatives|NIFTY|FUTIDX|31 Dec 2026|XX|-1||21000|DEMO01|False" & vbCrLf)
             Dim lstrAnswer As String = lobjReader.ReadLine().Trim()
             Assert.NotEqual("", lstrAnswer)
             Assert.NotEqual("Order Submitted", lstrAnswer)
             Assert.Equal(lintBefore, lobjBook.Orders.Count)
-        End Using
+        End Sub)
     End Sub
 End Class

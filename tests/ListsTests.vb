@@ -55,11 +55,11 @@ Public Class ListsTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub List_AddsTheReplyRowsAndColoursThemByTheRules()
+    ''' <summary>a list shown with colours on and the reply set, its rules read from pstrRules (lines of ListColors.txt); pobjUse checks it</summary>
+    Private Shared Sub WithColourRules(ByVal pstrRules As String, ByVal pobjUse As Action(Of InheritedList.InheritedList))
         Dim lstrFolder As String = Path.Combine(Path.GetTempPath(), "liststest" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.Combine(lstrFolder, "0"))
-        File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), "frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "|" & vbLf)
+        File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), pstrRules)
         InheritedList.InheritedList.ListColorController = New MyColorConfiguration.ColorController(0, lstrFolder, False)
         Dim lblnUseColors As Boolean = InheritedList.InheritedList.USE_COLORS
         InheritedList.InheritedList.USE_COLORS = True
@@ -67,9 +67,7 @@ Public Class ListsTests
         Try
             Using Host(lvwList)
                 lvwList.SetMessage(REPLY)
-                Assert.Equal(2, lvwList.Items.Count)
-                Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
-                Assert.NotEqual(Drawing.Color.Red.ToArgb, lvwList.Items(0).SubItems(0).BackColor.ToArgb)
+                pobjUse(lvwList)
             End Using
         Finally
             InheritedList.InheritedList.ListColorController = Nothing
@@ -77,28 +75,26 @@ Public Class ListsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub List_AddsTheReplyRowsAndColoursThemByTheRules()
+        WithColourRules("frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "|" & vbLf,
+                        Sub(lvwList)
+                            Assert.Equal(2, lvwList.Items.Count)
+                            Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
+                            Assert.NotEqual(Drawing.Color.Red.ToArgb, lvwList.Items(0).SubItems(0).BackColor.ToArgb)
+                        End Sub)
+    End Sub
+
     ' A rule that gives only a back colour leaves the fore colour that another rule gave the row:
     ' the blank colour of a rule changes nothing (ListColors.txt), it is not put in as Color.Empty.
     <Fact>
     Public Sub List_KeepsTheForeColourOfARuleWhereAnotherGivesOnlyABackColour()
-        Dim lstrFolder As String = Path.Combine(Path.GetTempPath(), "liststest" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(Path.Combine(lstrFolder, "0"))
-        File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), "frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "||" & vbLf &
-                                                                           "frmListTest|2|Qty|0|>|6||" & Drawing.Color.Blue.ToArgb & "|" & vbLf)
-        InheritedList.InheritedList.ListColorController = New MyColorConfiguration.ColorController(0, lstrFolder, False)
-        Dim lblnUseColors As Boolean = InheritedList.InheritedList.USE_COLORS
-        InheritedList.InheritedList.USE_COLORS = True
-        Dim lvwList As New InheritedList.InheritedList
-        Try
-            Using Host(lvwList)
-                lvwList.SetMessage(REPLY)
-                Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
-                Assert.Equal(Drawing.Color.Blue.ToArgb, lvwList.Items(1).SubItems(0).ForeColor.ToArgb)
-            End Using
-        Finally
-            InheritedList.InheritedList.ListColorController = Nothing
-            InheritedList.InheritedList.USE_COLORS = lblnUseColors
-        End Try
+        WithColourRules("frmListTest|1|Qty|0|>|6|" & Drawing.Color.Red.ToArgb & "||" & vbLf &
+                        "frmListTest|2|Qty|0|>|6||" & Drawing.Color.Blue.ToArgb & "|" & vbLf,
+                        Sub(lvwList)
+                            Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
+                            Assert.Equal(Drawing.Color.Blue.ToArgb, lvwList.Items(1).SubItems(0).ForeColor.ToArgb)
+                        End Sub)
     End Sub
 
     ' A click on a number column's header sorts it (high to low first) with the blank cells after
