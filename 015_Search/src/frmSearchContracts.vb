@@ -108,6 +108,7 @@ Partial Public Class frmSearchContracts
     Private lstrStringBuilder As StringBuilder
     Private mblnsearchincomplete As Boolean
     Private mstrReceiveFunctionName As String
+    Private mobjSearchError As Exception
 
 #End Region
 
@@ -330,6 +331,7 @@ Partial Public Class frmSearchContracts
                 End If
 
             End If
+            Me.Cursor = Cursors.Default
             txtSymbol.Text = ""
         Else : MyMessage.Show("Please Select a Contract Or Security To Add", , GUI.Constants.MY_TITLE, CustomDialogIcons.Tick)
         End If
@@ -415,7 +417,11 @@ Partial Public Class frmSearchContracts
             End If
 
         Catch ex As Exception
-
+            If Not mobjScriptMasterBW.IsBusy Then
+                Me.Cursor = Cursors.Default
+                mblnsearchincomplete = False
+            End If
+            MyMessage.Show(ex.Message, , GUI.Constants.MY_TITLE, CustomDialogIcons.Alert)
         End Try
 
 
@@ -783,6 +789,7 @@ Partial Public Class frmSearchContracts
                     lstrStringBuilder.Append("~")
                 End While
             Catch ex As Exception
+                mobjSearchError = ex
             Finally
                 If Not lsqlreader Is Nothing Then
                     lsqlreader.Close()
@@ -862,6 +869,7 @@ Partial Public Class frmSearchContracts
                 End While
 
             Catch ex As Exception
+                mobjSearchError = ex
             Finally
                 If Not lsqlreader Is Nothing Then
                     lsqlreader.Close()
@@ -974,6 +982,7 @@ Partial Public Class frmSearchContracts
                     lstrStringBuilder.Append("~")
                 End While
             Catch ex As Exception
+                mobjSearchError = ex
             Finally
                 If Not lsqlreader Is Nothing Then
                     lsqlreader.Close()
@@ -1073,6 +1082,7 @@ Partial Public Class frmSearchContracts
                     lstrStringBuilder.Append("~")
                 End While
             Catch ex As Exception
+                mobjSearchError = ex
             Finally
                 If Not lsqlreader Is Nothing Then
                     lsqlreader.Close()
@@ -1334,8 +1344,9 @@ Partial Public Class frmSearchContracts
         ElseIf cboMarket.SelectedIndex < 0 Then
             MyMessage.Show("Please Select A Market", , GUI.Constants.MY_TITLE, CustomDialogIcons.Tick) : Return
         End If
-        ' This flag is set here and cleared only in RunWorkerCompleted, so it blocks a second
-        ' Refresh while the worker runs. RunWorkerAsync throws if it is called on a busy worker.
+        ' This flag is set here and cleared in RunWorkerCompleted, or when the search fails before
+        ' the worker starts, so it blocks a second Refresh while the worker runs. RunWorkerAsync
+        ' throws if it is called on a busy worker.
         ' FindScrip starts searches without touching this flag.
         If mblnsearchincomplete Then Exit Sub
         mblnsearchincomplete = True
@@ -1359,11 +1370,11 @@ Partial Public Class frmSearchContracts
                                  ctlExpiryDate.ExpiryDate, _
                                  txtSymbol.Text)
             End If
-            If lvwSearchedContracts.Items.Count > 0 Then
-                lvwSearchedContracts.Items.Item(0).Selected = True
-                Me.AcceptButton = btnAdd
-            End If
         Catch ex As Exception
+            If Not mobjScriptMasterBW.IsBusy Then
+                Me.Cursor = Cursors.Default
+                mblnsearchincomplete = False
+            End If
             MyMessage.Show(ex.Message, , GUI.Constants.MY_TITLE, CustomDialogIcons.Alert)
         End Try
     End Sub
@@ -1401,7 +1412,7 @@ Partial Public Class frmSearchContracts
         End If
 
         ' The automatic search passes no group or company and bypasses RefreshForm's busy flag.
-        If pblnAutoRefresh Then
+        If pblnAutoRefresh AndAlso Not mobjScriptMasterBW.IsBusy Then
 
             If mintMarketID = MKT_EQUITY_VALUE Then
                 SearchSecurities(mintExchangeID, _
@@ -1724,7 +1735,7 @@ Partial Public Class frmSearchContracts
         End Select
     End Sub
     ' Stands in for user32's GetInputState, which Mono cannot call: input may be pending, so DoEvents runs.
-    Private Function GetInputState() As Long
+    Private Function GetInputState() As Integer
         Return 1
     End Function
     Private Sub lvwSearchedContracts_KeyDown(ByVal sender As Object, _
@@ -1738,8 +1749,8 @@ Partial Public Class frmSearchContracts
     End Sub
 
     Private Sub lvwSearchedContracts_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwSearchedContracts.LostFocus
-        ' Enter goes back to Refresh once the list loses focus. RefreshForm switches it to Add
-        ' when the list has rows.
+        ' Enter goes back to Refresh once the list loses focus. A finished Refresh search switches
+        ' it to Add when the list has rows.
         Me.AcceptButton = btnRefresh
     End Sub
 
@@ -1774,7 +1785,15 @@ Partial Public Class frmSearchContracts
         lvwSearchedContracts.SetMessage(lobjRecordHelper)
         lvwSearchedContracts.EndUpdate()
         Me.Cursor = Cursors.Default
+        If Not mobjSearchError Is Nothing Then
+            MyMessage.Show(mobjSearchError.Message, , GUI.Constants.MY_TITLE, CustomDialogIcons.Alert)
+            mobjSearchError = Nothing
+        End If
         lvwSearchedContracts.Select()
+        If mblnsearchincomplete AndAlso lvwSearchedContracts.Items.Count > 0 Then
+            lvwSearchedContracts.Items.Item(0).Selected = True
+            Me.AcceptButton = btnAdd
+        End If
         mobjScriptMasterBW.Dispose()
         ' The flag is cleared last, so a new search can start only after the buffer has been
         ' handed to the list.
