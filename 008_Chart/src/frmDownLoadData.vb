@@ -435,7 +435,6 @@ Public Class frmDownLoadData
                 Me.Cursor = Cursors.Default
                 Me.lvwSearchedContracts.Select()
             End If
-        Catch ex As Exception
         Finally
             Me.Cursor = Cursors.Default
         End Try
