@@ -125,9 +125,9 @@ Public Class MyContractFieldController
                         ' Hashtable.Add throws on a repeated key, so two rows for one pair whose
                         ' CommonName matches after Trim and ToUpper make the whole lookup fall
                         ' into the outer Catch and return Nothing. The pair is then treated as
-                        ' unsupported. ActualName is not trimmed, so 'BCNSERIESNAME ' keeps its
-                        ' trailing space.
-                        lhshValues.Add(lobjReader.Item("CommonName").ToString.Trim.ToUpper, lobjReader.Item("ActualName").ToString)
+                        ' unsupported. ActualName is trimmed too, so 'BCNSERIESNAME ' names its
+                        ' column.
+                        lhshValues.Add(lobjReader.Item("CommonName").ToString.Trim.ToUpper, lobjReader.Item("ActualName").ToString.Trim)
                         lblnRowsExtracted = True
                     End While
                     ' At least one row must exist. Otherwise the pair counts as unsupported and no

@@ -85,10 +85,10 @@ Imports System.Reflection
                     While lobjSQLDataReader.Read
                         ' Keys are trimmed and upper-cased, so "BoardLotQuantity",
                         ' "BOARDLOTQUANTITY " and "boardlotquantity" all reach the same property.
-                        ' ActualName is stored exactly as read and is not trimmed. Two rows with
-                        ' the same CommonName for one pair make Hashtable.Add throw, and the outer
-                        ' catch then returns Nothing for the whole pair.
-                        lobjHash.Add(lobjSQLDataReader("CommonName").ToString.Trim.ToUpper, lobjSQLDataReader("ActualName").ToString)
+                        ' ActualName is trimmed too. Two rows with the same CommonName for one pair
+                        ' make Hashtable.Add throw, and the outer catch then returns Nothing for the
+                        ' whole pair.
+                        lobjHash.Add(lobjSQLDataReader("CommonName").ToString.Trim.ToUpper, lobjSQLDataReader("ActualName").ToString.Trim)
                         lblnAdd = True
                     End While
                     ' A pair with no rows yields Nothing rather than an empty object. Callers rely
