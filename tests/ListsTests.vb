@@ -112,7 +112,7 @@ Public Class ListsTests
     Private Shared Function NewScripSearch() As Search.frmSearchContracts
         ' The search reports through a BackgroundWorker: its events must come back to this thread, which pumps them.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(New String() {"2^1", "1^1", "2^2"})
+        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.InitializeEMS(New String() {"2^1", "1^1", "2^2", "1^2"})
         Search.frmSearchContracts.BusinessLogic = Utilities.BusinessLogic.GetInstance
         Dim lfrmSearch As New Search.frmSearchContracts
         lfrmSearch.Show()
@@ -151,6 +151,21 @@ Public Class ListsTests
         WaitUntil(Function() lvwFound.Columns.Count > 0 AndAlso lvwFound.IsEmptyListMsgShown)
         Assert.Equal(0, lvwFound.GetItemCount)
         Assert.True(lvwFound.IsEmptyListMsgShown)
+        lfrmSearch.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ScripSearch_RefreshListsTheBseFutureSelectedForAdd()
+        Dim lfrmSearch As Search.frmSearchContracts = NewScripSearch()
+        lfrmSearch.ExchangeId = 1
+        lfrmSearch.MarketId = 2
+        Using CloseMessages()
+            CType(lfrmSearch.Controls.Find("btnRefresh", True)(0), Button).PerformClick()
+            Dim lvwFound As InheritedList.InheritedVirtualListfast = SearchGrid(lfrmSearch)
+            Assert.True(WaitUntil(Function() lvwFound.SelectedIndices.Count > 0))
+            Assert.Equal("SENSEX", lvwFound.GetItemAt(0, 3))
+            Assert.Same(lfrmSearch.Controls.Find("btnAdd", True)(0), lfrmSearch.AcceptButton)
+        End Using
         lfrmSearch.Dispose()
     End Sub
 
