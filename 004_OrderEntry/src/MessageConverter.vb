@@ -162,21 +162,17 @@ Public Class MessageConverter
         If (Not (mobjMessageStructureQueue Is Nothing)) Then
 
             ' To avoid race condition lock the Queue object while reading the elements from it 
+            ' and while modifying the current msg structure
             SyncLock mobjMessageStructureQueue
 
                 'Get top item from queue 
                 Dim strTopMsgStructFromQueue As String = If(mobjMessageStructureQueue.Count > 0, CStr(mobjMessageStructureQueue.Peek()), Nothing)
 
-                ' To avoid race condition hold the queue lock while modifying the current msg structure
-                SyncLock mobjMessageStructureQueue
-
-                    If (Not pstrNew61MsgStruct.Trim.Equals(strTopMsgStructFromQueue)) Then
-                        mstrCurrentMsgStructure = pstrNew61MsgStruct
-                    Else
-                        mstrCurrentMsgStructure = CStr(mobjMessageStructureQueue.Dequeue())
-                    End If
-
-                End SyncLock
+                If (Not pstrNew61MsgStruct.Trim.Equals(strTopMsgStructFromQueue)) Then
+                    mstrCurrentMsgStructure = pstrNew61MsgStruct
+                Else
+                    mstrCurrentMsgStructure = CStr(mobjMessageStructureQueue.Dequeue())
+                End If
 
             End SyncLock
 
