@@ -57,7 +57,7 @@ Public Class CashOrderEntry
     ''' <summary>
     ''' Copies every public property of the source onto this instance, matched by name through
     ''' reflection. Any exception ends the copy silently. The response delegate is assigned after
-    ''' the copy, or in the Catch when the copy fails.
+    ''' the copy, whether or not it failed.
     ''' </summary>
     Public Sub New(ByVal pobjCashOrderInfo As CashOrderInfo)
         Try
@@ -78,12 +78,11 @@ Public Class CashOrderEntry
                     End If
                 Next
             End If
-            mobjMessageArrivedDelegate = Nothing
-            ' Passed to GetDataFromServer so HTTP replies reach OrderResponseArrived.
-            mobjMessageArrivedDelegate = AddressOf OrderResponseArrived
         Catch objException As Exception
-            mobjMessageArrivedDelegate = AddressOf OrderResponseArrived
         End Try
+        mobjMessageArrivedDelegate = Nothing
+        ' Passed to GetDataFromServer so HTTP replies reach OrderResponseArrived.
+        mobjMessageArrivedDelegate = AddressOf OrderResponseArrived
     End Sub
 
     ''' <summary>

@@ -131,15 +131,14 @@ Public Class DerivativesOrderEntry
                     End If
                 Next
             End If
-            ' The response delegate is created after the copy loop inside the same Try. If
-            ' copying throws, the Catch creates it, so HTTP replies for this instance are still
-            ' delivered.
-            mobjMessageArrivedDelegate = Nothing
-            mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
 
         Catch ex As Exception
-            mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
+
         End Try
+        ' The response delegate is created after the copy loop, also when copying throws, so HTTP
+        ' replies for this instance are still delivered.
+        mobjMessageArrivedDelegate = Nothing
+        mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
     End Sub
 
 #End Region
