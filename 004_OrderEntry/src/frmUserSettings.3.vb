@@ -70,8 +70,8 @@ Partial Public Class frmUserSettings
 
             If txtTickerNoOfPanels.Visible = True Then
                 ' CInt throws on blank or non-numeric text, which ends up in the catch below,
-                ' where its message is shown. The accepted range is 1 to 10 inclusive, and it is checked only while the
-                ' field is visible.
+                ' where its message is shown. The accepted range is 1 to 10 inclusive, and it is
+                ' checked only while the field is visible.
                 If (CInt(txtTickerNoOfPanels.Text) < 1 Or CInt(txtTickerNoOfPanels.Text) > 10) Then
                     MyMessage.Show("No.of TradeTicker Panels Should be Greater than 0 and Less than " & CStr(10), gstrMyTitle, CStr(0))
                     txtTickerNoOfPanels.Focus()
