@@ -10,7 +10,7 @@ Public Class DerivativesOrderInfo
 
     ''' <summary>
     ''' Ids of the fields a message about a derivatives order points at. Volume is 9 and Price 10,
-    ''' as the order leg's prompts (BuySellFuturesControl.5) expect.
+    ''' as the order leg's prompts (BuySellFuturesControl.SaveAndCombos.vb) expect.
     ''' </summary>
     Public Enum AddDerivativesOrderPropertyId
         Exchange = 1
