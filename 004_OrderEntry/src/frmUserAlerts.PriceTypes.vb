@@ -187,7 +187,7 @@ Partial Public Class frmUserAlerts
                             ' Selected by IndexName, ignoring case. With no match the combo keeps
                             ' its previous selection and text.
                             For Each lobjItem As IndexItem In cboUAIndexName.Items
-                                If CStr(lobjItem.IndexName.ToUpper) = lstrValue.ToString.ToUpper Then
+                                If lobjItem.IndexName.ToUpper = lstrValue.ToString.ToUpper Then
                                     cboUAIndexName.SelectedItem = lobjItem
                                     cboUAIndexName.Text = lstrValue
                                 End If

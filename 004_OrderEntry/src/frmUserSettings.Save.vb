@@ -271,8 +271,8 @@ Partial Public Class frmUserSettings
 
             ' The font is stored as "family,size,style", with the style as the FontStyle number.
             ' For example, Arial 9pt Bold gives "Arial,9,1".
-            gobjInteractiveMessageFont = CStr(lblSETInteractiveFont.Font.FontFamily.Name.ToString) + "," + lblSETInteractiveFont.Font.Size.ToString + "," + CStr(lblSETInteractiveFont.Font.Style)
-            gobjIndicesFont = CStr(lblIndicesFontSelector.Font.FontFamily.Name.ToString) + "," + lblIndicesFontSelector.Font.Size.ToString + "," + CStr(lblIndicesFontSelector.Font.Style)
+            gobjInteractiveMessageFont = lblSETInteractiveFont.Font.FontFamily.Name.ToString + "," + lblSETInteractiveFont.Font.Size.ToString + "," + CStr(lblSETInteractiveFont.Font.Style)
+            gobjIndicesFont = lblIndicesFontSelector.Font.FontFamily.Name.ToString + "," + lblIndicesFontSelector.Font.Size.ToString + "," + CStr(lblIndicesFontSelector.Font.Style)
 
             gfrmMDIMain.SetIndicesFont = New Font(lblIndicesFontSelector.Font.FontFamily.Name.ToString(), lblIndicesFontSelector.Font.Size, lblIndicesFontSelector.Font.Style)
 

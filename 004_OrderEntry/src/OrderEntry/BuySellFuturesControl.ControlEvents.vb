@@ -38,7 +38,7 @@ Partial Public Class BuySellFuturesControl
                 If gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_NSE_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_NCDEX_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_GBOT_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_MCX_VALUE Then
                     ' OrElse keeps CDbl from seeing an empty trigger. A non-numeric trigger
                     ' throws, and the Catch leaves the book type empty.
-                    If CStr(mobjOrderEntry.TriggerPrice.Trim) = "" OrElse CDbl(mobjOrderEntry.TriggerPrice.Trim) = 0 Then
+                    If mobjOrderEntry.TriggerPrice.Trim = "" OrElse CDbl(mobjOrderEntry.TriggerPrice.Trim) = 0 Then
                         lstrOrderType = Constants.General.ORDER_TYPE_RL
                     Else
                         lstrOrderType = Constants.General.ORDER_TYPE_SL
@@ -262,7 +262,7 @@ Partial Public Class BuySellFuturesControl
         'This was done purposefully so as to prevent a '000000000WIPRO000000000' type of input
         Dim delim() As Char = {"."c, "-"c}
         Dim oStrBuild As New System.Text.StringBuilder
-        oStrBuild.Append(CStr(""))
+        oStrBuild.Append("")
         Dim oTextBox As TextBox
         oTextBox = CType(sender, TextBox)
         ' Only the numeric pieces between '.' and '-' are kept, so signs and decimal points are

@@ -225,7 +225,7 @@ Partial Public Class BuySellFuturesControl
                 mobjOrderEntry.Symbol = mobjOrderEntry.ContractInfo.Symbol
                 mobjOrderEntry.Name = mobjOrderEntry.ContractInfo.Name
                 mobjOrderEntry.ExpiryDate = mobjOrderEntry.ContractInfo.DisplayExpiryDate
-                mobjOrderEntry.StrikePrice = CStr(mobjOrderEntry.ContractInfo.DisplayStrikePrice)
+                mobjOrderEntry.StrikePrice = mobjOrderEntry.ContractInfo.DisplayStrikePrice
                 mobjOrderEntry.OptionType = mobjOrderEntry.ContractInfo.OptionType
                 ' MCX, GBOT and USE currency default to a volume of 1. Every other exchange and
                 ' market defaults to the contract's board lot quantity.

@@ -214,7 +214,7 @@ Public Class DerivativesOrderEntry
             Me.Symbol = Me.ContractInfo.Symbol
             Me.Name = Me.ContractInfo.Name
             Me.ExpiryDate = Me.ContractInfo.DisplayExpiryDate
-            Me.StrikePrice = CStr(Me.ContractInfo.DisplayStrikePrice)
+            Me.StrikePrice = Me.ContractInfo.DisplayStrikePrice
             Me.OptionType = Me.ContractInfo.OptionType
             Me.Token = Me.ContractInfo.Id
         End If

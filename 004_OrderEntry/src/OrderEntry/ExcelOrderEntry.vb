@@ -616,12 +616,12 @@ Public Class ExcelOrderEntry
 
         ' The market text is compared without regard to case. Commodities keep their retention
         ' status while derivatives and currency clear it.
-        If (pobjDerivativeOrderEntry.Market.Trim.ToUpper = CType(Constants.General.MKT_DERIVATIVE, String).ToUpper) _
-        OrElse (pobjDerivativeOrderEntry.Market.Trim.ToUpper = CType(Constants.General.MKT_CURRENCY, String).ToUpper) Then
+        If (pobjDerivativeOrderEntry.Market.Trim.ToUpper = Constants.General.MKT_DERIVATIVE.ToUpper) _
+        OrElse (pobjDerivativeOrderEntry.Market.Trim.ToUpper = Constants.General.MKT_CURRENCY.ToUpper) Then
             pobjDerivativeOrderEntry.GoodTillCancel = ""
             pobjDerivativeOrderEntry.OrderRetentionStatus = ""
             pobjDerivativeOrderEntry.GoodTillDate = ""
-        ElseIf (pobjDerivativeOrderEntry.Market.Trim.ToUpper = CType(Constants.General.MKT_COMMODITIES, String).ToUpper) Then
+        ElseIf (pobjDerivativeOrderEntry.Market.Trim.ToUpper = Constants.General.MKT_COMMODITIES.ToUpper) Then
             pobjDerivativeOrderEntry.GoodTillCancel = ""
             pobjDerivativeOrderEntry.GoodTillDate = ""
         End If
