@@ -379,7 +379,7 @@ Namespace OrderEntry
             End If
 
             txtDisclosedVolume.Text = mobjOrderEntry.DisclosedVolume
-            ' Changed To remove Backoffice ID Null Pointer Issue Entry
+            ' Clears the back office ID before it is filled in below.
             ctlBackOfficeId.ResetText()
             If Not gblnIVRS_Configured Then
 
