@@ -41,7 +41,7 @@ Partial Public Class BuySellFuturesControl
 
             '! If volume is blank - Don't call save order again
 
-            If lintCount = 9 AndAlso txtVolume.Text.Length > 0 Then
+            If lintCount = OrderEntry.DerivativesOrderInfo.AddDerivativesOrderPropertyId.Volume AndAlso txtVolume.Text.Length > 0 Then
                 '! check for minorder and maxOrder
                 If lstrMessage IsNot Nothing AndAlso lstrMessage.Length > 0 AndAlso (UCase(lstrMessage).IndexOf("MAX") >= 0 OrElse UCase(lstrMessage).IndexOf("MIN") >= 0) Then
                     If MyMessage.Show(lstrMessage & ControlChars.NewLine & " Do you want to proceed ?", gstrMyTitle, mstrTitle, CustomDialogButtons.YesNo, CustomDialogIcons.Question) = CustomDialogResults.Yes Then
@@ -56,7 +56,7 @@ Partial Public Class BuySellFuturesControl
             End If
             ' A protection-percentage warning resaves with the third flag False, unlike the volume
             ' warnings.
-            If lintCount = 10 AndAlso txtPrice.Text.Length > 0 AndAlso lstrMessage IsNot Nothing AndAlso lstrMessage.Length > 0 AndAlso UCase(lstrMessage).IndexOf("PROT %") >= 0 Then
+            If lintCount = OrderEntry.DerivativesOrderInfo.AddDerivativesOrderPropertyId.Price AndAlso txtPrice.Text.Length > 0 AndAlso lstrMessage IsNot Nothing AndAlso lstrMessage.Length > 0 AndAlso UCase(lstrMessage).IndexOf("PROT %") >= 0 Then
                 If MyMessage.Show(lstrMessage & ControlChars.NewLine & " Do you want to proceed ?", gstrMyTitle, mstrTitle, CustomDialogButtons.YesNo, CustomDialogIcons.Question) = CustomDialogResults.Yes Then
                     llngRet = mobjOrderEntry.SaveOrder(lstrMessage, lintCount, True, True, False, False)
                     blnTriggerWarningError = True
@@ -66,7 +66,7 @@ Partial Public Class BuySellFuturesControl
             End If
 
 
-            If lintCount = 90 AndAlso txtVolume.Text.Length > 0 AndAlso txtPrice.Text.Trim.Length > 0 Then
+            If lintCount = OrderEntry.OrderInfo.AddOrderPropertyId.Price AndAlso txtVolume.Text.Length > 0 AndAlso txtPrice.Text.Trim.Length > 0 Then
                 If lstrMessage IsNot Nothing AndAlso lstrMessage.Length > 0 AndAlso (UCase(lstrMessage).IndexOf("MAX") >= 0 OrElse UCase(lstrMessage).IndexOf("MIN") >= 0) Then
                     If MyMessage.Show(lstrMessage & ControlChars.NewLine & " Do you want to proceed ?", gstrMyTitle, mstrTitle, CustomDialogButtons.YesNo, CustomDialogIcons.Question) = CustomDialogResults.Yes Then
                         ' If the user already accepted a volume warning above, the first flag
