@@ -285,7 +285,7 @@ Namespace OrderEntry
             ' Modes 1 and 3 copy every field. Mode 2 keeps exchange, symbol and series from the
             ' existing order and always takes the sub-user back office ID. Any other mode copies
             ' only the segment value.
-            If mobjOrderEntry.Mode = 1 OrElse mobjOrderEntry.Mode = 3 Then
+            If mobjOrderEntry.Mode = CashOrderInfo.Modes.AddMode OrElse mobjOrderEntry.Mode = CashOrderInfo.Modes.ArbitrageMode Then
                 mobjOrderEntry.Exchange = cboExchange.Text
                 mobjOrderEntry.Symbol = txtSymbol.Text.Trim()
                 mobjOrderEntry.Series = txtSeries.Text.Trim()
@@ -317,7 +317,7 @@ Namespace OrderEntry
                 mobjOrderEntry.OrderType = cboBookType.Text.Trim()
                 mobjOrderEntry.BookType = cboBookType.Text.Trim()
 
-            ElseIf mobjOrderEntry.Mode = 2 Then
+            ElseIf mobjOrderEntry.Mode = CashOrderInfo.Modes.QueryMode Then
                 mobjOrderEntry.Volume = txtVolume.Text.Trim()
                 mobjOrderEntry.DisclosedVolume = txtDisclosedVolume.Text.Trim()
                 mobjOrderEntry.Price = txtPrice.Text.Trim()
@@ -387,7 +387,7 @@ Namespace OrderEntry
                 ' For Mode 1, a non-blank account prefix takes precedence over the order's back
                 ' office ID. RETAIN_CLIENT below can still replace both with the previous order's
                 ' ID.
-                If (mobjOrderEntry.Mode = 1 AndAlso gstrAccountPrefix.Trim.Length > 0) Then
+                If (mobjOrderEntry.Mode = CashOrderInfo.Modes.AddMode AndAlso gstrAccountPrefix.Trim.Length > 0) Then
                     ctlBackOfficeId.SetTxtBackOfficeId = gstrAccountPrefix
                 Else
                     ctlBackOfficeId.SetTxtBackOfficeId = mobjOrderEntry.BackOfficeId
@@ -395,7 +395,7 @@ Namespace OrderEntry
 
 
                 If RETAIN_CLIENT Then
-                    If mobjOrderEntry.Mode = 1 OrElse mobjOrderEntry.Mode = 3 Then
+                    If mobjOrderEntry.Mode = CashOrderInfo.Modes.AddMode OrElse mobjOrderEntry.Mode = CashOrderInfo.Modes.ArbitrageMode Then
                         If BACKOFFICE_ID_OF_PREVIOUS_ORDER.Trim.Length > 0 Then
                             ctlBackOfficeId.SetTxtBackOfficeId = BACKOFFICE_ID_OF_PREVIOUS_ORDER
                             SetParticipantCodeOnBackOfficeIDChanged()
@@ -484,7 +484,7 @@ Namespace OrderEntry
                     txtTriggerPrice.Text = mobjOrderEntry.TriggerPrice
                     txtTriggerPrice.Enabled = True
 
-                    If mobjOrderEntry.Mode = 2 AndAlso gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange) = EX_BSE_VALUE Then
+                    If mobjOrderEntry.Mode = CashOrderInfo.Modes.QueryMode AndAlso gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange) = EX_BSE_VALUE Then
                         cboBookType.Enabled = False
                     End If
 
@@ -502,7 +502,7 @@ Namespace OrderEntry
             Call FillSegmentValues()
             ' Setting SelectedValue restores the saved segment, and the resulting selection change
             ' can reapply the segment's delivery rule.
-            If mobjOrderEntry.Mode = 2 Then
+            If mobjOrderEntry.Mode = CashOrderInfo.Modes.QueryMode Then
                 txtVolume.Focus()
                 CmbSegment.SelectedValue = mobjOrderEntry.SegmentValue
 

@@ -31,10 +31,10 @@ Partial Public Class BuySellFuturesControl
     Private Sub SetOrderType()
         Dim lstrOrderType As String = String.Empty
         Try
-            If Me.mobjOrderEntry.Mode = 1 Then
+            If Me.mobjOrderEntry.Mode = enumOrderMode.AddOrder Then
                 lstrOrderType = ""
                 Exit Sub
-            ElseIf Me.mobjOrderEntry.Mode = 2 Then
+            ElseIf Me.mobjOrderEntry.Mode = enumOrderMode.ModifyOrder Then
                 If gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_NSE_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_NCDEX_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_GBOT_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = Constants.General.EX_MCX_VALUE Then
                     ' OrElse keeps CDbl from seeing an empty trigger. A non-numeric trigger
                     ' throws, and the Catch leaves the book type empty.
@@ -293,8 +293,8 @@ Partial Public Class BuySellFuturesControl
     End Sub
 
     Private Sub mnuOrderEntry_Popup(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOrderEntry.Popup
-        If Me.mobjOrderEntry.Mode <> 2 Then
-            If Me.mobjOrderEntry.Mode = 1 Then
+        If Me.mobjOrderEntry.Mode <> enumOrderMode.ModifyOrder Then
+            If Me.mobjOrderEntry.Mode = enumOrderMode.AddOrder Then
                 Exit Sub
             End If
         Else
@@ -312,7 +312,7 @@ Partial Public Class BuySellFuturesControl
 
     Private Sub ctlBackOfficeId_BackOfficeIdChanged() Handles ctlBackOfficeId.BackOfficeIdChanged
         ' Only in Mode 3 is the change passed on through BackOfficeIdChanged.
-        If Me.mobjOrderEntry.Mode = 3 Then
+        If Me.mobjOrderEntry.Mode = enumOrderMode.AddArbitrage Then
             RaiseEvent BackOfficeIdChanged(Me, ctlBackOfficeId.SubUserBackOfficeId)
         End If
         SetParticipantCodeOnBackOfficeIDChanged()
@@ -343,7 +343,7 @@ Partial Public Class BuySellFuturesControl
     Private Sub txtVolume_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtVolume.TextChanged
         ' Only Mode 3 forwards quantity edits. A value received through ReceiveQuantityChange also
         ' passes through here and is raised again in that mode.
-        If Me.mobjOrderEntry.Mode = 3 Then
+        If Me.mobjOrderEntry.Mode = enumOrderMode.AddArbitrage Then
             RaiseEvent QuantityChanged(Me, txtVolume.Text)
         End If
     End Sub
@@ -456,7 +456,7 @@ Partial Public Class BuySellFuturesControl
                     Else
                         lblTriggerPrice.Text = "Trg Prc"
                         'If Price > 0 and the order is not being modified then reset the trigger entry
-                        If (Me.mobjOrderEntry.Mode <> 2 AndAlso cboBookType.Text <> Constants.General.ORDER_TYPE_STOPLOSS_NONCONV AndAlso cboBookType.Text <> Constants.General.ORDER_TYPE_SL AndAlso cboBookType.Text <> Constants.General.ORDER_TYPE_LIMIT) Then
+                        If (Me.mobjOrderEntry.Mode <> enumOrderMode.ModifyOrder AndAlso cboBookType.Text <> Constants.General.ORDER_TYPE_STOPLOSS_NONCONV AndAlso cboBookType.Text <> Constants.General.ORDER_TYPE_SL AndAlso cboBookType.Text <> Constants.General.ORDER_TYPE_LIMIT) Then
                             txtTriggerPrice.Text = ""
                             txtTriggerPrice.Enabled = False
 
