@@ -1453,8 +1453,8 @@ namespace SearchControl
 				if (value != null) {
 					string[] lstrDates = new string[value.Length + 1];
 					lstrDates[0] = "";
-					var _with1 = value.Length - 1;
-					for (intIndex = 0; intIndex <= _with1; intIndex++) {
+					var lintLastIndex = value.Length - 1;
+					for (intIndex = 0; intIndex <= lintLastIndex; intIndex++) {
 						lstrDates[intIndex + 1] = value[intIndex];
 					}
 				}
@@ -1476,13 +1476,13 @@ namespace SearchControl
 			}
 			
 			int i;
-			var _with2 = mlngSecurityTokens.Length - 1;
-			for (i = 0; i <= _with2; i++) {
+			var lintLastSecurityIndex = mlngSecurityTokens.Length - 1;
+			for (i = 0; i <= lintLastSecurityIndex; i++) {
 				mlngSecurityTokens[i] = -1;
 			}
 			
-			var _with3 = mlngContractTokens.Length - 1;
-			for (i = 0; i <= _with3; i++) {
+			var lintLastContractIndex = mlngContractTokens.Length - 1;
+			for (i = 0; i <= lintLastContractIndex; i++) {
 				mlngContractTokens[i] = -1;
 			}
 			
@@ -1767,8 +1767,8 @@ namespace SearchControl
 			set 	{
 				this.cmbOptionType.SelectedIndex =  -1;
 				int lintIndex;
-				var _with4 = this.cmbOptionType.Items.Count - 1;
-				for (lintIndex = 0; lintIndex <= _with4; lintIndex++) {
+				var lintLastIndex = this.cmbOptionType.Items.Count - 1;
+				for (lintIndex = 0; lintIndex <= lintLastIndex; lintIndex++) {
 					if (Operators.ConditionalCompareObjectEqual(this.cmbOptionType.Items[lintIndex], value, false)) {
 						this.cmbOptionType.SelectedIndex = lintIndex;
 						break;
@@ -1945,8 +1945,8 @@ namespace SearchControl
 				int i;
 				Utilities.ScriptCollection lcolScripts = e.Script;
 				if (lcolScripts.Count > 0) {
-					var _with5 = lcolScripts.Count - 1;
-					for (i = 0; i <= _with5; i++) {
+					var lintLastIndex = lcolScripts.Count - 1;
+					for (i = 0; i <= lintLastIndex; i++) {
 						Utilities.Security lobjScrip = (Utilities.Security)(object)lcolScripts.Item(i);
 					}
 				}
@@ -1969,8 +1969,8 @@ namespace SearchControl
 				int i;
 				Utilities.ScriptCollection lcolScripts = e.Script;
 				if (lcolScripts.Count > 0) {
-					var _with6 = lcolScripts.Count - 1;
-					for (i = 0; i <= _with6; i++) {
+					var lintLastIndex = lcolScripts.Count - 1;
+					for (i = 0; i <= lintLastIndex; i++) {
 						Utilities.Contract lcontract = (Utilities.Contract)(object)lcolScripts.Item(i);
 					}
 				}
