@@ -1947,7 +1947,7 @@ namespace SearchControl
 				if (lcolScripts.Count > 0) {
 					var lintLastIndex = lcolScripts.Count - 1;
 					for (i = 0; i <= lintLastIndex; i++) {
-						Utilities.Security lobjScrip = (Utilities.Security)(object)lcolScripts.Item(i);
+						Utilities.Security lobjScrip = (Utilities.Security)lcolScripts.Item(i);
 					}
 				}
 			}
@@ -1971,7 +1971,7 @@ namespace SearchControl
 				if (lcolScripts.Count > 0) {
 					var lintLastIndex = lcolScripts.Count - 1;
 					for (i = 0; i <= lintLastIndex; i++) {
-						Utilities.Contract lcontract = (Utilities.Contract)(object)lcolScripts.Item(i);
+						Utilities.Contract lcontract = (Utilities.Contract)lcolScripts.Item(i);
 					}
 				}
 			}

@@ -148,7 +148,7 @@ Partial Public Class UtilitiesHelper
         ''' (FUTCUR, OPTCUR...), else derivatives.
         ''' </summary>
         Public Function GetMarketIDBasedOnSegmentNInstrumentName(ByVal pstrSegmentId As String, ByVal pstrInstrumentName As String) As String
-            Select Case CStr(pstrSegmentId).Trim
+            Select Case pstrSegmentId.Trim
                 Case "1"
                     Return "1"
                 Case "2", "3"
@@ -175,7 +175,7 @@ Partial Public Class UtilitiesHelper
 
         Public Function IsValidExchange(ByVal pstrExchangeId As String) As Boolean
             Dim lintExchange As Integer
-            If Not Integer.TryParse(CStr(pstrExchangeId).Trim, lintExchange) Then Return False
+            If Not Integer.TryParse(pstrExchangeId.Trim, lintExchange) Then Return False
             If lintExchange <= 0 OrElse lintExchange >= mstrExchanges.Length Then Return False
             For lintMarket As Integer = 1 To mstrMarkets.Length - 1
                 If mintValidMarketIDs(lintExchange, lintMarket) <> 0 Then Return True
@@ -185,7 +185,7 @@ Partial Public Class UtilitiesHelper
 
         Public Function IsValidMarket(ByVal pstrMarketId As String) As Boolean
             Dim lintMarket As Integer
-            If Not Integer.TryParse(CStr(pstrMarketId).Trim, lintMarket) Then Return False
+            If Not Integer.TryParse(pstrMarketId.Trim, lintMarket) Then Return False
             If lintMarket <= 0 OrElse lintMarket >= mstrMarkets.Length Then Return False
             For lintExchange As Integer = 1 To mstrExchanges.Length - 1
                 If mintValidMarketIDs(lintExchange, lintMarket) <> 0 Then Return True
@@ -195,7 +195,7 @@ Partial Public Class UtilitiesHelper
 
         Public Function IsValidSegment(ByVal pstrSegmentId As String) As Boolean
             Dim lintSegment As Integer
-            If Not Integer.TryParse(CStr(pstrSegmentId).Trim, lintSegment) Then Return False
+            If Not Integer.TryParse(pstrSegmentId.Trim, lintSegment) Then Return False
             For lintMarket As Integer = 1 To mstrMarkets.Length - 1
                 If Array.IndexOf(mintMarketSegments(lintMarket), lintSegment) >= 0 AndAlso IsValidMarket(CStr(lintMarket)) Then Return True
             Next
