@@ -16,7 +16,7 @@ Public Class GetDataForStocks
     Public Shared Event ForceDoEvent()
 
     ''' <summary>Milliseconds.</summary>
-    Public Shared HttpTimeOut As Integer = 60000
+    Public Shared HttpTimeOut As Integer = HTTPRequestHelper.Constants.HTTPConstants.DEFAULT_TIMEOUT
     Public Shared Use_SecureConnection As Boolean = False
     Public Shared HttpCompressed As Boolean = False
     Public Shared Expect100Continue As Boolean = False

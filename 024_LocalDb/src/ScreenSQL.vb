@@ -191,7 +191,7 @@ Public Class ScreenSQL
         Dim lstrNames, lstrTypes, lstrWidths, lstrPositions As New List(Of String)
         For Each lobjField As ScreenField In lobjFields
             lstrNames.Add(lobjField.DisplayName)
-            lstrTypes.Add(If(lobjField.DataType = 2 OrElse lobjField.DataType = 3, "SRNO", "SLAO"))
+            lstrTypes.Add(If(lobjField.DataType = ScreenFieldBean.DATA_TYPE_INTEGER OrElse lobjField.DataType = ScreenFieldBean.DATA_TYPE_DOUBLE, "SRNO", "SLAO"))
             lstrWidths.Add(CStr(lobjField.Width))
             lstrPositions.Add(CStr(lobjField.Position))
         Next
