@@ -146,7 +146,7 @@ Public Class ScreenSQL
 
 #Region "Net position (LDB mode)"
     ''' <summary>Asks the host for the connection of the transaction database that holds the net position view.</summary>
-    Public Event GetDatabaseConnection(ByRef pobjDatabaseConn As SqlConnection, ByVal mintScreenId As Integer)
+    Public Event GetDatabaseConnection(ByRef pobjDatabaseConn As SqlConnection, ByVal pintScreenId As Integer)
 
     ''' <summary>Column display name (upper case) -> field index in a net position record (-1: no field, shown as "0").</summary>
     Public Property NameLocationMap() As Hashtable

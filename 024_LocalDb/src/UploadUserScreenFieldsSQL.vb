@@ -73,7 +73,7 @@ Public Class UploadUserScreenFieldsSQL
     ''' </summary>
     Public Function OnUploadUserScreenFields() As Boolean
         Dim lintErrCount As Integer = 0
-        Dim lstrReturnPassword As String
+        Dim lstrMessage As String
         Dim lobjExc As Exception
 
         RaiseEvent ProcessUserScreenFieldsMessage("")
@@ -86,13 +86,13 @@ Public Class UploadUserScreenFieldsSQL
         End Try
 
         If CreateUserScreenFieldsTable() Then
-            lstrReturnPassword = UploadUserScreenFields(mlngUserId)
+            lstrMessage = UploadUserScreenFields(mlngUserId)
             ' The upload returns its summary text on success and "" when it threw. A non-empty
             ' value therefore means a completed run, whose summary is shown through
             ' DisplayMessage.
-            If lstrReturnPassword <> "" Then
+            If lstrMessage <> "" Then
                 lintErrCount = lintErrCount + 1
-                RaiseEvent DisplayMessage(lstrReturnPassword)
+                RaiseEvent DisplayMessage(lstrMessage)
             End If
             Return True
         Else
@@ -326,7 +326,7 @@ Public Class UploadUserScreenFieldsSQL
 
         Dim lobjGenRdr As OdbcDataReader = Nothing
         Dim lintCount As Integer
-        Dim lstrInsertCommand As String
+        Dim lstrSelectQuery As String
         Dim lstrReturnString As New StringBuilder
         Dim lintIndex As Integer
         Dim lobjExc As Exception
@@ -334,7 +334,7 @@ Public Class UploadUserScreenFieldsSQL
 
 
         Try
-            lstrInsertCommand = " SELECT  Distinct USFID , USFUSID , USFModeId , USFSCRID , USFSFID , USFPosition , USFCreatedBy , USFCreatedAt , USFLastUpdatedBy , USFLastUpdatedAt , USFFIELD1 , USFFIELD2 , USFFIELD3 , USFFIELD4 , USFROWSTATE " & _
+            lstrSelectQuery = " SELECT  Distinct USFID , USFUSID , USFModeId , USFSCRID , USFSFID , USFPosition , USFCreatedBy , USFCreatedAt , USFLastUpdatedBy , USFLastUpdatedAt , USFFIELD1 , USFFIELD2 , USFFIELD3 , USFFIELD4 , USFROWSTATE " & _
                 "FROM UserScreenFields WHERE USFUSID = " & plngUsId
 
             Do While lobjGenRdr.Read()
