@@ -1,4 +1,4 @@
-' Added by the 004 (main program) helper after 011 was done: the member the order legs read.
+' The member of the login details that the order legs read.
 Partial Public Class UtilitiesHelper
 
     Partial Public Class UtilityLoginDetails
