@@ -18,7 +18,7 @@ Public Class cmpButton
     ''' <summary>
     ''' Mono draws a button's caption with TextFormatFlags.TextBoxControl (whole lines only) in the
     ''' client area less 4 pixels a side, so in the screens' buttons under 22 pixels high (51x20
-    ''' Login, 47x19 Exit ...) it drew no caption at all. Without that flag the caption is drawn.
+    ''' Login, 47x19 Exit ...) it draws no caption at all. Without that flag the caption is drawn.
     ''' .NET has no such field, and its buttons stay as they are.
     ''' </summary>
     Private Sub ShowCaptionInLowButton()
