@@ -310,7 +310,7 @@ Partial Public Class TradingRights
             ElseIf ObjCtrl.GetType.ToString = TYPE_DATE_TIME_PICKER Then
                 If ObjCtrl.Visible Then
                     mobjRecordHelper.setFieldByName(ROW_DATA_START, ObjCtrl.Name.ToString.Substring(3), CType(ObjCtrl, DateTimePicker).Value)
-                Else 'BUGID 38911 when hidden, fill values with blank
+                Else 'when hidden, fill values with blank
                     mobjRecordHelper.setFieldByName(ROW_DATA_START, ObjCtrl.Name.ToString.Substring(3), "")
                 End If
             End If

@@ -62,7 +62,7 @@ Partial Public Class BackOffice
 
     Private mblnIsNormalUser As Boolean = True
 
-    'Add following for 3.68.0 IVRS Breif 6689
+    'For IVRS
     Private mblnShowTxtBackOfficeId As Boolean
     Private mblnShowCboBackOfficeId As Boolean
     Private mobjUtilityLoginDetails As UtilityLoginDetails
