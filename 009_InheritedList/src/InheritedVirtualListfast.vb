@@ -1032,9 +1032,9 @@ Partial Public Class InheritedVirtualListfast
         Options.GenerateExecutable = False
         Options.GenerateInMemory = True
         Options.IncludeDebugInformation = False
-        Dim Providerbasic As CodeDom.Compiler.CodeDomProvider
-        Providerbasic = CodeDom.Compiler.CodeDomProvider.CreateProvider("CSharp")
-        Results = Providerbasic.CompileAssemblyFromSource(Options, source)
+        Dim Provider As CodeDom.Compiler.CodeDomProvider
+        Provider = CodeDom.Compiler.CodeDomProvider.CreateProvider("CSharp")
+        Results = Provider.CompileAssemblyFromSource(Options, source)
         Return Results
     End Function
 

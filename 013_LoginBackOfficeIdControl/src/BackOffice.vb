@@ -702,7 +702,7 @@ Public Shared Property AccountPrefix() As String
         End If
     End Sub
 
-    Private Delegate Sub mobjDel_HandleUsers(ByVal pobjUsers As UserDetails())
+    Private Delegate Sub del_HandleUsers(ByVal pobjUsers As UserDetails())
 
     ''' <summary>
     ''' Marshals the search result onto the control's thread with BeginInvoke, then polls every 5 ms
@@ -710,9 +710,9 @@ Public Shared Property AccountPrefix() As String
     ''' updated.
     ''' </summary>
     Private Sub HandleSelectedUsers(ByVal pobjUsers As UserDetails())
-        Dim lobjDel_HandleUsers As mobjDel_HandleUsers
+        Dim lobjDel_HandleUsers As del_HandleUsers
         Dim lobjDelegate As [Delegate]
-        lobjDelegate = [Delegate].CreateDelegate(GetType(mobjDel_HandleUsers), Me, "HandleSelectedUsersOnMainThread")
+        lobjDelegate = [Delegate].CreateDelegate(GetType(del_HandleUsers), Me, "HandleSelectedUsersOnMainThread")
         ' Raised on this control's own thread (no Users.txt): a BeginInvoke waited for here would never run.
         If Not InvokeRequired Then HandleSelectedUsersOnMainThread(pobjUsers) : Exit Sub
         If Not lobjDelegate Is Nothing Then
