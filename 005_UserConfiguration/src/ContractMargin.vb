@@ -338,14 +338,14 @@ Partial Public Class ContractMargin
 
       If lobjControl.GetType().ToString() = TYPE_COMBO_BOX Then
         If lobjControl.Name.ToString() = "cboCMSegmentId" Then
-          lstrValue = mobjUtilityEMS.GetSegmentId(CType(cboCMSegmentId, cmpCombobox))
+          lstrValue = mobjUtilityEMS.GetSegmentId(cboCMSegmentId)
         End If
 
         If lobjControl.Name.ToString() = "cboCMEXID" Then
-          lstrValue = mobjUtilityEMS.GetExchangeId(CType(cboCMEXID, cmpCombobox))
+          lstrValue = mobjUtilityEMS.GetExchangeId(cboCMEXID)
         End If
         If lobjControl.Name.ToString() = "cboCMMarketId" Then
-          lstrValue = mobjUtilityEMS.GetMarketId(CType(cboCMMarketId, cmpCombobox))
+          lstrValue = mobjUtilityEMS.GetMarketId(cboCMMarketId)
         End If
 
         If (lobjControl.Name.ToString() = "cboCMMarginType" _
@@ -628,11 +628,11 @@ Partial Public Class ContractMargin
       ' Futures, options and commodity segments need a contract that the selector accepts. Equity
       ' needs symbol and series both filled or both empty. With no segment chosen the check
       ' passes.
-      If CStr(cboCMSegmentId.Text.ToString().ToUpper()) = SGT_FUTURES.ToUpper Or _
-          CStr(cboCMSegmentId.Text.ToString().ToUpper()) = SGT_OPTIONS Or _
+      If cboCMSegmentId.Text.ToString().ToUpper() = SGT_FUTURES.ToUpper Or _
+          cboCMSegmentId.Text.ToString().ToUpper() = SGT_OPTIONS Or _
           cboCMSegmentId.Text.ToString().ToUpper() = SGT_COMM_CASH Or _
           cboCMSegmentId.Text.ToString().ToUpper() = SGT_COMM_FUTURES Or _
-          CStr(cboCMSegmentId.Text.ToString().ToUpper()) = SGT_COMM_OPTIONS Then
+          cboCMSegmentId.Text.ToString().ToUpper() = SGT_COMM_OPTIONS Then
 
 
         lstrMessage = ctlContractSelector.IsValidContract()
@@ -640,7 +640,7 @@ Partial Public Class ContractMargin
         If lstrMessage.Trim <> "" Then
           Return (False)
         End If
-      ElseIf CStr(cboCMSegmentId.Text.ToString().ToUpper()) = SGT_EQUITY.ToUpper Then
+      ElseIf cboCMSegmentId.Text.ToString().ToUpper() = SGT_EQUITY.ToUpper Then
         If (txtCMSymbol.Text.Trim <> "" And txtCMSeries.Text.Trim <> "") Or (txtCMSymbol.Text.Trim = "" And txtCMSeries.Text.Trim = "") Then
         Else
           Return (False)
@@ -1131,23 +1131,23 @@ Partial Public Class ContractMargin
     Dim txtValueToSet As TextBox = Nothing
     comboMargin = CType(sender, ComboBox)
 
-    Select Case CStr(comboMargin.Name).ToUpper
-      Case CStr("cboCMMarginType").ToUpper
+    Select Case comboMargin.Name.ToUpper
+      Case "cboCMMarginType".ToUpper
         txtValueToSet = txtCMValue
-      Case CStr("cboCMSpecialMarginType").ToUpper
+      Case "cboCMSpecialMarginType".ToUpper
         txtValueToSet = txtCMSpecialValue
-      Case CStr("cboCMLienMarginType").ToUpper
+      Case "cboCMLienMarginType".ToUpper
         txtValueToSet = txtCMLienValue
-      Case CStr("cboCMFIELD3").ToUpper
+      Case "cboCMFIELD3".ToUpper
         txtValueToSet = txtCMFIELD1
     End Select
 
-    Select Case CStr(comboMargin.Text).ToUpper
-      Case CStr("AMOUNT/BOARD LOT").ToUpper
+    Select Case comboMargin.Text.ToUpper
+      Case "AMOUNT/BOARD LOT".ToUpper
         txtValueToSet.Tag = AMOUNT_TAG
-      Case CStr("AMOUNT FOR SINGLE SECURITY").ToUpper
+      Case "AMOUNT FOR SINGLE SECURITY".ToUpper
         txtValueToSet.Tag = AMOUNT_TAG
-      Case CStr("PERCENTAGE").ToUpper
+      Case "PERCENTAGE".ToUpper
         txtValueToSet.Tag = PERCENTAGE_TAG
       Case Else
         txtValueToSet.Tag = ""
@@ -1165,7 +1165,7 @@ Partial Public Class ContractMargin
 
     If cboCMSegmentId.SelectedIndex > 0 Then
       ' For equity, the security inputs are on and the contract is cleared.
-      If CStr(cboCMSegmentId.Text.ToUpper()) = SGT_EQUITY.ToUpper Then
+      If cboCMSegmentId.Text.ToUpper() = SGT_EQUITY.ToUpper Then
         ClearContract(ctlContractSelector)
         ctlContractSelector.Enabled = False
         btnSelectContract.Enabled = False

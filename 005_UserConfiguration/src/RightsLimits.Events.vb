@@ -44,7 +44,7 @@ Partial Public Class RightsLimits
 
         ' Index 0 is "USER" because FillUserProfileLevel adds USER before PROFILE. Only user-level
         ' rights require both login id and back-office id here.
-        If CType(Me.cboUserProfileLevel.SelectedIndex, Integer) = 0 Then
+        If Me.cboUserProfileLevel.SelectedIndex = 0 Then
             If (Me.txtUSLOGINID.Text.Trim = "" Or Me.txtUSBackOfficeId.Text.Trim = "") Then
                 CommonDialog.MyMessage.Show("Enter User details", "", mobjGetControlParent.Text, CommonDialog.CustomDialogIcons.CDIMSEONLY)
                 Exit Sub

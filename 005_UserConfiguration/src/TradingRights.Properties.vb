@@ -204,7 +204,7 @@ Partial Public Class TradingRights
             ' Only segment id "1" keeps the symbol in the text box. For every other segment the
             ' symbol is handed to the contract selector first and then cleared from the text box.
             If strSegment.ToUpper.Trim <> "1" Then 'When Not Futures
-                ctlContractSelector.Symbol = CStr(txtTRGSymbol.Text)
+                ctlContractSelector.Symbol = txtTRGSymbol.Text
                 txtTRGSymbol.Text = ""
             End If
         End If

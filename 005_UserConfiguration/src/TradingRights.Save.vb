@@ -177,7 +177,7 @@ Partial Public Class TradingRights
             If pobjControl.GetType.ToString = TYPE_CHECK_BOX Then
                 ' A box is checked when its Tag's bit is set in pintPermission. For example, 9
                 ' checks the boxes tagged 0 and 3.
-                If CInt(pintPermission) And 2 ^ CInt(pobjControl.Tag) Then
+                If pintPermission And 2 ^ CInt(pobjControl.Tag) Then
                     CType(pobjControl, CheckBox).Checked = True
                 End If
             End If

@@ -429,7 +429,7 @@ Public Class InheritedVirtualList
     ''' result has 9, with the old rows landing at 6-8.
     ''' </summary>
     Public Function AddNewRecord(ByVal pData As RecordHelper) As String()()
-        Dim strNewMessage(CInt(RecordHelper.records.Length))() As String
+        Dim strNewMessage(RecordHelper.records.Length)() As String
         Try
             If IscheckBoxVisible Then
                 ' Existing ticks move down one row so they stay on the same records after the
@@ -1481,7 +1481,7 @@ Public Class InheritedVirtualList
         Dim lintCounter As Integer
 
         If pblnIsColumnId = True Then
-            For lintCounter = 0 To CInt(Me.Columns.Count - 1)
+            For lintCounter = 0 To Me.Columns.Count - 1
                 ' A ColumnId match needs every column to be a MyColumnHeader, as
                 ' FillListViewColumns creates them.
                 If (CType(Me.Columns(lintCounter), MyColumnHeader)).ColumnId = Convert.ToInt16(pstrColumnIdentifier) Then
@@ -1489,7 +1489,7 @@ Public Class InheritedVirtualList
                 End If
             Next
         Else
-            For lintCounter = 0 To CInt(Me.Columns.Count - 1)
+            For lintCounter = 0 To Me.Columns.Count - 1
                 If Me.Columns(lintCounter).Text.Trim().ToUpper() = pstrColumnIdentifier.Trim().ToUpper() Then
                     Return Me.Columns(lintCounter).Index
                 End If

@@ -1650,7 +1650,7 @@ Partial Public Class InheritedVirtualListfast
                 If Me.SelectedIndices.Count = 1 Then
                     For i As Integer = 0 To Me.Columns.Count - 1
                         If pstrColumnHeader = Me.Columns(i).Text.Trim.ToUpper() Then
-                            Return Me.GetItemAt(CInt(Me.SelectedIndices(0)), i)
+                            Return Me.GetItemAt(Me.SelectedIndices(0), i)
                         End If
                     Next
 
