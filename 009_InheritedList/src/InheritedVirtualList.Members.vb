@@ -893,7 +893,7 @@ Public Class InheritedVirtualList
         Try
 
         ' Only screen id 86 also receives the live column collection.
-        If mstrScreenId = 86 Then
+        If mstrScreenId = ScreenConstants.SCREEN_LIST_NETPOSITION Then
             lobjScreenField.ColumnsForNetPosition = Me.Columns
         End If
 

@@ -1341,7 +1341,7 @@ Partial Public Class InheritedVirtualListfast
         ' The host container is hidden while the modal dialog is open and shown again afterwards.
         Me.Parent.Visible = False
         ' Only screen 86 passes its current columns to the dialog.
-        If CDbl(mstrScreenId) = 86 Then
+        If CDbl(mstrScreenId) = ScreenConstants.SCREEN_LIST_NETPOSITION Then
             lfrmScreenFields.ColumnsForNetPosition = Me.Columns
         End If
         lfrmScreenFields.ShowDialog(Me)

@@ -222,7 +222,7 @@ Public Class frmScreenFields
         ' Mandatory names are matched by exact text against the header text, so spelling, spaces
         ' and dots must match the net-position headers, for example "S. Qty." with its trailing
         ' dot.
-        If mlngScreenId = 86 Then
+        If mlngScreenId = ScreenConstants.SCREEN_LIST_NETPOSITION Then
             mobjMandatoryCols4NetPos = New ArrayList
             mobjMandatoryCols4NetPos.Add("Select")
             mobjMandatoryCols4NetPos.Add("Symbol")
@@ -251,7 +251,7 @@ Public Class frmScreenFields
         ' Screen 86 without the local database reads the live headers. Every other case goes
         ' through LoadScreenFields. mblnIsLoading is set around both so that ItemCheck ignores
         ' check changes made while loading.
-        If mlngScreenId = 86 AndAlso FetchNSaveToLDB = False Then
+        If mlngScreenId = ScreenConstants.SCREEN_LIST_NETPOSITION AndAlso FetchNSaveToLDB = False Then
             mblnIsLoading = True
             GetColumnListFrmFile()
             mblnIsLoading = False
@@ -652,9 +652,9 @@ Public Class frmScreenFields
                 End If
             Next columnIndex
             If index <= mintNumberOfRecords Then
-                lstrParamValue(index * lintNumberOfCol + 1) = CStr(mlngUserId)
-                lstrParamValue(index * lintNumberOfCol + 2) = CStr(ScreenConstants.MODE_THICK_CLIENT)
-                lstrParamValue(index * lintNumberOfCol + 3) = CStr(mlngScreenId)
+                lstrParamValue(index * lintNumberOfCol + UserScreenFields.USFUSID) = CStr(mlngUserId)
+                lstrParamValue(index * lintNumberOfCol + UserScreenFields.USFModeId) = CStr(ScreenConstants.MODE_THICK_CLIENT)
+                lstrParamValue(index * lintNumberOfCol + UserScreenFields.USFSCRID) = CStr(mlngScreenId)
                 lstrParamValue(index * lintNumberOfCol + UserScreenFields.USFPosition) = CStr(index)
                 ' GetWidth is passed the field id in column 2 and looks the width up in the
                 ' fetched record. A row with no record id takes the width from list column 3
@@ -773,7 +773,7 @@ Public Class frmScreenFields
                                     ByVal e As System.EventArgs) Handles btnSave.Click
         Dim mstrRetData As String
         ' Column 2 is set to the row position, so the file order follows the list order.
-        If mlngScreenId = 86 AndAlso Not FetchNSaveToLDB Then
+        If mlngScreenId = ScreenConstants.SCREEN_LIST_NETPOSITION AndAlso Not FetchNSaveToLDB Then
 
             For index As Integer = 0 To lvwScreenFields.Items.Count - 1
                 lvwScreenFields.Items(index).SubItems(2).Text = CStr(index)
@@ -808,7 +808,7 @@ Public Class frmScreenFields
         Dim lstrSFID As String
         ' On other screens, a non-removable field cannot be unchecked. Setting e.NewValue is what
         ' keeps the box checked.
-        If mlngScreenId <> 86 Then
+        If mlngScreenId <> ScreenConstants.SCREEN_LIST_NETPOSITION Then
 
 
             lstrSFID = lvwScreenFields.Items(e.Index).SubItems(2).Text
@@ -894,7 +894,7 @@ Public Class frmScreenFields
     ''' </summary>
     Public Function PersistInformation(ByRef pobjColumnHeader As ListView.ColumnHeaderCollection) As String
 
-        If mlngScreenId = 86 AndAlso FetchNSaveToLDB = False Then
+        If mlngScreenId = ScreenConstants.SCREEN_LIST_NETPOSITION AndAlso FetchNSaveToLDB = False Then
             Return SaveNetColumnListToFile(pobjColumnHeader)
         Else
             Try
