@@ -207,7 +207,7 @@ Public Class User
                 pcmd.CommandText = "Delete from Users.txt"
                 pcmd.ExecuteNonQuery()
                 ' The shared login details lose their sub-user Ids only after the delete returns.
-                ' A failure is only traced, and this stays as it was.
+                ' A failure is only traced.
                 mobjUserLoginDetails.SubUserIds = Nothing
             End If
         Catch ex As Exception
