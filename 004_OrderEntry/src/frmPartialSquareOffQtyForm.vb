@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Asks the quantity of a partial square off, at most the carried-forward quantity of the
-''' position (its sign does not matter); OK raises QtySelected with it (frmListNetPosition.3).
+''' position (its sign does not matter); OK raises QtySelected with it (frmListNetPosition.SquareOff).
 ''' </summary>
 Public Class frmPartialSquareOffQtyForm
     Inherits GUI.cmpForm

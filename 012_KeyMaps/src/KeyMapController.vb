@@ -162,7 +162,7 @@ Public Class KeyMapController
         Dim lstrCommon(,) As String = {{KeyMapConstants.KEY, "Token"}, {KeyMapConstants.TOKEN, "Token"}, {KeyMapConstants.EXCHANGE, "Exch"}, _
             {KeyMapConstants.MARKET, "Segment"}, {KeyMapConstants.SEGMENT, "Segment"}, {KeyMapConstants.USERID, "User Id"}}
         Dim lstrOrders(,) As String = {{KeyMapConstants.TOTALQTY, "Qty"}, {KeyMapConstants.TOTALPENDINGQTY, "Pending Qty"}, {KeyMapConstants.TOTALVALUE, "Value"}}
-        ' The net position lists name their columns as their record map does (frmListNetPosition.7.vb).
+        ' The net position lists name their columns as their record map does (frmListNetPosition.Subscriptions.vb).
         Dim lstrPositions(,) As String = {{KeyMapConstants.KEY, "SELECT"}, {KeyMapConstants.TOKEN, "SELECT"}, {KeyMapConstants.EXCHANGE, "EXCH"}, _
             {KeyMapConstants.MARKET, "MKT"}, {KeyMapConstants.SEGMENT, "SEG"}, {KeyMapConstants.USERID, "USERID"}, _
             {KeyMapConstants.BQTY, "B. QTY"}, {KeyMapConstants.BVAL, "B. VAL"}, {KeyMapConstants.SQTY, "S. QTY."}, {KeyMapConstants.SVAL, "S. VAL"}, _

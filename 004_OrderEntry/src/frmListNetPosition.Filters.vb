@@ -1,6 +1,6 @@
 Partial Public Class frmListNetPosition
     ''' <summary>
-    ''' Slots of mstrFilterParam as SetListNetPositionValues fills them (frmListNetPosition.4.vb):
+    ''' Slots of mstrFilterParam as SetListNetPositionValues fills them (frmListNetPosition.ServerCalls.vb):
     ''' the search of the screen that a broadcast record must match to be shown.
     ''' </summary>
     Private Enum Filters
