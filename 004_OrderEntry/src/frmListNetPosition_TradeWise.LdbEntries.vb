@@ -58,7 +58,7 @@ Partial Public Class frmListNetPosition_TradeWise
             Try
                 lobjBroadRefRecordHelper = New RecordHelper(pstrMessage)
                 'Changes  - No exception case for 828 comes and add it on netposition
-                If (lobjBroadRefRecordHelper.getField(0, 0)) <> 1 Then   'changes for bug id 16426
+                If (lobjBroadRefRecordHelper.getField(0, 0)) <> 1 Then
                     ' Rows start at record 5, so a message with fewer than 5 records changes
                     ' nothing and returns False.
                     If lobjBroadRefRecordHelper.numberOfRecords() >= 5 Then

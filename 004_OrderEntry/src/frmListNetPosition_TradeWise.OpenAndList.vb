@@ -30,7 +30,6 @@ Partial Public Class frmListNetPosition_TradeWise
 
 #Region "Private Global Variables"
 
-    'bug 16360,for
 
 #End Region
 
