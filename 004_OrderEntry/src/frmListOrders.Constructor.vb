@@ -1,12 +1,12 @@
 Partial Public Class frmListOrders
 
-    ' No piece of the class had a constructor: the designer's InitializeComponent was never run.
+    ' Runs the designer's InitializeComponent.
     Public Sub New()
         MyBase.New()
         InitializeComponent()
     End Sub
 
-    ' Controls that InitializeComponent (frmListOrders.vb) creates but no piece of the class declared.
+    ' Controls that InitializeComponent (frmListOrders.vb) creates.
     Private components As System.ComponentModel.IContainer
     Friend WithEvents pnlSearch As GUI.cmpPanel
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel

@@ -1,6 +1,6 @@
-' The order book's Load: no piece of frmListOrders had one, so nothing was listed. It does what the
+' The order book's Load. It does what the
 ' form's own code expects before a listing: the parameter and filter arrays, the status and book
-' type tables behind cboStatus / cboBookType, the handlers the form has but never joined, the search
+' type tables behind cboStatus / cboBookType, the form's handlers joined, the search
 ' panel docked (auto-hidden, F5 shows it) as the other books dock theirs, then one listing.
 Partial Public Class frmListOrders
 
