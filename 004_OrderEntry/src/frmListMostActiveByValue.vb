@@ -189,7 +189,7 @@ Public Class frmListMostActiveByValue
                 Dim strExchangeId As String = gobjUtilityEMS.GetExchangeId(strTempexchangeId(intCount).Trim)
                 ' The market column's text is resolved as a segment, and the market id is derived
                 ' from that segment with an empty instrument name.
-                Dim strMarketId As String = CType(gobjUtilityEMS.GetMarketIDBasedOnSegmentNInstrumentName(gobjUtilityEMS.GetSegmentId(strTempMarketId(intCount).Trim), ""), String)
+                Dim strMarketId As String = gobjUtilityEMS.GetMarketIDBasedOnSegmentNInstrumentName(gobjUtilityEMS.GetSegmentId(strTempMarketId(intCount).Trim), "")
                 strTempToken = strToken(intCount).Trim
                 ' The key joins token, exchange id and market id, so two selected rows for the
                 ' same security collapse into one. For example, two rows with token 1234, exchange

@@ -303,7 +303,7 @@ Partial Public Class frmListOrders
                 ctlSearchControl.SelectedDisplayExpiryDate = objContract.DisplayExpiryDate
                 ctlSearchControl.SelectedOptionType = objContract.OptionType
                 If objContract.DisplayStrikePrice <> "-0.01" AndAlso objContract.DisplayStrikePrice <> "-1" Then
-                    ctlSearchControl.SelectedDisplayStrikePrice = CStr(objContract.DisplayStrikePrice)
+                    ctlSearchControl.SelectedDisplayStrikePrice = objContract.DisplayStrikePrice
                 End If
             End If
         End If
@@ -387,7 +387,7 @@ Partial Public Class frmListOrders
                 ctlSearchControl.SelectedDisplayExpiryDate = objContract.DisplayExpiryDate
                 ctlSearchControl.SelectedOptionType = objContract.OptionType
                 If objContract.DisplayStrikePrice <> "-0.01" AndAlso objContract.DisplayStrikePrice <> "-1" Then
-                    ctlSearchControl.SelectedDisplayStrikePrice = CStr(objContract.DisplayStrikePrice)
+                    ctlSearchControl.SelectedDisplayStrikePrice = objContract.DisplayStrikePrice
                 End If
             End If
         End If
@@ -448,25 +448,25 @@ Partial Public Class frmListOrders
                     Select Case pstrName.Trim.ToUpper
 
                         Case KeyMapConstants.EXCHANGE.ToUpper
-                            pstrExchange = CType(ctlInheritedList.GetSelectedValue(strColumn), String)
+                            pstrExchange = ctlInheritedList.GetSelectedValue(strColumn)
                             GetValue = gobjUtilityEMS.GetExchangeId(pstrExchange)
 
                         Case KeyMapConstants.MARKET.ToUpper
-                            pstrMarket = CType(ctlInheritedList.GetSelectedValue(strColumn), String)
+                            pstrMarket = ctlInheritedList.GetSelectedValue(strColumn)
                             ' The market id comes from the segment of this column's value plus the
                             ' "Inst Type" column. A blank segment id gives Nothing.
                             pstrSegmentId = gobjUtilityEMS.GetSegmentId(pstrMarket)
                             If Not String.IsNullOrWhiteSpace(pstrSegmentId) Then
-                                pstrInstrumentName = CType(ctlInheritedList.GetSelectedValue("Inst Type"), String)
-                                GetValue = CStr(gobjUtilityEMS.GetMarketIDBasedOnSegmentNInstrumentName(pstrSegmentId, pstrInstrumentName))
+                                pstrInstrumentName = ctlInheritedList.GetSelectedValue("Inst Type")
+                                GetValue = gobjUtilityEMS.GetMarketIDBasedOnSegmentNInstrumentName(pstrSegmentId, pstrInstrumentName)
                             End If
 
                         Case KeyMapConstants.SEGMENT.ToUpper
-                            pstrSegment = CType(ctlInheritedList.GetSelectedValue(strColumn), String)
+                            pstrSegment = ctlInheritedList.GetSelectedValue(strColumn)
                             GetValue = gobjUtilityEMS.GetSegmentId(pstrSegment)
 
                         Case KeyMapConstants.TOKEN.ToUpper
-                            pstrToken = CType(ctlInheritedList.GetSelectedValue(strColumn), String)
+                            pstrToken = ctlInheritedList.GetSelectedValue(strColumn)
                             GetValue = pstrToken
 
                         ' These cases compare against the constant as written, not upper-cased, so

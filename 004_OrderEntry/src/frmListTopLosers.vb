@@ -190,10 +190,10 @@ Public Class frmListTopLosers
             ' Rows with any blank exchange, segment or token are skipped.
             If arrExg(i).Trim.Length > 0 AndAlso arrSeg(i).Trim.Length > 0 AndAlso arrToken(i).Trim.Length > 0 Then
 
-                strExchange = CStr(gobjUtilityEMS.GetExchangeId(arrExg(i).Trim))
+                strExchange = gobjUtilityEMS.GetExchangeId(arrExg(i).Trim)
                 ' The segment name becomes a segment id and then a market id, and that market id
                 ' is what GetScript receives as its third argument.
-                strSegment = CStr(gobjUtilityEMS.GetMarketIDBasedOnSegmentNInstrumentName(gobjUtilityEMS.GetSegmentId(arrSeg(i).Trim), ""))
+                strSegment = gobjUtilityEMS.GetMarketIDBasedOnSegmentNInstrumentName(gobjUtilityEMS.GetSegmentId(arrSeg(i).Trim), "")
                 strToken = arrToken(i).Trim
 
                 ' The key has the form token^exchange^segment, for example "1234^1^2". It makes a
