@@ -680,12 +680,12 @@ Partial Public Class frmAdminMarginSummary
         mstrDetailParameterValues(DepositLevelParameters.Id) = ctlInheritedList.GetItemAt(ctlInheritedList.SelectedIndices(0), SummaryParameters.Id)
 
         Try
-            Dim loginserverenycreatedatasplit As String
+            Dim lstrResult As String
             Dim lobjRecord As RecordSplitter.RecordHelper
 
-            loginserverenycreatedatasplit = GetDataFromServer(Constants.RmsConstants.URL_MARGIN_DETAILS, mstrDetailParameterNames, mstrDetailParameterValues, False, Nothing, False, "")
+            lstrResult = GetDataFromServer(Constants.RmsConstants.URL_MARGIN_DETAILS, mstrDetailParameterNames, mstrDetailParameterValues, False, Nothing, False, "")
 
-            lobjRecord = New RecordSplitter.RecordHelper(loginserverenycreatedatasplit)
+            lobjRecord = New RecordSplitter.RecordHelper(lstrResult)
 
             ' Only the status is checked here, with no minimum record count as in btnFind.
             If Convert.ToInt16(lobjRecord.getField(0, 0)) <> 0 Then

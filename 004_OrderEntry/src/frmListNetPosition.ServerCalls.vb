@@ -236,7 +236,7 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
         '	Scope				:	Private
         '*******************************************************************************
         Try
-            Dim objReturnCrOideer As LV_COLUMN
+            Dim lobjColOrder As LV_COLUMN
             Dim blnColOrderChanged As Boolean = False
             Dim strfilepath As String
             Dim strReader As System.IO.StreamReader
@@ -277,8 +277,8 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
                                         ' header text only.
                                         If astrColVals(0).Trim.ToUpper = ColHdr.Text.Trim.ToUpper Then
                                             'Set the order first                      
-                                            objReturnCrOideer.mask = LVCF_ORDER
-                                            objReturnCrOideer.iOrder = CInt(astrColVals(1))
+                                            lobjColOrder.mask = LVCF_ORDER
+                                            lobjColOrder.iOrder = CInt(astrColVals(1))
 
                                             ' With CharSet.Auto, SendMessage binds to the Unicode
                                             ' entry point, which matches LVM_SETCOLUMN (LVM_FIRST
@@ -286,7 +286,7 @@ Partial Public Class frmListNetPosition : Inherits GUI.cmpForm
                                             ' control reads iOrder and ignores the other LV_COLUMN
                                             ' fields, so the column's text and width are not
                                             ' touched here.
-                                            blnColOrderChanged = SendMessage(ctlInheritedList.Handle, LVM_SETCOLUMN, ColHdr.Index, objReturnCrOideer)
+                                            blnColOrderChanged = SendMessage(ctlInheritedList.Handle, LVM_SETCOLUMN, ColHdr.Index, lobjColOrder)
 
                                             ' A column named in mobjHideColList gets width 0
                                             ' whatever width the file stores. mobjHideColList must

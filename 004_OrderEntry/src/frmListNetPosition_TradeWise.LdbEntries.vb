@@ -372,7 +372,7 @@ Partial Public Class frmListNetPosition_TradeWise
             ' The PL cell text is converted to a number in the arithmetic below. If it is not
             ' numeric, the conversion throws before any cell is written, and the catch leaves CMP,
             ' MTM and MTMPL unchanged.
-            Dim objTemPls As String = ctlInheritedList.Items(pintItemIndx).SubItems(lintPLIndex).Text
+            Dim lstrPL As String = ctlInheritedList.Items(pintItemIndx).SubItems(lintPLIndex).Text
             If pstrMktid = Constants.General.MKT_CURRENCY_VALUE Then
                 ' Currency prices are scaled by 0.001 and then divided by the broadcast lot, for
                 ' example 75123400 * 0.001 / 1000 = 75.1234. mlngBroadLot must be nonzero.
@@ -382,11 +382,11 @@ Partial Public Class frmListNetPosition_TradeWise
                         ' A long position's MTM is (price - mdblCfApr) * |qty| * lot minus the
                         ' row's PL. For example, (75.1234 - 75) * 2 * 1000 - 100 = 146.8, so MTMPL
                         ' = 146.8 + 100 = 246.8.
-                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * Math.Abs(pintCFQTY)) * (mlngBroadLot)) - objTemPls
+                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * Math.Abs(pintCFQTY)) * (mlngBroadLot)) - lstrPL
                     Else
                         ' A short position reverses the price difference, so a price below
                         ' mdblCfApr gives a positive MTM.
-                        ldblCFMkTMNTM = (((mdblCfApr - pdblLTP) * Math.Abs(pintCFQTY)) * (mlngBroadLot)) - objTemPls
+                        ldblCFMkTMNTM = (((mdblCfApr - pdblLTP) * Math.Abs(pintCFQTY)) * (mlngBroadLot)) - lstrPL
                     End If
                 Else
                     ' A flat position (CF qty 0) has MTM 0, so MTMPL equals the PL cell.
@@ -397,7 +397,7 @@ Partial Public Class frmListNetPosition_TradeWise
                 ctlInheritedList.Items(pintItemIndx).SubItems(lintMTMIndex).Text = FormatNumber(ldblCFMkTMNTM, 4, TriState.True)
                 ' MTMPL adds the PL back, so it equals the price move times quantity (and lot)
                 ' alone.
-                ldblMTMPL = ldblCFMkTMNTM + objTemPls
+                ldblMTMPL = ldblCFMkTMNTM + lstrPL
                 ctlInheritedList.Items(pintItemIndx).SubItems(lintMTMPLIndex).Text = FormatNumber(ldblMTMPL, 4, TriState.True)
             Else
                 ' Other markets scale by 0.0001 before dividing by the lot, for example 1234500 *
@@ -409,9 +409,9 @@ Partial Public Class frmListNetPosition_TradeWise
                     If pstrExchId <> Constants.General.EX_NSE_VALUE OrElse pstrMktid <> Constants.General.MKT_DERIVATIVE_VALUE Then
 
 
-                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * pintCFQTY * mlngBroadLot) - CDbl(objTemPls))
+                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * pintCFQTY * mlngBroadLot) - CDbl(lstrPL))
                     Else
-                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * pintCFQTY) - CDbl(objTemPls))
+                        ldblCFMkTMNTM = (((pdblLTP - mdblCfApr) * pintCFQTY) - CDbl(lstrPL))
                     End If
 
 
@@ -421,7 +421,7 @@ Partial Public Class frmListNetPosition_TradeWise
 
                 ctlInheritedList.Items(pintItemIndx).SubItems(lintCMPColIndx).Text = FormatNumber(pdblLTP, 2, TriState.True)
                 ctlInheritedList.Items(pintItemIndx).SubItems(lintMTMIndex).Text = FormatNumber(ldblCFMkTMNTM, 2, TriState.True)
-                ldblMTMPL = ldblCFMkTMNTM + objTemPls
+                ldblMTMPL = ldblCFMkTMNTM + lstrPL
                 ctlInheritedList.Items(pintItemIndx).SubItems(lintMTMPLIndex).Text = FormatNumber(ldblMTMPL, 2, TriState.True)
             End If
         Catch objEx As Exception
