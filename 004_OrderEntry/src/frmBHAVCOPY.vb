@@ -80,7 +80,7 @@ Public Class frmBhavCopy
     End Sub
 
 
-    Private Sub frmListActivityLog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmBhavCopy_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         mstrParameterNames(BhavCopy.Exchange) = SearchConstants.PARAMEXCHANGE
         mstrParameterNames(BhavCopy.InstrumentType) = SearchConstants.PARAMINSTRUMENTTYPE
         mstrParameterNames(BhavCopy.OptionType) = SearchConstants.PARAMOPTIONTYPE

@@ -38,7 +38,7 @@ Public Class frmExchangeSpanMargin
 
 #End Region
 
-    Private Sub frmSpanMarginReport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmExchangeSpanMargin_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Setting SelectedIndex raises cmbMarket_SelectedIndexChanged, which fills the filter
         ' controls for the default exchange and market.
         Call modMDI.gobjUtilityEMS.FillExchangeCombo(cboExchange, False)

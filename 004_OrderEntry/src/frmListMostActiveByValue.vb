@@ -74,7 +74,7 @@ Public Class frmListMostActiveByValue
         End Try
     End Sub
 
-    Private Sub frmTradeProcessing_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmListMostActiveByValue_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ctlInheritedList.ScreenId = ScreenConstants.SCREEN_LIST_MOSTACTIVEBYVALUE
 
         lblGroupSeries.Visible = False
@@ -99,7 +99,7 @@ Public Class frmListMostActiveByValue
     ''' Closing is cancelled and the form only hidden, so the instance and its selections survive
     ''' and the Close button never disposes it.
     ''' </summary>
-    Private Sub frmInheritList_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub frmListMostActiveByValue_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         Me.Hide()
         e.Cancel = True
     End Sub
