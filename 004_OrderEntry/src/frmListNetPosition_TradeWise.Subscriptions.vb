@@ -272,9 +272,7 @@ Partial Public Class frmListNetPosition_TradeWise
                     lobjBulder.Append(mobjTokenColl.Item(lintCount) & "~")
                 Next
 
-                Dim lstrOpenMsg As String
-                lstrOpenMsg = "OPENMBP|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityConnParameters.LoginKeyValue & "|" & lobjBulder.ToString
-                Return lstrOpenMsg
+                Return "OPENMBP|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityConnParameters.LoginKeyValue & "|" & lobjBulder.ToString
             End If
             Return ""
         Catch
