@@ -5,7 +5,7 @@ Imports Utilities
 ''' watch. Enter validates every leg (validateNReturn: InvalidSelection or ValidationFinished);
 ''' the market watch then calls SetData, which adds the row: on the server through
 ''' /AddArbitrageMarketWatchTokens (the same names as the market watch's own add,
-''' frmMultiLegMW.8), or for a local market watch through GetInfoOnRowAdd; the row goes back with
+''' frmMultiLegMW.AddScrips), or for a local market watch through GetInfoOnRowAdd; the row goes back with
 ''' AddRow, a refusal with ErrorOccured.
 ''' </summary>
 Public Class ScripAddMultiLeggedDummy

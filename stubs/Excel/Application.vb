@@ -1,5 +1,5 @@
 ' Stand-in for the spreadsheet host program's Application object (ProgId "Excel.Application"), with the
-' members the market watch's Excel export and "Open Existing MW (API)" call (004 frmMultiLegMW.10/.11).
+' members the market watch's Excel export and "Open Existing MW (API)" call (004 frmMultiLegMW.ExcelApi/.ExcelSheets).
 ' Microsoft.VisualBasic's CreateObject here looks through the assemblies beside the calling program for a
 ' class whose ProgId attribute (or full name) is the one asked for, and makes one with New.
 ' There is no window: Visible is kept, nothing is drawn; add-ins are listed, not run.
