@@ -1,5 +1,5 @@
 ''' <summary>
-''' Grab analysis window. Nothing in the program opens it yet; the popup switching (modMDI.4)
+''' Grab analysis window. Nothing in the program opens it yet; the popup switching (modMDI.PopupsAndTracing)
 ''' skips it by name.
 ''' </summary>
 Public Class frmGrabAnalysis

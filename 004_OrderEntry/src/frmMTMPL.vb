@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Online mark-to-market profit and loss (gfrmOnlineMTMPL). The user setting that shows it is
-''' forced off (modMDI.8) and nothing opens it yet; TokenColl holds the scrips
+''' forced off (modMDI.UserSettings) and nothing opens it yet; TokenColl holds the scrips
 ''' ("token^exchangeId^marketId") of the positions it values, and GetOpenMessage subscribes to
 ''' their prices.
 ''' </summary>
