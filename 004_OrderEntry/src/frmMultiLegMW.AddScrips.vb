@@ -374,7 +374,7 @@ Partial Public Class frmMultiLegMW
         If lobjContracts.Count > 0 Then
             Dim lstrTokenInfo As String = ""
 
-            '[BugId : 3077] If local both mw and temporary then get max row from local tokens.
+            'If local both mw and temporary then get max row from local tokens.
             If gblnMarketWatchLocal OrElse mblnIsTemporaryMarketWatch Then
 
                 ' The form-level collection is reset for each batch added to a local or temporary
@@ -383,7 +383,7 @@ Partial Public Class frmMultiLegMW
                 lintCurrentRow = ctlMarketWatchControl.MaxRow
 
             Else
-                '[BugId : 3458] Currow gets passed as 0 instead of insert after row
+                'Insert after the highest row ever used, not at row 0
                 lintCurrentRow = mintMaxRowEver
 
             End If
@@ -516,7 +516,7 @@ Partial Public Class frmMultiLegMW
                 End If
             End If
 
-            '[BugId : 3077] If local both mw and temporary then get data from local tokens
+            'If local both mw and temporary then get data from local tokens
             If gblnMarketWatchLocal OrElse mblnIsTemporaryMarketWatch Then
 
                 SendInfoOnAddRowFromSearchScript(lstrResult, pblnAddBlankRow)

@@ -244,7 +244,6 @@ Partial Public Class frmMultiLegMW
                     mutToken.RowNumber = i
                     mutToken.LegId = cnt
                     mutToken.ExchangeId = GetExchangeIdFromSelectedLegKey(ctlMarketWatchControl.MW_Rows_Array(i).KeysTEM(cnt))
-                    'Issue 54425
                     mutToken.SegmentId = GetMarketIdFromSelectedLegKey(ctlMarketWatchControl.MW_Rows_Array(i).KeysTEM(cnt))
 
                     mutToken.Token = GetTokenFromSelectedLegKey(ctlMarketWatchControl.MW_Rows_Array(i).KeysTEM(cnt))

@@ -53,7 +53,7 @@ Partial Module modMDI
     ''' </returns>
     ''' <remarks>This function will form MessageString for the OPENMBP / CLOSEMBP message
     ''' </remarks>
-    ''' BUG_300: This function is originally written inside the frmMarketByPrice form where compiler isn't optimising things as needed.
+    ''' This function is originally written inside the frmMarketByPrice form where compiler isn't optimising things as needed.
     ''' Hence moved it to modMDI, so that the new method can be used in other forms and memory leaks can be avoided.
     Public Function GetMBPMessageString(Optional ByVal pblnOpen As Boolean = True, Optional ByVal pstrTokenString As String = "") As String
         Try
@@ -67,7 +67,7 @@ Partial Module modMDI
             Dim strMBPMessageString As String = ""
             Dim strExchangeSegmentId As String = ""
 
-            '(BUG ID: 130). The cdoes is changed for porting as per BSE stream, here the existing tokens are communicated 
+            'The cdoes is changed for porting as per BSE stream, here the existing tokens are communicated 
             '               to the Server instad of passing new one.
             Dim strExchangeId As String
             ' A Nothing argument throws on Trim; the outer Catch turns that into "".
@@ -206,7 +206,7 @@ Partial Module modMDI
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    ''' BUG_300: This function is originally written inside the frmMarketByPrice form where compiler isn't optimising things as needed.
+    ''' This function is originally written inside the frmMarketByPrice form where compiler isn't optimising things as needed.
     ''' Hence moved it to modMDI, so that the new method can be used in other forms and memory leaks can be avoided.
     Public Function GetOpenMBPMessage() As String()
         ' Collects the open message of every visible market-depth window. The result is an empty
@@ -217,7 +217,7 @@ Partial Module modMDI
             ' Each value is converted to GUI.cmpForm; a value of any other type throws here,
             ' outside any Try.
             For Each objCFormColl In gfrmPopupWinColl.Values
-                'Bug_300: There is only one instance of MBP if we change exh/seg all child instance are refreshed.
+                'There is only one instance of MBP if we change exh/seg all child instance are refreshed.
                 If (objCFormColl.GetType Is GetType(frmMarketByPrice) AndAlso objCFormColl.Visible) Then
                     Dim objfrmMarketByPriceListForm As frmMarketByPrice = objCFormColl
                     aryOpenMBPMsgColl.Add(objfrmMarketByPriceListForm.GetMessageString(True, ""))

@@ -72,7 +72,7 @@ Partial Module modMDI
 
 
 
-    ''CR69611 To set user defined focus and to retain client in order entry control
+    ''To set user defined focus and to retain client in order entry control
 
 
 
@@ -165,9 +165,7 @@ Partial Module modMDI
             gblnDisableConfirmationPopUp = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.DisableConfirmationPopUp, CStr(False)))
 
             OrderEntry.BuySellControl.RETAIN_CLIENT = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.RetainClient, CStr(False)))
-            'CR 64932
             frmQuoteOrderEntry.RETAIN_CLIENT = OrderEntry.BuySellControl.RETAIN_CLIENT
-            ' CR 64932
             gstrAccountPrefix = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.AccountPrefix, "")
 
             ' A prefix made only of spaces counts as none and hides the prefix field. A non-blank
@@ -185,7 +183,7 @@ Partial Module modMDI
             BackOffice.AccountPrefix = gstrRptAccountPrefix
 
             gblnRefreshBooksOnBroadcast = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.RefreshBooksOnBroadcast, CStr(False)))
-            gblnRefreshMTM = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.RefreshMTMInNetPostion, CStr(False))) 'CR57032
+            gblnRefreshMTM = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.RefreshMTMInNetPostion, CStr(False)))
 
             gblnOnlineMTMPL = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowOnlineMTMPL, CStr(False)))
             gblnOnlineMTMPL = False
@@ -199,51 +197,49 @@ Partial Module modMDI
 
             ' This preloads the back-office id used on the previous order, taken from the stored
             ' AccountCode.
-            OrderEntry.BuySellControl.BACKOFFICE_ID_OF_PREVIOUS_ORDER = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.AccountCode, "") 'Also CR approved - CR - 26 ( for faster user's order entry )
+            OrderEntry.BuySellControl.BACKOFFICE_ID_OF_PREVIOUS_ORDER = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.AccountCode, "") 'for faster user's order entry
 
 
             ' The default retention status is Constants.General.EOTODY when none is stored.
             gstrOrdRetentionStatus = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.OrdRetentionStatus, Constants.General.EOTODY) ' To get default Order retention status
-            gblnDoNotCloseMWonLock = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.DoNotCloseMWonLock, CStr(False))) 'CR 58263 ( not approved yet )
+            gblnDoNotCloseMWonLock = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.DoNotCloseMWonLock, CStr(False)))
 
             gblnSaveWindowLocationAndState = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SaveWindowLocationAndState, CStr(False)))
 
             gblnShowDownloadScriptsWarningOnLogin = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowDownloadScriptsWarningOnLogin, CStr(True)))
 
 
-            gstrArbitrageOrderPriceType = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ArbitrageOrderPriceType, Constants.General.ARBITRAGE_ORDERPRICE_TYPE_LTP) ''CR 58463
-            gstrArbitrageOrderVolumeType = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ArbitrageOrderVolumeType, Constants.General.ARBITRAGE_ORDERVOLUME_TYPE_FIXED) ''CR 58463
-            gstrArbitrageOrderVolumeValue = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ArbitrageOrderVolumeValue, "") ''CR 58463
+            gstrArbitrageOrderPriceType = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ArbitrageOrderPriceType, Constants.General.ARBITRAGE_ORDERPRICE_TYPE_LTP)
+            gstrArbitrageOrderVolumeType = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ArbitrageOrderVolumeType, Constants.General.ARBITRAGE_ORDERVOLUME_TYPE_FIXED)
+            gstrArbitrageOrderVolumeValue = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ArbitrageOrderVolumeValue, "")
 
-            gblnControlOnOrderEntry = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ControlOnOrderEntry, CStr(True))) 'CR 61112
-            gblnCustomOrderEntryKeys = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.CustomOrderEntryKeys, CStr(False))) 'CR 61112
-            gblnPromptIf_T_GroupScrip = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.PromptUserInTGroup, CStr(False))) 'CR 64984
-            gstrOrderKey1 = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.CustomOrderKey1, "") 'CR 61112
-            gstrOrderKey2 = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.CustomOrderKey2, "") 'CR 61112
-            gblnShowOrderDetails = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowOrderDetails, CStr(False))) 'CR 62476
+            gblnControlOnOrderEntry = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ControlOnOrderEntry, CStr(True)))
+            gblnCustomOrderEntryKeys = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.CustomOrderEntryKeys, CStr(False)))
+            gblnPromptIf_T_GroupScrip = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.PromptUserInTGroup, CStr(False)))
+            gstrOrderKey1 = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.CustomOrderKey1, "")
+            gstrOrderKey2 = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.CustomOrderKey2, "")
+            gblnShowOrderDetails = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowOrderDetails, CStr(False)))
             ' The value names the order-entry control that takes focus, "Quantity" by default.
-            gstrSetFocusOnControl = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.FocusOnOrderControl, "Quantity") 'CR 62476
-            gblnShowSingleLineBroadCast = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowSingleLineBroadCast, CStr(False))) 'CR 59913
-            gobjInteractiveMessageFont = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SelectedInteractiveMessageFont, Constants.General.INTERACTIVE_FONT)  'CR 61029
-            gobjIndicesFont = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SelectedIndicesFont, Constants.General.INDICES_FONT)  'CR 60555
-            gstrBUYConfirmMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.BUYConfirmMsgColor, Constants.General.BUYConfirmMsgColor) 'CR 61509
-            gstrSELLConfirmMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SELLConfirmMsgColor, Constants.General.SELLConfirmMsgColor)  'CR 61509
-            gstrBUYTradeMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.BUYTradeMsgColor, Constants.General.BUYTradeMsgColor)  'CR 61509
-            gstrSELLTradeMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SELLTradeMsgColor, Constants.General.SELLTradeMsgColor)  'CR 61509
-            gobjMBPBuyForeColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPBuyFOREColor, Constants.General.MBPBUYColor)  'CR 60493
-            gobjMBPSellForeColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPSellFOREColor, Constants.General.MBPSELLColor) 'CR 60493
-            gobjMBPBuyBackColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPBuyBackGroundColor, Constants.General.MBPBUYBackGroundColor)  'CR 60493
-            gobjMBPSellBackColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPSellBackGroundColor, Constants.General.MBPSELLBackGroundColor)  'CR 60493
-            gblnTimeInStatusStripDefault = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TimeInStatusStripDefault, CStr(True))) ' CR 59572
+            gstrSetFocusOnControl = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.FocusOnOrderControl, "Quantity")
+            gblnShowSingleLineBroadCast = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowSingleLineBroadCast, CStr(False)))
+            gobjInteractiveMessageFont = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SelectedInteractiveMessageFont, Constants.General.INTERACTIVE_FONT)
+            gobjIndicesFont = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SelectedIndicesFont, Constants.General.INDICES_FONT)
+            gstrBUYConfirmMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.BUYConfirmMsgColor, Constants.General.BUYConfirmMsgColor)
+            gstrSELLConfirmMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SELLConfirmMsgColor, Constants.General.SELLConfirmMsgColor)
+            gstrBUYTradeMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.BUYTradeMsgColor, Constants.General.BUYTradeMsgColor)
+            gstrSELLTradeMsgColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SELLTradeMsgColor, Constants.General.SELLTradeMsgColor)
+            gobjMBPBuyForeColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPBuyFOREColor, Constants.General.MBPBUYColor)
+            gobjMBPSellForeColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPSellFOREColor, Constants.General.MBPSELLColor)
+            gobjMBPBuyBackColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPBuyBackGroundColor, Constants.General.MBPBUYBackGroundColor)
+            gobjMBPSellBackColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPSellBackGroundColor, Constants.General.MBPSELLBackGroundColor)
+            gblnTimeInStatusStripDefault = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TimeInStatusStripDefault, CStr(True)))
             gblnDownloadClientMasterOnLogin = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.DownloadClientMasterOnLogin, CStr(True)))
-            gstrTimeInStatusStripForeColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TimeInStatusStripForeGroundColor, "") ''CR 59572
-            gstrTimeInStatusStripBackColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TimeInStatusStripBackGroundColor, "")  ''CR 59572
-            gblnSetBlankBankOfficeId = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SetBlankBackOfficeId, CStr(False))) ' CR 64337
+            gstrTimeInStatusStripForeColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TimeInStatusStripForeGroundColor, "")
+            gstrTimeInStatusStripBackColor = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TimeInStatusStripBackGroundColor, "")
+            gblnSetBlankBankOfficeId = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.SetBlankBackOfficeId, CStr(False)))
             OrderEntry.BuySellControl.CONTROL_ON_ORDER_ENTRY = gblnControlOnOrderEntry
-            'CR 64932
 
             frmQuoteOrderEntry.CONTROL_ON_ORDER_ENTRY = gblnControlOnOrderEntry
-            'CR 64932
             OrderEntry.BuySellControl.ALWAYS_USE_DEFAULT_EXCHANGE = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.AlwaysUseDefaultExchange, CStr(False)))
             ' This must come after the exchange check above, so order entry gets the corrected
             ' exchange rather than the raw stored one.
@@ -259,13 +255,13 @@ Partial Module modMDI
             gblnShowCancelAllInOrderBook = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowCancelAllInOrderBook, CStr(True)))
             frmMultiLegMW.SHOW_HEADER = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowHeader, CStr(True)))
             frmMultiLegMW.SHOW_TITLE_BAR = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowTitleBar, CStr(True)))
-            gblnBeepOnTrade = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.BeepOnTrade, CStr(False))) 'CR 59005
-            frmMarketByPrice.ShowConciseMBP = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPConcise, CStr(False))) ' CR 59836
-            frmMarketByPrice.HideGridLines = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPHideGridLines, CStr(False))) 'CR 60202
+            gblnBeepOnTrade = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.BeepOnTrade, CStr(False)))
+            frmMarketByPrice.ShowConciseMBP = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPConcise, CStr(False)))
+            frmMarketByPrice.HideGridLines = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPHideGridLines, CStr(False)))
             ' The auction MBP reads the same MBPHideGridLines key as the normal MBP, so one
             ' setting governs both.
-            frmAuctionMBP.HideGridLines = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPHideGridLines, CStr(False))) 'CR 60202
-            'CR-49374-Trade-Ticker-Setting
+            frmAuctionMBP.HideGridLines = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.MBPHideGridLines, CStr(False)))
+            'Trade Ticker Setting
             TradeTickerSettings.ShowTradeTicker = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowTradeTicker, CStr(False)))
             ' The panel count is passed on as text; the default is "5".
             TradeTickerSettings.NoOfPanels = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.TradeTickerNoOfPanels, "5")
@@ -280,9 +276,9 @@ Partial Module modMDI
             gfrmMDIMain.sbarTradeTicker.Visible = TradeTickerSettings.ShowTradeTicker
             gfrmMDIMain.sbarStatus.Visible = Not TradeTickerSettings.ShowTradeTicker
             MultiLegMW.MultiLegMW.ShowSymbolColor = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ShowSymbolColor, CStr(False)))
-            gstrDefaultIndices = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.DefaultIndices, "") 'CR- 65435
-            gblnResizeMainWindow = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ResizeMainWindow, CStr(False))) 'CR 64798 
-            gblnAutoShowExchangeTime = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.AutoShowExchangeTime, CStr(False))) 'CR 64680
+            gstrDefaultIndices = UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.DefaultIndices, "")
+            gblnResizeMainWindow = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.ResizeMainWindow, CStr(False)))
+            gblnAutoShowExchangeTime = CBool(UserSettings.GetValueFromKey(gobjSQLLiteUserScreenFieldsCon, UserSettings.AutoShowExchangeTime, CStr(False)))
             GUI.FormDetails.SaveWindowsLocationAndSize = gblnSaveWindowLocationAndState
             If gblnSaveWindowLocationAndState Then
                 ' The window-settings table is opened before the saved layout is read from it.

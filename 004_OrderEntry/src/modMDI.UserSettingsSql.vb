@@ -50,9 +50,6 @@ Partial Module modMDI
 #Region "Set Focus On Control (2 Jan 2015)"
 #End Region
 
-    ''CHANGE: 20140627:FasTrade_ReadOnlyVersion: Start
-    ''CHANGE: 20140627:FasTrade_ReadOnlyVersion: End
-
 #Region "RPCS Master Change (10 April 2015)"
 #End Region
 
@@ -60,17 +57,7 @@ Partial Module modMDI
 
 #End Region
 
-    ''Change Id #OM002: Order Modification Start
-
-    ''Change Id #OM002: Order Modification End
-
-    ''' Change Id #BP001: Function of Show Admin Pop Up END
-
-
-    ''Change Id #SO003-D030428-Provide the option to not to show the confirmation pop up Start
-    ''Change Id #SO003-D030428-Provide the option to not to show the confirmation pop up end
-
-    ''Change id #SB-S001-S030313-Key Maps -Broadcast the Custom Key Maps through a User Setting Provision.
+    ''Key Maps -Broadcast the Custom Key Maps through a User Setting Provision.
 
     ''variable to store User settings value for Arbitrage order
 #End Region
@@ -168,15 +155,13 @@ Partial Module modMDI
             gblnSaveWindowLocationAndState = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SaveWindowLocationAndState, CType(False, String)), Boolean)
 
             ''gblnShowDownloadScriptsWarningOnLogin flag used to fetch show Dowload Scripts Warning 
-            ''CHANGE: 20140627:FasTrade_ReadOnlyVersion: Start
             gblnShowDownloadScriptsWarningOnLogin = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowDownloadScriptsWarningOnLogin, CType(True, String)), Boolean)
-            ''CHANGE: 20140627:FasTrade_ReadOnlyVersion: End
 
             ''variables added for arbitrage order
             gstrArbitrageOrderPriceType = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ArbitrageOrderPriceType, General.ARBITRAGE_ORDERPRICE_TYPE_LTP)
             gstrArbitrageOrderVolumeType = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ArbitrageOrderVolumeType, General.ARBITRAGE_ORDERVOLUME_TYPE_FIXED)
             gstrArbitrageOrderVolumeValue = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ArbitrageOrderVolumeValue, "")
-            ''''variable added for order key maps ''change id #SB-S001-S030313
+            ''''variable added for order key maps
             gblnControlOnOrderEntry = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ControlOnOrderEntry, CType(True, String)), Boolean)
             gblnCustomOrderEntryKeys = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.CustomOrderEntryKeys, CType(False, String)), Boolean)
             gstrOrderKey1 = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.CustomOrderKey1, "")
@@ -209,7 +194,7 @@ Partial Module modMDI
             gblnSetBlankBankOfficeId = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SetBlankBackOfficeId, CType(False, String)), Boolean)
             ' This depends on gblnControlOnOrderEntry, which is read further up. Keep this line
             ' below that read.
-            OrderEntry.BuySellControl.CONTROL_ON_ORDER_ENTRY = gblnControlOnOrderEntry   ''''Change Id#SB-S001-S030313-Key Maps - Assigned the CONTROL_ON_ORDER_ENTRY variable with the the value gblnControlOnOrderEntry from user settings
+            OrderEntry.BuySellControl.CONTROL_ON_ORDER_ENTRY = gblnControlOnOrderEntry   ''''Key Maps - Assigned the CONTROL_ON_ORDER_ENTRY variable with the the value gblnControlOnOrderEntry from user settings
             frmQuoteOrderEntry.CONTROL_ON_ORDER_ENTRY = gblnControlOnOrderEntry
             OrderEntry.BuySellControl.ALWAYS_USE_DEFAULT_EXCHANGE = CBool(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.AlwaysUseDefaultExchange, CType(False, String)))
             ' This must come after the exchange fallback above, so the order entry default is
@@ -222,7 +207,7 @@ Partial Module modMDI
             FasTradeListview.ObjectListView.UseColor = gblnUSEColorReports
             '17072012 : To Control the freezing of the Key Books when user freezes a keybook.
             gblnFeezeKeyBooks = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.FreezeKeyBooks, CType(True, String)), Boolean)
-            ''Change id #NP001: Showing Square off button if the user has the previlege to modify the net position (Added on 31072012)
+            ''Showing Square off button if the user has the previlege to modify the net position (Added on 31072012)
             gblnShowSquareOffInNetPosition = CBool(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowSquareOffInNetPosition, CType(False, String)))
             gblnShowCancelAllInOrderBook = CBool(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowCancelAllInOrderBook, CType(True, String)))
 
@@ -250,7 +235,7 @@ Partial Module modMDI
             ' The trade ticker and the status bar share a place, so exactly one of them is shown.
             gfrmMDIMain.sbarStatus.Visible = Not TradeTickerSettings.ShowTradeTicker
 
-            MultiLegMW.MultiLegMW.ShowSymbolColor = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowSymbolColor, CType(False, String)), Boolean) ''#SKL01.64 20130402-Changed
+            MultiLegMW.MultiLegMW.ShowSymbolColor = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowSymbolColor, CType(False, String)), Boolean)
             gstrDefaultIndices = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.DefaultIndices, CType("", String))
             gblnResizeMainWindow = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ResizeMainWindow, CType(False, String)), Boolean)
             gblnAutoShowExchangeTime = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.AutoShowExchangeTime, CType(False, String)), Boolean)
@@ -326,9 +311,7 @@ Partial Module modMDI
                 gobjTransactionConn = Nothing
             End If
 
-            ''CHANGE: 20140627:FasTrade_ReadOnlyVersion: Start
             gblnShowDownloadScriptsWarningOnLogin = True
-            ''CHANGE: 20140627:FasTrade_ReadOnlyVersion: End
 
             gobjKeyMapController = Nothing
             GUI.cmpForm.FormsHash = Nothing

@@ -293,7 +293,6 @@ Partial Module modMDI
     Public gMaxMessagesCount As Integer = 40
     Public gblnTerminalLocked As Boolean = False
     Public glngLockInterval As Long = ConnSettings.DEFAULT_LOCK_INTERVAL
-    'Defect Id : 14250
     Public glngLogOutInterval As Long = ConnSettings.DEFAULT_LOGOUT_INTERVAL
 
     ''' <summary>
