@@ -90,7 +90,7 @@ Public Class ScriptAddControl
 
     Private Sub SetContractSelector()
         If ctlContractSelector.Visible AndAlso cboExchange.Text.Length > 0 AndAlso mstrMarket.Length > 0 Then
-            ctlContractSelector.SetExchangeMarket(CStr(gobjUtilityEMS.GetExchangeId(cboExchange.Text)), CStr(gobjUtilityEMS.GetMarketId(mstrMarket)))
+            ctlContractSelector.SetExchangeMarket(gobjUtilityEMS.GetExchangeId(cboExchange.Text), gobjUtilityEMS.GetMarketId(mstrMarket))
         End If
     End Sub
 

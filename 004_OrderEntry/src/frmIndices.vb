@@ -202,9 +202,9 @@ Public Class frmIndices
                     ' Only ddc and gif columns keep their own type. Every other type is shown as
                     ' text.
                     If larrMWColumns(lintMWCol).Type = DataType.Cellddc OrElse larrMWColumns(lintMWCol).Type = DataType.Cellgif Then
-                        larrMW2DArray(lintMWRow)(lintMWCol) = New MultiLegMW.MWData(lobjRecordHelper.getField(CInt(lintMWRow + 5), CInt(lintMWCol)), larrMWColumns(lintMWCol).Type)
+                        larrMW2DArray(lintMWRow)(lintMWCol) = New MultiLegMW.MWData(lobjRecordHelper.getField(lintMWRow + 5, lintMWCol), larrMWColumns(lintMWCol).Type)
                     Else
-                        larrMW2DArray(lintMWRow)(lintMWCol) = New MultiLegMW.MWData(lobjRecordHelper.getField(CInt(lintMWRow + 5), CInt(lintMWCol)), DataType.CellText)
+                        larrMW2DArray(lintMWRow)(lintMWCol) = New MultiLegMW.MWData(lobjRecordHelper.getField(lintMWRow + 5, lintMWCol), DataType.CellText)
                     End If
                 Next
 

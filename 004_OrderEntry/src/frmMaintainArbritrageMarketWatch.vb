@@ -1498,7 +1498,7 @@ Public Class frmMaintainArbritrageMarketWatch
             If Not blnMWExists Then
                 Dim objMarketWatch As New LDB.LocalMarketWatch.MarketWatch
                 objMarketWatch.Id = CInt(rhPostEx.getField(1, 0))
-                objMarketWatch.Name = CStr(rhPostEx.getField(1, 2))
+                objMarketWatch.Name = rhPostEx.getField(1, 2)
                 objMarketWatch.Type = CStr(1)
                 gobjMarketWatchColl.Add(objMarketWatch)
                 mlngMarketWatchId = CLng(rhPostEx.getField(1, 0))
@@ -2132,11 +2132,11 @@ Public Class frmMaintainArbritrageMarketWatch
                 If Not strField4 Is Nothing Then
                     strField4 = strField4 + ","
                 End If
-                strLegName = CType(CType(objControl, MarketWatchLegInfo).txtName, cmpTextbox).Text.Trim
+                strLegName = CType(objControl, MarketWatchLegInfo).txtName.Text.Trim
 
                 'insert the exchange 
-                strExchange = gobjUtilityEMS.GetExchangeId(CType(CType(objControl, MarketWatchLegInfo).cboExchange, cmpCombobox).Text)
-                strMarket = gobjUtilityEMS.GetMarketId(CType(CType(objControl, MarketWatchLegInfo).cboMarket, cmpCombobox).Text)
+                strExchange = gobjUtilityEMS.GetExchangeId(CType(objControl, MarketWatchLegInfo).cboExchange.Text)
+                strMarket = gobjUtilityEMS.GetMarketId(CType(objControl, MarketWatchLegInfo).cboMarket.Text)
 
                 ' A blank name is refused when there is more than one leg panel.
                 If strLegName = "" Then

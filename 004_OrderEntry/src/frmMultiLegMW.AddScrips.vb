@@ -603,8 +603,8 @@ Partial Public Class frmMultiLegMW
             Next
 
             larrValues(0) = mlngMarketWatchId.ToString
-            larrValues(1) = CType("-1", String).ToString
-            larrValues(2) = CType("-1", String).ToString
+            larrValues(1) = "-1"
+            larrValues(2) = "-1"
 
             mlngBlankRowImageIndex -= 1
             larrValues(3) = mlngBlankRowImageIndex.ToString

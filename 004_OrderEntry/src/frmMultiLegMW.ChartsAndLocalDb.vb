@@ -53,13 +53,13 @@ Partial Public Class frmMultiLegMW
         ' containing "LTP" is handled here even if it also contains a later column's text.
         If InStr(strColName, "LTP", CompareMethod.Text) Then
             ShowSecurityContractDetails()
-        ElseIf InStr(strColName, CStr(gstrSymbolColNm), CompareMethod.Text) Then
+        ElseIf InStr(strColName, gstrSymbolColNm, CompareMethod.Text) Then
             lFrm.ShowMarketByPrice(New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape))
 
         ElseIf InStr(strColName, "TOT TRD QTY", CompareMethod.Text) Then
             lFrm.ShowMarketMovement(Nothing)
 
-        ElseIf InStr(strColName, CStr(gstrBuyQtyColNm), CompareMethod.Text) OrElse InStr(strColName, CStr(gstrBuyPriceColNm), CompareMethod.Text) Then
+        ElseIf InStr(strColName, gstrBuyQtyColNm, CompareMethod.Text) OrElse InStr(strColName, gstrBuyPriceColNm, CompareMethod.Text) Then
             If gintCurrentSegment = MKT_EQUITY_VALUE Then
                 lFrm.CMBuyOrder(New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape))
 
@@ -72,7 +72,7 @@ Partial Public Class frmMultiLegMW
             ElseIf gintCurrentSegment = MKT_CURRENCY_VALUE Then
                 lFrm.CurrencyBuyOrder(New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape))
             End If
-        ElseIf InStr(strColName, CStr(gstrSellQtyColNm), CompareMethod.Text) OrElse InStr(strColName, CStr(gstrSellPriceColNm), CompareMethod.Text) Then
+        ElseIf InStr(strColName, gstrSellQtyColNm, CompareMethod.Text) OrElse InStr(strColName, gstrSellPriceColNm, CompareMethod.Text) Then
 
             If gintCurrentSegment = MKT_EQUITY_VALUE Then
                 lFrm.CMSellOrder(New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape))

@@ -355,7 +355,7 @@ Partial Module modMDI
 
         Try
 
-            For iCount = 0 To (CType(pobjctrlControlsCollection.Count, Integer) - 1)
+            For iCount = 0 To (pobjctrlControlsCollection.Count - 1)
 
                 objCtrl = pobjctrlControlsCollection.Item(iCount)
 
@@ -526,7 +526,7 @@ Partial Module modMDI
         Finally
             ' pobjCallerForm must not be Nothing, because the Finally sets its Cursor through late
             ' binding. Late binding here needs Option Strict Off.
-            CType(pobjCallerForm, Object).Cursor = Cursors.Default
+            pobjCallerForm.Cursor = Cursors.Default
         End Try
     End Sub
 

@@ -168,15 +168,15 @@ Partial Module modMDI
             gstrOrderKey2 = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.CustomOrderKey2, "")
             gblnShowOrderDetails = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowOrderDetails, CType(False, String)), Boolean)
             ' With nothing stored, focus goes to the control named "Quantity".
-            gstrSetFocusOnControl = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.FocusOnOrderControl, CType("Quantity", String))
+            gstrSetFocusOnControl = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.FocusOnOrderControl, "Quantity")
 
             ''Added variable for displaying single line broadcast
             gblnShowSingleLineBroadCast = CBool(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowSingleLineBroadCast, CType(False, String)))
 
 #Region "Color Preferences Functions"
             ''Added the way to fetch user color using UserSettingsSQL.vb on 13/01/2013 for changed Constants.General
-            gobjInteractiveMessageFont = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SelectedInteractiveMessageFont, CType(General.INTERACTIVE_FONT, String))
-            gobjIndicesFont = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SelectedIndicesFont, CType(General.INDICES_FONT, String))
+            gobjInteractiveMessageFont = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SelectedInteractiveMessageFont, General.INTERACTIVE_FONT)
+            gobjIndicesFont = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SelectedIndicesFont, General.INDICES_FONT)
             gstrBUYConfirmMsgColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.BUYConfirmMsgColor, CType(General.BUYConfirmMsgColor, String))
             gstrSELLConfirmMsgColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SELLConfirmMsgColor, CType(General.SELLConfirmMsgColor, String))
             gstrBUYTradeMsgColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.BUYTradeMsgColor, CType(General.BUYTradeMsgColor, String))
@@ -189,8 +189,8 @@ Partial Module modMDI
 
             gblnTimeInStatusStripDefault = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TimeInStatusStripDefault, CType(True, String)), Boolean)
             gblnDownloadClientMasterOnLogin = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.DownloadClientMasterOnLogin, CType(True, String)), Boolean)
-            gstrTimeInStatusStripForeColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TimeInStatusStripForeGroundColor, CType("", String))
-            gstrTimeInStatusStripBackColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TimeInStatusStripBackGroundColor, CType("", String))
+            gstrTimeInStatusStripForeColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TimeInStatusStripForeGroundColor, "")
+            gstrTimeInStatusStripBackColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TimeInStatusStripBackGroundColor, "")
             gblnSetBlankBankOfficeId = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.SetBlankBackOfficeId, CType(False, String)), Boolean)
             ' This depends on gblnControlOnOrderEntry, which is read further up. Keep this line
             ' below that read.
@@ -224,11 +224,11 @@ Partial Module modMDI
             frmAuctionMBP.HideGridLines = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.MBPHideGridLines, CType(False, String)), Boolean)
             TradeTickerSettings.ShowTradeTicker = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowTradeTicker, CType(False, String)), Boolean)
             ' The panel count stays as text, with "5" as the default.
-            TradeTickerSettings.NoOfPanels = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TradeTickerNoOfPanels, CType("5", String))
+            TradeTickerSettings.NoOfPanels = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TradeTickerNoOfPanels, "5")
             ' Colours are stored as ARGB integers in text. Color.Blue.ToArgb() is 0xFF0000FF,
             ' stored as "-16776961"; red is "-65536".
-            TradeTickerSettings.BuyColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TradeTickerBuyColor, CType(System.Drawing.Color.Blue.ToArgb.ToString(), String))
-            TradeTickerSettings.SellColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TradeTickerSellColor, CType(System.Drawing.Color.Red.ToArgb.ToString(), String))
+            TradeTickerSettings.BuyColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TradeTickerBuyColor, System.Drawing.Color.Blue.ToArgb.ToString())
+            TradeTickerSettings.SellColor = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.TradeTickerSellColor, System.Drawing.Color.Red.ToArgb.ToString())
             ' gfrmMDIMain must exist before this runs. If it is Nothing, the exception skips every
             ' read from here down, including the window layout.
             gfrmMDIMain.sbarTradeTicker.Visible = TradeTickerSettings.ShowTradeTicker
@@ -236,7 +236,7 @@ Partial Module modMDI
             gfrmMDIMain.sbarStatus.Visible = Not TradeTickerSettings.ShowTradeTicker
 
             MultiLegMW.MultiLegMW.ShowSymbolColor = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ShowSymbolColor, CType(False, String)), Boolean)
-            gstrDefaultIndices = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.DefaultIndices, CType("", String))
+            gstrDefaultIndices = UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.DefaultIndices, "")
             gblnResizeMainWindow = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.ResizeMainWindow, CType(False, String)), Boolean)
             gblnAutoShowExchangeTime = CType(UserSettingsSQL.GetValueFromKey(gobjUserScreenFieldsConn, UserSettingsSQL.AutoShowExchangeTime, CType(False, String)), Boolean)
 
