@@ -2182,13 +2182,13 @@ Public Class frmMaintainArbritrageMarketWatch
                         If (astrFieldLegInfo.Length > 0) Then
                             objField4 = New Field4
                             For intInnerCtr = 0 To astrFieldLegInfo.Length - 1
-                                If intInnerCtr = 0 Then
+                                If intInnerCtr = Field4.Field4Details.Name Then
                                     objField4.Name = astrFieldLegInfo(intInnerCtr)
-                                ElseIf intInnerCtr = 2 Then
+                                ElseIf intInnerCtr = Field4.Field4Details.MarketId Then
                                     If astrFieldLegInfo(intInnerCtr).Trim.Length > 0 Then
                                         objField4.MarketId = CInt(astrFieldLegInfo(intInnerCtr))
                                     End If
-                                ElseIf intInnerCtr = 1 Then
+                                ElseIf intInnerCtr = Field4.Field4Details.ExchangeId Then
                                     If astrFieldLegInfo(intInnerCtr).Trim.Length > 0 Then
                                         objField4.ExchangeId = CInt(astrFieldLegInfo(intInnerCtr))
                                     End If

@@ -174,11 +174,11 @@ Partial Public Class frmMultiLegMW
 
             ' Five fields, Id|ExchangeId|SegmentId|Token|RowState. For example, Id 7, exchange 1,
             ' segment 2, token 500, state 1 gives "7|1|2|500|1".
-            larrTokenInfo(0) = pobjMWToken.Id
-            larrTokenInfo(1) = pobjMWToken.ExchangeId
-            larrTokenInfo(2) = pobjMWToken.SegmentId
-            larrTokenInfo(3) = pobjMWToken.Token
-            larrTokenInfo(4) = pobjMWToken.RowState
+            larrTokenInfo(MW_TOKEN_INFO.Id) = pobjMWToken.Id
+            larrTokenInfo(MW_TOKEN_INFO.ExchangeId) = pobjMWToken.ExchangeId
+            larrTokenInfo(MW_TOKEN_INFO.SegmentId) = pobjMWToken.SegmentId
+            larrTokenInfo(MW_TOKEN_INFO.Token) = pobjMWToken.Token
+            larrTokenInfo(MW_TOKEN_INFO.RowState) = pobjMWToken.RowState
 
             lstrTokenInfo = String.Join("|", larrTokenInfo)
         Catch ex As Exception

@@ -477,25 +477,25 @@ Partial Public Class frmMultiLegMW
         Dim arrMWInfo(19) As String
         Try
             'Default values
-            arrMWInfo(0) = pobjMarketWatch.Id
-            arrMWInfo(1) = pobjMarketWatch.UserId
-            arrMWInfo(2) = pobjMarketWatch.Name
-            arrMWInfo(3) = pobjMarketWatch.SegmentId
-            arrMWInfo(4) = pobjMarketWatch.Format
-            arrMWInfo(16) = pobjMarketWatch.NoOfLegs
-            arrMWInfo(17) = pobjMarketWatch.SortType
-            arrMWInfo(18) = pobjMarketWatch.SortFrequency
-            arrMWInfo(5) = pobjMarketWatch.CreatedBy
-            arrMWInfo(6) = pobjMarketWatch.CreatedAt
-            arrMWInfo(7) = pobjMarketWatch.LastUpdatedBy
-            arrMWInfo(8) = pobjMarketWatch.LastUpdatedAt
-            arrMWInfo(9) = pobjMarketWatch.Field1
-            arrMWInfo(10) = pobjMarketWatch.Field2
-            arrMWInfo(11) = pobjMarketWatch.Field3
-            arrMWInfo(12) = pobjMarketWatch.Field4
-            arrMWInfo(13) = pobjMarketWatch.RowState
-            arrMWInfo(14) = pobjMarketWatch.Type
-            arrMWInfo(15) = pobjMarketWatch.Admin
+            arrMWInfo(MW_INFO.MWID) = pobjMarketWatch.Id
+            arrMWInfo(MW_INFO.MWUSID) = pobjMarketWatch.UserId
+            arrMWInfo(MW_INFO.MWName) = pobjMarketWatch.Name
+            arrMWInfo(MW_INFO.MWSegmentId) = pobjMarketWatch.SegmentId
+            arrMWInfo(MW_INFO.MWFormat) = pobjMarketWatch.Format
+            arrMWInfo(MW_INFO.MWNoOfLegs) = pobjMarketWatch.NoOfLegs
+            arrMWInfo(MW_INFO.MWSortType) = pobjMarketWatch.SortType
+            arrMWInfo(MW_INFO.MWSortFrequency) = pobjMarketWatch.SortFrequency
+            arrMWInfo(MW_INFO.MWCreatedBy) = pobjMarketWatch.CreatedBy
+            arrMWInfo(MW_INFO.MWCreatedAt) = pobjMarketWatch.CreatedAt
+            arrMWInfo(MW_INFO.MWLastUpdatedBy) = pobjMarketWatch.LastUpdatedBy
+            arrMWInfo(MW_INFO.MWLastUpdatedAt) = pobjMarketWatch.LastUpdatedAt
+            arrMWInfo(MW_INFO.MWFIELD1) = pobjMarketWatch.Field1
+            arrMWInfo(MW_INFO.MWFIELD2) = pobjMarketWatch.Field2
+            arrMWInfo(MW_INFO.MWFIELD3) = pobjMarketWatch.Field3
+            arrMWInfo(MW_INFO.MWFIELD4) = pobjMarketWatch.Field4
+            arrMWInfo(MW_INFO.MWROWSTATE) = pobjMarketWatch.RowState
+            arrMWInfo(MW_INFO.MWType) = pobjMarketWatch.Type
+            arrMWInfo(MW_INFO.MWAdmin) = pobjMarketWatch.Admin
 
             Return String.Join("|", arrMWInfo)
         Catch ex As Exception
@@ -516,37 +516,37 @@ Partial Public Class frmMultiLegMW
                 strValue(intArrayCounter) = ""
             Next
 
-            strValue(0) = pobjMWField.Id    '1
-            strValue(1) = pobjMWField.FieldId  '2
-            strValue(2) = pobjMWField.LegId    '3
-            strValue(3) = pintPosition
+            strValue(MW_COLUMN_INFO.MWFID) = pobjMWField.Id    '1
+            strValue(MW_COLUMN_INFO.MWFFieldId) = pobjMWField.FieldId  '2
+            strValue(MW_COLUMN_INFO.MWFLegId) = pobjMWField.LegId    '3
+            strValue(MW_COLUMN_INFO.MWFPosition) = pintPosition
             If pobjMWField.FormulaID > 0 Then
                 Dim arlUserFormulas As ArrayList = mobjMarketWatchController.MarketWatchUserFormulas
                 For intIndex As Integer = 0 To arlUserFormulas.Count - 1
                     If CType(arlUserFormulas(intIndex), FormulaData).Id = pobjMWField.FormulaID Then
                         ' Formula columns send the formula name and text in place of the display
                         ' name.
-                        strValue(4) = CType(arlUserFormulas(intIndex), FormulaData).FormulaName ' Sent FormulaName instead of FieldName
-                        strValue(5) = CType(arlUserFormulas(intIndex), FormulaData).Formula
+                        strValue(MW_COLUMN_INFO.SFDisplayName) = CType(arlUserFormulas(intIndex), FormulaData).FormulaName ' Sent FormulaName instead of FieldName
+                        strValue(MW_COLUMN_INFO.FormulaText) = CType(arlUserFormulas(intIndex), FormulaData).Formula
                         ' Side effect: a matched formula marks the caller's field as Selected. If
                         ' several formulas share the id, the last one's name and text are kept.
                         pobjMWField.Selected = True
                     End If
                 Next
             Else
-                strValue(4) = pobjMWField.DisplayName
-                strValue(5) = ""
+                strValue(MW_COLUMN_INFO.SFDisplayName) = pobjMWField.DisplayName
+                strValue(MW_COLUMN_INFO.FormulaText) = ""
             End If
 
-            strValue(6) = pobjMWField.Field3  '7
-            strValue(7) = pobjScreenField.Alignment  '8
-            strValue(8) = "0" '9
-            strValue(9) = pobjScreenField.DataType  '11
-            strValue(10) = pobjScreenField.Position '12
-            strValue(11) = pobjMWField.SortOrder    '13 - DB No
-            strValue(12) = pobjMWField.SortSequence '14 - DB No
+            strValue(MW_COLUMN_INFO.MWFFIELD3) = pobjMWField.Field3  '7
+            strValue(MW_COLUMN_INFO.SFTypeAlign) = pobjScreenField.Alignment  '8
+            strValue(MW_COLUMN_INFO.SFTypeHidden) = "0" '9
+            strValue(MW_COLUMN_INFO.SFDataType) = pobjScreenField.DataType  '11
+            strValue(MW_COLUMN_INFO.SFPosition) = pobjScreenField.Position '12
+            strValue(MW_COLUMN_INFO.MWFSortOrder) = pobjMWField.SortOrder    '13 - DB No
+            strValue(MW_COLUMN_INFO.MWFSortSequence) = pobjMWField.SortSequence '14 - DB No
 
-            strValue(13) = pobjMWField.RowState '15 - RowState of Column
+            strValue(MW_COLUMN_INFO.MWFROWSTATE) = pobjMWField.RowState '15 - RowState of Column
 
             Return String.Join("|", strValue)
         Catch ex As Exception

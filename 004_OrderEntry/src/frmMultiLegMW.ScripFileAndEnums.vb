@@ -174,16 +174,16 @@ Partial Public Class frmMultiLegMW
 
                         If strFields IsNot Nothing Then
 
-                            If strFields.Length = 8 Then
+                            If strFields.Length = ScripFile.Size Then
 
-                                intExchangeId = CInt(gobjUtilityEMS.GetExchangeId(strFields(0)))
+                                intExchangeId = CInt(gobjUtilityEMS.GetExchangeId(strFields(ScripFile.Exchanage)))
 
                                 ' An unknown exchange skips the line.
                                 If intExchangeId > 0 Then
 
-                                    intMarketId = CInt(gobjUtilityEMS.GetMarketId(strFields(1)))
-                                    lngExpiryDate = CLng(gobjUtilityScript.GetLongExpiryDateForScript(intExchangeId, strFields(5), CStr(intMarketId)))
-                                    strStrikePrice = UtilityScript.GetActualStrikePrice(strFields(6))
+                                    intMarketId = CInt(gobjUtilityEMS.GetMarketId(strFields(ScripFile.Market)))
+                                    lngExpiryDate = CLng(gobjUtilityScript.GetLongExpiryDateForScript(intExchangeId, strFields(ScripFile.ExpiryDate), CStr(intMarketId)))
+                                    strStrikePrice = UtilityScript.GetActualStrikePrice(strFields(ScripFile.StrikePrice))
 
                                     ' A blank strike is sent as "-1".
                                     If strStrikePrice.Trim().Length = 0 Then
@@ -192,21 +192,21 @@ Partial Public Class frmMultiLegMW
 
                                     ' BSE equity lines with no series are looked up by the scrip
                                     ' code in the symbol field.
-                                    If intExchangeId = General.EX_BSE_VALUE AndAlso intMarketId = General.MKT_EQUITY_VALUE AndAlso strFields(3).Trim().Length = 0 Then
-                                        objScript = gobjBusinessLogic.ScriptDetails.GetSecurityWithBseScripCode(strFields(2))
+                                    If intExchangeId = General.EX_BSE_VALUE AndAlso intMarketId = General.MKT_EQUITY_VALUE AndAlso strFields(ScripFile.Series).Trim().Length = 0 Then
+                                        objScript = gobjBusinessLogic.ScriptDetails.GetSecurityWithBseScripCode(strFields(ScripFile.Symbol))
                                     Else
-                                        objScript = gobjBusinessLogic.ScriptDetails.GetScript(intExchangeId, intMarketId, strFields(2), strFields(4), CStr(lngExpiryDate), strStrikePrice, strFields(7), strFields(3))
+                                        objScript = gobjBusinessLogic.ScriptDetails.GetScript(intExchangeId, intMarketId, strFields(ScripFile.Symbol), strFields(ScripFile.InstrumentName), CStr(lngExpiryDate), strStrikePrice, strFields(ScripFile.OptionType), strFields(ScripFile.Series))
                                     End If
 
                                 End If
 
-                            ElseIf strFields.Length = 3 Then
+                            ElseIf strFields.Length = CompactFile.Size Then
 
-                                intExchangeId = CInt(gobjUtilityEMS.GetExchangeId(strFields(0)))
-                                intMarketId = CInt(gobjUtilityEMS.GetMarketId(strFields(1)))
+                                intExchangeId = CInt(gobjUtilityEMS.GetExchangeId(strFields(CompactFile.Exchange)))
+                                intMarketId = CInt(gobjUtilityEMS.GetMarketId(strFields(CompactFile.Market)))
                                 ' A non-numeric token throws here, which ends the read loop.
                                 ' Scrips read before that line are still added below.
-                                objScript = gobjBusinessLogic.ScriptDetails.GetScriptByToken(intExchangeId, CLng(strFields(2)), intMarketId)
+                                objScript = gobjBusinessLogic.ScriptDetails.GetScriptByToken(intExchangeId, CLng(strFields(CompactFile.Token)), intMarketId)
 
                             ElseIf strFields.Length = 1 Then
 

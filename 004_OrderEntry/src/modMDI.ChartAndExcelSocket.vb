@@ -289,7 +289,7 @@ Partial Friend Module modMDI
             If lobjRecordHelper.getField(0, 0) = Constants.General.SUCCESS_FLAG Then
 
                 larrTemp(0) = CStr(75)
-                larrTemp(1) = CStr(2073)
+                larrTemp(1) = Constants.StockConstants.ORDER_ENTRY_CONFIRMATION
 
                 For i As Integer = 0 To lobjRecordHelper.getField(0, 2) - 2
                     For Each keyString In frmListOrders.OrderLocationHash.Keys
