@@ -39,16 +39,16 @@ Partial Friend Module modMDI
     End Sub
 
     Public Function ConvertKey(ByVal pstrKey As String) As String
-        Dim pstrConvestedKey As New Text.StringBuilder
-        Dim gadrstrcompletekey() As String
-        gadrstrcompletekey = pstrKey.Split("^"c)
-        pstrConvestedKey.Append(gadrstrcompletekey(2))
-        pstrConvestedKey.Append("||")
-        pstrConvestedKey.Append(gadrstrcompletekey(0))
-        pstrConvestedKey.Append("||")
-        pstrConvestedKey.Append(gobjUtilityEMS.GetExchangeString(gadrstrcompletekey(1)))
-        pstrConvestedKey.Append("||")
-        Return pstrConvestedKey.ToString
+        Dim lsbConvertedKey As New Text.StringBuilder
+        Dim larrKeyParts() As String
+        larrKeyParts = pstrKey.Split("^"c)
+        lsbConvertedKey.Append(larrKeyParts(2))
+        lsbConvertedKey.Append("||")
+        lsbConvertedKey.Append(larrKeyParts(0))
+        lsbConvertedKey.Append("||")
+        lsbConvertedKey.Append(gobjUtilityEMS.GetExchangeString(larrKeyParts(1)))
+        lsbConvertedKey.Append("||")
+        Return lsbConvertedKey.ToString
     End Function
 
     Private Sub HandleChartsOPENMessage(ByVal pstrKey As String)

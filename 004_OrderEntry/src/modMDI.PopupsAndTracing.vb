@@ -346,9 +346,9 @@ Partial Module modMDI
 							' child.
 							lbytTabIndex = CType(gfrmPopupWinColl(gstrActivePopupWin), cmpForm).Tag + 1
 						Else
-							lbytTabIndex = gstrActivePopUpTabIndex
+							lbytTabIndex = gintLastPopupTabIndex
 						End If
-						If lbytTabIndex > gstrActivePopUpTabIndex Then
+						If lbytTabIndex > gintLastPopupTabIndex Then
 							If (gfrmMDIMain.ActiveMdiChild) IsNot Nothing Then
 								gstrActivePopupWin = ""
 								Putfocus(gfrmMDIMain.ActiveMdiChild.Handle)
@@ -382,7 +382,7 @@ Partial Module modMDI
 								' on by one, so the next visible popup gets focus. This depends on
 								' the Hashtable key order.
 								lbytTabIndex = lbytTabIndex + 1
-								If lbytTabIndex > gstrActivePopUpTabIndex Then
+								If lbytTabIndex > gintLastPopupTabIndex Then
 									If pblnCalledFrmPOPUP AndAlso (gfrmMDIMain.ActiveMdiChild) IsNot Nothing Then
 										Putfocus(gfrmMDIMain.ActiveMdiChild.Handle)
 										Return False
@@ -456,7 +456,7 @@ Partial Module modMDI
 			End If
 		End If
 		If pblnResetTags Then
-			gstrActivePopUpTabIndex = lbytIndex
+			gintLastPopupTabIndex = lbytIndex
 		End If
 		Return lblnFormVisible
 

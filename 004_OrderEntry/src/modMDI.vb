@@ -146,7 +146,7 @@ Partial Module modMDI
     Public gstrSymbolColNm As String = "SYMBOL"
     Public gintNoOfMWOpen As Short = 0
     Public gstrActivePopupWin As String = ""
-    Public gstrActivePopUpTabIndex As Integer = 0
+    Public gintLastPopupTabIndex As Integer = 0
     Public gblnIsMBPActive As Boolean = False
     Public gintNumberOfMarketWatch As Integer = 0
     Public gintMaxNoOfMWsCreatable As Integer = 25
