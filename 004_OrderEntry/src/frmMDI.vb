@@ -37,7 +37,7 @@ Public Class frmMDI
     Private mobjHeartBeat As HeartBeat
     Private mfrmLockTerminal As frmLockTerminal
 
-    ''' <summary>seconds between two heartbeats</summary>
+    ''' <summary>milliseconds between two heartbeats</summary>
     Private Const HEARTBEAT_INTERVAL As Integer = 5000
     Private Const MSG_EXCHANGE As Integer = 0
     Private Const MSG_ORDER As Integer = 1
