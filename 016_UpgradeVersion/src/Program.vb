@@ -63,7 +63,6 @@ Module startUp
                 System.IO.File.Delete(IO.Path.Combine(Application.StartupPath, DEBUG_VERSION_FILE_NAME))
             End If
         Catch ex As Exception
-            ' 17-Jan-07, Bug fix Id 3934. 
         End Try
     End Sub
     ''' <summary>
