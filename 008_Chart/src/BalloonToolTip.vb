@@ -1,4 +1,4 @@
-' Chart.CustomToolTip.BalloonToolTip: the chart's balloon tool tip, missing from the tree.
+' Chart.CustomToolTip.BalloonToolTip: the chart's balloon tool tip.
 ' frmChart creates one and sets its icon (LoadInitialSettings); a WinForms balloon ToolTip.
 Namespace CustomToolTip
 

@@ -1,5 +1,5 @@
-' The rest of frmChartsExe: BroadCastMsgArrived, called by BroadCastPump for each queued broadcast,
-' was missing from the tree. It turns the price ticks the main program relays into the bar of the
+' The rest of frmChartsExe: BroadCastMsgArrived, called by BroadCastPump for each queued broadcast.
+' It turns the price ticks the main program relays into the bar of the
 ' current interval and hands that bar to the chart window of the tick's key through UpdateChart.
 Partial Public Class frmChartsExe
 

@@ -1,6 +1,6 @@
-' frmCombinationalCharts: the picker of price and volume chart types for the basic chart, missing
-' from the tree. frmChart listens to its shared onChartTypeSelection (LoadInitialSettings ->
-' SetCombinationalCharts); nothing in the tree shows it.
+' frmCombinationalCharts: the picker of price and volume chart types for the basic chart.
+' frmChart listens to its shared onChartTypeSelection (LoadInitialSettings ->
+' SetCombinationalCharts); nothing shows it.
 Public Class frmCombinationalCharts
     Inherits GUI.cmpForm
 
