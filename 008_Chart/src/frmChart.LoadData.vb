@@ -295,7 +295,7 @@ Partial Public Class frmChart
 
             LoadInitialSettings()
             ShowHideChartsOptions(False)
-            toolBarFucntion("ZOOMOUT")
+            toolBarFunction("ZOOMOUT")
         Catch ex As Exception
             Trace.WriteLine("Error in Refresh Char " & ex.Message)
             Trace.WriteLine("Error in Refresh Char " & ex.StackTrace)
@@ -613,11 +613,11 @@ Partial Public Class frmChart
     End Sub
 
     Private Sub tbZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbZoomIn.Click
-        toolBarFucntion("ZOOMIN")
+        toolBarFunction("ZOOMIN")
     End Sub
 
     Private Sub tbZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbZoomOut.Click
-        toolBarFucntion("ZOOMOUT")
+        toolBarFunction("ZOOMOUT")
     End Sub
 
     ''' <summary>
@@ -655,7 +655,7 @@ Partial Public Class frmChart
     ''' </summary>
     Private Sub HandleScrollLeft(ByVal sender As Object, ByVal e As System.EventArgs)
         If (tbLeftMove.Pressed) Then
-            toolBarFucntion("SCROLLLEFT")
+            toolBarFunction("SCROLLLEFT")
         Else
             mobjScrollTimer.Stop()
             mobjScrollTimer = Nothing
@@ -664,7 +664,7 @@ Partial Public Class frmChart
 
     Private Sub HandleScrollRight(ByVal sender As Object, ByVal e As System.EventArgs)
         If (tbRightMove.Pressed) Then
-            toolBarFucntion("SCROLLRIGHT")
+            toolBarFunction("SCROLLRIGHT")
         Else
             mobjScrollTimer.Stop()
             mobjScrollTimer = Nothing

@@ -77,7 +77,7 @@ Partial Public Class frmChart
 
 #End Region
     'This procedure Handle all toolbar functions
-    Public Sub toolBarFucntion(ByVal pstrMenutext As String)
+    Public Sub toolBarFunction(ByVal pstrMenutext As String)
         Try
             ' Labels with no body do nothing when chosen, and neither does any text that is not
             ' listed.
@@ -454,7 +454,7 @@ Partial Public Class frmChart
             Exit Sub
         End If
         ' The text is trimmed and upper-cased so that it matches Case labels such as "2D BAR".
-        toolBarFucntion(UCase(cboPriceChartType.Text.Trim))
+        toolBarFunction(UCase(cboPriceChartType.Text.Trim))
     End Sub
 
     Private Sub cboVolChartType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboVolChartType.SelectedIndexChanged
@@ -462,12 +462,12 @@ Partial Public Class frmChart
         If (chkPrice.Checked) Then
             Exit Sub
         End If
-        toolBarFucntion(UCase(cboVolChartType.Text.Trim))
+        toolBarFunction(UCase(cboVolChartType.Text.Trim))
     End Sub
 
 
     Private Sub btnIndHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIndHelp.Click
-        toolBarFucntion("INDHELP")
+        toolBarFunction("INDHELP")
     End Sub
 
     Private Sub frmChart_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
