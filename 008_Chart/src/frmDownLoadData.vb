@@ -669,7 +669,7 @@ Public Class frmDownLoadData
                 Dim lintExchangeId As Integer = mobjBusinessLogic.EMS.GetExchangeId(Me.cboExchange.Text)
                 Dim lintMarketId As Integer = mobjBusinessLogic.EMS.GetMarketId(Me.cboMarket.Text)
                 mstrSelMkt = lintMarketId
-                ' Only the exchange and market combos are disabled. onNoDataFound, which every
+                ' Only the exchange and market combos are disabled. ReportOutcome, which every
                 ' download outcome reaches, enables them again.
                 Call EnableDisableCntrls(False)
                 ' The branch is chosen by market text, not by id. Securities contribute their
@@ -733,13 +733,13 @@ Public Class frmDownLoadData
                     Me.Invoke(ShowStatus, "Downloading data from server", True)
                     mobjGetdaForStocks.GetDataFromServer("/DataForFinChart", GetNamesArray().ToArray(GetType(String)), GetValuesArray(lstrFileData, "H", "0"), False, mobjHTTPResponseDelegate)
                 Else
-                    Call onNoDataFound("Data present in local")
+                    Call ReportOutcome("Data present in local")
                 End If
             Else
-                Call onNoDataFound("Error Occurred While Downloding Data")
+                Call ReportOutcome("Error Occurred While Downloding Data")
             End If
         Catch ex As Exception
-            Call onNoDataFound("Error Occurred While Downloding Data")
+            Call ReportOutcome("Error Occurred While Downloding Data")
         Finally
             Me.Invoke(ShowStatus, "", False)
         End Try
@@ -769,12 +769,12 @@ Public Class frmDownLoadData
                     lstrFormDta = LDB.ConvertDataForFile(pstrResult, False, False)
                     LDB.WriteDataToFile(lstrIdentfr, lstrFormDta, blnAppend, False)
                 End If
-                Call onNoDataFound("Data Downloaded Successfully")
+                Call ReportOutcome("Data Downloaded Successfully")
             Else
-                Call onNoDataFound("Error Occurred While Downloding Data")
+                Call ReportOutcome("Error Occurred While Downloding Data")
             End If
         Catch ex As Exception
-            Call onNoDataFound("Error Occurred While Downloding Data")
+            Call ReportOutcome("Error Occurred While Downloding Data")
         Finally
             Me.Invoke(ShowStatus, "", False)
             ' The reply comes on the HTTP helper's thread, so this leaves mobjPrgBarThread, which may
@@ -807,10 +807,10 @@ Public Class frmDownLoadData
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this reports every outcome, including success, and always enables the
+    ''' Reports every outcome, including success, and always enables the
     ''' exchange and market combos again.
     ''' </summary>
-    Private Sub onNoDataFound(Optional ByVal pstrMsg As String = "No Data Found")
+    Private Sub ReportOutcome(Optional ByVal pstrMsg As String = "No Data Found")
         MessageBox.Show(pstrMsg, "Chart", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Me.Invoke(New Action(Of Boolean)(AddressOf EnableDisableCntrls), True)
     End Sub
