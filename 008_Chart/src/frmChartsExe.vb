@@ -134,11 +134,11 @@ Partial Public Class frmChartsExe
                 Dim lstrVal As String = lobjSr.ReadLine()
                 lstrVal = lobjSr.ReadLine()
                 If lstrVal.Trim() <> "" Then
-                    Dim larrDepthdata() As String = lstrVal.Split("|"c)
+                    Dim larrColorGroups() As String = lstrVal.Split("|"c)
                     Dim lstrArray() As String
 
-                    If larrDepthdata.Length >= 1 Then
-                        lstrArray = larrDepthdata(0).Split(","c)
+                    If larrColorGroups.Length >= 1 Then
+                        lstrArray = larrColorGroups(0).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentWallColor(2)
                             CurrentWallColor(0) = CInt(lstrArray(0))
@@ -146,8 +146,8 @@ Partial Public Class frmChartsExe
                             CurrentWallColor(2) = CInt(lstrArray(2))
                         End If
                     End If
-                    If larrDepthdata.Length >= 2 Then
-                        lstrArray = larrDepthdata(1).Split(","c)
+                    If larrColorGroups.Length >= 2 Then
+                        lstrArray = larrColorGroups(1).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentBackDropColor(2)
                             CurrentBackDropColor(0) = CInt(lstrArray(0))
@@ -155,8 +155,8 @@ Partial Public Class frmChartsExe
                             CurrentBackDropColor(2) = CInt(lstrArray(2))
                         End If
                     End If
-                    If larrDepthdata.Length >= 3 Then
-                        lstrArray = larrDepthdata(2).Split(","c)
+                    If larrColorGroups.Length >= 3 Then
+                        lstrArray = larrColorGroups(2).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentPriceColor(2)
                             CurrentPriceColor(0) = CInt(lstrArray(0))
@@ -164,8 +164,8 @@ Partial Public Class frmChartsExe
                             CurrentPriceColor(2) = CInt(lstrArray(2))
                         End If
                     End If
-                    If larrDepthdata.Length >= 4 Then
-                        lstrArray = larrDepthdata(3).Split(","c)
+                    If larrColorGroups.Length >= 4 Then
+                        lstrArray = larrColorGroups(3).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentVolumeColor(2)
                             CurrentVolumeColor(0) = CInt(lstrArray(0))
@@ -173,8 +173,8 @@ Partial Public Class frmChartsExe
                             CurrentVolumeColor(2) = CInt(lstrArray(2))
                         End If
                     End If
-                    If larrDepthdata.Length >= 5 Then
-                        lstrArray = larrDepthdata(4).Split(","c)
+                    If larrColorGroups.Length >= 5 Then
+                        lstrArray = larrColorGroups(4).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentGridsColor(2)
                             CurrentGridsColor(0) = CInt(lstrArray(0))
@@ -183,8 +183,8 @@ Partial Public Class frmChartsExe
                         End If
                     End If
 
-                    If larrDepthdata.Length >= 6 Then
-                        lstrArray = larrDepthdata(5).Split(","c)
+                    If larrColorGroups.Length >= 6 Then
+                        lstrArray = larrColorGroups(5).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentFootNoteColor(2)
                             CurrentFootNoteColor(0) = CInt(lstrArray(0))
@@ -193,8 +193,8 @@ Partial Public Class frmChartsExe
                         End If
                     End If
 
-                    If larrDepthdata.Length >= 7 Then
-                        lstrArray = larrDepthdata(6).Split(","c)
+                    If larrColorGroups.Length >= 7 Then
+                        lstrArray = larrColorGroups(6).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim currentAxisColor(2)
                             currentAxisColor(0) = CInt(lstrArray(0))
@@ -203,8 +203,8 @@ Partial Public Class frmChartsExe
                         End If
                     End If
 
-                    If larrDepthdata.Length >= 8 Then
-                        lstrArray = larrDepthdata(7).Split(","c)
+                    If larrColorGroups.Length >= 8 Then
+                        lstrArray = larrColorGroups(7).Split(","c)
                         If lstrArray.Length >= 3 Then
                             ReDim CurrentLegendsColor(2)
                             CurrentLegendsColor(0) = CInt(lstrArray(0))
@@ -375,10 +375,10 @@ Partial Public Class frmChartsExe
 
                 ' The request starts from the highest stored intraday id, so only newer ticks are
                 ' asked for.
-                Dim lintintraStartDate As Integer = LDB.GetIntraDayMaxID(pstrToken)
+                Dim lintIntraMaxId As Integer = LDB.GetIntraDayMaxID(pstrToken)
 
                 Me.BeginInvoke(ShowStatus, New Object() {"Downloading Data", True})
-                mobjGetdaForStocks.GetDataFromServer("/DataForFinChart", CType(GetNamesArray.ToArray(GetType(String)), String()), GetValuesArray(mstrKey, "I", CStr(lintintraStartDate)), False, mobjHTTPResponseDelegate)
+                mobjGetdaForStocks.GetDataFromServer("/DataForFinChart", CType(GetNamesArray.ToArray(GetType(String)), String()), GetValuesArray(mstrKey, "I", CStr(lintIntraMaxId)), False, mobjHTTPResponseDelegate)
 
             End If
         Catch ex As Exception
@@ -389,7 +389,7 @@ Partial Public Class frmChartsExe
   
     Private mobjBroadCastQueue As Queue
     Private mobjBroadCastSyncQueue As Queue
-    Private mstrBroadcastWinProcThread As Thread
+    Private mobjBroadcastPumpThread As Thread
 
     Private mblnIntradayChart As Boolean
     Private mstrBroadcastStream As String
@@ -743,10 +743,10 @@ Partial Public Class frmChartsExe
         startBroadCastThread()
         mobjBroadCastQueue = New Queue
         mobjBroadCastSyncQueue = Queue.Synchronized(mobjBroadCastQueue)
-        mstrBroadcastWinProcThread = New Thread(AddressOf BroadCastPump)
+        mobjBroadcastPumpThread = New Thread(AddressOf BroadCastPump)
 
-        mstrBroadcastWinProcThread.Name = "Broadcast Pump"
-        mstrBroadcastWinProcThread.Start()
+        mobjBroadcastPumpThread.Name = "Broadcast Pump"
+        mobjBroadcastPumpThread.Start()
 
         'Set this instance to the global Object.
         gfrmMdiMain = Me
@@ -768,9 +768,9 @@ Partial Public Class frmChartsExe
                 mobjBroadCastThread.Abort()
                 mobjBroadCastThread = Nothing
             End If
-            If mstrBroadcastWinProcThread Is Nothing = False Then
-                mstrBroadcastWinProcThread.Abort()
-                mstrBroadcastWinProcThread = Nothing
+            If mobjBroadcastPumpThread Is Nothing = False Then
+                mobjBroadcastPumpThread.Abort()
+                mobjBroadcastPumpThread = Nothing
             End If
             If Not mobjBroadCastSyncQueue Is Nothing Then
                 ' Once the queue is Nothing, AddBroadcast stops enqueuing.
@@ -1080,9 +1080,9 @@ Partial Public Class frmChartsExe
             ' Runs on the socket thread. Only messages with fields 7 and 8 of record 0 filled are
             ' queued.
             If Not mobjBroadCastSyncQueue Is Nothing AndAlso Not String.IsNullOrWhiteSpace(pstrMsg) Then
-                Dim lstrMsg As New RecordHelper(pstrMsg)
-                If lstrMsg.getField(0, 8).Trim.Length > 0 AndAlso _
-                    lstrMsg.getField(0, 7).Trim.Length > 0 Then
+                Dim lobjRecord As New RecordHelper(pstrMsg)
+                If lobjRecord.getField(0, 8).Trim.Length > 0 AndAlso _
+                    lobjRecord.getField(0, 7).Trim.Length > 0 Then
                     mobjBroadCastSyncQueue.Enqueue(pstrMsg)
                 End If
             End If
