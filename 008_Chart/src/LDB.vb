@@ -250,7 +250,7 @@ Public Class LDB
     Public Shared Function deletePrevIntraDayData(ByVal pstrToken As String, ByVal pdate As String) As Boolean
         Dim mobjConn As OleDbConnection = Nothing
         Dim mobjLDBCmd As OleDbCommand = Nothing
-        Dim strMAxId As Integer = 0
+        Dim intRowCount As Integer = 0
         Dim mblnIsdeleted As Boolean = False
 
         Try
@@ -262,11 +262,11 @@ Public Class LDB
             ' literal, including its quotes or # signs. The count avoids running DELETE when no
             ' row is older.
             mobjLDBCmd.CommandText = "SELECT count(*) FROM " & pstrToken & ".TXT WHERE " & modStartUp.IntraTblColName.IntraDate & " < " & pdate
-            strMAxId = mobjLDBCmd.ExecuteScalar
-            If strMAxId > 0 Then
+            intRowCount = mobjLDBCmd.ExecuteScalar
+            If intRowCount > 0 Then
                 mobjLDBCmd.CommandText = "DELETE FROM " & pstrToken & ".TXT WHERE " & modStartUp.IntraTblColName.IntraDate & " < " & pdate
-                strMAxId = mobjLDBCmd.ExecuteNonQuery
-                If strMAxId > 0 Then
+                intRowCount = mobjLDBCmd.ExecuteNonQuery
+                If intRowCount > 0 Then
                     mblnIsdeleted = True
                 Else
                     mblnIsdeleted = False

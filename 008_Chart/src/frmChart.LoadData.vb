@@ -33,7 +33,7 @@ Partial Public Class frmChart
         Dim dSElval As String
         Dim dblSetVal As Double
         Dim dblGetVal As Double
-        Dim dblMin As Long
+        Dim lngIndNumber As Long
         Dim dbGetJDate As Double
         Dim pNewData() As Double
         Dim pvtDefault As Double
@@ -150,7 +150,7 @@ Partial Public Class frmChart
             Case UCase(mntCntxtCustInd.Text)
                 thisIndID = 0
                 szIndName = ""
-                dblMin = 0
+                lngIndNumber = 0
                 pvtType = STOCKCHARTXLib.Indicator.indCustomIndicator
                 ' Each custom indicator gets a new panel of its own.
                 thisIndID = StockChartX1.AddChartPanel()
@@ -158,9 +158,9 @@ Partial Public Class frmChart
                 ' The name is numbered from the count already on the chart. With one custom
                 ' indicator present, the new one is named "Custom indicator 2"; the first one
                 ' keeps the plain name.
-                dblMin = StockChartX1.GetIndicatorCountByType(pvtType) + 1
-                If (dblMin > 1) Then
-                    szIndName = szIndName & " " & dblMin
+                lngIndNumber = StockChartX1.GetIndicatorCountByType(pvtType) + 1
+                If (lngIndNumber > 1) Then
+                    szIndName = szIndName & " " & lngIndNumber
                 End If
                 StockChartX1.AddIndicatorSeries(pvtType, szIndName, thisIndID, True)
                 ' These register the parameters that the custom indicator's dialog shows: periods

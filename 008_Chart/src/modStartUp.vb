@@ -46,11 +46,11 @@ Module modStartUp
         DeleteDebugFile()
 
         Dim objTracker As TextWriterTraceListener
-        Dim TraceSwitch As AppSettingsReader = New AppSettingsReader()
+        Dim objReader As AppSettingsReader = New AppSettingsReader()
         Try
 
 
-            If CBool(TraceSwitch.GetValue(DEBUG_NAME, GetType(Boolean))) = True Then
+            If CBool(objReader.GetValue(DEBUG_NAME, GetType(Boolean))) = True Then
                 objTracker = New TextWriterTraceListener(Application.StartupPath & IO.Path.DirectorySeparatorChar & DEBUG_FILE_NAME)
                 objTracker.Name = DEBUG_NAME
                 Debug.Listeners.Add(objTracker)
@@ -61,7 +61,7 @@ Module modStartUp
         Catch ex As Exception
 
         End Try
-        TraceSwitch = Nothing
+        objReader = Nothing
 
     End Sub
 
