@@ -82,17 +82,17 @@ Public Class frmUpgardeVersion
     ''' Update the lable and progress bar to show the current %age of file download.
     ''' </remarks>
     ''' Created On - 26/Oct/2007
-    Delegate Sub del_StatusDownloadRate(ByVal pstrDownloadRate As Integer, ByVal pstrBtyesRecvd As String)
-    Private Sub ShowDownLoadRate(ByVal pstrDownloadRate As Integer, ByVal pstrBtyesRecvd As String)
+    Delegate Sub del_StatusDownloadRate(ByVal pintDownloadRate As Integer, ByVal pstrBytesRecvd As String)
+    Private Sub ShowDownLoadRate(ByVal pintDownloadRate As Integer, ByVal pstrBytesRecvd As String)
         ' When called off the UI thread, the method re-runs itself on the UI thread through
         ' Invoke, which waits for it to finish.
         If (Me.InvokeRequired) Then
-            Invoke(New del_StatusDownloadRate(AddressOf ShowDownLoadRate), New Object() {pstrDownloadRate, pstrBtyesRecvd})
+            Invoke(New del_StatusDownloadRate(AddressOf ShowDownLoadRate), New Object() {pintDownloadRate, pstrBytesRecvd})
         Else
-            Me.lblDownLoadRate.Text = "Application_Version4.zip : " & pstrDownloadRate & "% completed. Bytes Received " & pstrBtyesRecvd
+            Me.lblDownLoadRate.Text = "Application_Version4.zip : " & pintDownloadRate & "% completed. Bytes Received " & pstrBytesRecvd
             ' Value must stay within Minimum and Maximum; with the designer default of 0 to 100
             ' the percentage maps directly, e.g. 45 fills 45% of the bar.
-            Me.prgDownloadRate.Value = pstrDownloadRate
+            Me.prgDownloadRate.Value = pintDownloadRate
             'Controlled passed to the system for executing the messgae queue
             Application.DoEvents()
         End If
