@@ -393,7 +393,7 @@ Partial Public Class frmChart
                 MessageBox.Show("Chart emailed successfully ", mstrTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Catch ex As Exception
-                MessageBox.Show("Unable to Send Email -" & ex.Message.ToString(), mstrTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("Unable to Send Email -" & ex.Message, mstrTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Finally
         End Try

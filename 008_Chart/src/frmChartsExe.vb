@@ -548,7 +548,7 @@ Partial Public Class frmChartsExe
                 onNoDataFound("Error occurred while fetching data")
             End If
         Catch ex As Exception
-            onNoDataFound(ex.Message.ToString)
+            onNoDataFound(ex.Message)
         Finally
             Me.BeginInvoke(ShowStatus, New Object() {"Fetching Data From Local", False})
 

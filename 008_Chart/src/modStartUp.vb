@@ -22,8 +22,8 @@ Module modStartUp
     Public Const INTRADAYTBLNM As String = "tblIntraday"
 
     Public Const DISPLACEMENT_UPDATE As Integer = 6
-    Public INTRADAY_DATEWISE_FOLDER As String = IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & Now.ToLongDateString().ToString
-    Public HISTORICAL_DATEWISE_FOLDER As String = IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & Now.ToLongDateString().ToString
+    Public INTRADAY_DATEWISE_FOLDER As String = IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "IntraDayData") & IO.Path.DirectorySeparatorChar & Now.ToLongDateString()
+    Public HISTORICAL_DATEWISE_FOLDER As String = IO.Path.DirectorySeparatorChar & IO.Path.Combine("ChartsData", "Historical") & IO.Path.DirectorySeparatorChar & Now.ToLongDateString()
     Public Const FileExtention As String = ".TXT"
 
 
