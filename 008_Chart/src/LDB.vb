@@ -381,8 +381,7 @@ Public Class LDB
         mstrDay = mstrDateTime.Substring(mstrDateTime.Length - 2, 2)
         ' mstrMM is passed as the hour, mstrSS as the minute and mstrDay as the second. The order
         ' of the arguments must stay matched to the substrings above.
-        Dim mCstdtTime As New DateTime(CInt(mstrYear), CInt(mstrArr(1)), CInt(mstrArr(0)), CInt(mstrMM), CInt(mstrSS), CInt(mstrDay))
-        Return mCstdtTime
+        Return New DateTime(CInt(mstrYear), CInt(mstrArr(1)), CInt(mstrArr(0)), CInt(mstrMM), CInt(mstrSS), CInt(mstrDay))
     End Function
 
     ''' <summary>
@@ -434,8 +433,7 @@ Public Class LDB
     ''' </summary>
     Public Shared Function ConvertDataForFile(ByVal pstrData As String, ByVal pblnAddHeader As Boolean, Optional ByVal ISIntraday As Boolean = True) As String
         Dim mstrbfDataForFile As New Text.StringBuilder
-        Dim mstrCacheData As String = pstrData
-        Dim mstrEachLines() As String = mstrCacheData.Split("~"c)
+        Dim mstrEachLines() As String = pstrData.Split("~"c)
         Dim mintLoopTill As Integer = CInt(mstrEachLines(1))
         If pblnAddHeader Then
             If ISIntraday = True Then

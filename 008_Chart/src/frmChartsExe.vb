@@ -959,8 +959,7 @@ Partial Public Class frmChartsExe
     ''' then. Handlers reached this way run before the calling loop resumes.
     ''' </summary>
     Private Sub check4IpStates()
-        Dim curinputstate As Integer = GetInputState()
-        If Not curinputstate = 0 Then
+        If Not GetInputState() = 0 Then
             Application.DoEvents()
         End If
     End Sub
