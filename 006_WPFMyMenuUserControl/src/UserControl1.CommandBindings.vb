@@ -1,6 +1,6 @@
 ' The lost markup gave every menu item its Name, Header and Command, and bound each Command to
 ' one of the CommandBinding_Executed handlers that InitializeComponent (MainWindow.xaml.vb) lists.
-' Handler N raises the Nth event of UserControl1.4/.5 (their raisers, in file order).
+' Handler N raises the Nth event of UserControl1.ClickRaisers/.MenuEvents (their raisers, in file order).
 Partial Public Class UserControl1
     Inherits System.Windows.Controls.UserControl
 

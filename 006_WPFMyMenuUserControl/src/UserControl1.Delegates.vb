@@ -1,4 +1,4 @@
-' The delegate types of the events About_Clicked .. Batch_Clicked, which UserControl1.15.xaml.vb
+' The delegate types of the events About_Clicked .. Batch_Clicked, which UserControl1.EventDelegates.xaml.vb
 ' declares for the other events (the names sorting before BhavCopy were lost from it).
 Partial Public Class UserControl1
     Inherits System.Windows.Controls.UserControl
