@@ -515,7 +515,7 @@ Partial Public Class ContractSelector
     Public WriteOnly Property SetOptionType() As String
         Set(ByVal Value As String)
             For intOptionTypeCount As Integer = 0 To cmbOptionType.Items.Count - 1
-                If cmbOptionType.Items.Item(intOptionTypeCount) = CStr(Value) Then
+                If cmbOptionType.Items.Item(intOptionTypeCount) = Value Then
                     cmbOptionType.SelectedIndex = intOptionTypeCount
                 End If
             Next

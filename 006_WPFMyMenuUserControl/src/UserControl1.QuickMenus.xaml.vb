@@ -58,7 +58,7 @@ Partial Public Class UserControl1
                 ' menu is hidden, in which case the next matching category is tried.
                 If arrQuickMenus(i).ToUpper.Contains("File".ToUpper) = True AndAlso mntFile.Visibility = Visibility.Visible Then
                     For j As Integer = 0 To mntFile.Items.Count - 1
-                        Dim myItem As Object = CType(mntFile.Items(j), Object)
+                        Dim myItem As Object = mntFile.Items(j)
                         ' This is an exact type test, so subclasses, separators and other item
                         ' types are passed over.
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) Then
@@ -146,7 +146,7 @@ Partial Public Class UserControl1
                     ' Same lookup as the File branch; copies without the quick-access marker go to
                     ' rgView.
                     For j As Integer = 0 To mntView.Items.Count - 1
-                        Dim myItem As Object = CType(mntView.Items(j), Object)
+                        Dim myItem As Object = mntView.Items(j)
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) Then
                             If CType(myItem, Control).Visibility = Visibility.Visible Then
                                 If CType(myItem, RibbonApplicationMenuItem).Name.Trim = arrQuickMenus(i).Trim.Replace("QuickAccess", "") Then
@@ -201,7 +201,7 @@ Partial Public Class UserControl1
                     ' Same lookup as the File branch; copies without the quick-access marker go to
                     ' rgAdmin.
                     For j As Integer = 0 To mntAdmin.Items.Count - 1
-                        Dim myItem As Object = CType(mntAdmin.Items(j), Object)
+                        Dim myItem As Object = mntAdmin.Items(j)
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) Then
                             If CType(myItem, Control).Visibility = Visibility.Visible Then
                                 If CType(myItem, RibbonApplicationMenuItem).Name.Trim = arrQuickMenus(i).Trim.Replace("QuickAccess", "") Then
@@ -255,7 +255,7 @@ Partial Public Class UserControl1
                     ' Same lookup as the File branch; copies without the quick-access marker go to
                     ' rgTools.
                     For j As Integer = 0 To mntTools.Items.Count - 1
-                        Dim myItem As Object = CType(mntTools.Items(j), Object)
+                        Dim myItem As Object = mntTools.Items(j)
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) Then
                             If CType(myItem, Control).Visibility = Visibility.Visible Then
                                 If CType(myItem, RibbonApplicationMenuItem).Name.Trim = arrQuickMenus(i).Trim.Replace("QuickAccess", "") Then
@@ -307,7 +307,7 @@ Partial Public Class UserControl1
                     ' Same lookup as the File branch; copies without the quick-access marker go to
                     ' rgEmployee.
                     For j As Integer = 0 To mntEmployee.Items.Count - 1
-                        Dim myItem As Object = CType(mntEmployee.Items(j), Object)
+                        Dim myItem As Object = mntEmployee.Items(j)
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) Then
                             If CType(myItem, Control).Visibility = Visibility.Visible Then
                                 If CType(myItem, RibbonApplicationMenuItem).Name.Trim = arrQuickMenus(i).Trim.Replace("QuickAccess", "") Then
@@ -360,7 +360,7 @@ Partial Public Class UserControl1
                     ' Same lookup as the File branch; copies without the quick-access marker go to
                     ' rgAts.
                     For j As Integer = 0 To mntATS.Items.Count - 1
-                        Dim myItem As Object = CType(mntATS.Items(j), Object)
+                        Dim myItem As Object = mntATS.Items(j)
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) Then
                             If CType(myItem, Control).Visibility = Visibility.Visible Then
                                 If CType(myItem, RibbonApplicationMenuItem).Name.Trim = arrQuickMenus(i).Trim.Replace("QuickAccess", "") Then
@@ -416,7 +416,7 @@ Partial Public Class UserControl1
                     ' goes to rgQuickAccess whether or not the entry carries the marker. The entry
                     ' must contain "usefull" in any letter case.
                     For j As Integer = 0 To mntUsefullLinks.Items.Count - 1
-                        Dim myItem As Object = CType(mntUsefullLinks.Items(j), Object)
+                        Dim myItem As Object = mntUsefullLinks.Items(j)
                         If myItem.GetType Is GetType(RibbonApplicationMenuItem) AndAlso CType(myItem, Control).Visibility = Visibility.Visible AndAlso CType(myItem, RibbonApplicationMenuItem).Name.Trim = arrQuickMenus(i).Trim.Replace("QuickAccess", "") Then
                             Dim strSuffix As String = myItem.Name.Replace("mnt", "rmi")
                             Dim rmi As RibbonMenuItem = New RibbonMenuItem()

@@ -65,7 +65,7 @@ Public Class KeyMapController
                 lobjFKM.ActionCode = lobjAction.ActionID
                 lobjFKM.ActionName = lobjAction.Name
                 lobjFKM.KeyData = lobjAction.DefaultKey
-                lobjFKM.KeyCode = If(lobjAction.DefaultKey = Keys.None, "", CType(lobjAction.DefaultKey, Keys).ToString)
+                lobjFKM.KeyCode = If(lobjAction.DefaultKey = Keys.None, "", lobjAction.DefaultKey.ToString)
                 mobjFormKeyMappingCollection.Add(lobjFKM)
             Next
             LoadUserMappings()

@@ -1561,7 +1561,7 @@ Public Class MarketWatchHelper
             '' Get the Leg Id At Same index in LegID Array
             lintLegId = CType(larrIds(lintI), Short)
             ' LegIDs(i) gives the leg that the row at Rows(i) uses for this instrument.
-            lintRowPos = CType(lobjMWRow.PositionOnScreen, Integer)
+            lintRowPos = lobjMWRow.PositionOnScreen
             '' Get All the Columns Related to Leg
             lobjMWColArr = DirectCast(marrLegWiseCols(lintLegId).ToArray(GetType(MWColumn)), MWColumn())
             Dim lintK As Short
@@ -1609,7 +1609,7 @@ Public Class MarketWatchHelper
 
                 '' Get the Leg Id At Same index in LegID Array
                 lintLegId = CType(lcolIds(lintI), Short)
-                lintRowPos = CType(lobjMWRow.PositionOnScreen, Integer)
+                lintRowPos = lobjMWRow.PositionOnScreen
                 '' Get All the Columns Related to Leg
                 lobjMWColArr = DirectCast(marrLegWiseCols(lintLegId).ToArray(GetType(MWColumn)), MWColumn())
 
