@@ -731,7 +731,7 @@ Public Class MarketWatchHelper
     ''' </summary>
     Public Function FillDatahash_BC_And_Attribute(ByRef pintReocrdPointer As Short, Optional ByRef pstrBCMessageArrived_OR_ReturnKeys As String = "") As ArrayList
         Try
-            Dim lblnInis As Boolean
+            Dim lblnIsBroadcast As Boolean
             Dim lintCount As Short = 0
 
             '' Is Obj that will be returned with 
@@ -751,7 +751,7 @@ Public Class MarketWatchHelper
                 pintReocrdPointer = 0
                 lobjRecordHelper = New RecordSplitter.RecordHelper(pstrBCMessageArrived_OR_ReturnKeys)
                 lintCount = pintReocrdPointer + 1
-                lblnInis = True
+                lblnIsBroadcast = True
             Else
                 lintCount = CInt(mobjRecordHelper.getField(pintReocrdPointer, 2))
                 pintReocrdPointer += 1
@@ -791,7 +791,7 @@ Public Class MarketWatchHelper
 
                 ' A tick for an instrument not in the hash is ignored and Nothing is returned, so
                 ' no new entry is ever created from a broadcast.
-                If lblnInis AndAlso lobjMWRef Is Nothing Then
+                If lblnIsBroadcast AndAlso lobjMWRef Is Nothing Then
                     Return Nothing
                 ElseIf lobjMWRef Is Nothing Then
                     '' it should not happen actulay means this record is got in datahash
