@@ -1788,12 +1788,10 @@ Public Class MarketWatchHelper
 
     Public Function getPrice(ByVal PintExchange As Integer, ByVal PintMarket As Integer, ByVal PintToken As Integer, ByVal pblnIsBuy As Boolean) As Double
         Dim lstrKeyEMT As String
-        Dim ldblRetVal As Double = 0
 
         ' The key is "token^exchange^market": getPrice(1, 2, 345) looks up "345^1^2".
         lstrKeyEMT = PintToken & "^" & PintExchange & "^" & PintMarket
-        ldblRetVal = getPrice(lstrKeyEMT, pblnIsBuy)
-        Return ldblRetVal
+        Return getPrice(lstrKeyEMT, pblnIsBuy)
     End Function
 
     Public Function getPrice(ByVal pstrKeyEMT As String, ByVal pblnIsBuy As Boolean) As Double
@@ -1913,9 +1911,7 @@ Public Class MarketWatchHelper
             ' In a String function -1 becomes "-1", which is returned when the grid has no rows.
             Return -1
         End If
-        Dim lstrKey As String = ""
-        lstrKey = mobjMarketWatchControl.GetCurrentKey
-        Return lstrKey
+        Return mobjMarketWatchControl.GetCurrentKey
     End Function
 
     Public Function getCurrentTokens() As String()
