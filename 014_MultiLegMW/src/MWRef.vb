@@ -291,9 +291,9 @@ Public Class MWRef
                 ' Open interest messages carry values from position 5. Positions 5, 6 and 7 map to
                 ' panel cells 34, 55 and 56, as in ValuePositionIn70.
                 For lint70Pos As Integer = lintOpenInterestPosition To lstrNewBroadCast.Length - 1 ' lintOpenInterestPosition = 5 Is the Position of Open Interest in 70 MW
-                    If lint70Pos = 5 Then lintPosInPanel = 34 ' This is the position of Open Interest in MW Panel.
-                    If lint70Pos = 6 Then lintPosInPanel = 55 ' This is the position of H:OI in MW Panel.
-                    If lint70Pos = 7 Then lintPosInPanel = 56 ' This is the position of L:OI in MW Panel.
+                    If lint70Pos = ValuePositionIn70.OpenInterest Then lintPosInPanel = 34 ' This is the position of Open Interest in MW Panel.
+                    If lint70Pos = ValuePositionIn70.OpenInterestHigh Then lintPosInPanel = 55 ' This is the position of H:OI in MW Panel.
+                    If lint70Pos = ValuePositionIn70.OpenInterestLow Then lintPosInPanel = 56 ' This is the position of L:OI in MW Panel.
                     ' A blank cell is seeded with "0" so the first real figure can be compared; a
                     ' positive first value then shows green.
                     If mobjMWData(lintPosInPanel).Value Is Nothing OrElse mobjMWData(lintPosInPanel).Value.Trim.Length = 0 Then mobjMWData(lintPosInPanel).Value = CStr(0)
@@ -493,12 +493,12 @@ Public Class MWRow
             ' The upper bound is read once before the loop starts, so reusing lint70Pos as the
             ' counter does not change the leg count.
             For lint70Pos = 0 To lint70Pos
-                mintIds(lint70Pos) = CInt(parrstrRow(0 + lintpos))
-                mintTokens(lint70Pos) = CInt(parrstrRow(3 + lintpos))
+                mintIds(lint70Pos) = CInt(parrstrRow(MWROW_FIELDS.Id + lintpos))
+                mintTokens(lint70Pos) = CInt(parrstrRow(MWROW_FIELDS.Token + lintpos))
                 ' Key layout is Token^Exchange^Market; GetMarketId relies on the market being the
                 ' third segment.
-                mstrKeysTEM(lint70Pos) = parrstrRow(3 + lintpos) & "^" & parrstrRow(1 + lintpos) & "^" & parrstrRow(2 + lintpos)
-                mintRowstates(lint70Pos) = CInt(parrstrRow(4 + lintpos))
+                mstrKeysTEM(lint70Pos) = parrstrRow(MWROW_FIELDS.Token + lintpos) & "^" & parrstrRow(MWROW_FIELDS.Exchange + lintpos) & "^" & parrstrRow(MWROW_FIELDS.Market + lintpos)
+                mintRowstates(lint70Pos) = CInt(parrstrRow(MWROW_FIELDS.Rowstate + lintpos))
                 lintpos = lintpos + 5
             Next
         Catch ex As Exception
