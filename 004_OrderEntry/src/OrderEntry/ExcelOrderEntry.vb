@@ -369,8 +369,8 @@ Public Class ExcelOrderEntry
 
 
                 'Useful only for Cash.
-                If mintMode = 1 OrElse mintMode = 3 Then mobjCashOrderEntry.Mode = 1
-                If mintMode = 2 Then mobjCashOrderEntry.Mode = 2
+                If mintMode = 1 OrElse mintMode = 3 Then mobjCashOrderEntry.Mode = CashOrderInfo.Modes.AddMode
+                If mintMode = 2 Then mobjCashOrderEntry.Mode = CashOrderInfo.Modes.QueryMode
 
 
                 'Assign data
@@ -409,8 +409,8 @@ Public Class ExcelOrderEntry
 
 
                 'Useful only for F&O.
-                If mintMode = 1 OrElse mintMode = 3 Then mobjDerivtivesOrderEntry.Mode = 1
-                If mintMode = 2 Then mobjDerivtivesOrderEntry.Mode = 2
+                If mintMode = 1 OrElse mintMode = 3 Then mobjDerivtivesOrderEntry.Mode = enumOrderMode.AddOrder
+                If mintMode = 2 Then mobjDerivtivesOrderEntry.Mode = enumOrderMode.ModifyOrder
 
                 ' Mode is already set at this point, which SetDerivativeValuesFromControl below
                 ' needs, since it reads Mode to add the edit identifiers.
@@ -585,10 +585,10 @@ Public Class ExcelOrderEntry
         pobjCashOrderEntry.ImmediateOrCancel = mlbnIsIOC
         pobjCashOrderEntry.OrderType = Constants.General.ORDER_TYPE_RL
         pobjCashOrderEntry.BookType = Constants.General.ORDER_TYPE_RL
-        If pobjCashOrderEntry.Mode = 2 Then pobjCashOrderEntry.OrderRetentionStatus = mstrGoodTillDate
+        If pobjCashOrderEntry.Mode = CashOrderInfo.Modes.QueryMode Then pobjCashOrderEntry.OrderRetentionStatus = mstrGoodTillDate
         pobjCashOrderEntry.ProClientIndicator = mblnIsProClient
         'If IsModify or function field changed mode will be 2
-        If pobjCashOrderEntry.Mode = 2 Then
+        If pobjCashOrderEntry.Mode = CashOrderInfo.Modes.QueryMode Then
             pobjCashOrderEntry.TransactionCode = "2040"
 
             pobjCashOrderEntry.RowState = mstrRowState
@@ -638,7 +638,7 @@ Public Class ExcelOrderEntry
         pobjDerivativeOrderEntry.ParticipantCode = ""
 
         'If IsModify or function field changed mode will be 2
-        If pobjDerivativeOrderEntry.Mode = 2 Then
+        If pobjDerivativeOrderEntry.Mode = enumOrderMode.ModifyOrder Then
             pobjDerivativeOrderEntry.TransactionCode = "2040"
             pobjDerivativeOrderEntry.RowState = mstrRowState
             pobjDerivativeOrderEntry.OrderId = mstrOrderId
