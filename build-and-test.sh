@@ -2,7 +2,8 @@
 # Builds every project of the solution into bin/ and runs the xunit tests under Mono in a virtual display.
 # Each test class runs in a runner process of its own: the screens leave Mono's Windows Forms state
 # (windows, fonts, finalizers) behind, and one class must not trip over another's. A class whose
-# runner dies or hangs without writing its results is run once more; a class whose tests fail is not.
+# runner dies or hangs without writing its results is run again, up to three times in all; a class
+# whose tests fail is not.
 set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build TradingTerminal.sln -c Debug -v q -nologo || exit 1
@@ -43,7 +44,7 @@ rm -f tests/bin/results-*.xml
 # Classes named on the command line run alone (bash build-and-test.sh StartTests ...).
 CLASSES="${*:-$(sed -n 's/^Public Class \([A-Za-z]*Tests\)\b.*/\1/p' tests/*.vb)}"
 for class in $CLASSES; do
-  for attempt in 1 2; do
+  for attempt in 1 2 3; do
     { [ -n "$XVFB" ] && kill -0 $XVFB 2>/dev/null; } || start_display
     fresh_run_folder || exit 1
     timeout 150 mono --debug tests/run/xunit.console.exe tests/run/Tests.dll -noshadow -noappdomain -parallel none -class "Tests.$class" -xml "tests/bin/results-$class.xml" > "tests/bin/run-$class.$attempt.log" 2>&1
