@@ -1,7 +1,8 @@
 ' The order book's Load. It does what the
 ' form's own code expects before a listing: the parameter and filter arrays, the status and book
 ' type tables behind cboStatus / cboBookType, the form's handlers joined, the search
-' panel docked (auto-hidden, F5 shows it) as the other books dock theirs, then one listing.
+' panel docked (auto-hidden, F5 shows it) as the other books dock theirs; the first listing follows
+' once it shows.
 Partial Public Class frmListOrders
 
     Private Sub frmListOrders_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -63,6 +64,14 @@ Partial Public Class frmListOrders
         ShowHideSearchPnl(dockmanger, mblnDockpnlstate)
 
         mblnLoadComplete = True
+    End Sub
+
+    ''' <summary>
+    ''' The first listing waits until the window is shown: under Mono, InvokeRequired answers False on
+    ''' other threads until then, and the reply's handler would fill the list on its worker thread
+    ''' while the window is still being laid out.
+    ''' </summary>
+    Private Sub frmListOrders_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ListOrder(True, True)
     End Sub
 
