@@ -252,8 +252,8 @@ Partial Public Class UserControl1
             Dim obj As Object
 
             obj = Me.mntFile.Items(i)
-            ' A plain RibbonApplicationMenuItem is matched by its own name only. Any other entry
-            ' is checked by name, and then its children are searched.
+            ' A plain RibbonApplicationMenuItem is matched by its own name only. A separator is
+            ' skipped. Any other entry is checked by name, and then its children are searched.
             If obj.GetType() Is GetType(RibbonApplicationMenuItem) Then
                 ' The target name is "MNTFILE" plus the trimmed second token, compared without
                 ' case. For example, the line "File, Open" hides a control named mntFileOpen. Only
@@ -262,16 +262,16 @@ Partial Public Class UserControl1
                     DirectCast(obj, Control).Visibility = Windows.Visibility.Collapsed
                     Exit For
                 End If
-            Else
+            ElseIf obj.GetType() IsNot GetType(RibbonSeparator) Then
                 If DirectCast(obj, Control).Name.Trim.ToUpper = "mntFile".ToUpper + pstrarray(1).Trim.ToUpper Then
                     DirectCast(obj, Control).Visibility = Windows.Visibility.Collapsed
                     Exit For
                 End If
                 For l As Integer = 0 To obj.Items.Count() - 1
-                    ' Children of a non-plain entry must be RibbonApplicationMenuItem, or this
-                    ' assignment throws.
-                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
-                    If DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntFile".ToUpper + pstrarray(1).Trim.ToUpper Then
+                    ' A child that is not a RibbonApplicationMenuItem, such as a separator, is
+                    ' skipped.
+                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = TryCast(obj.Items(l), System.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
+                    If mntitems IsNot Nothing AndAlso DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntFile".ToUpper + pstrarray(1).Trim.ToUpper Then
                         DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
@@ -292,14 +292,14 @@ Partial Public Class UserControl1
                     DirectCast(obj, Control).Visibility = Windows.Visibility.Collapsed
                     Exit For
                 End If
-            Else
+            ElseIf obj.GetType() IsNot GetType(RibbonSeparator) Then
                 If DirectCast(obj, Control).Name.Trim.ToUpper = "mntView".ToUpper + pstrarray(1).Trim.ToUpper Then
                     DirectCast(obj, Control).Visibility = Windows.Visibility.Collapsed
                     Exit For
                 End If
                 For l As Integer = 0 To obj.Items.Count() - 1
-                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
-                    If DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntView".ToUpper + pstrarray(1).Trim.ToUpper Then
+                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = TryCast(obj.Items(l), System.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
+                    If mntitems IsNot Nothing AndAlso DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntView".ToUpper + pstrarray(1).Trim.ToUpper Then
                         DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
@@ -320,14 +320,14 @@ Partial Public Class UserControl1
                     DirectCast(obj, Control).Visibility = Windows.Visibility.Collapsed
                     Exit For
                 End If
-            Else
+            ElseIf obj.GetType() IsNot GetType(RibbonSeparator) Then
                 If DirectCast(obj, Control).Name.Trim.ToUpper = "mntAdmin".ToUpper + pstrarray(1).Trim.ToUpper Then
                     DirectCast(obj, Control).Visibility = Windows.Visibility.Collapsed
                     Exit For
                 End If
                 For l As Integer = 0 To obj.Items.Count() - 1
-                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = obj.Items(l)
-                    If DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntAdmin".ToUpper + pstrarray(1).Trim.ToUpper Then
+                    Dim mntitems As System.Windows.Controls.Ribbon.RibbonApplicationMenuItem = TryCast(obj.Items(l), System.Windows.Controls.Ribbon.RibbonApplicationMenuItem)
+                    If mntitems IsNot Nothing AndAlso DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Name.Trim.ToUpper = "mntAdmin".ToUpper + pstrarray(1).Trim.ToUpper Then
                         DirectCast(mntitems, System.Windows.Controls.Ribbon.RibbonApplicationMenuItem).Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
