@@ -24,7 +24,7 @@ Partial Public Class UserControl1
                     ' name stays visible. The search goes only two levels deep.
                     Exit Sub
                 End If
-            Else
+            ElseIf objitem.GetType() IsNot GetType(RibbonSeparator) Then
                 ' A container entry can be hidden by its own name before its children are
                 ' searched.
                 If CType(objitem, Control).Name.Trim.ToUpper = "mntEmployee".ToUpper & pstrarray(1).Trim.ToUpper Then
@@ -32,12 +32,13 @@ Partial Public Class UserControl1
                     Exit Sub
                 End If
                 ' objitem is typed Object, so Items is found by late binding at run time. This
-                ' needs Option Strict Off, and every item that reaches here must expose Items.
+                ' needs Option Strict Off, and every item that reaches here, a separator being
+                ' skipped above, must expose Items.
                 For intitemcount As Integer = 0 To objitem.Items.Count - 1
-                    ' Each child is assigned to RibbonApplicationMenuItem, so a child of any other
-                    ' type throws an InvalidCastException here.
-                    Dim objmenuitem As RibbonApplicationMenuItem = objitem.Items(intitemcount)
-                    If objmenuitem.Name.Trim.ToUpper = "mntEmployee".ToUpper & pstrarray(1).Trim.ToUpper Then
+                    ' A child of any type other than RibbonApplicationMenuItem, such as a
+                    ' separator, is skipped.
+                    Dim objmenuitem As RibbonApplicationMenuItem = TryCast(objitem.Items(intitemcount), RibbonApplicationMenuItem)
+                    If objmenuitem IsNot Nothing AndAlso objmenuitem.Name.Trim.ToUpper = "mntEmployee".ToUpper & pstrarray(1).Trim.ToUpper Then
                         objmenuitem.Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
@@ -56,14 +57,14 @@ Partial Public Class UserControl1
                     ' loop.
                     Exit For
                 End If
-            Else
+            ElseIf objitem.GetType() IsNot GetType(RibbonSeparator) Then
                 If CType(objitem, Control).Name.Trim.ToUpper = "mntUsefullLinks".ToUpper & pstrarray(1).Trim.ToUpper Then
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
                 For intitemcount As Integer = 0 To objitem.Items.Count - 1
-                    Dim objmenuitem As RibbonApplicationMenuItem = objitem.Items(intitemcount)
-                    If objmenuitem.Name.Trim.ToUpper = "mntUsefullLinks".ToUpper & pstrarray(1).Trim.ToUpper Then
+                    Dim objmenuitem As RibbonApplicationMenuItem = TryCast(objitem.Items(intitemcount), RibbonApplicationMenuItem)
+                    If objmenuitem IsNot Nothing AndAlso objmenuitem.Name.Trim.ToUpper = "mntUsefullLinks".ToUpper & pstrarray(1).Trim.ToUpper Then
                         objmenuitem.Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
@@ -80,14 +81,14 @@ Partial Public Class UserControl1
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
-            Else
+            ElseIf objitem.GetType() IsNot GetType(RibbonSeparator) Then
                 If CType(objitem, Control).Name.Trim.ToUpper = "mntTools".ToUpper & pstrarray(1).Trim.ToUpper Then
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
                 For intitemcount As Integer = 0 To objitem.Items.Count - 1
-                    Dim objmenuitem As RibbonApplicationMenuItem = objitem.Items(intitemcount)
-                    If objmenuitem.Name.Trim.ToUpper = "mntTools".ToUpper & pstrarray(1).Trim.ToUpper Then
+                    Dim objmenuitem As RibbonApplicationMenuItem = TryCast(objitem.Items(intitemcount), RibbonApplicationMenuItem)
+                    If objmenuitem IsNot Nothing AndAlso objmenuitem.Name.Trim.ToUpper = "mntTools".ToUpper & pstrarray(1).Trim.ToUpper Then
                         objmenuitem.Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
@@ -104,14 +105,14 @@ Partial Public Class UserControl1
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
-            Else
+            ElseIf objitem.GetType() IsNot GetType(RibbonSeparator) Then
                 If CType(objitem, Control).Name.Trim.ToUpper = "mntATS".ToUpper & pstrarray(1).Trim.ToUpper Then
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
                 For intitemcount As Integer = 0 To objitem.Items.Count - 1
-                    Dim objmenuitem As RibbonApplicationMenuItem = objitem.Items(intitemcount)
-                    If objmenuitem.Name.Trim.ToUpper = "mntATS".ToUpper & pstrarray(1).Trim.ToUpper Then
+                    Dim objmenuitem As RibbonApplicationMenuItem = TryCast(objitem.Items(intitemcount), RibbonApplicationMenuItem)
+                    If objmenuitem IsNot Nothing AndAlso objmenuitem.Name.Trim.ToUpper = "mntATS".ToUpper & pstrarray(1).Trim.ToUpper Then
                         objmenuitem.Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
@@ -128,14 +129,14 @@ Partial Public Class UserControl1
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
-            Else
+            ElseIf objitem.GetType() IsNot GetType(RibbonSeparator) Then
                 If CType(objitem, Control).Name.Trim.ToUpper = "mntHelp".ToUpper & pstrarray(1).Trim.ToUpper Then
                     CType(objitem, Control).Visibility = Windows.Visibility.Collapsed
                     Exit Sub
                 End If
                 For intitemcount As Integer = 0 To objitem.Items.Count - 1
-                    Dim objmenuitem As RibbonApplicationMenuItem = objitem.Items(intitemcount)
-                    If objmenuitem.Name.Trim.ToUpper = "mntHelp".ToUpper & pstrarray(1).Trim.ToUpper Then
+                    Dim objmenuitem As RibbonApplicationMenuItem = TryCast(objitem.Items(intitemcount), RibbonApplicationMenuItem)
+                    If objmenuitem IsNot Nothing AndAlso objmenuitem.Name.Trim.ToUpper = "mntHelp".ToUpper & pstrarray(1).Trim.ToUpper Then
                         objmenuitem.Visibility = Windows.Visibility.Collapsed
                         Exit Sub
                     End If
