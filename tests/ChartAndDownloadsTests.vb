@@ -1,7 +1,8 @@
 Imports System.IO
 
-' Chart.exe started alone, live ticks relayed to it, the updater started from the terminal, and the
-' masters downloaded at login from the FTP stand-in (stubs/ftp/serve-version.sh).
+' Chart.exe started alone, live ticks relayed to it, the chart window's colour and data menus, the
+' updater started from the terminal, and the masters downloaded at login from the FTP stand-in
+' (stubs/ftp/serve-version.sh).
 Public Class ChartAndDownloadsTests
     Implements IClassFixture(Of TradingServerFixture)
 
@@ -85,6 +86,40 @@ Public Class ChartAndDownloadsTests
             lobjSocket.stopBroadCastRcvThread()
             lobjSocket.DisconnectSocket()
             WaitUntil(Function() gobjServerSocket Is Nothing)
+        End Using
+    End Sub
+
+    ''' <summary>runs pobjAct while a timer answers the colour dialog with its button pstrButton (OK or Cancel)</summary>
+    Private Shared Sub AnsweringTheColorDialog(ByVal pstrButton As String, ByVal pobjAct As Action)
+        Using lobjTimer As New Timer With {.Interval = 200}
+            AddHandler lobjTimer.Tick, Sub()
+                                           Dim lfrmDialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Color")
+                                           If lfrmDialog IsNot Nothing Then CType(lfrmDialog.Controls.Cast(Of Control)().First(Function(c) c.Text = pstrButton), Button).PerformClick()
+                                       End Sub
+            lobjTimer.Start()
+            pobjAct()
+        End Using
+    End Sub
+
+    ' On a technical chart the colour dialog cancelled leaves the fore colour as it was, whatever
+    ' colour the chart's other dialog (CD1) holds.
+    <Fact>
+    Public Sub ForeColorDialogCancelled_LeavesTheForeColour()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart()
+            lobjChart.CD1.Color = Drawing.Color.Red
+            AnsweringTheColorDialog("Cancel", Sub() lobjChart.mntCntxtForeclr.PerformClick())
+            Assert.Equal(Drawing.Color.White, lobjChart.StockChartX1.ChartForeColor)
+        End Using
+    End Sub
+
+    ' On a technical chart the gradient bottom takes the colour picked in the dialog (black, which it
+    ' opens on), not the colour the chart's other dialog (CD1) holds.
+    <Fact>
+    Public Sub GradientBottomDialog_AppliesTheColourPicked()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart()
+            lobjChart.CD1.Color = Drawing.Color.Red
+            AnsweringTheColorDialog("OK", Sub() lobjChart.mntCntxtGradientBtm.PerformClick())
+            Assert.Equal(Drawing.Color.Black.ToArgb(), lobjChart.StockChartX1.BackGradientBottom.ToArgb())
         End Using
     End Sub
 

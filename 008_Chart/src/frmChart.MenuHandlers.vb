@@ -379,31 +379,31 @@ Partial Public Class frmChart
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.ChartForeColor = Me.CD1.Color
+                Me.StockChartX1.ChartForeColor = ColorDialog.Color
             ElseIf lblmenu = UCase(mntBackClr.Text) Then
                 If mblnIsTechnicalChart = False Then
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.ChartBackColor = Me.CD1.Color
+                Me.StockChartX1.ChartBackColor = ColorDialog.Color
             ElseIf lblmenu = UCase(mntCntxtGrodClr.Text) Then
                 If mblnIsTechnicalChart = False Then
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.Gridcolor = Me.CD1.Color
+                Me.StockChartX1.Gridcolor = ColorDialog.Color
             ElseIf lblmenu = UCase(mntUptckColr.Text) Then
                 If mblnIsTechnicalChart = False Then
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
                 Me.StockChartX1.UpColor = ColorDialog.Color
             ElseIf lblmenu = UCase(mntCntxtDwnTckClr.Text) Then
@@ -411,20 +411,20 @@ Partial Public Class frmChart
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.DownColor = Me.CD1.Color
+                Me.StockChartX1.DownColor = ColorDialog.Color
             ElseIf lblmenu = UCase(mntCntxtSeriesclr.Text) Then
                 SeriesName = InputBox.ShowInputBox(False, "Series Color", "Series name:", Me.StockChartX1.Symbol & ".close")
                 If mblnIsTechnicalChart = False Then
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
                 ' SeriesColor and BarColor take an OLE colour integer, hence ToOle. The colour
                 ' properties above take a Color directly.
-                Me.StockChartX1.SeriesColor(SeriesName) = System.Drawing.ColorTranslator.ToOle(CD1.Color)
+                Me.StockChartX1.SeriesColor(SeriesName) = System.Drawing.ColorTranslator.ToOle(ColorDialog.Color)
             ElseIf lblmenu = UCase(mntCntxtSnglBarClr.Text) Then
                 ' A blank entry becomes 0 and exits. Bar numbers above RecordCount also exit
                 ' before any dialog is shown.
@@ -440,15 +440,16 @@ Partial Public Class frmChart
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.BarColor(BarNum, Me.StockChartX1.Symbol & ".close") = System.Drawing.ColorTranslator.ToOle(CD1.Color)
+                Me.StockChartX1.BarColor(BarNum, Me.StockChartX1.Symbol & ".close") = System.Drawing.ColorTranslator.ToOle(ColorDialog.Color)
             ElseIf lblmenu = UCase(mntCntxtGradientTop.Text) Then
                 If mblnIsTechnicalChart = False Then
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    Me.StockChartX1.BackGradientTop = Me.CD1.Color
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+                    Me.StockChartX1.BackGradientTop = ColorDialog.Color
                     Me.StockChartX1.Update()
                 End If
             ElseIf lblmenu = UCase(mntCntxtGradientBtm.Text) Then
@@ -456,19 +457,19 @@ Partial Public Class frmChart
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.BackGradientBottom = Me.CD1.Color
+                Me.StockChartX1.BackGradientBottom = ColorDialog.Color
                 Me.StockChartX1.Update()
             ElseIf lblmenu = UCase(mntCntxtGradientValVw.Text) Then
                 If mblnIsTechnicalChart = False Then
                     CD1.ShowColor()
                     Exit Sub
                 Else
-                    ColorDialog.ShowDialog()
+                    If ColorDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End If
-                Me.StockChartX1.ValueViewGradientTop = Me.CD1.Color
-                Me.StockChartX1.ValueViewGradientBottom = Me.CD1.Color
+                Me.StockChartX1.ValueViewGradientTop = ColorDialog.Color
+                Me.StockChartX1.ValueViewGradientBottom = ColorDialog.Color
                 Me.StockChartX1.Update()
             ElseIf lblmenu = UCase(mntCntxtSeriesUDClrs.Text) Then
                 ' This branch runs only for technical charts. Other chart types ignore the click
