@@ -123,6 +123,26 @@ Public Class ChartAndDownloadsTests
         End Using
     End Sub
 
+    ' Set Series Value with the new-value prompt cleared leaves the record's value as it was.
+    <Fact>
+    Public Sub SetSeriesValue_NewValueCleared_LeavesTheValue()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart(), lobjTimer As New Timer With {.Interval = 200}
+            AddHandler lobjTimer.Tick, Sub()
+                                           Dim lfrmPrompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Series Value")
+                                           If lfrmPrompt Is Nothing Then Exit Sub
+                                           Dim ltxtReply As Control = lfrmPrompt.Controls.Find("textBox1", True)(0)
+                                           Select Case lfrmPrompt.Controls.Find("lblDescription", True)(0).Text
+                                               Case "Record number:" : ltxtReply.Text = "2"
+                                               Case "New value:" : ltxtReply.Text = ""
+                                           End Select
+                                           CType(lfrmPrompt.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                       End Sub
+            lobjTimer.Start()
+            lobjChart.mntCntxtSetseriesVal.PerformClick()
+            Assert.Equal(101.5, lobjChart.StockChartX1.GetValue("ACC.close", 2))
+        End Using
+    End Sub
+
     ' Download Updates starts the updater from the current folder with the login's FTP settings in
     ' the one argument its Main splits (its log, VERSIONLOG.txt beside it, shows what it read).
     <Fact>

@@ -99,8 +99,8 @@ Partial Public Class frmChart
                 dblGetVal = StockChartX1.GetValue(szSeriesName, lRecNum)
 
                 dSElval = InputBox.ShowInputBox(True, "Series Value", "New value:", dblGetVal.ToString)
-                ' An empty reply writes 0 into the series, not the old value.
-                If dSElval = "" Then dSElval = "0"
+                ' An empty reply leaves the series as it was.
+                If dSElval = "" Then Exit Sub
                 dblSetVal = Double.Parse(dSElval)
 
                 ' EditValue locates the record by its Julian date, so the record number is first
