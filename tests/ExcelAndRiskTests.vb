@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The menu items joined to the quote, MTM user and DP screens, and the risk screens (span margin,
-''' margin summary, DP stocks, MTM blocked users) against the stand-in server.
+''' margin summary, DP stocks, MTM blocked users) against the stand-in server, and the option
+''' pricer's implied volatility.
 ''' </summary>
 Public Class RiskTests
     Inherits LoggedInSession
@@ -58,6 +59,14 @@ Public Class RiskTests
             Assert.Equal("&Sell", gfrmFloatingOrder.Controls.Find("btnSaveOrder", True)(0).Text)
             gfrmFloatingOrder.Hide()
         End Using
+    End Sub
+
+    ' The implied volatility of a one-year at-the-money call priced at volatility 20 is 20.
+    <Fact>
+    Public Sub ImpliedVolatility_FindsTheVolatilityOfThePrice()
+        Dim lobjFormula As New BlackScholes
+        Dim ldblPrice As Double = lobjFormula.CalculateOptionPrice("Call", 0, 100, 100, 365, 0, 0, 20)
+        Assert.Equal(20.0, lobjFormula.CalculateImpliedVolatalityOld("Call", "0", 100, 100, 365, 0, 0, ldblPrice, 0, 100), 3)
     End Sub
 
     ' client1 is held as blocked (data/mtmblocks.txt); it is given a position first.

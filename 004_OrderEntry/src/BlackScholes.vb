@@ -18,7 +18,7 @@ Public Class BlackScholes
 
     ''' <summary>
     ''' Bisects volatility between 1 and an upper bound that doubles until its price reaches the
-    ''' target. It returns 0 when the price at 100 already exceeds the target, and -1.0E+40 once the
+    ''' target. It returns 0 when the price at 1 already exceeds the target, and -1.0E+40 once the
     ''' bound passes 1E+10. Otherwise it returns the midpoint priced within 0.00001, or the last
     ''' midpoint.
     ''' </summary>
@@ -37,7 +37,7 @@ Public Class BlackScholes
         root1 = 0.00001
         root2 = 10000000000.0
         ldblImpliedVolatility = -1.0E+40
-        ldblOptionValue = calculateOptionPrice(pCallPutFlag, CInt(pEuropeanAmericanFlag), pUnderlyingAssetPrice, pStrikePrice, pTimeToExpiry, pRiskFreeInterest, pDividendYield, ldblHigh)
+        ldblOptionValue = calculateOptionPrice(pCallPutFlag, CInt(pEuropeanAmericanFlag), pUnderlyingAssetPrice, pStrikePrice, pTimeToExpiry, pRiskFreeInterest, pDividendYield, ldblLow)
 
         If ldblOptionValue > pOptionPrice Then
             ' The -1 arguments make CalculateGreeks compute d1 and d2 itself.
