@@ -17,8 +17,9 @@ Public Class MarketInfoTests
         Assert.True(WaitUntil(Function() lctlStrip.IndiceNameValue <> lstrAtLogin))
     End Sub
 
-    ' The index window of a strip's index shows the server's ten columns (Name to Year Low) and
-    ' follows the live records in each, up to a new year high.
+    ' The index window of a strip's index shows the server's ten columns (Name to Year Low), one row
+    ' for each index of its source and segment, and follows the live records in each, up to a new
+    ' year high.
     <Fact>
     Public Sub IndexWindow_ShowsTheServersColumnsAndFollowsAllOfThem()
         Dim lstrName As String = mobjSession.MainWindow.pnlIndices.Controls.OfType(Of IndexInfoControl).First().IndiceNameTag.Trim.ToUpper
@@ -27,6 +28,7 @@ Public Class MarketInfoTests
         gobjfrmIndices.Show()
         Dim lctlGrid As MultiLegMW.MultiLegMW = gobjfrmIndices.ctlIndices
         Assert.Equal(10, lctlGrid.MaxCol)
+        Assert.Equal(mobjServer.Host.Store.Indices.Where(Function(x) x.Source = lobjIndex.Source AndAlso x.Segment = lobjIndex.Segment).Count(), lctlGrid.MaxRow)
         Dim lintRow As Integer = Enumerable.Range(0, lctlGrid.MaxRow).First(Function(r) lctlGrid.GetCellData(r, 0).ToUpper = lstrName)
         Dim ldecYearHigh As Decimal
         SyncLock mobjServer.Host.Store.SyncRoot

@@ -175,10 +175,10 @@ Public Class frmIndices
         Try
             lobjRecordHelper = New RecordHelper(pstrMsg)
             lintTotalColumn = lobjRecordHelper.numberOfFields(ROW_COLUMN_NAME) - 1
-            lintTotalRows = CInt(lobjRecordHelper.getField(1, 1))
+            lintTotalRows = CInt(lobjRecordHelper.getField(1, 1)) - 1
 
-            ' ReDim(n) gives n + 1 slots, and the loops run 0 To n. A count of 3 therefore builds
-            ' 4 rows from records 5 to 8.
+            ' ReDim(n) gives n + 1 slots, and the loops run 0 To n, so n is the count less one. A
+            ' count of 3 therefore builds 3 rows from records 5 to 7.
             ReDim larrMW2DArray(lintTotalRows)
             ReDim larrMWColumns(lintTotalColumn)
             ReDim larrMWRows(lintTotalRows)
