@@ -1,5 +1,5 @@
 ' Tests of the chart program (008_Chart): live ticks turned into bars, and an indicator added from
-' the chart window's indicator list.
+' the chart window's indicator list; and of the terminal's own chart window (004's frmChart).
 Public Class ChartTests
 
     ' An intraday chart window of ACC with three one-minute bars, shown so that it can be invoked.
@@ -64,6 +64,21 @@ Public Class ChartTests
             Assert.Equal(lobjChartX.GetPanelBySeriesName("ACC.close"), lobjChartX.GetPanelBySeriesName("Simple Moving Average"))
             Assert.NotEqual(lobjChartX.GetPanelBySeriesName("ACC.close"), lobjChartX.GetPanelBySeriesName("Williams %R"))
             Assert.NotEqual(-1, lobjChartX.GetPanelBySeriesName("Williams %R"))
+        End Using
+    End Sub
+
+    ' The terminal's chart window of an NSE currency contract opens its chart page once, in its
+    ' embedded browser, however often it is activated.
+    <Fact>
+    Public Sub TerminalChartWindow_OpensItsPageOnceInItsBrowser()
+        Using lfrmChart As New Global.frmChart With {.Key = "7^2^4"}
+            Dim lintOpened As Integer
+            AddHandler lfrmChart.ctlWebBrowser.NavigateComplete2, Sub(s, e) lintOpened += 1
+            lfrmChart.Show()
+            For i As Integer = 1 To 2
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lfrmChart, New Object() {EventArgs.Empty})
+            Next
+            Assert.Equal(1, lintOpened)
         End Using
     End Sub
 

@@ -471,13 +471,6 @@ Public Class IEEvents
     Public lobjCallingForm As frmChart
     Private icp As System.Runtime.InteropServices.UCOMIConnectionPoint
     Private cookie As Integer = -1
-    ''' <summary>
-    ''' Process.Start with a URL opens it in the default browser handler, in addition to the
-    ''' embedded Navigate2.
-    ''' </summary>
     Public Sub New(ByRef ie As AxSHDocVw.AxWebBrowser, ByVal pstrUrl As String)
-#If Not TIBCOEnabled Then
-        System.Diagnostics.Process.Start(pstrUrl)
-#End If
     End Sub
 End Class
