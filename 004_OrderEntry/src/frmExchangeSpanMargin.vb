@@ -39,6 +39,12 @@ Public Class frmExchangeSpanMargin
 #End Region
 
     Private Sub frmExchangeSpanMargin_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' ISLDB must be set before the form loads, because the SQL helper is taken only here. It is
+        ' taken first, since the market handler below already reads script data through it.
+        If mblnIsLDB Then
+            mobjUtilityScripSQL = Utilities.UtilitiesHelper.UtilityScritSql.GetInstance
+            mobjSQLConnection = Utilities.UtilitiesHelper.UtilityScritSql.MastersConnection
+        End If
         ' Setting SelectedIndex raises cmbMarket_SelectedIndexChanged, which fills the filter
         ' controls for the default exchange and market.
         Call modMDI.gobjUtilityEMS.FillExchangeCombo(cboExchange, False)
@@ -46,12 +52,6 @@ Public Class frmExchangeSpanMargin
         Call modMDI.gobjUtilityEMS.FillMarketCombo(cmbMarket, False)
         cmbMarket.SelectedIndex = 0
         GetData()
-        ' ISLDB must be set before the form loads, because it is read only here. The load runs
-        ' after GetData, so the first fetch does not depend on it.
-        If mblnIsLDB Then
-            mobjUtilityScripSQL = Utilities.UtilitiesHelper.UtilityScritSql.GetInstance
-            mobjSQLConnection = Utilities.UtilitiesHelper.UtilityScritSql.MastersConnection
-        End If
     End Sub
 
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
