@@ -67,9 +67,6 @@ Public Class frmChangePwd
             ' shown on failure.
             larrVal = lstrAns.Split("|")
         Catch objError As Exception
-            ' Outside dialog mode a server error is dropped silently and mstrResult keeps its
-            ' prior value.
-            If Not mblnIsDialog Then Exit Sub
             mstrResult = "CANCEL"
             ExceptionHandler(Me.Text, "btnSubmit_Click", objError)
             Exit Sub
