@@ -58,6 +58,14 @@ Public Class MarketWatchLayoutTests
     End Sub
 
     <Fact>
+    Public Sub TokenOfTheSelectedRowAboveShortRange()
+        Dim lfrmWatch As frmMultiLegMW = OpenWatch(2)
+        Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+        lobjGrid.OnItemClicked(Array.IndexOf(Keys(lobjGrid), "500001^1^1"), 1)
+        Assert.Equal(500001, lfrmWatch.getToken(True))
+    End Sub
+
+    <Fact>
     Public Sub NewTwoLegWatchShowsItsFormulaOfTheLegs()
         Using lfrmBuilder As New MultiLegMW.frmFormulaBuilder
             lfrmBuilder.Show()

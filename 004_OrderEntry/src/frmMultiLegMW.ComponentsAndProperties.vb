@@ -466,7 +466,7 @@ Partial Public Class frmMultiLegMW
     ''' Returns the current row's code for the chosen segment. It returns 0 when there is no
     ''' control, no rows, or no key for that market.
     ''' </summary>
-    Public Function getToken(ByVal isCM As Boolean) As Short
+    Public Function getToken(ByVal isCM As Boolean) As Integer
         Dim intCurrentRow As Integer
         Dim mrw As MultiLegMW.MWRow
 
