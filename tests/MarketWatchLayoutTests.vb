@@ -58,6 +58,21 @@ Public Class MarketWatchLayoutTests
     End Sub
 
     <Fact>
+    Public Sub CopiedRowIsTheOnePastedFurtherDown()
+        Dim lfrmWatch As frmMultiLegMW = OpenWatch(2)
+        Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl
+        Dim lobjExpected As List(Of String) = Keys(lobjGrid).ToList()
+        Dim lstrCopied As String = lobjExpected(1)
+        lobjExpected.RemoveAt(1)
+        lobjExpected.Insert(3, lstrCopied)
+        lobjGrid.OnItemClicked(1, 1)
+        PressKey(lfrmWatch, Windows.Forms.Keys.Control Or Windows.Forms.Keys.C)
+        lobjGrid.OnItemClicked(3, 1)
+        PressKey(lfrmWatch, Windows.Forms.Keys.Control Or Windows.Forms.Keys.V)
+        Assert.Equal(lobjExpected, Keys(lobjGrid))
+    End Sub
+
+    <Fact>
     Public Sub TokenOfTheSelectedRowAboveShortRange()
         Dim lfrmWatch As frmMultiLegMW = OpenWatch(2)
         Dim lobjGrid As MultiLegMW.MultiLegMW = lfrmWatch.ctlMarketWatchControl

@@ -84,16 +84,16 @@ Partial Public Class frmMultiLegMW
             e.Handled = True
         ElseIf e.Control AndAlso _
                 (e.KeyCode = System.Windows.Forms.Keys.C OrElse e.KeyCode = System.Windows.Forms.Keys.X) Then
-            ' The row key and source window are remembered for a later Ctrl+V. Cut also records
-            ' the source row, so paste can move it.
+            ' The row key, source row and source window are remembered for a later Ctrl+V, so
+            ' paste can move the row that was cut or copied.
             mstrRowKey = ctlMarketWatchControl.GetCurrentKeys
             If mstrRowKey IsNot Nothing Then
                 If e.KeyCode = System.Windows.Forms.Keys.C Then
                     mblnIsCopy = True
                 ElseIf e.KeyCode = System.Windows.Forms.Keys.X Then
                     mblnIsCopy = False
-                    mintOldRow = ctlMarketWatchControl.CurRow
                 End If
+                mintOldRow = ctlMarketWatchControl.CurRow
                 mobjSenderMW = Me
 
             Else
