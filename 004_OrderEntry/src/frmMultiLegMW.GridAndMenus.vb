@@ -68,12 +68,15 @@ Partial Public Class frmMultiLegMW
             AllResult = CommonDialog.MyMessage.Show("Are you sure you want change column settings??" + vbCrLf + "Because column settings applying Make close Excel MarketWatch(ATS)", gstrMyTitle, Me.Text, CommonDialog.CustomDialogButtons.YesNoCancel, CommonDialog.CustomDialogIcons.Question)
             ' No and Cancel both leave the columns unchanged.
             If AllResult = CommonDialog.CustomDialogResults.Yes Then
-                ' Only the first Excel process returned is ended, and the ATS flag is cleared so
-                ' later column edits skip this prompt.
+                ' The Excel process whose main window is the ATS sheet's application is ended, and
+                ' the ATS flag is cleared so later column edits skip this prompt.
                 Dim myArr As Process() = Process.GetProcessesByName("EXCEL")
-                If myArr.Length > 0 Then
-                    myArr(0).Kill()
-                End If
+                For i As Integer = 0 To myArr.GetUpperBound(0)
+                    If myArr(i).MainWindowHandle.ToString() = mobjMarketWatchHelper.getExcelWorkSheet.Application.Hwnd.ToString() Then
+                        myArr(i).Kill()
+                        Exit For
+                    End If
+                Next
                 gblnIsAtsMarketWatchOpen = False
                 EditMWColumns(Nothing, Nothing)
             End If
