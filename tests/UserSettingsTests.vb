@@ -127,4 +127,22 @@ Public Class UserSettingsTests
         Assert.Contains("Please enter value for AccountPrefix", Assert.Single(lobjShown))
         Assert.True(lblnStillOpen)
     End Sub
+
+    <Fact>
+    Public Sub RefusedSaveThenCancelLeavesTheOrderDefaultsAsTheyWere()
+        Dim lblnUse As Boolean = gblnUseDefaultQuantity
+        Dim llngQuantity As Long = glngDefaultQuantity
+        Dim lstrMax As String = gstrMaxOrderQuantity
+        Dim lobjShown As List(Of String) = PressSettingsKey(Sub(f)
+                                                                Find(Of TextBox)(f, "txtMaxOrderQuantity").Text = "100"
+                                                                Find(Of CheckBox)(f, "chkUseOrderDefaultQuantity").Checked = True
+                                                                Find(Of TextBox)(f, "txtDefaultQty").Text = "500"
+                                                                Find(Of Button)(f, "btnSave").PerformClick()
+                                                                Find(Of Button)(f, "btnCancel").PerformClick()
+                                                            End Sub)
+        Assert.Contains("Default order Quantity should be less than or equal to Maximum order quantity", Assert.Single(lobjShown))
+        Assert.Equal(lblnUse, gblnUseDefaultQuantity)
+        Assert.Equal(llngQuantity, glngDefaultQuantity)
+        Assert.Equal(lstrMax, gstrMaxOrderQuantity)
+    End Sub
 End Class

@@ -79,8 +79,93 @@ Partial Public Class frmUserSettings
                 End If
             End If
 
-            ' The default exchange and the flags below are assigned before the remaining checks.
-            ' An exit further down leaves them already changed.
+            ' A default that is switched on needs its value. These checks and the ones after them
+            ' all run before any preference is assigned, so a refused save changes none of them.
+            If chkUseOrderDefaultDQ.Checked = True AndAlso txtDefaultDQ.Text.Length = 0 Then
+                MyMessage.Show("Enter Value DefaultDQ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtDefaultDQ.Select()
+                Exit Sub
+            End If
+            If chkDQInpercentage.Checked = True AndAlso txtDQPercentage.Text.Length = 0 Then
+                MyMessage.Show("Enter DefaultDQ % age", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtDQPercentage.Select()
+                Exit Sub
+            End If
+            If chkUseOrderDefaultPrice.Checked = True AndAlso txtDefaultPrice.Text.Length = 0 Then
+                MyMessage.Show("Enter DefaultPrice", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtDefaultPrice.Select()
+                Exit Sub
+            End If
+            If chkUseOrderDefaultQuantity.Checked = True AndAlso txtDefaultQty.Text.Length = 0 Then
+                MyMessage.Show("Enter DefaultQty", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtDefaultQty.Select()
+                Exit Sub
+            End If
+            If chkUserDefaultProtectionPercentage.Checked = True AndAlso txtDefaultProtectionPrice.Text.Length = 0 Then
+                MyMessage.Show("Enter DefaultProtectionPrice", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtDefaultProtectionPrice.Select()
+                Exit Sub
+            End If
+
+            ' The min/max comparison runs only when both fields are numeric, so a blank on either
+            ' side skips it.
+            If Microsoft.VisualBasic.IsNumeric(txtMaxOrderQuantity.Text) AndAlso Microsoft.VisualBasic.IsNumeric(txtMinOrderQuantity.Text) Then
+                If CLng(txtMinOrderQuantity.Text) > CLng(txtMaxOrderQuantity.Text) Then
+                    MyMessage.Show("Minimum order Quantity should be less than or equal to Maximum order quantity", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
+                    txtMinOrderQuantity.Focus()
+                    Exit Sub
+                End If
+            End If
+
+            If Microsoft.VisualBasic.IsNumeric(txtMaxOrderQuantity.Text) Then
+                If chkUseOrderDefaultQuantity.Checked = True Then
+                    ' A maximum of 0 turns off the upper check on the default quantity.
+                    If (CLng(txtMaxOrderQuantity.Text) <> 0) Then
+                        If Long.Parse(txtDefaultQty.Text) > CLng(txtMaxOrderQuantity.Text) Then
+                            MyMessage.Show("Default order Quantity should be less than or equal to Maximum order quantity", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
+                            txtDefaultQty.Focus()
+                            Exit Sub
+                        End If
+                    End If
+                End If
+            End If
+
+            If Microsoft.VisualBasic.IsNumeric(txtMinOrderQuantity.Text) Then
+                If chkUseOrderDefaultQuantity.Checked = True Then
+                    ' A minimum of 0 turns off the lower check on the default quantity.
+                    If (CLng(txtMinOrderQuantity.Text) <> 0) Then
+                        If Long.Parse(txtDefaultQty.Text) < CLng(txtMinOrderQuantity.Text) Then
+                            MyMessage.Show("Default order Quantity should not be less than to Minimum order quantity", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
+                            txtDefaultQty.Focus()
+                            Exit Sub
+                        End If
+                    End If
+                End If
+            End If
+
+            If txtHighlightedDecimal.Text.Trim = "" Then
+                MyMessage.Show("Highlighted Decimal should not be blank ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtHighlightedDecimal.Focus()
+                Exit Sub
+            End If
+
+            ' Only the upper bound of 4 is checked here. CInt throws on non-numeric text, and that
+            ' exception lands in the catch below.
+            If CInt(txtHighlightedDecimal.Text.Trim()) > CInt(4) Then
+                MyMessage.Show("Highlighted Decimal should not be greater than 4 ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                txtHighlightedDecimal.Focus()
+                Exit Sub
+            End If
+
+            If chkCustomOrdKeys.Checked = True Then
+                If txtOrdKey1.Text = "" AndAlso txtOrdKey2.Text = "" Then
+                    MyMessage.Show("Enter atleast one key", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
+                    txtOrdKey1.Focus()
+                    Exit Sub
+                End If
+            End If
+
+            ' Every check has passed here; the preferences are assigned from the fields below.
             gstrDefaultExchange = cboDefaultExchnage.Text
             gblnUseDefaultDQ = chkUseOrderDefaultDQ.Checked
             If (gblnUseDefaultDQ = True) Then
@@ -88,10 +173,6 @@ Partial Public Class frmUserSettings
                     ' Long.Parse throws on non-numeric text. The same applies to the parses of DQ
                     ' percentage and quantity, and CDbl does the same for price and protection.
                     glngDefaultDisclosedQuantity = Long.Parse(txtDefaultDQ.Text)
-                Else
-                    MyMessage.Show("Enter Value DefaultDQ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                    txtDefaultDQ.Select()
-                    Exit Sub
                 End If
             End If
 
@@ -101,10 +182,6 @@ Partial Public Class frmUserSettings
             If (gblnUseDefaultDQPercent = True) Then
                 If (txtDQPercentage.Text.Length > 0) Then
                     glngDQPercentage = Long.Parse(txtDQPercentage.Text)
-                Else
-                    MyMessage.Show("Enter DefaultDQ % age", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                    txtDQPercentage.Select()
-                    Exit Sub
                 End If
             End If
 
@@ -113,10 +190,6 @@ Partial Public Class frmUserSettings
             If (gblnUseDefaultPrice = True) Then
                 If (txtDefaultPrice.Text.Length > 0) Then
                     glngDefaultPrice = CDbl(txtDefaultPrice.Text)
-                Else
-                    MyMessage.Show("Enter DefaultPrice", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                    txtDefaultPrice.Select()
-                    Exit Sub
                 End If
             End If
 
@@ -124,10 +197,6 @@ Partial Public Class frmUserSettings
             If (gblnUseDefaultQuantity = True) Then
                 If (txtDefaultQty.Text.Length > 0) Then
                     glngDefaultQuantity = Long.Parse(txtDefaultQty.Text)
-                Else
-                    MyMessage.Show("Enter DefaultQty", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                    txtDefaultQty.Select()
-                    Exit Sub
                 End If
             End If
 
@@ -135,25 +204,11 @@ Partial Public Class frmUserSettings
             If (gblnUseDefaultProtectionPercentage = True) Then
                 If (txtDefaultProtectionPrice.Text.Length > 0) Then
                     glngDefaultProtectionPercentage = CDbl(txtDefaultProtectionPrice.Text)
-                Else
-                    MyMessage.Show("Enter DefaultProtectionPrice", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                    txtDefaultProtectionPrice.Select()
-                    Exit Sub
                 End If
             End If
             gblnDefaultSettingOfProClientIfApplicable = chkDefaultSelectProClient.Checked
             gstrMaxOrderQuantity = txtMaxOrderQuantity.Text
             gstrMinOrderQuantity = txtMinOrderQuantity.Text
-            ' The min/max comparison runs only when both fields are numeric, so a blank on either
-            ' side skips it.
-            If Microsoft.VisualBasic.IsNumeric(gstrMaxOrderQuantity) AndAlso Microsoft.VisualBasic.IsNumeric(gstrMinOrderQuantity) Then
-                If CLng(gstrMinOrderQuantity) > CLng(gstrMaxOrderQuantity) Then
-                    MyMessage.Show("Minimum order Quantity should be less than or equal to Maximum order quantity", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
-                    txtMinOrderQuantity.Focus()
-                    Exit Sub
-                End If
-            End If
-
             gstrMaxOrderValue = txtMaxOrderValue.Text
 
             If (txtMaxOrderValue.Text.Length > 0) Then
@@ -163,32 +218,6 @@ Partial Public Class frmUserSettings
             End If
 
             gblnShowOrderDetails = chkShowOrderDetails.Checked
-
-            If Microsoft.VisualBasic.IsNumeric(gstrMaxOrderQuantity) Then
-                If gblnUseDefaultQuantity = True Then
-                    ' A maximum of 0 turns off the upper check on the default quantity.
-                    If (CLng(gstrMaxOrderQuantity) <> 0) Then
-                        If glngDefaultQuantity > CLng(gstrMaxOrderQuantity) Then
-                            MyMessage.Show("Default order Quantity should be less than or equal to Maximum order quantity", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
-                            txtDefaultQty.Focus()
-                            Exit Sub
-                        End If
-                    End If
-                End If
-            End If
-
-            If Microsoft.VisualBasic.IsNumeric(gstrMinOrderQuantity) Then
-                If gblnUseDefaultQuantity = True Then
-                    ' A minimum of 0 turns off the lower check on the default quantity.
-                    If (CLng(gstrMinOrderQuantity) <> 0) Then
-                        If glngDefaultQuantity < CLng(gstrMinOrderQuantity) Then
-                            MyMessage.Show("Default order Quantity should not be less than to Minimum order quantity", gstrMyTitle, Me.Text, CustomDialogIcons.Information)
-                            txtDefaultQty.Focus()
-                            Exit Sub
-                        End If
-                    End If
-                End If
-            End If
 
             gblnShowAdminPopUp = chkShowAdminPopUp.Checked
             gblnDisableConfirmationPopUp = chkConfirmationPopups.Checked
@@ -207,20 +236,6 @@ Partial Public Class frmUserSettings
             gblnRefreshMTM = chkRefreshMTM.Checked
             gblnOnlineMTMPL = chkOnlineMTM.Checked
             gblnFloatingIndices = chkFloatingIndices.Checked
-
-            If txtHighlightedDecimal.Text.Trim = "" Then
-                MyMessage.Show("Highlighted Decimal should not be blank ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                txtHighlightedDecimal.Focus()
-                Exit Sub
-            End If
-
-            ' Only the upper bound of 4 is checked here. CInt throws on non-numeric text, and that
-            ' exception lands in the catch below.
-            If CInt(txtHighlightedDecimal.Text.Trim()) > CInt(4) Then
-                MyMessage.Show("Highlighted Decimal should not be greater than 4 ", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                txtHighlightedDecimal.Focus()
-                Exit Sub
-            End If
 
             gintHighlightedDecInMBPMW = CInt(txtHighlightedDecimal.Text.Trim())
 
@@ -241,14 +256,6 @@ Partial Public Class frmUserSettings
             gblnControlOnOrderEntry = chkControlOnOrderEntry.Checked
             gblnCustomOrderEntryKeys = chkCustomOrdKeys.Checked
             gblnPromptIf_T_GroupScrip = chkPromptUserForTGroup.Checked
-
-            If chkCustomOrdKeys.Checked = True Then
-                If txtOrdKey1.Text = "" AndAlso txtOrdKey2.Text = "" Then
-                    MyMessage.Show("Enter atleast one key", gstrMyTitle, Me.Text, CustomDialogIcons.Exclamation)
-                    txtOrdKey1.Focus()
-                    Exit Sub
-                End If
-            End If
 
 
             gstrOrderKey1 = txtOrdKey1.Text
