@@ -46,6 +46,34 @@ Public Class AdminTests
         Assert.Equal("127.0.0.1:18080", lobjReply.getFieldByName(Constants.General.ROW_DATA_START, "UCServerURL"))
     End Sub
 
+    ' A configuration for a profile picked in the profile search is saved for that profile.
+    <Fact>
+    Public Sub UserConfigurationDetails_SavesTheConfigurationOfThePickedProfile()
+        Dim lstrProfileId As String
+        Dim lstrLoginKey As String = mobjServer.PostLogin("/LoginServlet", "admin", "admin123").getField(1, 1)
+        DataForStocks.GetDataForStocks.GetInstance().ConnectionParameters.LoginKeyValue = lstrLoginKey
+        Using lobjTimer As Timer = CloseMessages(), lobjForm As New Form, lobjDetails As New UserConfiguration.UserConfigurationDetails
+            lobjDetails.GetDataFromServer = DataForStocks.GetDataForStocks.GetInstance()
+            lobjDetails.GetParentForm = lobjForm
+            lobjForm.Controls.Add(lobjDetails)
+            lobjForm.Show()
+            lobjDetails.Controls.Find("cboUserProfileLevel", True)(0).Text = Constants.General.LEVEL_PROFILE
+            lobjDetails.Controls.Find("txtUCServerURL", True)(0).Text = "127.0.0.1:18081"
+            CType(lobjDetails.Controls.Find("btnProfileSearch", True)(0), Button).PerformClick()
+            Dim lfrmSearch As Search.frmProfileSearch = Application.OpenForms.OfType(Of Search.frmProfileSearch)().Last()
+            Dim lobjButtons As List(Of Button) = lfrmSearch.Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).ToList()
+            lobjButtons.First(Function(b) b.Text = "&Find").PerformClick()
+            Dim lobjFound As ListViewItem = lfrmSearch.Controls.OfType(Of ListView)().First().Items(0)
+            lstrProfileId = lobjFound.Text
+            lobjFound.Selected = True
+            lobjButtons.First(Function(b) b.Text = "&Select").PerformClick()
+            CType(lobjDetails.Controls.Find("btnSave", True)(0), Button).PerformClick()
+            lfrmSearch.Dispose()
+        End Using
+        Dim lobjReply As RecordSplitter.RecordHelper = Post(Constants.UserConfigurationBean.SERVLET_NAME_PREEDIT_USERCONFIGURATION, Constants.UserConfigurationBean.f_PFId, lstrProfileId)
+        Assert.Equal("127.0.0.1:18081", lobjReply.getFieldByName(Constants.General.ROW_DATA_START, "UCServerURL"))
+    End Sub
+
     ' ListUserConfiguration shows the configurations the server holds, one row each, id first.
     <Fact>
     Public Sub ListUserConfiguration_ShowsTheServersConfigurations()

@@ -288,6 +288,7 @@ Public Class UserConfigurationDetails
                         Dim lp As SearchedProfile
                         lp = .Item(1)
                         txtprofile.Text = lp.ProfileName
+                        txtUCPFId.Text = lp.ProfileId
                     End If
                 End With
             End If
