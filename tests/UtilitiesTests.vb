@@ -52,6 +52,14 @@ Public Class UtilitiesTests
         Assert.False(LocalDbUtility.OpenUserSpecificDatabase(lobjConnection, 42, "NoSuchDatabase", lstrFolder))
     End Sub
 
+    ' Rebuilding a user's screen-field table is not reported as done when its rows could not be fetched.
+    <Fact>
+    Public Sub UploadUserScreenFields_FailedFetchIsNotReportedAsSuccess()
+        Dim lobjConnection As Finisar.SQLite.SQLiteConnection = Nothing
+        Dim lobjUpload As New LocalDb.UploadUserScreenFields(42, lobjConnection)
+        Assert.False(lobjUpload.OnUploadUserScreenFields())
+    End Sub
+
     <Fact>
     Public Sub UtilityEMS_OffersOnlyThePairsTheLoginAllows()
         Dim lobjEMS As New UtilityEMS

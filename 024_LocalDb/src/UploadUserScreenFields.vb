@@ -61,9 +61,10 @@ Public Class UploadUserScreenFields
     End Sub
 
     ''' <summary>
-    ''' Returns True whenever the table is created, even if some or all row inserts fail. Those
-    ''' failures appear only in the message text. An error while opening is reported and the method
-    ''' carries on, and table creation then returns False unless the connection is open.
+    ''' Returns True once the table is created and the upload runs through, even if some or all row
+    ''' inserts fail. Those failures appear only in the message text. An upload that throws returns
+    ''' False. An error while opening is reported and the method carries on, and table creation then
+    ''' returns False unless the connection is open.
     ''' </summary>
     Public Function OnUploadUserScreenFields() As Boolean
         Dim mintRecordCount As Integer = 0
@@ -95,7 +96,7 @@ Public Class UploadUserScreenFields
             End If
 
 
-            Return True
+            Return (mstrMessage <> "")
         End If
 
         Return False

@@ -68,8 +68,8 @@ Public Class UploadUserScreenFieldsSQL
 #Region " Upload SQLite User Screen Fields SQLite DB"
 
     ''' <summary>
-    ''' Returns True whenever the table was recreated, even if the insert step then failed. Returns
-    ''' False only when the table could not be dropped or created.
+    ''' Returns True once the table was recreated and the upload ran through, even if some row inserts
+    ''' failed. Returns False when the table could not be dropped or created, or when the upload threw.
     ''' </summary>
     Public Function OnUploadUserScreenFields() As Boolean
         Dim lintErrCount As Integer = 0
@@ -94,7 +94,7 @@ Public Class UploadUserScreenFieldsSQL
                 lintErrCount = lintErrCount + 1
                 RaiseEvent DisplayMessage(lstrMessage)
             End If
-            Return True
+            Return lstrMessage <> ""
         Else
             Return False
         End If
