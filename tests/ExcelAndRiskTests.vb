@@ -195,4 +195,19 @@ Public Class ExcelTests
             Assert.Equal(lintBefore, lobjBook.Orders.Count)
         End Sub)
     End Sub
+
+    ' A market depth record reaches the sheet with the scrip's six details put in after field 6,
+    ' and every field of the record after them.
+    <Fact>
+    Public Sub MarketDepthForExcel_KeepsEveryFieldAfterTheScripDetails()
+        WithExcelAddIn(Sub(lobjWriter, lobjReader, lobjBook, lintBefore)
+            Dim lstrDepth As String
+            SyncLock mobjServer.Host.Store.SyncRoot
+                lstrDepth = TradingServer.BroadcastRecords.MarketByPrice(mobjServer.Host.Store.Instruments.Values.First())
+            End SyncLock
+            SendDataToExcel(New SocketConnection.MessageArrivedEventArgs(lstrDepth))
+            Dim lstrFields() As String = lstrDepth.Split("|"c)
+            Assert.Equal(lstrFields.Skip(7), lobjReader.ReadLine().Split("|"c).Skip(13).Take(lstrFields.Length - 7))
+        End Sub)
+    End Sub
 End Class

@@ -192,7 +192,7 @@ Partial Friend Module modMDI
         lobjScript = gobjUtilityScript.GetScript(CInt(pobjRecordHelper.getField(0, 2)), CLng(pobjRecordHelper.getField(0, 4)), CInt(pobjRecordHelper.getField(0, 3)))
         Try
 
-            For i As Integer = 0 To pobjRecordHelper.numberOfFields(0) - 1
+            For i As Integer = 0 To pobjRecordHelper.numberOfFields(0) + 5
 
                 If i < 7 Then
                     lstrResult.Append(pobjRecordHelper.getField(0, i))
