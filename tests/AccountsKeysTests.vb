@@ -165,6 +165,18 @@ Public Class AccountsKeysTests
         Assert.Equal("12", LDB.User.GetUserId(" cl002 "))
     End Sub
 
+    ' At login a dealer's sub-users read from that file give the login details their back-office
+    ' ids, by which the account picker finds them.
+    <Fact>
+    Public Sub AdminJunior_GivesTheSubUsersBackOfficeIds()
+        Dim lstrFolder As String = NewFolder()
+        LoginBackOfficeIdControl.User.SaveUsers(lstrFolder, New Utilities.UserDetails() {Client("11", "CL001", "Ravi", "Kumar"), Client("12", "CL002", "Asha", "Rao")})
+        LDB.User.FilePath = lstrFolder
+        gobjUtilityLoginDetails = New Utilities.UtilitiesHelper.UtilityLoginDetails
+        InitializeAdminJunior()
+        Assert.Equal({"CL001", "CL002"}, gobjUtilityLoginDetails.SubUserBackOfficeIds)
+    End Sub
+
     ' A temporary market watch kept in the user's local database: its scrips are stored row by row,
     ' and deleting a row moves the rows below it up.
     <Fact>

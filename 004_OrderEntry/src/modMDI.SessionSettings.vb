@@ -230,8 +230,7 @@ Partial Module modMDI
 
         Try
             adminOrJunior = objUserDetails.CheckForUsersWithOwnerId()
-            ' Both of these arrays are filled from SubUsersLoginIds.
-            arrstrSubUserBackOfficeIds = objUserDetails.SubUsersLoginIds
+            arrstrSubUserBackOfficeIds = objUserDetails.SubUsersBackOfficeIds
             arrstrSubUsersLoginIDs = objUserDetails.SubUsersLoginIds
 
             subUserDetailsForSmartSearch = objUserDetails.SubUserDetailsForSmartSearch
