@@ -561,7 +561,9 @@ Partial Public Class frmListNetPosition
                     ' The whole queue is drained before the stop flag is checked again.
                     While mobjMBPQueue.Count > 0
                         strWorkingString = CStr(mobjMBPQueue.Dequeue())
-                        RefreshMTM(strWorkingString)
+                        ' BeginInvoke runs RefreshMTM on the UI thread; under Mono, Invoke would run it
+                        ' here while the window loads.
+                        Me.EndInvoke(Me.BeginInvoke(New Action(Of String)(AddressOf RefreshMTM), strWorkingString))
                     End While
                 End If
                 Threading.Thread.Sleep(5)

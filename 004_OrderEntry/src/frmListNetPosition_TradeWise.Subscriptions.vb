@@ -466,7 +466,9 @@ Partial Public Class frmListNetPosition_TradeWise
 
                 If mobjMBPQueue IsNot Nothing Then
                     While (mobjMBPQueue.Count > 0)
-                        RefreshMTM(CType(mobjMBPQueue.Dequeue(), String))
+                        ' BeginInvoke runs RefreshMTM on the UI thread; under Mono, Invoke would run it
+                        ' here while the window loads.
+                        Me.EndInvoke(Me.BeginInvoke(New Action(Of String)(AddressOf RefreshMTM), CType(mobjMBPQueue.Dequeue(), String)))
                     End While
                 End If
 
