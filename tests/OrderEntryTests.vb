@@ -38,6 +38,23 @@ Public Class OrderEntryTests
         End Using
     End Sub
 
+    ' A price such as 2450.55 needs its decimal point: a '.' typed in the price box is kept.
+    <Fact>
+    Public Sub DecimalPointTypedInThePriceIsKept()
+        Using New MainWindowSession(mobjServer, "demo", "demo123", "trans123")
+            glngCMToken = 1002
+            gstrCMExchange = Constants.General.EX_NSE
+            gfrmMDIMain.CMBuyOrder(Nothing)
+            Application.DoEvents()
+            Dim lobjPrice As TextBox = CType(gfrmFloatingOrder.Controls.Find("txtPrice", True)(0), TextBox)
+            lobjPrice.Text = "2450"
+            lobjPrice.Select(4, 0)
+            Dim lobjKey As Message = Message.Create(lobjPrice.Handle, &H102, New IntPtr(AscW("."c)), IntPtr.Zero)
+            GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lobjPrice, New Object() {lobjKey})
+            Assert.Equal("2450.", lobjPrice.Text)
+        End Using
+    End Sub
+
     ' A future that is in no open watch has no last price; with the default protection % on, a buy
     ' at a limit price validates without a protection warning and reaches the book.
     <Fact>

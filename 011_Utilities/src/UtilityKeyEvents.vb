@@ -1,13 +1,13 @@
 ''' <summary>
-''' KeyPress handlers for text boxes: digits only, digits with a sign, and free text without the
-''' characters that separate fields and records in messages to the server (| ~ ^).
+''' KeyPress handlers for text boxes: digits and the decimal point, the same with a sign, and free
+''' text without the characters that separate fields and records in messages to the server (| ~ ^).
 ''' </summary>
 Public Class UtilityKeyEvents
 
     Private Const SPECIAL_CHARACTERS As String = "|~^"
 
     Public Shared Sub TextBox_Numeric_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then e.Handled = True
+        If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) AndAlso e.KeyChar <> "."c Then e.Handled = True
     End Sub
 
     Public Shared Sub TextBox_Numeric_KeyPress_withMinusPlusSign(ByVal sender As Object, ByVal e As KeyPressEventArgs)
