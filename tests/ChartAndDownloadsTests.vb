@@ -143,6 +143,23 @@ Public Class ChartAndDownloadsTests
         End Using
     End Sub
 
+    ' Add Horizontal Line at an index level with decimals (46360.75) adds a line at that value.
+    <Fact>
+    Public Sub HorizontalLine_AtADecimalIndexLevel_IsAdded()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart(), lobjTimer As New Timer With {.Interval = 200}
+            AddHandler lobjTimer.Tick, Sub()
+                                           Dim lfrmPrompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Horizontal Line")
+                                           If lfrmPrompt Is Nothing Then Exit Sub
+                                           lfrmPrompt.Controls.Find("textBox1", True)(0).Text = "46360.75"
+                                           CType(lfrmPrompt.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                       End Sub
+            lobjTimer.Start()
+            lobjChart.mntCntxtHzLn.PerformClick()
+            Dim lobjObjects As IList = CType(GetType(AxSTOCKCHARTXLib.AxStockChartX).GetField("mObjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lobjChart.StockChartX1), IList)
+            Assert.Equal(46360.75, CDbl(lobjObjects(0).V1))
+        End Using
+    End Sub
+
     ' Download Updates starts the updater from the current folder with the login's FTP settings in
     ' the one argument its Main splits (its log, VERSIONLOG.txt beside it, shows what it read).
     <Fact>

@@ -275,7 +275,7 @@ Partial Public Class frmChart
     End Sub
 
     Public Sub DrawingMenusHandler(ByRef pobjMenu As System.Windows.Forms.ToolStripMenuItem)
-        Dim lintValue As Short
+        Dim lintValue As Double
         Dim Value As String
         Dim lblMenu As String
 
@@ -314,14 +314,13 @@ Partial Public Class frmChart
         ElseIf lblMenu = UCase(mntSloidRect.Text) Then
             Me.StockChartX1.DrawLineStudy(STOCKCHARTXLib.StudyType.lsRectangle, "Test z-Order Back")
         ElseIf lblMenu = UCase(mntCntxtHzLn.Text) Then
-            ' Short.Parse accepts only whole numbers in the Int16 range, -32768 to 32767. Decimals
-            ' such as 101.5 or larger prices throw. A blank entry draws the line at 0.
+            ' A blank entry draws the line at 0.
             lintValue = 0
             Value = InputBox.ShowInputBox(True, "Horizontal Line", "Set at value:")
             If Value = "" Then
                 Value = "0"
             End If
-            lintValue = Short.Parse(Value)
+            lintValue = Double.Parse(Value)
             'sample of adding a horizontal line
             Dim Idx As Short = CShort(Me.StockChartX1.GetPanelBySeriesName(Me.StockChartX1.Symbol & ".close"))
             ' The line is added only when the close series is found in a panel; -1 means it is not
