@@ -56,7 +56,7 @@ Public Class ListsTests
     End Sub
 
     ''' <summary>a list shown with colours on and the reply set, its rules read from pstrRules (lines of ListColors.txt); pobjUse checks it</summary>
-    Private Shared Sub WithColourRules(ByVal pstrRules As String, ByVal pobjUse As Action(Of InheritedList.InheritedList))
+    Private Shared Sub WithColourRules(ByVal pstrRules As String, ByVal pobjUse As Action(Of InheritedList.InheritedList), Optional ByVal pstrReply As String = REPLY)
         Dim lstrFolder As String = Path.Combine(Path.GetTempPath(), "liststest" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.Combine(lstrFolder, "0"))
         File.WriteAllText(Path.Combine(lstrFolder, "0", "ListColors.txt"), pstrRules)
@@ -66,7 +66,7 @@ Public Class ListsTests
         Dim lvwList As New InheritedList.InheritedList
         Try
             Using Host(lvwList)
-                lvwList.SetMessage(REPLY)
+                lvwList.SetMessage(pstrReply)
                 pobjUse(lvwList)
             End Using
         Finally
@@ -83,6 +83,16 @@ Public Class ListsTests
                             Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
                             Assert.NotEqual(Drawing.Color.Red.ToArgb, lvwList.Items(0).SubItems(0).BackColor.ToArgb)
                         End Sub)
+    End Sub
+
+    ' A rule such as "Price > 100" compares a price with paise in it as a number.
+    <Fact>
+    Public Sub List_ColoursARowWhosePriceHasDecimalsByAGreaterThanRule()
+        WithColourRules("frmListTest|1|Price|0|>|100|" & Drawing.Color.Red.ToArgb & "|" & vbLf,
+                        Sub(lvwList)
+                            Assert.Equal(Drawing.Color.Red.ToArgb, lvwList.Items(1).SubItems(0).BackColor.ToArgb)
+                            Assert.NotEqual(Drawing.Color.Red.ToArgb, lvwList.Items(0).SubItems(0).BackColor.ToArgb)
+                        End Sub, "0||2|3~Order No|Price|Hidden~SLAO|SRNO|HRNO~90|60|50~1|2|3~A1|99.95|x~A2|2450.55|y")
     End Sub
 
     ' A rule that gives only a back colour leaves the fore colour that another rule gave the row:

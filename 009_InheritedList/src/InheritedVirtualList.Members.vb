@@ -1502,8 +1502,8 @@ Public Class InheritedVirtualList
     ''' <summary>
     ''' For "=", two non-numeric values match ignoring case and surrounding spaces. If either value
     ''' is numeric the raw strings must be identical, so "5" and "5.0" differ. The other operators
-    ''' treat a blank left side as 0 and parse both sides as Int32, so "1.5" throws. Unknown
-    ''' operators give False.
+    ''' treat a blank left side as 0 and parse both sides as Double, so "1.5" compares as a
+    ''' number. Unknown operators give False.
     ''' </summary>
     Private Function CompareValues(ByVal pstrCompareCondition As String, ByVal pstrLHSValue As String, ByVal pstrRHSValue As String) As Boolean
         Select Case pstrCompareCondition
@@ -1515,16 +1515,16 @@ Public Class InheritedVirtualList
                 End If
             Case ">"
                 If pstrLHSValue.Trim().Length = 0 Then pstrLHSValue = "0"
-                Return (Convert.ToInt32(pstrLHSValue) > Convert.ToInt32(pstrRHSValue))
+                Return (Convert.ToDouble(pstrLHSValue) > Convert.ToDouble(pstrRHSValue))
             Case "<"
                 If pstrLHSValue.Trim().Length = 0 Then pstrLHSValue = "0"
-                Return (Convert.ToInt32(pstrLHSValue) < Convert.ToInt32(pstrRHSValue))
+                Return (Convert.ToDouble(pstrLHSValue) < Convert.ToDouble(pstrRHSValue))
             Case "<="
                 If pstrLHSValue.Trim().Length = 0 Then pstrLHSValue = "0"
-                Return (Convert.ToInt32(pstrLHSValue) <= Convert.ToInt32(pstrRHSValue))
+                Return (Convert.ToDouble(pstrLHSValue) <= Convert.ToDouble(pstrRHSValue))
             Case ">="
                 If pstrLHSValue.Trim().Length = 0 Then pstrLHSValue = "0"
-                Return (Convert.ToInt32(pstrLHSValue) >= Convert.ToInt32(pstrRHSValue))
+                Return (Convert.ToDouble(pstrLHSValue) >= Convert.ToDouble(pstrRHSValue))
             Case Else
                 Return False
         End Select
