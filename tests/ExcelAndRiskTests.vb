@@ -61,12 +61,16 @@ Public Class RiskTests
         End Using
     End Sub
 
-    ' The implied volatility of a one-year at-the-money call priced at volatility 20 is 20.
+    ' The implied volatility of a one-year at-the-money call priced at volatility 20 is 20. With a
+    ' dividend yield of 5, d1 = (0 - 0.05 + 0.02) / 0.2 = -0.15 and the call delta is
+    ' e^(-0.05) N(-0.15) = 0.951229 * 0.440382 = 0.41890.
     <Fact>
     Public Sub ImpliedVolatility_FindsTheVolatilityOfThePrice()
         Dim lobjFormula As New BlackScholes
         Dim ldblPrice As Double = lobjFormula.CalculateOptionPrice("Call", 0, 100, 100, 365, 0, 0, 20)
         Assert.Equal(20.0, lobjFormula.CalculateImpliedVolatalityOld("Call", "0", 100, 100, 365, 0, 0, ldblPrice, 0, 100), 3)
+        lobjFormula.CalculateOptionPrice("Call", 0, 100, 100, 365, 0, 5, 20)
+        Assert.Equal(0.4189, lobjFormula.GetDelta, 4)
     End Sub
 
     ' client1 is held as blocked (data/mtmblocks.txt); it is given a position first.

@@ -330,7 +330,7 @@ Public Class BlackScholes
             'we have call price here
             'calculate Delta
             'delta = e-yt*n(d1)
-            mdblDelta = mobjFormula.StandardNormalCumulativeDistribution(pDistribution1)
+            mdblDelta = mobjFormula.StandardNormalCumulativeDistribution(pDistribution1) * Math.Exp(-(pDividendYield / 100) * (pTimeToExpiry / 365))
 
             'calculate Theta
             'theta = -(s*x*e-yt*npd1)/2*sqrt(t) + qs*e-yt*nd1 - r*k*e-rt*nd2
@@ -350,7 +350,7 @@ Public Class BlackScholes
 
             'calculate Delta
             '  delta = e-yt(n(d1) - 1)
-            mdblDelta = -1 * mobjFormula.StandardNormalCumulativeDistribution(-pDistribution1)
+            mdblDelta = -1 * mobjFormula.StandardNormalCumulativeDistribution(-pDistribution1) * Math.Exp(-(pDividendYield / 100) * (pTimeToExpiry / 365))
 
             'calculate Theta
             'theta = -(s*y*e-yt*npd1)/2*sqrt(t) - qs*e-yt*nd-1 + r*k*e-rt*nd-2
