@@ -123,22 +123,27 @@ Public Class ChartAndDownloadsTests
         End Using
     End Sub
 
-    ' Set Series Value with the new-value prompt cleared leaves the record's value as it was.
-    <Fact>
-    Public Sub SetSeriesValue_NewValueCleared_LeavesTheValue()
-        Using lobjChart As Chart.frmChart = ChartTests.OpenChart(), lobjTimer As New Timer With {.Interval = 200}
+    ''' <summary>runs pobjAct while a timer answers each prompt titled pstrTitle with OK, after typing the reply
+    ''' that pobjReplies gives its description (a description it does not name keeps its text)</summary>
+    Private Shared Sub AnsweringThePrompt(ByVal pstrTitle As String, ByVal pobjReplies As Dictionary(Of String, String), ByVal pobjAct As Action)
+        Using lobjTimer As New Timer With {.Interval = 200}
             AddHandler lobjTimer.Tick, Sub()
-                                           Dim lfrmPrompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Series Value")
+                                           Dim lfrmPrompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = pstrTitle)
                                            If lfrmPrompt Is Nothing Then Exit Sub
-                                           Dim ltxtReply As Control = lfrmPrompt.Controls.Find("textBox1", True)(0)
-                                           Select Case lfrmPrompt.Controls.Find("lblDescription", True)(0).Text
-                                               Case "Record number:" : ltxtReply.Text = "2"
-                                               Case "New value:" : ltxtReply.Text = ""
-                                           End Select
+                                           Dim lstrReply As String = Nothing
+                                           If pobjReplies.TryGetValue(lfrmPrompt.Controls.Find("lblDescription", True)(0).Text, lstrReply) Then lfrmPrompt.Controls.Find("textBox1", True)(0).Text = lstrReply
                                            CType(lfrmPrompt.Controls.Find("cmdOK", True)(0), Button).PerformClick()
                                        End Sub
             lobjTimer.Start()
-            lobjChart.mntCntxtSetseriesVal.PerformClick()
+            pobjAct()
+        End Using
+    End Sub
+
+    ' Set Series Value with the new-value prompt cleared leaves the record's value as it was.
+    <Fact>
+    Public Sub SetSeriesValue_NewValueCleared_LeavesTheValue()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart()
+            AnsweringThePrompt("Series Value", New Dictionary(Of String, String) From {{"Record number:", "2"}, {"New value:", ""}}, Sub() lobjChart.mntCntxtSetseriesVal.PerformClick())
             Assert.Equal(101.5, lobjChart.StockChartX1.GetValue("ACC.close", 2))
         End Using
     End Sub
@@ -146,15 +151,8 @@ Public Class ChartAndDownloadsTests
     ' Add Horizontal Line at an index level with decimals (46360.75) adds a line at that value.
     <Fact>
     Public Sub HorizontalLine_AtADecimalIndexLevel_IsAdded()
-        Using lobjChart As Chart.frmChart = ChartTests.OpenChart(), lobjTimer As New Timer With {.Interval = 200}
-            AddHandler lobjTimer.Tick, Sub()
-                                           Dim lfrmPrompt As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Horizontal Line")
-                                           If lfrmPrompt Is Nothing Then Exit Sub
-                                           lfrmPrompt.Controls.Find("textBox1", True)(0).Text = "46360.75"
-                                           CType(lfrmPrompt.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-                                       End Sub
-            lobjTimer.Start()
-            lobjChart.mntCntxtHzLn.PerformClick()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart()
+            AnsweringThePrompt("Horizontal Line", New Dictionary(Of String, String) From {{"Set at value:", "46360.75"}}, Sub() lobjChart.mntCntxtHzLn.PerformClick())
             Dim lobjObjects As IList = CType(GetType(AxSTOCKCHARTXLib.AxStockChartX).GetField("mObjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lobjChart.StockChartX1), IList)
             Assert.Equal(46360.75, CDbl(lobjObjects(0).V1))
         End Using
