@@ -78,6 +78,7 @@ Partial Module modMDI
                     oProcess = Process.GetProcessById(mintChartExeProcId)
                     If Not oProcess Is Nothing Then
                         oProcess.Kill()
+                        mintChartExeProcId = 0
                     Else
                         mintChartExeProcId = 0
                     End If
@@ -108,19 +109,20 @@ Partial Module modMDI
             End If
         Catch ex As Exception
             ' A failure here is only traced, and mintChartExeProcId keeps whatever value it had
-            ' before.
+            ' before, or 0 once an earlier instance was killed.
             Trace.WriteLine("Error in OpenChartWindow.   " & ex.Message)
         End Try
     End Sub
     Public Sub CloseChartExe()
         Try
-            ' The stored id is not cleared after a successful kill. A later call therefore tries
-            ' the same id again and relies on the catch to reset it to 0.
+            ' The stored id is cleared after a successful kill, so a later call cannot kill
+            ' another process that the OS has given the same id.
             If mintChartExeProcId > 0 Then
                 Try
                     Dim oProcess As Process = Process.GetProcessById(mintChartExeProcId)
                     If Not oProcess Is Nothing Then
                         oProcess.Kill()
+                        mintChartExeProcId = 0
                     Else
                         mintChartExeProcId = 0
                     End If
