@@ -229,9 +229,7 @@ Partial Public Class frmListNetPosition
                 Else
                     ldblCMP = ldblCMP * 10000
                 End If
-                ' CShort throws an OverflowException for quantities outside -32768 to 32767; the
-                ' empty Catch swallows it, leaving the new CF quantity written but MTM unchanged.
-                CalculateMTMPL(pstrExchId, lstrMktId, ldblLtp, pintItemIndx, CShort(lintCFQty))
+                CalculateMTMPL(pstrExchId, lstrMktId, ldblLtp, pintItemIndx, lintCFQty)
                 mintUpdateItemIndex = pintItemIndx
                 mintCFQTY = lintCFQty
             End If
@@ -244,7 +242,7 @@ Partial Public Class frmListNetPosition
     ''' PL back. For example, outside currency, with LTP 250000, lot 1, mdblCfApr 20, CF qty 10 and
     ''' PL 30: CMP is 25.00, MTM is (25-20)*10*1-30 = 20, and MTMPL is 50.
     ''' </summary>
-    Private Sub CalculateMTMPL(ByVal pstrExchId As String, ByVal pstrMktid As String, ByVal pdblLTP As Double, ByVal pintItemIndx As Short, ByVal pintCFQTY As Short)
+    Private Sub CalculateMTMPL(ByVal pstrExchId As String, ByVal pstrMktid As String, ByVal pdblLTP As Double, ByVal pintItemIndx As Short, ByVal pintCFQTY As Long)
         Try
             Dim ldblMTMPLTmp As Double 'Temp variable to hold back MTMPL value
             Dim lstrPL As String 'Copy of PL value as string using GetItemAt

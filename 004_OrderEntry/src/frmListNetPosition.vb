@@ -183,9 +183,9 @@ Partial Public Class frmListNetPosition
     ''' </summary>
     Private mintUpdateItemIndex As Int16 = -1
     ''' <summary>
-    ''' Int16 caps this carried quantity at 32767.
+    ''' The carried quantity of the last row recalculated.
     ''' </summary>
-    Private mintCFQTY As Int16 = 0
+    Private mintCFQTY As Long = 0
 #End Region
 
     ''' <summary>

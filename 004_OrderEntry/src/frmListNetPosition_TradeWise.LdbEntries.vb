@@ -330,12 +330,10 @@ Partial Public Class frmListNetPosition_TradeWise
                 Else
                     ldblCmp *= 10000
                 End If
-                ' CalculateMTMPL takes a Short. A CF qty outside -32768..32767 throws here, the
-                ' catch swallows it, and the MTM cells stay unchanged.
                 CalculateMTMPL(pstrExchId, lstrMarket, ldblLTP, pintItemIndx, llngCFQty)
                 ' This records the last row and CF qty that were recalculated.
                 mintUpdateItemIndex = pintItemIndx
-                mintCFQTY = CShort(llngCFQty)
+                mintCFQTY = llngCFQty
             End If
 
         Catch objEx As Exception
@@ -362,7 +360,7 @@ Partial Public Class frmListNetPosition_TradeWise
                                ByVal pstrMktid As String, _
                                ByVal pdblLTP As Double, _
                                ByVal pintItemIndx As Short, _
-                                ByVal pintCFQTY As Short)
+                                ByVal pintCFQTY As Long)
 
         Dim ldblCFMkTMNTM As Double
         Try

@@ -191,7 +191,7 @@ Partial Public Class frmListNetPosition_TradeWise
     ''' -1 is never a valid ListView index, so it can stand for no item.
     ''' </summary>
     Private mintUpdateItemIndex As Short = -1
-    Private mintCFQTY As Short = 0
+    Private mintCFQTY As Long = 0
 
     'Hide Column
     <DllImport("user32.dll", EntryPoint:="SendMessage", CharSet:=CharSet.Auto, SetLastError:=True)> _
