@@ -55,11 +55,11 @@ Public Class OrderBookModifyTests
         Assert.Equal(lintBefore + 1, lobjBook.Orders.Count)
         Assert.True(WaitUntil(Function() Val(Cell(lfrmBook.ctlInheritedList, lobjOrder.ExchangeOrderNumber, "Price")) = 2310))
     End Sub
-    ''' <summary>a cash order for INFY (NSE) posted as CashOrderEntry lays it out; price 0 trades at once</summary>
-    Private Shared Function PostOrder(ByVal pstrPrice As String) As String
+    ''' <summary>a buy of INFY (NSE), or of another NSE scrip, posted as CashOrderEntry lays it out; price 0 trades at once</summary>
+    Private Shared Function PostOrder(ByVal pstrPrice As String, Optional ByVal pstrToken As String = "1002", Optional ByVal pstrMarket As String = "1", Optional ByVal pstrVolume As String = "1", Optional ByVal pstrTrigger As String = "0") As String
         Dim lstrNames() As String = {Constants.OrderBean.f_Token, Constants.OrderBean.f_NseToken, Constants.OrderBean.f_Destination, Constants.OrderBean.f_Market, Constants.OrderBean.f_Volume, Constants.OrderBean.f_Price,
             Constants.OrderBean.f_TriggerPrice, Constants.OrderBean.f_DisclosedVolume, Constants.UserBean.f_BackOfficeId, Constants.OrderBean.f_Field3, Constants.OrderBean.f_BuySellIndicator, Constants.OrderConstants.PARAMORDERIOC, "", ""}
-        Dim lstrValues() As String = {"1002", "1002", "2", "1", "1", pstrPrice, "0", "0", "DEMO01", "N", Constants.General.BUY_VALUE, "0", "", ""}
+        Dim lstrValues() As String = {pstrToken, pstrToken, "2", pstrMarket, pstrVolume, pstrPrice, pstrTrigger, "0", "DEMO01", "N", Constants.General.BUY_VALUE, "0", "", ""}
         Return New RecordSplitter.RecordHelper(DataForStocks.GetDataForStocks.GetInstance().GetDataFromServer(Constants.OrderConstants.URL_ADD_ORDER, lstrNames, lstrValues, False, Nothing)).getField(0, 1).Split(" "c)(1)
     End Function
 
@@ -75,6 +75,21 @@ Public Class OrderBookModifyTests
         Dim lstrSecond As String = PostOrder("0")
         Assert.True(WaitUntil(Function() Cell(lobjList, lstrSecond, "Status") = "Traded"))
         Assert.Equal("Traded", Cell(lobjList, lstrFirst, "Status"))
+    End Sub
+
+    ' A stop notification (2212) comes on the trade stream (76) in the trade record's layout; the
+    ' resting stop-loss order's row, a NIFTY future's, turns a normal order with no trigger.
+    <Fact>
+    Public Sub StopNotification_TurnsTheStopLossOrderOfAFutureNormal()
+        gfrmMDIMain.OpenOrderList(Nothing)
+        Dim lobjList As InheritedList.InheritedVirtualListfast = CType(gfrmPopupWinColl("frmListOrders"), frmListOrders).ctlInheritedList
+        Dim lstrOrder As String = PostOrder("19000.00", "35001", "2", "50", "18990.00")
+        Assert.True(WaitUntil(Function() Val(Cell(lobjList, lstrOrder, "Trg Price")) = 18990))
+        Dim lstrStop() As String = New TradingServer.TradeFill With {.Order = TradingServer.OrderBook.Of(mobjServer.Host).Orders.First(Function(o) o.ExchangeOrderNumber = lstrOrder), .Time = Date.Now}.ToRecord("76")
+        lstrStop(1) = Constants.StockConstants.ON_STOP_NOTIFICATION
+        gfrmMDIMain.RouteMessage(New SocketConnection.MessageArrivedEventArgs(String.Join("|", lstrStop)))
+        Assert.True(WaitUntil(Function() Val(Cell(lobjList, lstrOrder, "Trg Price")) = 0))
+        Assert.Equal("Normal", Cell(lobjList, lstrOrder, "Book"))
     End Sub
 
     ' The trade book opens with its trades pane shown, listing the user's trades above the totals row.

@@ -208,10 +208,11 @@ Partial Public Class frmListOrders
                             lstrInst = pobjTradeRecordHelper.getField(0, CInt(mobjTradeNameLocationMap.Item("INST TYPE"))).ToString.Trim.ToUpper
 
                         ElseIf pobjTradeRecordHelper.getField(0, 1) = StockConstants.ON_STOP_NOTIFICATION Then
-                            ' Instrument stays empty here, so only a row whose instrument cell is
-                            ' blank after trimming can match.
+                            ' The stop notification comes on the trade stream in the trade record's
+                            ' layout (order id in field 30), so its instrument is read by the trade map.
                             lstrExchange = pobjTradeRecordHelper.getField(0, 3).ToString.Trim.ToUpper
                             lstrSegment = pobjTradeRecordHelper.getField(0, 4).ToString.Trim.ToUpper
+                            lstrInst = pobjTradeRecordHelper.getField(0, CInt(mobjTradeNameLocationMap.Item("INST TYPE"))).ToString.Trim.ToUpper
                         ElseIf pobjTradeRecordHelper.getField(0, 1) = StockConstants.ORDER_PRICE_CONFIRMATION Then
                             lstrExchange = pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("EXCH"))).ToString.Trim.ToUpper
                             lstrSegment = pobjTradeRecordHelper.getField(0, CInt(mobjOrderNameLocationMap.Item("SEGMENT"))).ToString.Trim.ToUpper
