@@ -302,6 +302,7 @@ Partial Public Class RightsLimits
         ' hidden during the modal dialog until ReceiveSelectedUser shows it.
         If mobjFrmUserSearch.IsDisposed Then
             mobjFrmUserSearch = New Search.frmUserSearch()
+            AddHandler mobjFrmUserSearch.SelectionFinished, AddressOf ReceiveSelectedUser
         End If
         mobjFrmUserSearch.MultiSelect = False
         mobjFrmUserSearch.Clear()

@@ -252,6 +252,7 @@ Public Class UserConfigurationDetails
     Private Sub btnUserSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUserSearch.Click
         If mobjFrmUserSearch.IsDisposed Then
             mobjFrmUserSearch = New frmUserSearch
+            AddHandler mobjFrmUserSearch.SelectionFinished, AddressOf ReceiveSelectedUser
         End If
         mobjFrmUserSearch.MultiSelect = False
         mobjFrmUserSearch.Clear()
