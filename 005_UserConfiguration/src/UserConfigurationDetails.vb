@@ -531,10 +531,11 @@ Public Class UserConfigurationDetails
         pobjParamNames(2) = Constants.UserConfigurationBean.f_PFId
         pobjParamValues(2) = mstrProfileId
         Try
-            ' A failed request is ignored here and leaves lstrResult empty.
+            ' A request that throws is shown, and the configuration is not loaded.
             lstrResult = mobjGetDataFromServer.GetDataFromServer(Constants.UserConfigurationBean.SERVLET_NAME_PREEDIT_USERCONFIGURATION, pobjParamNames, pobjParamValues, False, Nothing)
         Catch ex As Exception
-
+            MyMessage.Show(ex.Message, "", MY_TITLE, CustomDialogIcons.CustomDialogIcons_Error)
+            Exit Sub
         End Try
 
         mobjRecordHelper = New RecordHelper(lstrResult)
