@@ -268,6 +268,27 @@ Public Class AdminScreensTests
         End Using
     End Sub
 
+    ' The user search of a configuration's details, closed with nothing picked, gives the hidden
+    ' details window back with what was typed.
+    <Fact>
+    Public Sub UserConfigurations_ClosingTheUserSearchShowsTheDetailsAgain()
+        Using lfrmMain As frmMDI = NewMainWindow(), lobjTimer As New Timer With {.Interval = 100}
+            lfrmMain.ctlMenu_UserConfigurations_Clicked()
+            Dim lobjList As UserConfiguration.ListUserConfiguration = lfrmMain.MdiChildren.OfType(Of frmListUserConfiguration)().Last().ctlListUserConfiguration
+            Click(lobjList, "btnAdd")
+            Fill(lobjList.UserConfiguration, "cboUserProfileLevel", Constants.General.LEVEL_USER, "txtUCServerURL", "127.0.0.1:18080")
+            AddHandler lobjTimer.Tick, Sub()
+                                           Dim lfrmSearch As Search.frmUserSearch = Application.OpenForms.OfType(Of Search.frmUserSearch)().FirstOrDefault(Function(f) f.Visible)
+                                           If lfrmSearch IsNot Nothing Then lfrmSearch.Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First(Function(b) b.Text = "&Close").PerformClick()
+                                       End Sub
+            lobjTimer.Start()
+            Click(lobjList.UserConfiguration, "btnUserSearch")
+            Assert.True(lobjList.CalledForm.Visible)
+            Assert.Equal("127.0.0.1:18080", Child(Of Control)(lobjList.UserConfiguration, "txtUCServerURL").Text)
+            lobjList.ParentForm.Close()
+        End Using
+    End Sub
+
     ' The logged-in users list shows every session the server holds: demo's and admin's.
     <Fact>
     Public Sub ListLoginInfo_ListsTheLoggedInUsers()

@@ -1198,7 +1198,7 @@ Partial Public Class ContractMargin
 
   ''' <summary>
   ''' The form is recreated if it was closed. It is shown modally while the host form is hidden, and
-  ''' ReceiveSelectedUser shows the host again.
+  ''' the host is shown again when it closes, whether or not a user was picked.
   ''' </summary>
   Private Sub btnFindUserId_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnFindUserId.Click
     If mobjFrmUserSearch.IsDisposed Then
@@ -1210,6 +1210,7 @@ Partial Public Class ContractMargin
 
     mobjGetControlParent.Visible = False
     mobjFrmUserSearch.ShowDialog()
+    mobjGetControlParent.Visible = True
 
   End Sub
 #End Region

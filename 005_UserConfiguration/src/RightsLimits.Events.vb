@@ -299,7 +299,7 @@ Partial Public Class RightsLimits
 
     Private Sub cmdFindUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindUser.Click
         ' A disposed search form cannot be shown again, so a new one is created. The host stays
-        ' hidden during the modal dialog until ReceiveSelectedUser shows it.
+        ' hidden during the modal dialog and is shown again when it closes, picked or not.
         If mobjFrmUserSearch.IsDisposed Then
             mobjFrmUserSearch = New Search.frmUserSearch()
             AddHandler mobjFrmUserSearch.SelectionFinished, AddressOf ReceiveSelectedUser
@@ -308,6 +308,7 @@ Partial Public Class RightsLimits
         mobjFrmUserSearch.Clear()
         mobjGetControlParent.Visible = False
         mobjFrmUserSearch.ShowDialog()
+        mobjGetControlParent.Visible = True
     End Sub
 
     Private Sub ReceiveSelectedUser(ByVal sender As Object, ByVal e As Search.UserSearchEventArgs)

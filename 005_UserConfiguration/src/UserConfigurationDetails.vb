@@ -247,7 +247,7 @@ Public Class UserConfigurationDetails
 
     ''' <summary>
     ''' The dialog is recreated if it was disposed. The parent form is hidden while the modal search
-    ''' is open. ReceiveSelectedUser shows it again.
+    ''' is open, and shown again when the search closes, whether or not a user was picked.
     ''' </summary>
     Private Sub btnUserSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUserSearch.Click
         If mobjFrmUserSearch.IsDisposed Then
@@ -258,6 +258,7 @@ Public Class UserConfigurationDetails
         mobjFrmUserSearch.Clear()
         mobjGetControlParent.Visible = False
         mobjFrmUserSearch.ShowDialog()
+        mobjGetControlParent.Visible = True
     End Sub
 
     ''' <summary>
