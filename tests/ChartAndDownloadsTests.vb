@@ -158,6 +158,16 @@ Public Class ChartAndDownloadsTests
         End Using
     End Sub
 
+    ' Right Drawing Space answered with text that is no number (pasted past the digits-only box)
+    ' takes the out-of-range fallback of 75 pixels.
+    <Fact>
+    Public Sub RightDrawingSpace_NotANumber_FallsBackTo75()
+        Using lobjChart As Chart.frmChart = ChartTests.OpenChart()
+            AnsweringThePrompt("Drawing Space", New Dictionary(Of String, String) From {{"Right drawing space pixels (1 to 300):", "abc"}}, Sub() lobjChart.mntCntxtRDS.PerformClick())
+            Assert.Equal(75, lobjChart.StockChartX1.RightDrawingSpacePixels)
+        End Using
+    End Sub
+
     ' Download Updates starts the updater from the current folder with the login's FTP settings in
     ' the one argument its Main splits (its log, VERSIONLOG.txt beside it, shows what it read).
     <Fact>

@@ -189,28 +189,25 @@ Partial Public Class frmChart
             Me.StockChartX1.YGrid = Not Me.StockChartX1.YGrid
         ElseIf lblmenu = UCase(mntCntxtSD.Text.Trim) Then
             ' A blank entry becomes "0", which is in range and gives zero decimals. Out-of-range
-            ' numbers fall back to 2, not to the prompt's default of 1. Non-numeric text makes
-            ' Integer.Parse throw, and nothing in this method catches it.
+            ' numbers and non-numeric text fall back to 2, not to the prompt's default of 1.
             ScalePrecision = 0
             value = InputBox.ShowInputBox(True, "Scale Decimals", "Y Scale decimals (0 to 4):", "1")
             If value = "" Then
                 value = "0"
             End If
-            ScalePrecision = Integer.Parse(value)
-            If ScalePrecision < 0 OrElse ScalePrecision > 4 Then
+            If Not Integer.TryParse(value, ScalePrecision) OrElse ScalePrecision < 0 OrElse ScalePrecision > 4 Then
                 ScalePrecision = 2
             End If
             Me.StockChartX1.ScalePrecision = ScalePrecision
         ElseIf lblmenu = UCase(mntCntxtRDS.Text.Trim) Then
             ' A blank entry becomes "0". That is below the 1 to 300 range, so it falls back to 75
-            ' pixels. Non-numeric text throws from Integer.Parse.
+            ' pixels, as non-numeric text does.
             RightDrwSpace = 0
             RDS = InputBox.ShowInputBox(True, "Drawing Space", "Right drawing space pixels (1 to 300):", "75")
             If RDS = "" Then
                 RDS = "0"
             End If
-            RightDrwSpace = Integer.Parse(RDS)
-            If RightDrwSpace < 1 OrElse RightDrwSpace > 300 Then
+            If Not Integer.TryParse(RDS, RightDrwSpace) OrElse RightDrwSpace < 1 OrElse RightDrwSpace > 300 Then
                 RightDrwSpace = 75
             End If
             Me.StockChartX1.RightDrawingSpacePixels = RightDrwSpace
@@ -236,21 +233,21 @@ Partial Public Class frmChart
             pobjMenu.Checked = Not Me.StockChartX1.DisplayInfoText
             Me.StockChartX1.DisplayInfoText = Not Me.StockChartX1.DisplayInfoText
         ElseIf lblmenu = UCase(mntCntxtYScale.Text.Trim) Then
-            ' Blank answers become 0. If either bound is 0, panel 0 goes back to automatic scaling
-            ' instead of taking a one-sided limit. Example: max 120 and min blank resets the
-            ' scale.
+            ' Blank or non-numeric answers become 0. If either bound is 0, panel 0 goes back to
+            ' automatic scaling instead of taking a one-sided limit. Example: max 120 and min blank
+            ' resets the scale.
             YMax = 0
             YMin = 0
             lblPmt = InputBox.ShowInputBox(True, "Scale", "Max price:")
             If lblPmt = "" Then
                 lblPmt = "0"
             End If
-            YMax = Double.Parse(lblPmt)
+            Double.TryParse(lblPmt, YMax)
             lblPmt = InputBox.ShowInputBox(True, "Scale", "Min price:")
             If lblPmt = "" Then
                 lblPmt = "0"
             End If
-            YMin = Double.Parse(lblPmt)
+            Double.TryParse(lblPmt, YMin)
             If YMax = 0 OrElse YMin = 0 Then
                 StockChartX1.ResetYScale(0)
             Else
