@@ -73,10 +73,9 @@ Partial Public Class frmChart
             Case UCase(mntSeriesVal.Text)
                 szSeriesName = InputBox.ShowInputBox(False, "Series Value", "Series name:", StockChartX1.Symbol & ".close")
                 irecNum = InputBox.ShowInputBox(True, "Series Value", "Record number:", "10")
-                ' An empty reply means record 0. Integer.Parse throws on any other non-numeric
-                ' text, and nothing in this method catches it.
+                ' An empty or non-numeric reply means record 0.
                 If irecNum = "" Then irecNum = "0"
-                lRecNum = Integer.Parse(irecNum)
+                Integer.TryParse(irecNum, lRecNum)
 
                 dblVal = StockChartX1.GetValue(szSeriesName, lRecNum)
                 If dblVal = -987654321 Then
@@ -92,16 +91,16 @@ Partial Public Class frmChart
                 szSeriesName = InputBox.ShowInputBox(False, "Series Value", "Series name:", StockChartX1.Symbol & ".close")
                 szRecNum = InputBox.ShowInputBox(True, "Series Value", "Record number:", "10")
                 If szRecNum = "" Then szRecNum = "0"
-                lRecNum = Integer.Parse(szRecNum)
+                Integer.TryParse(szRecNum, lRecNum)
 
                 ' Reads the current value only to prefill the prompt below; the user can accept it
                 ' unchanged.
                 dblGetVal = StockChartX1.GetValue(szSeriesName, lRecNum)
 
                 dSElval = InputBox.ShowInputBox(True, "Series Value", "New value:", dblGetVal.ToString)
-                ' An empty reply leaves the series as it was.
+                ' An empty or non-numeric reply leaves the series as it was.
                 If dSElval = "" Then Exit Sub
-                dblSetVal = Double.Parse(dSElval)
+                If Not Double.TryParse(dSElval, dblSetVal) Then Exit Sub
 
                 ' EditValue locates the record by its Julian date, so the record number is first
                 ' turned into that record's date.

@@ -311,13 +311,13 @@ Partial Public Class frmChart
         ElseIf lblMenu = UCase(mntSloidRect.Text) Then
             Me.StockChartX1.DrawLineStudy(STOCKCHARTXLib.StudyType.lsRectangle, "Test z-Order Back")
         ElseIf lblMenu = UCase(mntCntxtHzLn.Text) Then
-            ' A blank entry draws the line at 0.
+            ' A blank or non-numeric entry draws the line at 0.
             lintValue = 0
             Value = InputBox.ShowInputBox(True, "Horizontal Line", "Set at value:")
             If Value = "" Then
                 Value = "0"
             End If
-            lintValue = Double.Parse(Value)
+            Double.TryParse(Value, lintValue)
             'sample of adding a horizontal line
             Dim Idx As Short = CShort(Me.StockChartX1.GetPanelBySeriesName(Me.StockChartX1.Symbol & ".close"))
             ' The line is added only when the close series is found in a panel; -1 means it is not
@@ -509,15 +509,14 @@ Partial Public Class frmChart
 
         lblmenu = UCase(PobjMenu.Text.Trim)
         If lblmenu = UCase(mntCntxtCndlWkWdth.Text) Then
-            ' A blank entry becomes 0. That is outside 1 to 5, so it resets to 1. Non-numeric text
-            ' throws from Integer.Parse.
+            ' A blank entry becomes 0. That is outside 1 to 5, so it resets to 1, as non-numeric
+            ' text does.
             LineThk = 0
             Value = InputBox.ShowInputBox(True, "Wick Width", "Width in pixels:", "1")
             If Value = "" Then
                 Value = "0"
             End If
-            LineThk = Integer.Parse(Value)
-            If LineThk < 1 OrElse LineThk > 5 Then LineThk = 1
+            If Not Integer.TryParse(Value, LineThk) OrElse LineThk < 1 OrElse LineThk > 5 Then LineThk = 1
             Me.StockChartX1.SeriesWeight(Me.StockChartX1.Symbol & ".close") = LineThk
             Me.StockChartX1.Update()
         ElseIf lblmenu = UCase(mntCntxt3D.Text) Then
