@@ -394,7 +394,8 @@ Partial Public Class frmChart
                 StockChartX1.RealTimeXLabels = True
             End If
         Catch ex As Exception
-
+            ' Passed on to ShowHideChartsOptions, which shows "Unable to Open chart" and traces it.
+            Throw
         End Try
     End Sub
 
