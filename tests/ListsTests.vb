@@ -119,6 +119,17 @@ Public Class ListsTests
         End Using
     End Sub
 
+    ' A date column (type "D", as the order book's entry times) sorts by date, latest first.
+    <Fact>
+    Public Sub List_SortsADateColumnByDate()
+        Dim lvwList As New InheritedList.InheritedList
+        Using Host(lvwList)
+            lvwList.SetMessage("0||3|2~Order No|Entry Date Time~SLAO|SLDO~90|120~1|2~A1|02 Jan 2025 09:15:00~A2|15 Dec 2024 10:00:00~A3|28 Feb 2025 11:30:00")
+            GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lvwList, {New ColumnClickEventArgs(1)})
+            Assert.Equal({"A3", "A1", "A2"}, lvwList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        End Using
+    End Sub
+
     Private Shared Function NewScripSearch() As Search.frmSearchContracts
         ' The search reports through a BackgroundWorker: its events must come back to this thread, which pumps them.
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())

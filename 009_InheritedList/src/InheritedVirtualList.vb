@@ -134,15 +134,15 @@ Partial Public Class InheritedVirtualList
                                                     Or objListViewItem1.SubItems(mColumn).Text Is Nothing = True _
                                                     Then Return 0
 
-                    ' Dates are compared as plain text with String.Compare, so the order is
-                    ' chronological only where the text format sorts that way. Without AltSort the
-                    ' arguments are swapped, giving descending order first.
+                    ' Dates are read with CDate (the current culture, as the fast list reads its
+                    ' date columns) and compared as dates. Without AltSort the arguments are
+                    ' swapped, giving descending order first.
                     If m_bAltSort = True Then
-                        Return System.String.Compare(CType(x, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text, _
-                                                     CType(y, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text)
+                        Return System.DateTime.Compare(CDate(CType(x, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text), _
+                                                       CDate(CType(y, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text))
                     Else
-                        Return System.String.Compare(CType(y, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text, _
-                                                     CType(x, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text)
+                        Return System.DateTime.Compare(CDate(CType(y, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text), _
+                                                       CDate(CType(x, System.Windows.Forms.ListViewItem).SubItems(mColumn).Text))
                     End If
 
 
