@@ -78,10 +78,8 @@ Partial Module modMDI
                     oProcess = Process.GetProcessById(mintChartExeProcId)
                     If Not oProcess Is Nothing Then
                         oProcess.Kill()
-                        mintChartExeProcId = 0
-                    Else
-                        mintChartExeProcId = 0
                     End If
+                    mintChartExeProcId = 0
                 Catch ex As Exception
                     mintChartExeProcId = 0
                 End Try
@@ -122,10 +120,8 @@ Partial Module modMDI
                     Dim oProcess As Process = Process.GetProcessById(mintChartExeProcId)
                     If Not oProcess Is Nothing Then
                         oProcess.Kill()
-                        mintChartExeProcId = 0
-                    Else
-                        mintChartExeProcId = 0
                     End If
+                    mintChartExeProcId = 0
                 Catch ex As Exception
                     mintChartExeProcId = 0
                 End Try
